@@ -1,0 +1,55 @@
+Partial Class I_Iva
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents Label3 As System.Windows.Forms.Label
+    Public WithEvents TotFValuta As System.Windows.Forms.TextBox
+    Public WithEvents TotFEuro As System.Windows.Forms.TextBox
+    Public WithEvents Label1 As System.Windows.Forms.Label
+    Public WithEvents Check3 As System.Windows.Forms.CheckBox
+    Public WithEvents DataCombo3 As System.Windows.Forms.ComboBox
+    Public WithEvents Label42 As System.Windows.Forms.Label
+    Public WithEvents Label12 As System.Windows.Forms.Label
+    Public WithEvents Descrizione As System.Windows.Forms.TextBox
+    Public WithEvents CheckBox2 As System.Windows.Forms.CheckBox
+    Public WithEvents Label10 As System.Windows.Forms.Label
+    Public WithEvents CheckBox1 As System.Windows.Forms.CheckBox
+    Public WithEvents Label7 As System.Windows.Forms.Label
+    Public WithEvents Label11 As System.Windows.Forms.Label
+    Public WithEvents DcProgetto As System.Windows.Forms.ComboBox
+    Public WithEvents Label29 As System.Windows.Forms.Label
+    Public WithEvents ImportoPrelievi As System.Windows.Forms.TextBox
+    Public WithEvents ImportoDepositi As System.Windows.Forms.TextBox
+    Public WithEvents Command3 As System.Windows.Forms.Button
+    Public WithEvents Eurodepositi As System.Windows.Forms.TextBox
+    Public WithEvents Europrelievi As System.Windows.Forms.TextBox
+    Public WithEvents Ref_Nr As System.Windows.Forms.TextBox
+    Public WithEvents ComboBox2 As System.Windows.Forms.ComboBox
+    Public WithEvents DCBItem As System.Windows.Forms.ComboBox
+    Public WithEvents Check1 As System.Windows.Forms.CheckBox
+    Public WithEvents Label24 As System.Windows.Forms.Label
+    Public WithEvents S_Budget As System.Windows.Forms.TextBox
+    Public WithEvents Label23 As System.Windows.Forms.Label
+    Public WithEvents Label13 As System.Windows.Forms.Label
+    Public WithEvents Label14 As System.Windows.Forms.Label
+    Public WithEvents Label22 As System.Windows.Forms.Label
+    Public WithEvents Label30 As System.Windows.Forms.Label
+    Public WithEvents Label31 As System.Windows.Forms.Label
+    Public WithEvents Label41 As System.Windows.Forms.Label
+    Public WithEvents Label43 As System.Windows.Forms.Label
+    Public WithEvents Label44 As System.Windows.Forms.Label
+    Public WithEvents Saldo1 As System.Windows.Forms.TextBox
+    Public WithEvents Command1 As System.Windows.Forms.Button
+    Public WithEvents EuroDare As System.Windows.Forms.TextBox
+    Public WithEvents EuroAvere As System.Windows.Forms.TextBox
+    Public WithEvents Command4 As System.Windows.Forms.Button
+    Public WithEvents SaldoEuro As System.Windows.Forms.TextBox
+    Public WithEvents Saldo As System.Windows.Forms.TextBox
+    Public WithEvents Avere As System.Windows.Forms.TextBox
+    Public WithEvents Dare As System.Windows.Forms.TextBox
+    Public WithEvents Label6 As System.Windows.Forms.Label
+    Public WithEvents Label28 As System.Windows.Forms.Label
+    Public WithEvents Label8 As System.Windows.Forms.Label
+    Public WithEvents Label27 As System.Windows.Forms.Label
+    Public WithEvents Label15 As System.Windows.Forms.Label
+    Public WithEvents Label26 As System.Windows.Forms.Label
+End Class

@@ -1,0 +1,96 @@
+Imports ADODB
+
+Module ModValute
+    Public Sub AggiornaDescrizioniValute()
+
+        With rrcd1
+
+            ' Keyset cursor with pessimistic locking, so each row can be updated in place.
+            .Open("valute", cn, 1, 2)
+
+            Do Until .EOF
+                ' Pulizia valute
+                .Fields("descrizione").Value = Trim(.Fields("descrizione").Value)
+                .Update()
+                .MoveNext()
+            Loop
+
+            .Close()
+        End With
+        ' pulizia della tabella cambi
+        sql = "UPDATE    CambiInfoEuro " & _
+        "Set IsoValuta = left$(IsoValuta, 3) " & _
+        "WHERE     (NOT (IsoValuta LIKE N'euro'))"
+        ' Cuts each code to its first three characters, e.g. 'USD ' becomes 'USD'; only the exact
+        ' value 'euro' is left whole.
+        EseguiSqlComm(sql)
+
+        ' pulizia della tabella cambi
+        sql = "UPDATE    cambiUIC " & _
+        "Set IsoValuta = left$(IsoValuta, 3) " & _
+        "WHERE (NOT (IsoValuta LIKE N'euro'))"
+        EseguiSqlComm(sql)
+
+    End Sub
+    Public Function F_UsaInforEuro(ByRef C_Progetto As Double) As Boolean
+        Dim ris As Boolean = False
+        Dim rs1 As Recordset
+        Dim A As Boolean
+
+        A = IsNt(C_Progetto)
+        ' Leaving here returns False, the Boolean default.
+        If A Then ' controllo se il progetto è nothing
+            Exit Function
+        End If
+        rs1 = New Recordset
+
+        With rs1
+            .Open("select * from " & _
+                  "progetti where " & _
+                  "id = " & C_Progetto, cn, 1, 2)
+            If .EOF = False Then
+                ' InfoEuro counts as set only when it holds -1; any other value, like a missing
+                ' project row, leaves the result False.
+                If .Fields("InfoEuro").Value = -1 Then
+                    ris = True
+                End If
+            End If
+            .Close()
+        End With
+        Return ris
+    End Function
+    Public Sub AggiornaValutaStato()
+        Dim rs As Recordset
+        Dim rs2 As Recordset
+
+        rs = New Recordset
+        rs2 = New Recordset
+        With rs
+            .Open("inforeuro" & NomePc, cn, 1, 2)
+            Do While Not .EOF
+                sql = "select "
+                sql &= vbCrLf & " * from stati"
+                sql &= vbCrLf & " where "
+                ' Apostrophes are doubled so a name like Cote d'Ivoire stays inside the quoted
+                ' literal; the match is a substring search.
+                sql &= vbCrLf & " descstato like '%" & Replace(.Fields("col001").Value & "", "'", "''") & "%'"
+                With rs2
+                    .Open(sql, cn, 1, 2)
+                    Stringa = .Fields("DescStato").Value
+                    .Fields("IsoValuta").Value = Trim(.Fields("IsoValuta").Value)
+                    If Not .EOF Then
+                        ' Only the first matching country row gets col003 as its currency code.
+                        .Fields("IsoValuta").Value = Trim(rs.Fields("col003").Value)
+                    Else
+                        Stringa = .Fields("DescStato").Value
+                    End If
+                    .Update()
+                    .Close()
+                End With
+                .MoveNext()
+            Loop
+            .Close()
+        End With
+    End Sub
+
+End Module

@@ -1,0 +1,33 @@
+Option Strict Off
+Option Explicit On
+Module ModuloNomeUtente
+	Public Declare Function WNetGetUserA Lib "mpr" (ByVal lpName As String, ByVal lpUserName As String, ByRef lpnLenght As Integer) As Integer
+	
+	''' <summary>
+	''' Returns the Windows user name. The name ends at the first null the API writes into the
+	''' 255-char buffer.
+	''' </summary>
+	Public Function NomeUtente() As String
+        Dim sNomeUtente As String
+		
+		sNomeUtente = " "
+		
+		i = 0
+		
+		Do 
+			sNomeUtente = sNomeUtente & " "
+			i = i + 1
+		Loop While i <= 253
+		
+		sNomeUtente = Space(255)
+		
+		Dim NOMEPc As String
+		NOMEPc = vbNullString
+		
+		Dim lPnlenght As Integer
+		lPnlenght = 255
+		
+		WNetGetUserA(NOMEPc, sNomeUtente, lPnlenght)
+		NomeUtente = Left(sNomeUtente, InStr(sNomeUtente, Chr(0)) - 1)
+	End Function
+End Module
