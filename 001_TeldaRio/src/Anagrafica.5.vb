@@ -139,4 +139,110 @@ Partial Friend Class Anagrafica
 			If Not IsNt(Id_ConInfo) Then LoadForm("DonazioniInfo", True)
 		End If
 	End Sub
+	' Ledger accounts a contact can be tied to: the groups with number1 > 0 of macro 1, 3 or 4
+	' (the choice the Shown handler prepares).
+	Private Sub CaricaPConti()
+		CaricaCB(DataConti, "SELECT idgruppo, budgetitem + ' ' + dettagli as NomeConto From GruppiCoge where number1 > 0 and idmacro in (1, 3, 4) ORDER BY BudgetItem", "NomeConto", "idgruppo")
+		If Not IsNt(C_IdGruppo) Then DataConti.Text = CaricaValore("gruppicoge", "budgetitem + ' ' + dettagli", "idgruppo", C_IdGruppo)
+	End Sub
+
+	' Payment terms.
+	Private Sub CaricaCondiPagamento()
+		CaricaCB(DataPagamto, "SELECT IDPagamento, Descrizione FROM CondizioniPagamento ORDER BY Descrizione", "Descrizione", "IDPagamento")
+		If Not IsNt(C_Pagamento) Then DataPagamto.Text = CaricaValore("CondizioniPagamento", "Descrizione", "IDPagamento", C_Pagamento)
+	End Sub
+
+	Private Sub DataConti_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles DataConti.SelectionChangeCommitted
+		If DataConti.SelectedValue Is Nothing Then Exit Sub
+		C_IdGruppo = DataConti.SelectedValue
+		DataConti.Text = DataConti.SelectedItem.ToString
+		Abi.Focus()
+	End Sub
+
+	Private Sub DataConti_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles DataConti.KeyPress
+		If Asc(e.KeyChar) = 13 Then Abi.Focus()
+	End Sub
+
+	' Delete clears the account.
+	Private Sub DataConti_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles DataConti.KeyUp
+		If e.KeyCode = Keys.Delete And e.Shift = 0 Then C_IdGruppo = 0 : DataConti.Text = ""
+	End Sub
+
+	Private Sub DataPagamto_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles DataPagamto.SelectionChangeCommitted
+		If DataPagamto.SelectedValue Is Nothing Then Exit Sub
+		C_Pagamento = DataPagamto.SelectedValue
+		DataPagamto.Text = DataPagamto.SelectedItem.ToString
+		Codice_fiscale.Focus()
+	End Sub
+
+	Private Sub DataPagamto_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles DataPagamto.KeyPress
+		If Asc(e.KeyChar) = 13 Then Codice_fiscale.Focus()
+	End Sub
+
+	' F3 opens the payment terms (as in the entry forms); Delete clears the choice.
+	Private Sub DataPagamto_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles DataPagamto.KeyUp
+		If e.KeyCode = Keys.F3 And e.Shift = 0 Then
+			Ripeti = True
+			Me.Cursor = Cursors.AppStarting
+			LoadForm("CondizioniPagamento", True)
+			Me.Cursor = Cursors.Default
+		End If
+		If e.KeyCode = Keys.Delete And e.Shift = 0 Then C_Pagamento = 0 : DataPagamto.Text = ""
+	End Sub
+
+	' Entering a field selects its text, so typing replaces it.
+	Private Sub Campo_Enter(ByVal sender As Object, ByVal e As EventArgs) Handles Abi.Enter, BIC.Enter, Banca.Enter, C_Corrente.Enter, C_indirizzopostaelettronica.Enter,
+			C_numero_fax.Enter, C_telefono_cellulare.Enter, C_telefono_ufficio.Enter, Cab.Enter, Cap.Enter, Cin.Enter, Codice_fiscale.Enter, Cognome.Enter,
+			DataConti.Enter, DataPagamto.Enter
+		Dim Campo As Control = CType(sender, Control)
+		If TypeOf Campo Is TextBox Then CType(Campo, TextBox).SelectAll() Else CType(Campo, ComboBox).SelectAll()
+	End Sub
+
+	' Enter moves to the next field of the form; ABI and CAB must be numeric (as in FrmDatiAzienda).
+	Private Sub Campo_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles Abi.KeyPress, Cab.KeyPress, Cin.KeyPress, C_Corrente.KeyPress,
+			Banca.KeyPress, BIC.KeyPress, Cap.KeyPress, Codice_fiscale.KeyPress, Cognome.KeyPress, C_telefono_ufficio.KeyPress, C_numero_fax.KeyPress,
+			C_telefono_cellulare.KeyPress, C_indirizzopostaelettronica.KeyPress, C_note_contatto.KeyPress
+		If Asc(e.KeyChar) <> 13 Then Exit Sub
+		e.Handled = True
+		If (sender Is Abi Or sender Is Cab) AndAlso Not IsNumeric(CType(sender, TextBox).Text) Then MsgBox(S_WrongData()) : Exit Sub
+		Dim Campi() As Control = {Abi, Cab, Cin, C_Corrente, Banca, IBAN, BIC, Intestatario, Cap, statooprovincia, Codice_fiscale, P_iva, Cognome, DataCombo5,
+			C_telefono_ufficio, C_numero_fax, C_telefono_cellulare, C_indirizzopostaelettronica, C_note_contatto, Nome}
+		Dim i As Integer = Array.IndexOf(Campi, sender)
+		If i >= 0 And i < Campi.Length - 1 Then Campi(i + 1).Focus()
+	End Sub
+
+	' A tax code is checked as such, a numeric one as a VAT number; a wrong one keeps the focus.
+	Private Sub Codice_fiscale_Leave(ByVal sender As Object, ByVal e As EventArgs) Handles Codice_fiscale.Leave
+		Dim Okok As Boolean
+		If Codice_fiscale.Text = "" Then Exit Sub
+		Codice_fiscale.Text = UCase(Codice_fiscale.Text)
+		If IsNumeric(Codice_fiscale.Text) Then ControllaPIva(Codice_fiscale.Text, Okok) Else CFISC(Codice_fiscale.Text, Okok)
+		If Not Okok Then Codice_fiscale.Focus()
+	End Sub
+
+	' Leaving the notes, the last field of a contact person, saves that person.
+	Private Sub C_note_contatto_Leave(ByVal sender As Object, ByVal e As EventArgs) Handles C_note_contatto.Leave
+		If IsNt(Nome.Text) Or IsNt(Id_Fornitore) Then Exit Sub
+		Salvataggio_contatto()
+		Ridimensiona()
+	End Sub
+
+	' New record: the form is cleared and the next save adds a contact.
+	Private Sub Command2_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Command2.Click
+		Id_Fornitore = 0
+		Azzera()
+		Azzera_contatto()
+		Frame2.Enabled = False
+		DataTipoAnagr.Focus()
+	End Sub
+
+	' Duplicate: the data shown stay, without the key, so the next save adds them as a new contact.
+	Private Sub Command10_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Command10.Click
+		If IsNt(Id_Fornitore) Then Exit Sub
+		Id_Fornitore = 0
+		IdContatto.Text = ""
+		Azzera_contatto()
+		Frame2.Enabled = False
+		Nomesocietà.Focus()
+	End Sub
 End Class

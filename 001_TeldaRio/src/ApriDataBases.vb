@@ -148,6 +148,8 @@ L0:
         percorsoFileServer = "C:\coge\FilesETS\NomeServer.txt"
         Dim NomeFileServer As String = GestioneTxt.LetturaTesto(percorsoFileServer)
         Nome_Server = NomeFileServer
+        ' The working database CoGeDatiTemp that Apri_Cs opens is on the same server.
+        Nome_ServerLocal = Nome_Server
     End Function
 
     Public Function Azienda_Aperta(ByRef C_Sede As Integer) As Integer

@@ -17,6 +17,7 @@ Module ApriSql
     Public S_C_sql_ContatorePd, S_C_sql, S_C_locale, S_C_locale_temp As String
     Public S_C_licenza, Sconnect As String
     Public Nome_Azienda, Nome_Server, Nome_Db, Nome_UID, Nome_PWD, NomePc As String
+    Public Nome_ServerLocal As String
     Public Id_DataBase, Id_Azienda As Double
     ''' <summary>
     ''' Both start as empty strings, while the other String fields here start as Nothing.

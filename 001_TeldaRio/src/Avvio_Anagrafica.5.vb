@@ -98,4 +98,66 @@ Partial Class Avvio_Anagrafica
 
     End Sub
 
+    ' Opens a screen of this menu and hides the menu (as the other buttons do). The budget screens
+    ' need the project chosen in DcProg1.
+    Private Sub ApriForm(ByVal NomeForm As String, ByVal ConProgetto As Boolean)
+        If ConProgetto And IsNothing.IsNt(Id_Progetto) Then MsgBox(S_NonCompleto) : DcProg1.Focus() : Exit Sub
+        Me.Cursor = Cursors.AppStarting
+        TreatForms.LoadForm(NomeForm, True)
+        Me.Hide()
+        Me.Cursor = Cursors.Default
+    End Sub
+
+    Private Sub Button12_Click(sender As Object, e As EventArgs) Handles Button12.Click
+        ApriForm("gestione_budgetVisualizza", True)
+    End Sub
+
+    Private Sub Button13_Click(sender As Object, e As EventArgs) Handles Button13.Click
+        ApriForm("GestioneBudgetVisualizzaSaldi", True)
+    End Sub
+
+    Private Sub Button14_Click(sender As Object, e As EventArgs) Handles Button14.Click
+        ApriForm("VisualizzaClassPdC", False)
+    End Sub
+
+    Private Sub Button15_Click(sender As Object, e As EventArgs) Handles Button15.Click
+        ApriForm("VisualizzaClassEts", False)
+    End Sub
+
+    Private Sub Button25_Click(sender As Object, e As EventArgs) Handles Button25.Click
+        ApriForm("VisualizzaClRendGestional", False)
+    End Sub
+
+    Private Sub Command14_Click(sender As Object, e As EventArgs) Handles Command14.Click
+        If AB_Inserisci = False Then MsgBox(S_NonAutorizzato) : Exit Sub
+        ApriForm("Cambi_ApplicaUic", False)
+    End Sub
+
+    ' DcProg1 chooses the current project (Id_Progetto) for the budget buttons.
+    Private Sub DcProg1_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DcProg1.SelectionChangeCommitted
+        If DcProg1.SelectedValue Is Nothing Then Exit Sub
+        Id_Progetto = DcProg1.SelectedValue
+        DcProg1.Text = DcProg1.SelectedItem.ToString
+        AnnoC.Focus()
+    End Sub
+
+    Private Sub DcProg1_Enter(sender As Object, e As EventArgs) Handles DcProg1.Enter
+        On Error Resume Next
+        If Not IsNothing.IsNt(Id_Progetto) Then DcProg1.Text = CaricaValore("progetti", "titolobreve", "id", Id_Progetto)
+        DcProg1.SelectAll()
+    End Sub
+
+    Private Sub DcProg1_KeyPress(sender As Object, e As KeyPressEventArgs) Handles DcProg1.KeyPress
+        If Asc(e.KeyChar) = 13 And Not IsNothing.IsNt(Id_Progetto) Then AnnoC.Focus()
+    End Sub
+
+    ' Delete clears the chosen project.
+    Private Sub DcProg1_KeyUp(sender As Object, e As KeyEventArgs) Handles DcProg1.KeyUp
+        If e.KeyCode = Keys.Delete And e.Shift = 0 Then Id_Progetto = 0 : DcProg1.Text = ""
+    End Sub
+
+    ' The system accounts page: the focus goes to its first table.
+    Private Sub Sitgen_Click(sender As Object, e As EventArgs) Handles Sitgen.Click, Sitgen.GotFocus
+        Button3.Focus()
+    End Sub
 End Class

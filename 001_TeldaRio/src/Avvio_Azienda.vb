@@ -28,7 +28,7 @@ Partial Friend Class Avvio_Azienda
     Private Declare Unicode Function SQLConfigDataSourceW _
         Lib "ODBCCP32.dll" _
             (hwndParent As IntPtr, fRequest As RequestFlags,
-             lpszDriver As String, lpszAttributes As String) As Boolean
+             <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPWStr)> lpszDriver As String, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPWStr)> lpszAttributes As String) As Boolean
 
     Private Function CreateDSN(NomeDsn As String,
                                Server_Name As String,

@@ -236,7 +236,7 @@ ErrGestione:
         rrcd0.Open(TblInput, cn, 1, 2)
         rrcd0.MoveFirst()
         ' Inizio is the day after the counter date, and only its year is used below.
-        Inizio = DateSerial(Year(rrcd0.Fields("iddate").Value), Month(rrcd0.Fields("iddate").Value), Day(rrcd0.Fields("iddate").Value) + 1)
+        Inizio = DateSerial(Year(rrcd0.Fields("iddate").Value), Month(rrcd0.Fields("iddate").Value), DateAndTime.Day(rrcd0.Fields("iddate").Value) + 1)
         rrcd0.Close()
         TblInput = "SELECT id, IDConto, tasso, idpagamento From  bustetabellacontiutili "
         Dim TassoINPS As Double

@@ -237,7 +237,7 @@ Friend Class Avvio_contabilita
 
         cn.Execute(sql)
 
-        nomeFileXls = ApriFileExcel(Me.CommonDialog1Open)
+        ApriFileExcel(Me.CommonDialog1Open, nomeFileXls)
         ' Leaving here keeps the freshly created, empty staging table.
         If IsNt(nomeFileXls) Then Exit Sub
 

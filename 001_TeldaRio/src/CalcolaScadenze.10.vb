@@ -87,7 +87,7 @@ Partial Module CalcolaScadenze
 
         ' DataScad never changes inside the loop, so every instalment is offset from the issue
         ' date, not from the previous instalment.
-        DataScad = Dateserial(Year(DataEmissione), Month(DataEmissione), Day(DataEmissione))
+        DataScad = Dateserial(Year(DataEmissione), Month(DataEmissione), DateAndTime.Day(DataEmissione))
 
         For K = 1 To NrRata
 
@@ -134,7 +134,7 @@ Partial Module CalcolaScadenze
 
             D = Y - (M * 30)
 
-            GiornoData = Day(DataScad)
+            GiornoData = DateAndTime.Day(DataScad)
             Mese = Month(DataScad)
             Anno = Year(DataScad)
 
@@ -352,7 +352,7 @@ Partial Module CalcolaScadenze
             End If
 
 
-            DataPagamento(K) = DateSerial(Year(DataApp), Month(DataApp), Day(DataApp))
+            DataPagamento(K) = DateSerial(Year(DataApp), Month(DataApp), DateAndTime.Day(DataApp))
             ' Each instalment is the integer quotient, and the last one takes whatever is left
             ' over, including any fraction. For example, 1000 over 3 gives 333, 333 and 334.
             ImportoPagamento(K) = ImportoDebito \ NrRata

@@ -113,7 +113,7 @@ Partial Module CalcolaScadenze
             rsScadenze.Close()
         End If
         ' Rebuilding the date through DateSerial drops any time part of DataEmissione.
-        appoggio = DateSerial(Year(DataEmissione), Month(DataEmissione), Day(DataEmissione))
+        appoggio = DateSerial(Year(DataEmissione), Month(DataEmissione), DateAndTime.Day(DataEmissione))
 
         If I = 0 Then
             I = 1
@@ -167,7 +167,7 @@ Partial Module CalcolaScadenze
             End If
             giorniResidui = IntGiorni - intMesi * 30
 
-            giornoPag = Day(appoggio)
+            giornoPag = DateAndTime.Day(appoggio)
             mesePag = Month(appoggio)
             annoPag = Year(appoggio)
 
@@ -392,7 +392,7 @@ primam1:
             If rsScadenze1.EOF = True Then
                 rsScadenze1.AddNew()
             End If
-            rsScadenze1.Fields("DataPagamento").Value = DateSerial(Year(DataRaTa), Month(DataRaTa), Day(DataRaTa))
+            rsScadenze1.Fields("DataPagamento").Value = DateSerial(Year(DataRaTa), Month(DataRaTa), DateAndTime.Day(DataRaTa))
             rsScadenze1.Fields("iddata").Value = DataEmissione
             rsScadenze1.Fields("idDebito").Value = idDebito
             rsScadenze1.Fields("idFornitore").Value = idFornitore

@@ -63,7 +63,7 @@ Partial Module CalcolaScadenze
             rrof.Close()
         End If
         ' Rebuilding the date from year, month and day drops any time part.
-        data_calcolata = DateSerial(Year(DataEmissione), Month(DataEmissione), Day(DataEmissione))
+        data_calcolata = DateSerial(Year(DataEmissione), Month(DataEmissione), DateAndTime.Day(DataEmissione))
         ' Instalments 1 to 12 read Scadenza1 to Scadenza12 and 13 reads Oltre12. Any other number
         ' leaves 0 days, so only the day and month rules apply.
         Select Case NrRata
@@ -103,7 +103,7 @@ Partial Module CalcolaScadenze
         End If
         ' Days left after whole months, e.g. 45 - 1 * 30 = 15.
         Dim nrgiorni1 As Integer = NRGiorni - (NRMesi * 30)
-        Dim GG As Integer = Day(data_calcolata)
+        Dim GG As Integer = DateAndTime.Day(data_calcolata)
         Dim MM As Integer = Month(data_calcolata)
         Anno = Year(data_calcolata)
         GG += nrgiorni1

@@ -90,7 +90,7 @@ Partial Module CalcolaScadenze
             For JK = 0 To NumeroRate - 1   'inizio scrittura scadenza rateo
                 ' DateSerial rolls month overflow into the next year and day overflow into the
                 ' next month. Example: 31 January plus one month becomes early March.
-                data_calcolata = DateSerial(Year(rrcd0.Fields("StartDate").Value), Month(rrcd0.Fields("StartDate").Value) + JK, Day(rrcd0.Fields("StartDate").Value))
+                data_calcolata = DateSerial(Year(rrcd0.Fields("StartDate").Value), Month(rrcd0.Fields("StartDate").Value) + JK, DateAndTime.Day(rrcd0.Fields("StartDate").Value))
 
                 IDPagamento = rrcd0.Fields("IDPagamento").Value
 
@@ -172,7 +172,7 @@ Partial Module CalcolaScadenze
                         mesi = (12 * scade_fattura) \ 360
                     End If
                     giorni_res = scade_fattura - mesi * 30
-                    giorno_calc = Day(data_calcolata)
+                    giorno_calc = DateAndTime.Day(data_calcolata)
                     mese = Month(data_calcolata)
                     anno = Year(data_calcolata)
                     giorno_calc = giorno_calc + giorni_res
@@ -362,7 +362,7 @@ Partial Module CalcolaScadenze
                         rrcd1.MoveFirst()
                     End If
                     'DataAttività DateStart
-                    rrcd1.Fields("DataPagamento").Value = DateSerial(Year(K), Month(K), Day(K))
+                    rrcd1.Fields("DataPagamento").Value = DateSerial(Year(K), Month(K), DateAndTime.Day(K))
                     rrcd1.Fields("DataPagamento").Value = K
 
                     rrcd1.Fields("iddata").Value = rrcd0.Fields("DateStart").Value

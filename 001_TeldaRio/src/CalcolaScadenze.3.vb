@@ -11,7 +11,7 @@ Partial Module CalcolaScadenze
         ' DateSerial rolls an out-of-range day back into the previous month, so day 1 of a month
         ' gives the last day of the month before. The carry-over therefore ends the day before
         ' Datainizio and, since BETWEEN is inclusive, shares no day with the detail rows.
-        Dim DataMenoUno As Date = DateSerial(Year(Datainizio), Month(Datainizio), Day(Datainizio) - 1)
+        Dim DataMenoUno As Date = DateSerial(Year(Datainizio), Month(Datainizio), DateAndTime.Day(Datainizio) - 1)
 
 
         ' The carry-over row is built only when DataBilancio comes before Datainizio. Otherwise
@@ -123,7 +123,7 @@ Partial Module CalcolaScadenze
         ' defines its contents.
         sql = " CREATE VIEW [MastriFornitoriAcces] AS "
 
-        Dim DataPiuUno As Date = DateSerial(Year(DataFine), Month(DataFine), Day(DataFine) + 1)
+        Dim DataPiuUno As Date = DateSerial(Year(DataFine), Month(DataFine), DateAndTime.Day(DataFine) + 1)
 
         sql += vbCrLf & " SELECT "
         sql += vbCrLf & " contatti.IdTipoAnagrafica,"

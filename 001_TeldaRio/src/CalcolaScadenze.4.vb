@@ -121,7 +121,7 @@ nxt2:
 
 
             ' Rebuilding the date from year, month and day drops any time part of StartDate.
-            DataPagamento = DateSerial(Year(rrcd0.Fields("StartDate").Value), Month(rrcd0.Fields("StartDate").Value), Day(rrcd0.Fields("StartDate").Value))
+            DataPagamento = DateSerial(Year(rrcd0.Fields("StartDate").Value), Month(rrcd0.Fields("StartDate").Value), DateAndTime.Day(rrcd0.Fields("StartDate").Value))
 
             rrcd1.Requery()
             ' Limits the payment rows to those of the current item, keyed by IdAutonumber.
@@ -170,7 +170,7 @@ nxt2:
                 End If
                 giorni__ = Scadenza - Mese * 30
 
-                GiornoSc = Day(DataPagamento)  'giorno
+                GiornoSc = DateAndTime.Day(DataPagamento)  'giorno
                 MeseSc = Month(DataPagamento)  'mese
                 AnnoSc = Year(DataPagamento)  'anno
 
@@ -355,7 +355,7 @@ nxt2:
                     rrcd1.MoveFirst()
                 End If
 
-                rrcd1.Fields!DataPagamento.Value = DateSerial(Year(DataPagamento1), Month(DataPagamento1), Day(DataPagamento1))
+                rrcd1.Fields!DataPagamento.Value = DateSerial(Year(DataPagamento1), Month(DataPagamento1), DateAndTime.Day(DataPagamento1))
                 rrcd1.Fields!DataPagamento.Value = DataPagamento1
 
 

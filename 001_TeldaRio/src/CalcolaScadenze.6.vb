@@ -18,7 +18,6 @@ Module CalcolaScadenze
     Private ImportoRata As Decimal
     Private id As Double
     Public TabRate As String
-    Public rcTemp As ADODB.Recordset
 
     ''' <summary>
     ''' Total paid against one debt, read from the module-level NomeTabellaPagamento, which has to

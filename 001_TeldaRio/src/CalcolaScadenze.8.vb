@@ -98,7 +98,7 @@ Partial Module CalcolaScadenze
             rcArrotondamenti.Close()
         End If
         ' Drops any time part of the issue date.
-        dt = DateSerial(Year(DataEmissione), Month(DataEmissione), Day(DataEmissione))
+        dt = DateSerial(Year(DataEmissione), Month(DataEmissione), DateAndTime.Day(DataEmissione))
 
         ' The start is clamped so the loop always runs at least once.
         If RateScadenza = 0 Then RateScadenza = 1
@@ -148,7 +148,7 @@ Partial Module CalcolaScadenze
                 AnniExtra = CShort(12 * MyScadenza \ 360)
             End If
             NumeroScadenze = CShort(MyScadenza - AnniExtra * 30)
-            GGScadenza = Day(dt)
+            GGScadenza = DateAndTime.Day(dt)
             MMScadenza = Month(dt)
             AAScadenza = Year(dt)
             GGScadenza = GGScadenza + NumeroScadenze
@@ -378,7 +378,7 @@ Partial Module CalcolaScadenze
             If rScadenzaResidua.EOF Then
                 rScadenzaResidua.AddNew()
             End If
-            rScadenzaResidua.Fields("DataPagamento").Value = DateSerial(Year(MyDueDate), Month(MyDueDate), Day(MyDueDate))
+            rScadenzaResidua.Fields("DataPagamento").Value = DateSerial(Year(MyDueDate), Month(MyDueDate), DateAndTime.Day(MyDueDate))
             rScadenzaResidua.Fields("iddata").Value = DataEmissione
             rScadenzaResidua.Fields("idDebito").Value = idDebito
             rScadenzaResidua.Fields("idFornitore").Value = idFornitore

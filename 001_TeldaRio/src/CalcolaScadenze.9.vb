@@ -1,13 +1,8 @@
 Imports ADODB
 Module CalcolaScadenze
 
-    Private IDPagamento As Double
-    Public DataPagamento() As Date
-    Public ImportoPagamento() As Decimal
     Private Controllo As Boolean
-    Private sqlS As String
     Private DataEmissione As Date
-    Private id As Double
 
     ''' <summary>
     ''' Takes a positive difference (old presented amount minus new amount) off the customer's later
@@ -30,7 +25,7 @@ Module CalcolaScadenze
             sqlS = sqlS & " where"
             ' DateSerial carries a negative day back into the previous month. For example, 5 March
             ' gives 23 February, or 24 February in a leap year.
-            DataEmissione = DateSerial(Year(DataScadenza), Month(DataScadenza), Day(DataScadenza) - 10)
+            DataEmissione = DateSerial(Year(DataScadenza), Month(DataScadenza), DateAndTime.Day(DataScadenza) - 10)
             ' Each pass re-runs this query. Receipts zeroed and marked presented in an earlier
             ' pass drop out, so the next pass reaches the next open receipt.
             sqlS = sqlS & " Presentata =0"

@@ -296,7 +296,7 @@ Friend Class CambiUICInterroga
             TblInput += " inizio = "
             ' Builds a year-month-day text for CONVERT style 102, so the server reads the date in
             ' the same order whatever the client's date format.
-            TblInput += " CONVERT(DATETIME, '" & Year(CDate(Inizio.Text)) & "-" & Month(CDate(Inizio.Text)) & "-" & Day(CDate(Inizio.Text)) & "', 102)"
+            TblInput += " CONVERT(DATETIME, '" & Year(CDate(Inizio.Text)) & "-" & Month(CDate(Inizio.Text)) & "-" & DateAndTime.Day(CDate(Inizio.Text)) & "', 102)"
 
             If Not IsNothing.IsNt(Trim(DCValute.Text)) Then
                 TblInput += " and "

@@ -304,7 +304,7 @@ Friend Class CambiUic
             TblInput = TblInput & " CONVERT(DATETIME, '" & _
                            Year(CDate(Inizio.Text)) & "-" & _
                           Month(CDate(Inizio.Text)) & "-" & _
-                           Day(CDate(Inizio.Text)) & "', 102)"
+                           DateAndTime.Day(CDate(Inizio.Text)) & "', 102)"
 
             rrcd0.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If Not rrcd0.EOF Then

@@ -416,7 +416,7 @@ uscita:
                     sql = sql & vbCrLf & " inizio = "
                     ' The date literal is built from year, month and day, so the statement does
                     ' not depend on the client's date format.
-                    sql = sql & vbCrLf & " CONVERT(DATETIME, '" & Year(rrcd0.Fields("Inizio").Value) & "-" & Month(rrcd0.Fields("Inizio").Value) & "-" & Day(rrcd0.Fields("Inizio").Value) & "', 102) "
+                    sql = sql & vbCrLf & " CONVERT(DATETIME, '" & Year(rrcd0.Fields("Inizio").Value) & "-" & Month(rrcd0.Fields("Inizio").Value) & "-" & DateAndTime.Day(rrcd0.Fields("Inizio").Value) & "', 102) "
 
                     cn.Execute(sql)
 
@@ -427,7 +427,7 @@ uscita:
                     sql = sql & vbCrLf & " idprogetto=" & rrcd3.Fields("id").Value
                     sql = sql & vbCrLf & " and "
                     sql = sql & vbCrLf & " inizio = "
-                    sql = sql & vbCrLf & " CONVERT(DATETIME, '" & Year(rrcd0.Fields("Inizio").Value) & "-" & Month(rrcd0.Fields("Inizio").Value) & "-" & Day(rrcd0.Fields("Inizio").Value) & "', 102) "
+                    sql = sql & vbCrLf & " CONVERT(DATETIME, '" & Year(rrcd0.Fields("Inizio").Value) & "-" & Month(rrcd0.Fields("Inizio").Value) & "-" & DateAndTime.Day(rrcd0.Fields("Inizio").Value) & "', 102) "
 
                     rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                     With rrcd1
@@ -480,7 +480,7 @@ uscita:
                         sql = sql & vbCrLf & " fine = "
                         sql = sql & vbCrLf & " CONVERT(DATETIME, '" & Year(rrcd11.Fields("maxfine").Value)
                         sql = sql & "-" & Month(rrcd11.Fields("maxfine").Value)
-                        sql = sql & "-" & Day(rrcd11.Fields("maxfine").Value)
+                        sql = sql & "-" & DateAndTime.Day(rrcd11.Fields("maxfine").Value)
                         sql = sql & "', 102) "
                         cn.Execute(sql)
                     End If
@@ -512,7 +512,7 @@ uscita:
                         sql = sql & vbCrLf & " inizio = "
                         sql = sql & vbCrLf & " CONVERT(DATETIME, '" & Year(rrcd11.Fields("maxfine").Value)
                         sql = sql & "-" & Month(rrcd11.Fields("maxfine").Value)
-                        sql = sql & "-" & Day(rrcd11.Fields("maxfine").Value)
+                        sql = sql & "-" & DateAndTime.Day(rrcd11.Fields("maxfine").Value)
                         sql = sql & "', 102) "
                         cn.Execute(sql)
                     End If

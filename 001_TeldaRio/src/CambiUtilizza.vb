@@ -10,7 +10,7 @@ Module CambiUtilizza
         End If
         If Not IsDate(iddate) Or IsNothing.IsNt(iddate) Then Return ritorno
         ' Drops any time of day so rates are compared by calendar date only.
-        dataCambio = DateSerial(Year(CDate(iddate)), Month(CDate(iddate)), Day(CDate(iddate)))
+        dataCambio = DateSerial(Year(CDate(iddate)), Month(CDate(iddate)), DateAndTime.Day(CDate(iddate)))
         sql = "select * from   "
         If ValutaIdeale.F_UsaUic() Then
             sql += vbCrLf & " CambiUIC  "

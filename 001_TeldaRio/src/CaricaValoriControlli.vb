@@ -650,6 +650,34 @@ errore:
 
     End Function
 
+    ''' <summary>
+    ''' As CaricaValore, the text to show in a combo: the NomeCampo of the Sorgente row whose
+    ''' Codice is Campo; Filtro, when not empty, is one more condition on that row. "" when Campo
+    ''' is empty or no row matches.
+    ''' </summary>
+    Public Function UtilioComboCodice(ByVal Sorgente As String, ByVal NomeCampo As String, ByVal Codice As String, ByVal Filtro As String, ByVal Campo As Object) As String
+        Dim Strs As New ADODB.Recordset
+        Dim Cmd As New ADODB.Command
+        UtilioComboCodice = ""
+        If IsNt(Campo) = True Then Exit Function
+
+        Cmd.ActiveConnection = cn
+        Cmd.CommandText = " select " & NomeCampo & " from " & Sorgente & " Where " & Codice & " = ?"
+        If IsNt(Filtro) = False Then Cmd.CommandText = Cmd.CommandText & " and (" & Filtro & ")"
+        Cmd.Parameters.Append(Cmd.CreateParameter("Codice", ADODB.DataTypeEnum.adDouble, ADODB.ParameterDirectionEnum.adParamInput, , CDbl(Campo)))
+
+        On Error GoTo errore
+        Strs.Open(Cmd, , ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
+        If Strs.EOF = False Then
+            If IsNt(Strs.Fields(0).Value) = False Then UtilioComboCodice = Strs.Fields(0).Value
+        End If
+        Strs.Close()
+        Exit Function
+
+errore:
+        MsgBox(Err.Description)
+    End Function
+
     Public Function CaricaValoreDBTemp(ByRef Sorgente As String, ByRef NomeCampo As String, ByRef Codice As String, ByRef Campo As Object, ByVal NomeDbT As String) As String
         Dim Strs As ADODB.Recordset
         Dim SSql As String

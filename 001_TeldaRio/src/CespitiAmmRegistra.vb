@@ -78,8 +78,8 @@ Friend Class CespitiAmmRegistra
         rrcd4.Fields("idsede").Value = Id_sedeglobale
         rrcd4.Fields("numerotransazione").Value = iii
         ' Ref_Nr and Description both take at most 40 characters of the asset title.
-        rrcd4.Fields("Ref_Nr").Value = Left(DataGrid1.Rows(C_rig).Cells("Cespite").Value, 40)
-        rrcd4.Fields("Description").Value = "Amm. Esercizio " + Left(DataGrid1.Rows(C_rig).Cells("Cespite").Value, 40)
+        rrcd4.Fields("Ref_Nr").Value = Strings.Left(DataGrid1.Rows(C_rig).Cells("Cespite").Value, 40)
+        rrcd4.Fields("Description").Value = "Amm. Esercizio " + Strings.Left(DataGrid1.Rows(C_rig).Cells("Cespite").Value, 40)
         rrcd4.Fields("importodepositi").Value = 0
         rrcd4.Fields("importoprelievi").Value = 0
         If DataGrid1.Rows(C_rig).Cells("IdValuta").Value > 1001 Then
@@ -148,8 +148,8 @@ Friend Class CespitiAmmRegistra
         rrcd4.Fields("dataFattura").Value = DataTransazione.Text
         rrcd4.Fields("idsede").Value = Id_sedeglobale
         rrcd4.Fields("numerotransazione").Value = iii
-        rrcd4.Fields("Ref_Nr").Value = Left(DataGrid1.Rows(C_rig).Cells("Cespite").Value, 40)
-        rrcd4.Fields("Description").Value = "Amm. Esercizio " + Left(DataGrid1.Rows(C_rig).Cells("Cespite").Value, 40)
+        rrcd4.Fields("Ref_Nr").Value = Strings.Left(DataGrid1.Rows(C_rig).Cells("Cespite").Value, 40)
+        rrcd4.Fields("Description").Value = "Amm. Esercizio " + Strings.Left(DataGrid1.Rows(C_rig).Cells("Cespite").Value, 40)
         rrcd4.Fields("importodepositi").Value = 0
         rrcd4.Fields("importoprelievi").Value = 0
         If DataGrid1.Rows(C_rig).Cells("IdValuta").Value > 1001 Then

@@ -84,4 +84,21 @@ Partial Friend Class CespitiCorrezione
     Private Sub DCBItem_Leave(sender As Object, e As EventArgs) Handles DCBItem.Leave
         CaricaDcBitem()
     End Sub
+    ' Saves the depreciation shown (as CespitiAmmRegistra does for all assets): the journal pair
+    ' first (Registra_PnAmm gives the transaction number), then the row of cespitiammortamenti.
+    Private Sub Command3_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles Command3.Click
+        If IsNt(Id_Cespite) Then Exit Sub
+        If Not IsDate(DataAmm.Text) Or Not IsNumeric(EuroAmm.Text) Then MsgBox(S_NonCompleto) : DataAmm.Focus() : Exit Sub
+        Me.Cursor = Cursors.WaitCursor
+        Registra_PnAmm()
+        SalvataggioAmm()
+        Ridimensiona()
+        Me.Cursor = Cursors.Default
+    End Sub
+
+    ' Exports the asset to Excel (as in CespitiInserimento).
+    Private Sub Command8_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles Command8.Click
+        If IsNt(Id_Cespite) Then Exit Sub
+        EsportaInExcel()
+    End Sub
 End Class

@@ -130,13 +130,13 @@ Partial Friend Class CespitiCorrezione
 		
 		If Not IsNt(Euro.Text) Then
 			If Not IsNt(DataInProcedura.Text) Then
-				Xdate = DateSerial(Year(CDate(DataInProcedura.Text)), Month(CDate(DataInProcedura.Text)), Day(CDate(DataInProcedura.Text)))
+				Xdate = DateSerial(Year(CDate(DataInProcedura.Text)), Month(CDate(DataInProcedura.Text)), DateAndTime.Day(CDate(DataInProcedura.Text)))
 			ElseIf Not IsNt(DataTransazione.Text) Then 
-				Xdate = DateSerial(Year(CDate(DataTransazione.Text)), Month(CDate(DataTransazione.Text)), Day(CDate(DataTransazione.Text)))
+				Xdate = DateSerial(Year(CDate(DataTransazione.Text)), Month(CDate(DataTransazione.Text)), DateAndTime.Day(CDate(DataTransazione.Text)))
 			ElseIf Not IsNt(DataInstallazione.Text) Then 
-				Xdate = DateSerial(Year(CDate(DataInstallazione.Text)), Month(CDate(DataInstallazione.Text)), Day(CDate(DataInstallazione.Text)))
+				Xdate = DateSerial(Year(CDate(DataInstallazione.Text)), Month(CDate(DataInstallazione.Text)), DateAndTime.Day(CDate(DataInstallazione.Text)))
 			ElseIf Not IsNt(DataAcquisto.Text) Then 
-				Xdate = DateSerial(Year(CDate(DataAcquisto.Text)), Month(CDate(DataAcquisto.Text)), Day(CDate(DataAcquisto.Text)))
+				Xdate = DateSerial(Year(CDate(DataAcquisto.Text)), Month(CDate(DataAcquisto.Text)), DateAndTime.Day(CDate(DataAcquisto.Text)))
 			End If
 			
 			' cerca nella tabella e valorizza in automatico: tipo bene, procedura di acquisto
@@ -226,13 +226,13 @@ Errore_Visualizza:
 			End If
 			If Not IsNt(Euro.Text) Then
 				If Not IsNt(DataInProcedura.Text) Then
-					XDataCalcolo = DateSerial(Year(CDate(DataInProcedura.Text)), Month(CDate(DataInProcedura.Text)), Day(CDate(DataInProcedura.Text)))
+					XDataCalcolo = DateSerial(Year(CDate(DataInProcedura.Text)), Month(CDate(DataInProcedura.Text)), DateAndTime.Day(CDate(DataInProcedura.Text)))
 				ElseIf Not IsNt(DataTransazione.Text) Then 
-					XDataCalcolo = DateSerial(Year(CDate(DataTransazione.Text)), Month(CDate(DataTransazione.Text)), Day(CDate(DataTransazione.Text)))
+					XDataCalcolo = DateSerial(Year(CDate(DataTransazione.Text)), Month(CDate(DataTransazione.Text)), DateAndTime.Day(CDate(DataTransazione.Text)))
 				ElseIf Not IsNt(DataInstallazione.Text) Then 
-					XDataCalcolo = DateSerial(Year(CDate(DataInstallazione.Text)), Month(CDate(DataInstallazione.Text)), Day(CDate(DataInstallazione.Text)))
+					XDataCalcolo = DateSerial(Year(CDate(DataInstallazione.Text)), Month(CDate(DataInstallazione.Text)), DateAndTime.Day(CDate(DataInstallazione.Text)))
 				ElseIf Not IsNt(DataAcquisto.Text) Then 
-					XDataCalcolo = DateSerial(Year(CDate(DataAcquisto.Text)), Month(CDate(DataAcquisto.Text)), Day(CDate(DataAcquisto.Text)))
+					XDataCalcolo = DateSerial(Year(CDate(DataAcquisto.Text)), Month(CDate(DataAcquisto.Text)), DateAndTime.Day(CDate(DataAcquisto.Text)))
 				End If
 			End If
 			' cerca nella tabella e valorizza in automatico: tipo bene, procedura di acquisto

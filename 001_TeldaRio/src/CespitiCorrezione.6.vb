@@ -67,16 +67,16 @@ Partial Class CespitiCorrezione
                 ' The first non-empty date wins, in this order: procedure, transaction,
                 ' installation, purchase. DateSerial keeps only the date part.
                 If Not IsNt(Me.DataInProcedura.Text) Then
-                    dataInserimento = DateSerial(Year(Me.DataInProcedura.Text), Month(Me.DataInProcedura.Text), Day(Me.DataInProcedura.Text))
+                    dataInserimento = DateSerial(Year(Me.DataInProcedura.Text), Month(Me.DataInProcedura.Text), DateAndTime.Day(Me.DataInProcedura.Text))
                 Else
                     If Not IsNt(Me.DataTransazione.Text) Then
-                        dataInserimento = DateSerial(Year(Me.DataTransazione.Text), Month(Me.DataTransazione.Text), Day(Me.DataTransazione.Text))
+                        dataInserimento = DateSerial(Year(Me.DataTransazione.Text), Month(Me.DataTransazione.Text), DateAndTime.Day(Me.DataTransazione.Text))
                     Else
                         If Not IsNt(Me.DataInstallazione.Text) Then
-                            dataInserimento = DateSerial(Year(Me.DataInstallazione.Text), Month(Me.DataInstallazione.Text), Day(Me.DataInstallazione.Text))
+                            dataInserimento = DateSerial(Year(Me.DataInstallazione.Text), Month(Me.DataInstallazione.Text), DateAndTime.Day(Me.DataInstallazione.Text))
                         Else
                             If Not IsNt(Me.DataAcquisto.Text) Then
-                                dataInserimento = DateSerial(Year(Me.DataAcquisto.Text), Month(Me.DataAcquisto.Text), Day(Me.DataAcquisto.Text))
+                                dataInserimento = DateSerial(Year(Me.DataAcquisto.Text), Month(Me.DataAcquisto.Text), DateAndTime.Day(Me.DataAcquisto.Text))
                             End If
                         End If
                     End If

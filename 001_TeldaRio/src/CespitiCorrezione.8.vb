@@ -175,11 +175,11 @@ Partial Friend Class CespitiCorrezione
         C_Tasso = 0
 
         If IsNt(DataTransazione.Text) = False Then
-            C_Data = DateSerial(Year(DataTransazione.Text), Month(DataTransazione.Text), Day(DataTransazione.Text))
+            C_Data = DateSerial(Year(DataTransazione.Text), Month(DataTransazione.Text), DateAndTime.Day(DataTransazione.Text))
         ElseIf IsNt(DataInstallazione.Text) = False Then
-            C_Data = DateSerial(Year(DataInstallazione.Text), Month(DataInstallazione.Text), Day(DataInstallazione.Text))
+            C_Data = DateSerial(Year(DataInstallazione.Text), Month(DataInstallazione.Text), DateAndTime.Day(DataInstallazione.Text))
         ElseIf IsNt(DataAcquisto.Text) = False Then
-            C_Data = DateSerial(Year(DataAcquisto.Text), Month(DataAcquisto.Text), Day(DataAcquisto.Text))
+            C_Data = DateSerial(Year(DataAcquisto.Text), Month(DataAcquisto.Text), DateAndTime.Day(DataAcquisto.Text))
 
         End If
         If IsDate(C_Data) = False Or IsNt(C_Data) Then
@@ -581,13 +581,13 @@ Partial Friend Class CespitiCorrezione
 
         If IsNt(DataInProcedura.Text) = False Then
 
-            C_Data = DateSerial(Year(DataInProcedura.Text), Month(DataInProcedura.Text), Day(DataInProcedura.Text))
+            C_Data = DateSerial(Year(DataInProcedura.Text), Month(DataInProcedura.Text), DateAndTime.Day(DataInProcedura.Text))
         ElseIf IsNt(DataTransazione.Text) = False Then
-            C_Data = DateSerial(Year(DataTransazione.Text), Month(DataTransazione.Text), Day(DataTransazione.Text))
+            C_Data = DateSerial(Year(DataTransazione.Text), Month(DataTransazione.Text), DateAndTime.Day(DataTransazione.Text))
         ElseIf IsNt(DataInstallazione.Text) = False Then
-            C_Data = DateSerial(Year(DataInstallazione.Text), Month(DataInstallazione.Text), Day(DataInstallazione.Text))
+            C_Data = DateSerial(Year(DataInstallazione.Text), Month(DataInstallazione.Text), DateAndTime.Day(DataInstallazione.Text))
         ElseIf IsNt(DataAcquisto.Text) = False Then
-            C_Data = DateSerial(Year(DataAcquisto.Text), Month(DataAcquisto.Text), Day(DataAcquisto.Text))
+            C_Data = DateSerial(Year(DataAcquisto.Text), Month(DataAcquisto.Text), DateAndTime.Day(DataAcquisto.Text))
         End If
 
         ' Leaving the amount field puts the procedure description back from C_Procedura. Nothing

@@ -17,18 +17,18 @@ Partial Class CespitiInserimento
         ' number is reused.
         If IsNt(N_pn.Text) = True Then
             ErrorHandling.AggiornaProgressivoPrimaNotaserie(iii)
-            VariabiliComuni.Sede_Passaggio = VariabiliLocali.Id_sedeglobale
+            VariabiliComuni.Sede_Passaggio = Variabili.Id_sedeglobale
             N_pn.Text = iii
         Else
             If N_pn.Text < 0 Then
                 ErrorHandling.AggiornaProgressivoPrimaNotaserie(iii)
-                VariabiliComuni.Sede_Passaggio = VariabiliLocali.Id_sedeglobale
+                VariabiliComuni.Sede_Passaggio = Variabili.Id_sedeglobale
                 N_pn.Text = iii
             Else
                 ' Reusing a number first deletes that number's rows for this site, so saving again
                 ' replaces the entry instead of adding a second copy.
                 iii = N_pn.Text
-                VariabiliComuni.Sede_Passaggio = VariabiliLocali.Id_sedeglobale
+                VariabiliComuni.Sede_Passaggio = Variabili.Id_sedeglobale
                 VariabiliComuni.sql = "delete from PartitaDoppia where numerotransazione =" & iii & " and idsede = " & VariabiliComuni.Sede_Passaggio
                 ModuliUniversali.EseguiSqlComm(VariabiliComuni.sql)
             End If
@@ -50,7 +50,7 @@ Partial Class CespitiInserimento
         rrcd4.Fields("IdConto").Value = 0
 
         rrcd4.Fields("dataTransazione").Value = DataTransazione.Text
-        rrcd4.Fields("idsede").Value = VariabiliLocali.Id_sedeglobale
+        rrcd4.Fields("idsede").Value = Variabili.Id_sedeglobale
         rrcd4.Fields("numerotransazione").Value = iii
 
         rrcd4.Fields("NumerofatturaAcquisto").Value = NumeroFattura.Text
@@ -144,7 +144,7 @@ Partial Class CespitiInserimento
         rrcd4.Fields("Correzione").Value = 0
         rrcd4.Fields("DataReport").Value = DataTransazione.Text
         rrcd4.Fields("dataTransazione").Value = DataTransazione.Text
-        rrcd4.Fields("idsede").Value = VariabiliLocali.Id_sedeglobale
+        rrcd4.Fields("idsede").Value = Variabili.Id_sedeglobale
         rrcd4.Fields("numerotransazione").Value = iii
         rrcd4.Fields("Ref_Nr").Value = Microsoft.VisualBasic.Left(Titolo.Text, 40)
         rrcd4.Fields("Description").Value = Microsoft.VisualBasic.Left(Descrizione.Text, 60)
@@ -230,12 +230,12 @@ Partial Class CespitiInserimento
         ' This runs after both rows are stored, so their IdNum values exist. It covers every row
         ' whose id is still null, not only these two. For example, IdNum 57 at site 3 gives 57003.
         ' Ids stay distinct only while site ids are below 1000.
-        VariabiliComuni.sql = "UPDATE partitadoppia set IdTransazione = IdNum *1000 + " & VariabiliLocali.Id_sedeglobale & " where idtransazione is null"
+        VariabiliComuni.sql = "UPDATE partitadoppia set IdTransazione = IdNum *1000 + " & Variabili.Id_sedeglobale & " where idtransazione is null"
 
         cn.Execute(VariabiliComuni.sql)
 
         ' Schedules are refreshed only after the ids have been assigned.
-        CalcolaScadenze.AggiornaScadenziari(iii, VariabiliLocali.Id_sedeglobale, False)
+        CalcolaScadenze.AggiornaScadenziari(iii, Variabili.Id_sedeglobale, False)
         Exit Sub
         MsgBox(Err.Description)
         Resume Next

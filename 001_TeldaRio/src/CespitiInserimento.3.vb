@@ -213,4 +213,23 @@ L0: MsgBox(Err.Description)
 	End Sub
 
 
+	Private Sub Datatransazione_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DataTransazione.Enter
+		DataTransazione.SelectAll()
+	End Sub
+
+	' Enter checks the date (as in CespitiCorrezione): a date before the closed period is cleared,
+	' a good one moves on to the project.
+	Private Sub Datatransazione_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles DataTransazione.KeyPress
+		If Asc(eventArgs.KeyChar) <> 13 And Asc(eventArgs.KeyChar) <> 9 Then Exit Sub
+		Dim d As String = DataTransazione.Text
+		Dim ok As Boolean
+		Formatta_data(d, ok)
+		If ok Then
+			DataTransazione.Text = d
+			If CDate(d) < LaDataDef() Then DataTransazione.Text = "" Else DcProgettoL.Focus()
+		ElseIf Not IsNt(d) Then
+			DataTransazione.SelectAll()
+			DataTransazione.Focus()
+		End If
+	End Sub
 End Class

@@ -13,13 +13,13 @@ Partial Friend Class CespitiInserimento
         If IsNt(Euro.Text) Then Exit Sub
         If IsNt(C_Progetto) Then Exit Sub
         If Not IsNt(Me.DataInProcedura.Text) Then
-            dataControllo = DateSerial(Year(CDate(DataInProcedura.Text)), Month(CDate(DataInProcedura.Text)), Day(CDate(DataInProcedura.Text)))
+            dataControllo = DateSerial(Year(CDate(DataInProcedura.Text)), Month(CDate(DataInProcedura.Text)), DateAndTime.Day(CDate(DataInProcedura.Text)))
         ElseIf Not IsNt(Me.DataTransazione.Text) Then
-            dataControllo = DateSerial(Year(CDate(DataTransazione.Text)), Month(CDate(DataTransazione.Text)), Day(CDate(DataTransazione.Text)))
+            dataControllo = DateSerial(Year(CDate(DataTransazione.Text)), Month(CDate(DataTransazione.Text)), DateAndTime.Day(CDate(DataTransazione.Text)))
         ElseIf Not IsNt(Me.DataInstallazione.Text) Then
-            dataControllo = DateSerial(Year(CDate(DataInstallazione.Text)), Month(CDate(DataInstallazione.Text)), Day(CDate(DataInstallazione.Text)))
+            dataControllo = DateSerial(Year(CDate(DataInstallazione.Text)), Month(CDate(DataInstallazione.Text)), DateAndTime.Day(CDate(DataInstallazione.Text)))
         ElseIf Not IsNt(Me.DataAcquisto.Text) Then
-            dataControllo = DateSerial(Year(CDate(DataAcquisto.Text)), Month(CDate(DataAcquisto.Text)), Day(CDate(DataAcquisto.Text)))
+            dataControllo = DateSerial(Year(CDate(DataAcquisto.Text)), Month(CDate(DataAcquisto.Text)), DateAndTime.Day(CDate(DataAcquisto.Text)))
         End If
         ' Shows the stored procedure's description, or the error text when no procedure is held.
         If Not IsNt(C_Procedura) Then

@@ -342,13 +342,13 @@ Partial Friend Class CespitiInserimento
         ' the Date default.
         Dim M_DataDoc As Date
         If Not IsNt(DataTransazione.Text) Then
-            M_DataDoc = DateSerial(Year(DataTransazione.Text), Month(DataTransazione.Text), Day(DataTransazione.Text))
+            M_DataDoc = DateSerial(Year(DataTransazione.Text), Month(DataTransazione.Text), DateAndTime.Day(DataTransazione.Text))
         Else
             If Not IsNt(DataInstallazione.Text) Then
-                M_DataDoc = DateSerial(Year(DataInstallazione.Text), Month(DataInstallazione.Text), Day(DataInstallazione.Text))
+                M_DataDoc = DateSerial(Year(DataInstallazione.Text), Month(DataInstallazione.Text), DateAndTime.Day(DataInstallazione.Text))
             Else
                 If Not IsNt(DataAcquisto.Text) Then
-                    M_DataDoc = DateSerial(Year(DataAcquisto.Text), Month(DataAcquisto.Text), Day(DataAcquisto.Text))
+                    M_DataDoc = DateSerial(Year(DataAcquisto.Text), Month(DataAcquisto.Text), DateAndTime.Day(DataAcquisto.Text))
                 End If
             End If
         End If

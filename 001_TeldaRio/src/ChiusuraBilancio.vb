@@ -82,8 +82,8 @@ Partial Friend Class ChiusuraBilancio
 
         ' DateSerial keeps only the date part of each field. When the start is after the closing
         ' date, the start falls back to DateSerial(2000, 1, 1) so the range is not empty.
-        DateStart = DateSerial(Year(DataInizioPeriodo.Text), Month(DataInizioPeriodo.Text), Day(DataInizioPeriodo.Text))
-        DateEnd = DateSerial(Year(DataDefinitiva.Text), Month(DataDefinitiva.Text), Day(DataDefinitiva.Text))
+        DateStart = DateSerial(Year(DataInizioPeriodo.Text), Month(DataInizioPeriodo.Text), DateAndTime.Day(DataInizioPeriodo.Text))
+        DateEnd = DateSerial(Year(DataDefinitiva.Text), Month(DataDefinitiva.Text), DateAndTime.Day(DataDefinitiva.Text))
         If DateStart > DateEnd Then
             DateStart = DateSerial(2000, 1, 1)
         End If
@@ -433,8 +433,8 @@ L0:
             ' Comparing with < against the next day includes every entry on the closing date
             ' whatever its time part. The literal is built from numeric year, month and day, so it
             ' does not depend on the client's date format.
-            dataSuccessiva = DateSerial(Year(DataDefinitiva.Text), Month(DataDefinitiva.Text), Day(DataDefinitiva.Text) + 1)
-            TblInput = TblInput & " WHERE (DataTransazione < " & "CONVERT(DATETIME,  '" & Year(dataSuccessiva) & "-" & Month(dataSuccessiva) & "-" & Day(dataSuccessiva) & "',102))"
+            dataSuccessiva = DateSerial(Year(DataDefinitiva.Text), Month(DataDefinitiva.Text), DateAndTime.Day(DataDefinitiva.Text) + 1)
+            TblInput = TblInput & " WHERE (DataTransazione < " & "CONVERT(DATETIME,  '" & Year(dataSuccessiva) & "-" & Month(dataSuccessiva) & "-" & DateAndTime.Day(dataSuccessiva) & "',102))"
             EseguiSqlComm(TblInput)
             ProgressBar1.Value = 0
             ProgressBar2.Value = 0
@@ -669,7 +669,7 @@ L0:
             ' DateSerial carries an overflowing day into the next month. A closing date on the
             ' 31st gives the 1st of the following month, and the last day of December gives the
             ' first day of the next year.
-            DataComodo = DateSerial(Year(DataDefinitiva.Text), Month(DataDefinitiva.Text), Day(DataDefinitiva.Text) + 1)
+            DataComodo = DateSerial(Year(DataDefinitiva.Text), Month(DataDefinitiva.Text), DateAndTime.Day(DataDefinitiva.Text) + 1)
             If ((Not IsNumeric(rrcd0.Fields("Valuta").Value)) Or rrcd0.Fields("Valuta").Value = 0) And ((Not IsNumeric(rrcd0.Fields("Euro").Value)) Or rrcd0.Fields("Euro").Value = 0) Then
             Else
 

@@ -408,7 +408,7 @@ Friend Class ControlloProceduraAcquisto
             If IsNt(Euro.Text) Then Exit Sub
             If IsNt(C_Progetto) Then Exit Sub
             Dim PData As Date
-            If IsNt(DutyDate.Text) = False Then PData = DateSerial(Year(CDate(DutyDate.Text)), Month(CDate(DutyDate.Text)), Day(CDate(DutyDate.Text)))
+            If IsNt(DutyDate.Text) = False Then PData = DateSerial(Year(CDate(DutyDate.Text)), Month(CDate(DutyDate.Text)), DateAndTime.Day(CDate(DutyDate.Text)))
             If IsNt(C_Procedura) = False Then
                 ' When no procedure is chosen, this text is put into the combo in place of a
                 ' selection.
@@ -487,7 +487,7 @@ Friend Class ControlloProceduraAcquisto
         If IsNt(Euro.Text) Then Exit Sub
         If IsNt(C_Progetto) Then Exit Sub
         Dim PData As Date
-        If IsNt(DutyDate.Text) = False Then PData = DateSerial(Year(CDate(DutyDate.Text)), Month(CDate(DutyDate.Text)), Day(CDate(DutyDate.Text)))
+        If IsNt(DutyDate.Text) = False Then PData = DateSerial(Year(CDate(DutyDate.Text)), Month(CDate(DutyDate.Text)), DateAndTime.Day(CDate(DutyDate.Text)))
         If IsNt(C_Procedura) = False Then
             DcProcAcq.Text = CaricaValore("CespitiProceduraAcquisti", "Descrizione", "ID", C_Procedura)
         Else
@@ -853,7 +853,7 @@ Friend Class ControlloProceduraAcquisto
         Dim PData As Date
         ' With no DutyDate, PData keeps the default Date value. The lookup then runs for that
         ' date.
-        If IsNt(DutyDate.Text) = False Then PData = DateSerial(Year(CDate(DutyDate.Text)), Month(CDate(DutyDate.Text)), Day(CDate(DutyDate.Text)))
+        If IsNt(DutyDate.Text) = False Then PData = DateSerial(Year(CDate(DutyDate.Text)), Month(CDate(DutyDate.Text)), DateAndTime.Day(CDate(DutyDate.Text)))
         If IsDate(PData) = False Or IsNt(PData) Then Exit Function
         sql = "select * from "
         ' F_UsaUic picks the rate table. Both tables are read through the same columns: inizio,

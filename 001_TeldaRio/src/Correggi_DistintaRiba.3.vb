@@ -104,7 +104,7 @@ Partial Friend Class Correggi_DistintaRiba
                 .Fields("Description").Value = .Fields("Description").Value & " Fatt. " & DataGrid2.Rows(C_rig).Cells("NFatture").Value
                 ' Drops a trailing " - " left by the invoice list. For example, "Fatt. 12 - 15 - "
                 ' becomes "Fatt. 12 - 15 ".
-                .Fields("Description").Value = Left(CStr(.Fields("Description").Value), Len(.Fields("Description").Value) - 2) & Replace(Right(.Fields("Description").Value, 3), " - ", "")
+                .Fields("Description").Value = Strings.Left(CStr(.Fields("Description").Value), Len(.Fields("Description").Value) - 2) & Replace(Strings.Right(.Fields("Description").Value, 3), " - ", "")
                 .Fields("Ref_Nr").Value = ""
                 .Fields("idContatto").Value = DataGrid2.Rows(C_rig).Cells("idFornitore").Value
                 ' The group is read again from the order's contact, so each order line posts to
@@ -203,7 +203,7 @@ Errore_Salva:
         End If
         If IsNothing.IsNt(DataGrid2.Rows(C_rig).Cells("Nfattura").Value) = False Then
             ' Uses the same trailing " - " removal as the ledger description.
-            Fatture.Text = Left(DataGrid2.Rows(C_rig).Cells("NFatture").Value, Len(DataGrid2.Rows(C_rig).Cells("NFatture").Value) - 2) & Replace(Right(DataGrid2.Rows(C_rig).Cells("NFatture").Value, 3), " - ", "")
+            Fatture.Text = Strings.Left(DataGrid2.Rows(C_rig).Cells("NFatture").Value, Len(DataGrid2.Rows(C_rig).Cells("NFatture").Value) - 2) & Replace(Strings.Right(DataGrid2.Rows(C_rig).Cells("NFatture").Value, 3), " - ", "")
         End If
         If IsNothing.IsNt(DataGrid2.Rows(C_rig).Cells("DataScadenza").Value) = False Then
             DataScadenza.Text = DataGrid2.Rows(C_rig).Cells("DataScadenza").Value

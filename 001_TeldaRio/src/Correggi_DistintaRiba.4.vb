@@ -137,11 +137,11 @@ Salto:
         TIRB.RRBC = rrcd1.Fields("MioABI").Value
         ' Day and month on two digits each, then the last two digits of the four-digit year. For
         ' example, day 5 of month 3 gives "0503" followed by the year part.
-        TIRB.RRBD = Format(Day(CDate(DataTransazione.Text)), "00") & Format(Month(CDate(DataTransazione.Text)), "00") & (Microsoft.VisualBasic.Right(Format(Year(CDate(DataTransazione.Text)), "00"), 2))
+        TIRB.RRBD = Format(DateAndTime.Day(CDate(DataTransazione.Text)), "00") & Format(Month(CDate(DataTransazione.Text)), "00") & (Microsoft.VisualBasic.Right(Format(Year(CDate(DataTransazione.Text)), "00"), 2))
         TIRB.RRBE = Space(20)
         ' Month and day are not zero-padded here, so the name length varies. Only the first 20
         ' characters fit in RRBE.
-        StringaDistinta = DataCombo3.Text & Year(CDate(DataTransazione.Text)) & Month(CDate(DataTransazione.Text)) & Day(CDate(DataTransazione.Text)) & "_" & Format(Id_Distinta, "000000") & ".txt"
+        StringaDistinta = DataCombo3.Text & Year(CDate(DataTransazione.Text)) & Month(CDate(DataTransazione.Text)) & DateAndTime.Day(CDate(DataTransazione.Text)) & "_" & Format(Id_Distinta, "000000") & ".txt"
         TIRB.RRBE = Mid(StringaDistinta, 1, 20)
         TIRB.RRBF = Space(6)
         TIRB.Filler2 = Space(68)
@@ -165,7 +165,7 @@ Salto:
         TIEF.REFE = Mid(StringaDistinta, 1, 20)
         TIEF.filler17 = Space(6)
         TIEF.REFF = Format(QuanteRiba, "0000000")
-        TIEF.REFG = 0
+        TIEF.REFG = "0"
         Dim d As Double = ImportoDistinta.Text
         ' Total in cents, with any fraction of a cent cut off. For example, 1234.56 becomes
         ' 123456, padded to "000000000123456".
@@ -190,7 +190,7 @@ Salto:
         TI14.R14B = Format(NumeroRibaDistinta, "0000000")
         TI14.R14C = TIRB.RRBD
         TI14.R14D = Space(6)
-        TI14.R14E = Format(Day(CDate(rrcd1.Fields("DataScadenza").Value)), "00") & Format(Month(CDate(rrcd1.Fields("DataScadenza").Value)), "00") & (Microsoft.VisualBasic.Right(Format(Year(CDate(rrcd1.Fields("DataScadenza").Value)), "0000"), 2))
+        TI14.R14E = Format(DateAndTime.Day(CDate(rrcd1.Fields("DataScadenza").Value)), "00") & Format(Month(CDate(rrcd1.Fields("DataScadenza").Value)), "00") & (Microsoft.VisualBasic.Right(Format(Year(CDate(rrcd1.Fields("DataScadenza").Value)), "0000"), 2))
         TI14.R14F = "30000"
         ' From here to the end of the sub, any failing statement is skipped. A field that fails to
         ' convert is then not assigned by this call.
@@ -272,6 +272,98 @@ Salto:
         TI40.R40E = Microsoft.VisualBasic.Left(rrcd0.Fields("città").Value, 25)
         TI40.filler9 = Space(20)
         Aggiungi("TI40R")
+    End Sub
+#End Region
+#Region "Pulsanti, griglia e apertura"
+    ' Opens on the batch chosen in RibaDistintaModifica (Id_Distinta): bank accounts, its
+    ' receipts, then the batch header taken from the first receipt.
+    Private Sub Correggi_DistintaRiba_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
+        On Error Resume Next
+        CaricaConti()
+        Ridimensiona()
+        If DataGrid2.Rows.Count = 0 Then Exit Sub
+        DataGrid2.CurrentCell = DataGrid2.Rows(0).Cells(DataGrid2.Columns.GetFirstColumn(DataGridViewElementStates.Visible).Index)
+        VisualizzaIntestazione()
+    End Sub
+
+    ' Receipts of the batch, with the client's name.
+    Private Sub Ridimensiona()
+        Dim Tabella As New DataTable
+        Apri_Cs()
+        Command = cs.CreateCommand
+        Command.CommandText = "SELECT C.NomeSocietà, R.* FROM ribadistinte R LEFT JOIN contatti C ON R.idFornitore = C.IdContatto WHERE R.numerodistinta = @Distinta ORDER BY R.numeroriba"
+        Command.Parameters.AddWithValue("@Distinta", Id_Distinta)
+        StringaExportDataGrid2 = Command.CommandText
+        Tabella.Load(Command.ExecuteReader())
+        Command.Dispose()
+        cs.Close()
+        DataGrid2.DataSource = New BindingSource(Tabella, Nothing)
+        For Each col As DataGridViewColumn In DataGrid2.Columns
+            col.HeaderCell = New DataGridViewAutoFilterColumnHeaderCell(col.HeaderCell)
+        Next
+        DataGrid2.ReadOnly = True
+    End Sub
+
+    ' Saves the receipt being edited; on success the grid and the batch total are reloaded.
+    Private Sub Command1_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles Command1.Click
+        Errore = False
+        SalvaRiga()
+        If Errore Then Exit Sub
+        On Error Resume Next
+        Ridimensiona()
+        VisualizzaIntestazione()
+    End Sub
+
+    ' Rewrites the batch's journal entry from the bank line and the receipts in the grid.
+    Private Sub Command3_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles Command3.Click
+        Errore_Dati = False
+        Me.Cursor = Cursors.WaitCursor
+        RegistraPrimaNota()
+        Me.Cursor = Cursors.Default
+        If Errore_Dati Then MsgBox(S_NonCompleto)
+    End Sub
+
+    ' Clears the receipt fields.
+    Private Sub Command5_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles Command5.Click
+        Azzera_Riga()
+    End Sub
+
+    Private Sub Command7_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles Command7.Click
+        Me.Close()
+    End Sub
+
+    ' The bank account (Sbf) of the batch.
+    Private Sub DataCombo3_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles DataCombo3.SelectionChangeCommitted
+        If DataCombo3.SelectedValue Is Nothing Then Exit Sub
+        C_contoCp = DataCombo3.SelectedValue
+        DataCombo3.Text = DataCombo3.SelectedItem.ToString
+        DescrizionePagamento.Focus()
+    End Sub
+
+    Private Sub DataCombo3_KeyPress(ByVal eventSender As Object, ByVal e As KeyPressEventArgs) Handles DataCombo3.KeyPress
+        If Asc(e.KeyChar) = 13 And Not IsNt(C_contoCp) Then DescrizionePagamento.Focus()
+    End Sub
+
+    Private Sub DescrizionePagamento_Enter(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles DescrizionePagamento.Enter
+        DescrizionePagamento.Select(0, Len(DescrizionePagamento.Text))
+    End Sub
+
+    ' Loads the double-clicked receipt into the edit fields.
+    Private Sub DataGrid2_DoubleClick(ByVal sender As Object, ByVal e As EventArgs) Handles DataGrid2.DoubleClick
+        If DataGrid2.CurrentRow Is Nothing Then Exit Sub
+        C_rig = DataGrid2.CurrentRow.Index
+        Visualizza_Riga()
+        DataScadenza.Focus()
+    End Sub
+
+    Private Sub Correggi_DistintaRiba_FormClosing(ByVal eventSender As Object, ByVal eventArgs As FormClosingEventArgs) Handles Me.FormClosing
+        On Error Resume Next
+        Close_rrcd()
+    End Sub
+
+    Private Sub Correggi_DistintaRiba_FormClosed(ByVal eventSender As Object, ByVal eventArgs As FormClosedEventArgs) Handles Me.FormClosed
+        On Error Resume Next
+        Back_Form()
     End Sub
 #End Region
 End Class

@@ -66,7 +66,7 @@ Partial Friend Class Correggi_DistintaRiba
         ScritturaRiba.TI51.R51H = Format(rrcd1.Fields("NumeroFattura").Value, "000000000").ToCharArray
 
         ' Six characters: two for the day, two for the month, and the last two digits of the year.
-        ScritturaRiba.TI51.R51I = (Format(Day(CDate(rrcd1.Fields("DataFattura").Value)), "00") & Format(Month(CDate(rrcd1.Fields("DataFattura").Value)), "00") & Strings.Right(Format(Year(CDate(rrcd1.Fields("DataFattura").Value)), "0000"), 2)).ToCharArray
+        ScritturaRiba.TI51.R51I = (Format(DateAndTime.Day(CDate(rrcd1.Fields("DataFattura").Value)), "00") & Format(Month(CDate(rrcd1.Fields("DataFattura").Value)), "00") & Strings.Right(Format(Year(CDate(rrcd1.Fields("DataFattura").Value)), "0000"), 2)).ToCharArray
 
 
         ScritturaRiba.TI51.filler13 = Space(34).ToCharArray
@@ -170,7 +170,7 @@ Module EstrattiContiBis
     Public Sub CreaEstrattoContoClienti(ByRef Datainizio As Date, ByRef DataFine As Date)
         ' DateSerial rolls an overflowing day into the next month, so day 31 + 1 of a 31-day month
         ' gives day 1 of the following month.
-        DataComodo = DateSerial(Year(DataFine), Month(DataFine), Day(DataFine) + 1)
+        DataComodo = DateSerial(Year(DataFine), Month(DataFine), DateAndTime.Day(DataFine) + 1)
         On Error Resume Next
         ' The view is created only when it is absent, and its date columns and the Id_Cliente
         ' filter are fixed into the view text, so later calls with other dates or another customer
@@ -257,7 +257,7 @@ Module EstrattiContiBis
         Resume Next
     End Sub
     Public Sub CreaEstrattoContoFornitori(ByRef Datainizio As Date, ByRef DataFine As Date)
-        DataComodo = DateSerial(Year(DataFine), Month(DataFine), Day(DataFine) + 1)
+        DataComodo = DateSerial(Year(DataFine), Month(DataFine), DateAndTime.Day(DataFine) + 1)
         On Error Resume Next
         ' The supplier view follows the same rules and is also filtered by Id_Cliente.
         If Not VerificaEsisteTabella("EstrattoContoScadenzeFornitori") Then

@@ -533,12 +533,12 @@ L1:     Dim maxpn As Double
             If Not rrcd30.EOF Then
                 LeggiDataNotaDebito = rrcd30.Fields("iddate").Value
             Else
-                LeggiDataNotaDebito = DateSerial(Year(DataNota), Month(DataNota), Day(DataNota) + 1)
+                LeggiDataNotaDebito = DateSerial(Year(DataNota), Month(DataNota), DateAndTime.Day(DataNota) + 1)
             End If
             rrcd30.Close()
             Exit Function
         Else
-            If IsNt(LeggiDataNotaDebito) Then LeggiDataNotaDebito = DateSerial(Year(Today), Month(Today), Day(Today))
+            If IsNt(LeggiDataNotaDebito) Then LeggiDataNotaDebito = DateSerial(Year(Today), Month(Today), DateAndTime.Day(Today))
         End If
 
         Err.Clear()

@@ -114,7 +114,7 @@ Friend Class FattureAnticipo
         ' on the chosen day are included even if DataFattura carries a time. DateSerial rolls day
         ' 31 + 1 into day 1 of the next month. CalcolaTotale builds the same bound, and both must
         ' stay in step so the total shown matches the set walked here.
-        DataComodo = DateSerial(Year(Data.Text), Month(Data.Text), Day(Data.Text) + 1)
+        DataComodo = DateSerial(Year(Data.Text), Month(Data.Text), DateAndTime.Day(Data.Text) + 1)
 
         '##########################################################################
         '#  EMISSIONE PER IMPORTI 
@@ -293,7 +293,7 @@ Uscita:
         sql = sql & vbCrLf & " (Presentata =0 or Presentata is null)"
         ' Same day-plus-one bound as in Emissione, so the portfolio total covers exactly the
         ' invoices Emissione can mark.
-        ModiData = DateSerial(Year(Data.Text), Month(Data.Text), Day(Data.Text) + 1)
+        ModiData = DateSerial(Year(Data.Text), Month(Data.Text), DateAndTime.Day(Data.Text) + 1)
         sql = sql & vbCrLf & " and Datafattura < " & StringaData(ModiData)
         rrcd0.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         'PORTAFOGLIO DISPONIBILE totale delle riba

@@ -129,7 +129,7 @@ Friend Class FattureAnticipo1
         QuanteRiba = 0
         ' DateSerial rolls a day past month end into the next month. For example, 31/01 gives
         ' 01/02.
-        DataComodo = DateSerial(Year(CDate(Data.Text)), Month(CDate(Data.Text)), Day(CDate(Data.Text)) + 1)
+        DataComodo = DateSerial(Year(CDate(Data.Text)), Month(CDate(Data.Text)), DateAndTime.Day(CDate(Data.Text)) + 1)
         sql = "SELECT   *  "
         sql += vbCrLf & " From "
         sql += vbCrLf & " ClientiAnticipoFatture"

@@ -21,6 +21,7 @@ Partial Friend Class Find_error
     Dim Command01 As SqlCommand
     Private PosDgv1 As Integer
     Private PosStart1 As Integer
+    Private StringaExportDataGrid1, StringaExportDataGrid2, StringaExportDataGrid3, StringaExportDataGrid4, StringaExportDataGrid5 As String
     Private StringaExportDataGrid6 As String
     Private StringaExportDataGrid7 As String
 

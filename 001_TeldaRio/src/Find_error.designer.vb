@@ -1,5 +1,23 @@
 Partial Class Find_error
 	Inherits System.Windows.Forms.Form
+	' The controls InitializeComponent creates that no piece declares, and the constructor that runs it.
+	Private components As System.ComponentModel.IContainer
+	Public ToolTip1 As System.Windows.Forms.ToolTip
+	Public WithEvents ComboLingua As System.Windows.Forms.ComboBox
+	Public WithEvents Command8 As System.Windows.Forms.Button
+	Public WithEvents Command4 As System.Windows.Forms.Button
+	Public WithEvents Frame1 As System.Windows.Forms.GroupBox
+	Public WithEvents Errori As System.Data.DataTable
+	Public CommonDialog1 As System.Windows.Forms.OpenFileDialog
+	Public CommonDialog1Save As System.Windows.Forms.SaveFileDialog
+	Public CommonDialog1Font As System.Windows.Forms.FontDialog
+	Public CommonDialog1Color As System.Windows.Forms.ColorDialog
+	Public CommonDialog1Print As System.Windows.Forms.PrintDialog
+	Public WithEvents Label1, Label2, Label3, Label4, Label5, Label6, Label8, Label9, Label20, Label21 As System.Windows.Forms.Label
+
+	Public Sub New()
+		InitializeComponent()
+	End Sub
 #Region "Windows Form Designer generated code "
 	<System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
 		Me.components = New System.ComponentModel.Container()

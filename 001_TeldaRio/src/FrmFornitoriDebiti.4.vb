@@ -38,7 +38,7 @@ Partial Class FrmFornitoriDebiti
 
             ' The sign of Speso_budget is flipped before it is compared with SaldoScadenziario
             ' below.
-            Saldo.Text = FormatNumber(Speso_budget(Id_Fornitore) * -1, 2)
+            Saldo.Text = FormatNumber(Speso_budget(Id_Fornitore, 0, 0, 0, 0) * -1, 2)
             'SALDO SCADENZIARIO
 
             Sql2 = "SELECT SUM(ImportoDebito) AS sommafatture" & " FROM Fornitoridebiti where idfornitore =" & Id_Fornitore & " and DataRegistrazione > " & StringaData(F_DataBilancio)

@@ -49,6 +49,37 @@ Module Funzioni
 
     End Function
 
+    ''' <summary>
+    ''' True when postings use the administrative branch: the Contatore of the datiGenerali row
+    ''' "Sede Amministrativa" (-1 gives True, 0 False). A missing row is created with Contatore 0.
+    ''' </summary>
+    Public Function UsaSedeAmm() As Boolean
+        Dim rSede As ADODB.Recordset
+        UsaSedeAmm = False
+        rSede = New ADODB.Recordset
+        rSede.Open("select * from datiGenerali where descrizione ='Sede Amministrativa'", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        If rSede.EOF Then
+            rSede.AddNew()
+            rSede.Fields("Descrizione").Value = "Sede Amministrativa"
+            rSede.Fields("Contatore").Value = 0
+            UsaSedeAmm = rSede.Fields("Contatore").Value * -1
+            rSede.Update()
+        Else
+            If IsNothing.IsNt(rSede.Fields("Contatore").Value) Then
+                rSede.Fields("Contatore").Value = 0
+                rSede.Update()
+            End If
+            UsaSedeAmm = rSede.Fields("Contatore").Value * -1
+        End If
+        rSede.Close()
+    End Function
 
+    ''' <summary>
+    ''' The setting Chiave of section Sezione saved on this PC (SaveSetting under the program's
+    ''' name), "" when it was never saved.
+    ''' </summary>
+    Public Function ReadSetting(ByVal Chiave As String, ByVal Sezione As String) As String
+        ReadSetting = GetSetting(My.Application.Info.AssemblyName, Sezione, Chiave, "")
+    End Function
 
 End Module

@@ -21,16 +21,16 @@ Module FunzioniBudget
         Dim mrs As Recordset
         ' Each site owns the id block from site*100 to site*100+99, so site 3 uses 300 to 399. If
         ' the block has no project yet, the block base (300) is returned.
-        Dim RicVoceMassimo As Double = VariabiliLocali.Id_sedeglobale * 100
-        If IsNt(VariabiliLocali.Id_sedeglobale) = True Then Return RicVoceMassimo
+        Dim RicVoceMassimo As Double = Variabili.Id_sedeglobale * 100
+        If IsNt(Variabili.Id_sedeglobale) = True Then Return RicVoceMassimo
         mrs = New Recordset
         With mrs
             Ssql = "Select "
             Ssql = Ssql & " max(id) As Id"
             Ssql = Ssql & " from progetti"
             Ssql = Ssql & " where "
-            Ssql = Ssql & " id between " & VariabiliLocali.Id_sedeglobale * 100
-            Ssql = Ssql & " and " & ((VariabiliLocali.Id_sedeglobale + 1) * 100) - 1
+            Ssql = Ssql & " id between " & Variabili.Id_sedeglobale * 100
+            Ssql = Ssql & " and " & ((Variabili.Id_sedeglobale + 1) * 100) - 1
             .Open(Ssql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 If IsNt(.Fields("id").Value) = False Then

@@ -702,7 +702,7 @@ errore:
 
         ' Adding one day turns the strict "inizio <" test into "on or before data_report".
         ' DateSerial rolls over, so day 31 of a month becomes day 1 of the next month.
-        data_tasso1 = DateSerial(Year(data_report), Month(data_report), Day(data_report) + 1)
+        data_tasso1 = DateSerial(Year(data_report), Month(data_report), DateAndTime.Day(data_report) + 1)
 
 
         sql = "select * from   "

@@ -45,7 +45,7 @@ L0:
         F_DataIncrAnno = ""
         If IsNt(data) Then Exit Function
         If Not IsDate(data) Then Exit Function
-        F_DataIncrAnno = DateSerial(Year(data) + 1, Month(data), Day(data))
+        F_DataIncrAnno = DateSerial(Year(data) + 1, Month(data), DateAndTime.Day(data))
         If FineAnno Then
             F_DataIncrAnno = DateSerial(Year(data) + 1, 12, 31)
         ElseIf FineMese Then
@@ -59,7 +59,7 @@ L0:
         F_DataIncrMese = ""
         If IsNt(data) Then Exit Function
         If Not IsDate(data) Then Exit Function
-        F_DataIncrMese = DateSerial(Year(data), Month(data) + Mesi, Day(data))
+        F_DataIncrMese = DateSerial(Year(data), Month(data) + Mesi, DateAndTime.Day(data))
         If FineMese Then F_DataIncrMese = DateSerial(Year(data), Month(data) + Mesi + 1, 0)
 
     End Function

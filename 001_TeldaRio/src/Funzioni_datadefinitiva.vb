@@ -299,7 +299,7 @@ Module Funzioni_datadefinitiva
 
         ' CONVERT style 102 reads the date year first. Month and day are not zero-padded, so
         ' 05/03/2022 becomes '2022-3-5'.
-        DataStartElaborazione = " CONVERT(DATETIME, '" & Year(LaDataDef()) & "-" & Month(LaDataDef) & "-" & Day(LaDataDef) & "', 102)"
+        DataStartElaborazione = " CONVERT(DATETIME, '" & Year(LaDataDef()) & "-" & Month(LaDataDef) & "-" & DateAndTime.Day(LaDataDef) & "', 102)"
 
     End Function
     Public Function DataStartElaborazioneCambi() As String
@@ -307,7 +307,7 @@ Module Funzioni_datadefinitiva
         Dim dat As Date
         dat = LaDataDef()
 
-        DataStartElaborazioneCambi = " CONVERT(DATETIME, '" & Year(dat) & "-" & Month(dat) & "-" & Day(dat) & "', 102)"
+        DataStartElaborazioneCambi = " CONVERT(DATETIME, '" & Year(dat) & "-" & Month(dat) & "-" & DateAndTime.Day(dat) & "', 102)"
 
     End Function
     ''' <summary>

@@ -32,7 +32,7 @@ Partial Module Funzioni_leggi_conto_fornitori
 
         ReDim Preserve StringaImportPd(1)
         Dim DataAppoggio As Date
-        DataAppoggio = DateSerial(Year(F_DataBilancio), Month(F_DataBilancio), Day(F_DataBilancio))
+        DataAppoggio = DateSerial(Year(F_DataBilancio), Month(F_DataBilancio), DateAndTime.Day(F_DataBilancio))
         Dim DataAppoggio1 As Date
 ERRORE:
         DataAppoggio1 = DateSerial(2000, 1, 1)

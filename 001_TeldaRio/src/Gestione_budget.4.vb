@@ -162,4 +162,79 @@ Partial Friend Class Gestione_budget
 
     End Sub
 
+    ' "Aggiungi Conto": the kind (income or expense) reloads the groups not yet in the budget.
+    Private Sub Genere_Click(ByVal sender As Object, ByVal e As EventArgs) Handles RadioButton2.Click, RadioButton3.Click
+        C_IdGruppo = 0
+        DcBitem1.Text = ""
+        CaricaNuoviConti()
+        CaricaDcBitem()
+    End Sub
+
+    Private Sub DcBitem1_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles DcBitem1.SelectionChangeCommitted
+        If DcBitem1.SelectedValue Is Nothing Then Exit Sub
+        C_IdGruppo = DcBitem1.SelectedValue
+        DcBitem1.Text = DcBitem1.SelectedItem.ToString
+        Command3.Focus()
+    End Sub
+
+    ' Adds the group chosen in DcBitem1 to the budget of this project and year: a row of conti
+    ' filled as Avvio_Anagrafica's CaricaBudgets fills the rows it creates, amounts at zero.
+    Private Sub Command3_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Command3.Click
+        If IsNt(C_IdGruppo) Or IsNt(Id_Progetto) Or IsNt(Id_Anno) Then DcBitem1.Focus() : Exit Sub
+        Dim Cmd As New ADODB.Command
+        Cmd.ActiveConnection = cn
+        Cmd.CommandText = "SELECT G.IdGruppo, G.IdMacro, G.number1, G.BudgetItem, G.Dettagli, B.IdGruppi_1 FROM Gruppicoge G" &
+            " INNER JOIN BilancioRiclETSConn E ON E.Id = G.IDBilETS INNER JOIN BilRendConti B ON B.IdEcon = E.IdEcon" &
+            " INNER JOIN Progetti P ON P.IdAreaBil = B.IdAreaBil WHERE G.IdGruppo = ? AND P.Id = ?"
+        Cmd.Parameters.Append(Cmd.CreateParameter("IdGruppo", DataTypeEnum.adDouble, ParameterDirectionEnum.adParamInput, 8, C_IdGruppo))
+        Cmd.Parameters.Append(Cmd.CreateParameter("IdProgetto", DataTypeEnum.adDouble, ParameterDirectionEnum.adParamInput, 8, Id_Progetto))
+        Dim G As New ADODB.Recordset
+        G.Open(Cmd, , CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)
+        If G.EOF Then G.Close() : Exit Sub
+        Dim NomeMastro As String = Strings.Left(G.Fields("BudgetItem").Value, Mastro_lungo() + Conto_lungo() + 1)
+        Dim R As New ADODB.Recordset
+        R.Open("select * from conti where idnum = 0", cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+        R.AddNew()
+        R.Fields("nomeconto").Value = G.Fields("Dettagli").Value
+        R.Fields("ContoReport").Value = G.Fields("BudgetItem").Value
+        R.Fields("idprogetto").Value = Id_Progetto
+        R.Fields("Anno").Value = Id_Anno
+        R.Fields("IdGruppo").Value = C_IdGruppo
+        R.Fields("category").Value = NomeMastro
+        R.Fields("IdTitolo").Value = F_IdTitolo(Id_Progetto, NomeMastro)
+        R.Fields("number").Value = FormatIntZero(CLng(G.Fields("number1").Value), SConto_lungo(), "0")
+        R.Fields("Idmacro").Value = G.Fields("IdMacro").Value
+        R.Fields("IdGruppi").Value = G.Fields("IdGruppi_1").Value
+        For Each Campo As String In {"FirstBudget", "Revisions", "BudgetEuro", "SpesoEuro", "Seleziona"}
+            R.Fields(Campo).Value = 0
+        Next
+        For k As Integer = 1 To 12
+            R.Fields("Budget" & k).Value = 0
+            R.Fields("Speso" & k).Value = 0
+        Next
+        R.Update()
+        R.Close()
+        G.Close()
+        C_IdGruppo = 0
+        DcBitem1.Text = ""
+        CaricaNuoviConti()
+        CaricaDcBitem()
+        Ridimensiona()
+    End Sub
+
+    ' Exports the budget grid to Excel (as Ric_anagrafica's export).
+    Private Sub Command8_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Command8.Click
+        On Error Resume Next
+        GestisciExcel.GetExcel(VariabiliComuni.NomeFolderTemp & "\ExpForm.xlsx")
+        MyXl.Application.Visible = True
+        GestisciExcel.FocusSheet("ExpForm")
+        DataGrid1.SelectAll()
+        Clipboard.SetDataObject(DataGrid1.GetClipboardContent)
+        xlSheet.Range("A1").Activate()
+        xlSheet.Paste()
+        xlSheet.Cells.EntireColumn.AutoFit()
+        xlSheet.Columns("A:A").Select()
+        MyXl.Selection.Delete(Shift:=Microsoft.Office.Interop.Excel.XlDirection.xlToLeft)
+        GestisciExcel.SalvaXls(Me.Name)
+    End Sub
 End Class

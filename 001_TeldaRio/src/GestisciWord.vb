@@ -230,6 +230,18 @@ L0:     ApriFileDoc = False
         End With
 
     End Sub
+    ''' <summary>
+    ''' Types the text as a new paragraph at the very end of the document, the counterpart of
+    ''' WdAddParagrafBeginning.
+    ''' </summary>
+    Public Sub WdAddParagrafEnd(Testo As String)
+        With MyWord
+            WordDoc.Activate()
+            WDVaiAllaFine()
+            .Selection.TypeParagraph()
+            .Selection.TypeText(Testo)
+        End With
+    End Sub
     Public Sub WdAddSpazio()
 
         With MyWord

@@ -32,7 +32,7 @@ Partial Friend Class I_Iva
                     Data.Text = rrcd0.Fields("UltimaDataAcquisti").Value
                     Data_definitiva = Data.Text
                 Else
-                    Data.Text = DateSerial(Year(rrcd0.Fields("UltimaDataAcquistir").Value), Month(rrcd0.Fields("UltimaDataAcquistir").Value), 1 + Day(rrcd0.Fields("UltimaDataAcquistir").Value))
+                    Data.Text = DateSerial(Year(rrcd0.Fields("UltimaDataAcquistir").Value), Month(rrcd0.Fields("UltimaDataAcquistir").Value), 1 + DateAndTime.Day(rrcd0.Fields("UltimaDataAcquistir").Value))
                     Data_definitiva = Data.Text
                 End If
             ElseIf Tipoiva = "V" Or Tipoiva = "VR" Or Tipoiva = "VD" Then
@@ -40,7 +40,7 @@ Partial Friend Class I_Iva
                     Data.Text = rrcd0.Fields("UltimaDatavendite").Value
                     Data_definitiva = Data.Text
                 Else
-                    Data.Text = DateSerial(Year(rrcd0.Fields("UltimaDatavenditer").Value), Month(rrcd0.Fields("UltimaDatavenditer").Value), 1 + Day(rrcd0.Fields("UltimaDatavenditer").Value))
+                    Data.Text = DateSerial(Year(rrcd0.Fields("UltimaDatavenditer").Value), Month(rrcd0.Fields("UltimaDatavenditer").Value), 1 + DateAndTime.Day(rrcd0.Fields("UltimaDatavenditer").Value))
                     Data_definitiva = Data.Text
                 End If
             End If
@@ -179,7 +179,7 @@ Partial Friend Class I_Iva
     Private Sub DCBItem_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DCBItem.KeyUp
         With DCBItem
             ' Delete clears both the account id and the text.
-            If e.KeyValue = KeyCodeConstants.vbKeyDelete Then
+            If e.KeyValue = Keys.Delete Then
                 C_Conto = 0
                 .Text = ""
             End If

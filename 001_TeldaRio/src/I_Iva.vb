@@ -103,7 +103,7 @@ Partial Class I_Iva
     ''' The ampersand marks A as the mnemonic, so the label shows "Show All". Being WithEvents, its
     ''' Click handlers bind on this initializer.
     ''' </summary>
-    Private WithEvents ShowAllLabel As System.Windows.Forms.ToolStripStatusLabel = New Windows.Forms.ToolStripStatusLabel("Show &All")
+    Private WithEvents ShowAllLabel As System.Windows.Forms.ToolStripStatusLabel = New System.Windows.Forms.ToolStripStatusLabel("Show &All")
     Dim C_IdQuadro As Integer
     Dim C_IdAreaBil As Integer
     Dim C_IdModulo As Integer

@@ -6,7 +6,12 @@ Partial Friend Class I_IvaPreparaStampe
     ''' section. The row is created if missing and then accumulated, so running twice over the same
     ''' period doubles the totals already stored.
     ''' </summary>
-    Private Sub ElaboraIntraMensile()
+    ' The annual run: the intra-EU entries of the whole year, folded in the same way.
+    Private Sub ElaboraIntraAnnuale()
+        ElaboraIntraMensile(True)
+    End Sub
+
+    Private Sub ElaboraIntraMensile(Optional ByVal Annuale As Boolean = False)
         TblInput = " SELECT  "
         TblInput = TblInput & " partitadoppiaIntra.SezIva"
 
@@ -31,41 +36,44 @@ Partial Friend Class I_IvaPreparaStampe
 
         TblInput = TblInput & " where  intra =1 And ((DataTransazione BETWEEN"
         ' se liquidazione 1 si fa da mese a mese prima
-        If Not IsNt(Liquidazione) Then
+        If Annuale Then
+            Stringa = DateSerial(Anno.Text, 12, 31)
+            TblInput = TblInput & " CONVERT(DATETIME,'" & Year(Stringa) & "-1-1',102) and CONVERT(DATETIME,  '" & Year(Stringa) & "-12-31',102))"
+        ElseIf Not IsNt(Liquidazione) Then
             If Liquidazione = 1 Then
                 Mese_Prima = DateSerial(Anno.Text, Mese.Text, 1)
                 ' Dates are built as year-month-day without zero padding, for example '2024-3-1',
                 ' and read with CONVERT style 102.
-                TblInput = TblInput & " CONVERT(DATETIME,'" & Year(Mese_Prima) & "-" & Month(Mese_Prima) & "-" & Day(Mese_Prima) & "',102) "
+                TblInput = TblInput & " CONVERT(DATETIME,'" & Year(Mese_Prima) & "-" & Month(Mese_Prima) & "-" & DateAndTime.Day(Mese_Prima) & "',102) "
                 ' Day 0 of the next month is the last day of the selected month. For example, 2024
                 ' and month 2 give DateSerial(2024, 3, 0), which is 29 Feb 2024, and month 12
                 ' rolls over to 31 December.
                 Stringa = DateSerial(Anno.Text, Mese.Text + 1, 0)
-                TblInput = TblInput & " and CONVERT(DATETIME,  '" & Year(Stringa) & "-" & Month(Stringa) & "-" & Day(Stringa) & "',102))"
+                TblInput = TblInput & " and CONVERT(DATETIME,  '" & Year(Stringa) & "-" & Month(Stringa) & "-" & DateAndTime.Day(Stringa) & "',102))"
             Else
                 ' In quarterly mode Mese holds the quarter number. Any value other than 2, 3 or 4
                 ' is treated as the first quarter, 1 January to 31 March.
                 Select Case Mese.Text
                     Case 2
                         Mese_Prima = DateSerial(Anno.Text, 4, 1)
-                        TblInput = TblInput & " CONVERT(DATETIME,'" & Year(Mese_Prima) & "-" & Month(Mese_Prima) & "-" & Day(Mese_Prima) & "',102) "
+                        TblInput = TblInput & " CONVERT(DATETIME,'" & Year(Mese_Prima) & "-" & Month(Mese_Prima) & "-" & DateAndTime.Day(Mese_Prima) & "',102) "
                         Stringa = DateSerial(Anno.Text, 7, 0)
-                        TblInput = TblInput & " and CONVERT(DATETIME,  '" & Year(Stringa) & "-" & Month(Stringa) & "-" & Day(Stringa) & "',102))"
+                        TblInput = TblInput & " and CONVERT(DATETIME,  '" & Year(Stringa) & "-" & Month(Stringa) & "-" & DateAndTime.Day(Stringa) & "',102))"
                     Case 3
                         Mese_Prima = DateSerial(Anno.Text, 7, 1)
-                        TblInput = TblInput & " CONVERT(DATETIME,'" & Year(Mese_Prima) & "-" & Month(Mese_Prima) & "-" & Day(Mese_Prima) & "',102) "
+                        TblInput = TblInput & " CONVERT(DATETIME,'" & Year(Mese_Prima) & "-" & Month(Mese_Prima) & "-" & DateAndTime.Day(Mese_Prima) & "',102) "
                         Stringa = DateSerial(Anno.Text, 10, 0)
-                        TblInput = TblInput & " and CONVERT(DATETIME,  '" & Year(Stringa) & "-" & Month(Stringa) & "-" & Day(Stringa) & "',102))"
+                        TblInput = TblInput & " and CONVERT(DATETIME,  '" & Year(Stringa) & "-" & Month(Stringa) & "-" & DateAndTime.Day(Stringa) & "',102))"
                     Case 4
                         Mese_Prima = DateSerial(Anno.Text, 10, 1)
-                        TblInput = TblInput & " CONVERT(DATETIME,'" & Year(Mese_Prima) & "-" & Month(Mese_Prima) & "-" & Day(Mese_Prima) & "',102) "
+                        TblInput = TblInput & " CONVERT(DATETIME,'" & Year(Mese_Prima) & "-" & Month(Mese_Prima) & "-" & DateAndTime.Day(Mese_Prima) & "',102) "
                         Stringa = DateSerial(Anno.Text, 12, 31)
-                        TblInput = TblInput & " and CONVERT(DATETIME,  '" & Year(Stringa) & "-" & Month(Stringa) & "-" & Day(Stringa) & "',102))"
+                        TblInput = TblInput & " and CONVERT(DATETIME,  '" & Year(Stringa) & "-" & Month(Stringa) & "-" & DateAndTime.Day(Stringa) & "',102))"
                     Case Else
                         Mese_Prima = DateSerial(Anno.Text, 1, 1)
-                        TblInput = TblInput & " CONVERT(DATETIME,'" & Year(Mese_Prima) & "-" & Month(Mese_Prima) & "-" & Day(Mese_Prima) & "',102) "
+                        TblInput = TblInput & " CONVERT(DATETIME,'" & Year(Mese_Prima) & "-" & Month(Mese_Prima) & "-" & DateAndTime.Day(Mese_Prima) & "',102) "
                         Stringa = DateSerial(Anno.Text, 4, 0)
-                        TblInput = TblInput & " and CONVERT(DATETIME,  '" & Year(Stringa) & "-" & Month(Stringa) & "-" & Day(Stringa) & "',102))"
+                        TblInput = TblInput & " and CONVERT(DATETIME,  '" & Year(Stringa) & "-" & Month(Stringa) & "-" & DateAndTime.Day(Stringa) & "',102))"
                 End Select
 
             End If
@@ -73,7 +81,7 @@ Partial Friend Class I_IvaPreparaStampe
             ' With no Liquidazione setting the period is the single selected month.
             TblInput = TblInput & " CONVERT(DATETIME,'" & Year(DateSerial(Anno.Text, Mese.Text, 1)) & "-" & Month(DateSerial(Anno.Text, Mese.Text, 1)) & "-1',102) "
             Stringa = DateSerial(Anno.Text, Mese.Text + 1, 0)
-            TblInput = TblInput & " and CONVERT(DATETIME,  '" & Year(Stringa) & "-" & Month(Stringa) & "-" & Day(Stringa) & "',102))"
+            TblInput = TblInput & " and CONVERT(DATETIME,  '" & Year(Stringa) & "-" & Month(Stringa) & "-" & DateAndTime.Day(Stringa) & "',102))"
 
         End If
         ' The period end is stored as periodo on every row this run creates.

@@ -486,7 +486,7 @@ ErrorePrimaNota:
                 End If
                 .Fields("iddate").Value = Data.Text
                 ' The date is rebuilt from its year, month and day, which drops any time part.
-                Data_definitiva = DateSerial(Year(.Fields("iddate").Value), Month(.Fields("iddate").Value), Day(.Fields("iddate").Value))
+                Data_definitiva = DateSerial(Year(.Fields("iddate").Value), Month(.Fields("iddate").Value), DateAndTime.Day(.Fields("iddate").Value))
                 .Update()
             End With
         End If
@@ -1074,7 +1074,7 @@ Errore:
                 ' With no row for the year, Data_definitiva is left unchanged. A null iddate gives
                 ' the fixed fallback below.
                 If IsNt(rrcd0.Fields("iddate").Value) = False Then
-                    Data_definitiva = DateSerial(Year(rrcd0.Fields("iddate").Value), Month(rrcd0.Fields("iddate").Value), Day(rrcd0.Fields("iddate").Value))
+                    Data_definitiva = DateSerial(Year(rrcd0.Fields("iddate").Value), Month(rrcd0.Fields("iddate").Value), DateAndTime.Day(rrcd0.Fields("iddate").Value))
                 Else
                     Data_definitiva = DateSerial(2010, 1, 1)
                 End If

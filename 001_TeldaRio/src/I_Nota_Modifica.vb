@@ -399,7 +399,7 @@ Err_ControlliArchivi:
             End If
             .Fields("iddate").Value = Data.Text
             ' Data_definitiva is rebuilt from the stored value as a date with no time part.
-            Data_definitiva = DateSerial(Year(.Fields("iddate").Value), Month(.Fields("iddate").Value), Day(.Fields("iddate").Value))
+            Data_definitiva = DateSerial(Year(.Fields("iddate").Value), Month(.Fields("iddate").Value), DateAndTime.Day(.Fields("iddate").Value))
             .Update()
         End With
     End Sub
@@ -847,7 +847,7 @@ Err_0:
 
             ' This is the same last-digit rule as in the Load handler, applied to the stored
             ' idnota.
-            If Right(.Fields("idnota").Value, 1) = 2 Then
+            If Strings.Right(.Fields("idnota").Value, 1) = 2 Then
                 tipoiva = "VR"
             End If
 
@@ -964,7 +964,7 @@ Err_0:
             rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If Not rrcd0.EOF Then
                 rrcd0.MoveFirst()
-                Data_definitiva = DateSerial(Year(rrcd0.Fields("iddate").Value), Month(rrcd0.Fields("iddate").Value), Day(rrcd0.Fields("iddate").Value))
+                Data_definitiva = DateSerial(Year(rrcd0.Fields("iddate").Value), Month(rrcd0.Fields("iddate").Value), DateAndTime.Day(rrcd0.Fields("iddate").Value))
             End If
             rrcd0.Close()
 
@@ -986,7 +986,7 @@ Err_0:
 
         ' A note whose id ends in 2 is treated as a credit (VR). For example, 1052 gives VR and
         ' 1051 gives V. The same rule is applied again when the header is loaded.
-        If Right(Id_Nota, 1) = 2 Then
+        If Strings.Right(Id_Nota, 1) = 2 Then
 
             tipoiva = "VR"
 

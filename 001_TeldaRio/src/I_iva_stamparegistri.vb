@@ -605,9 +605,9 @@ Friend Class I_iva_stamparegistri
     TblInput = TblInput & "%')"
     TblInput = TblInput & " and (P.DataTransazione BETWEEN"
     Mese_Prima = DateSerial(CInt(Anno.Text), 1, 1)
-    TblInput = TblInput & " CONVERT(DATETIME,'" & Year(Mese_Prima) & "-" & Month(Mese_Prima) & "-" & Day(Mese_Prima) & "',102) "
+    TblInput = TblInput & " CONVERT(DATETIME,'" & Year(Mese_Prima) & "-" & Month(Mese_Prima) & "-" & DateAndTime.Day(Mese_Prima) & "',102) "
     Stringa = DateSerial(CInt(Anno.Text), 12, 31)
-    TblInput = TblInput & " and CONVERT(DATETIME,  '" & Year(CDate(Stringa)) & "-" & Month(CDate(Stringa)) & "-" & Day(CDate(Stringa)) & "',102))"
+    TblInput = TblInput & " and CONVERT(DATETIME,  '" & Year(CDate(Stringa)) & "-" & Month(CDate(Stringa)) & "-" & DateAndTime.Day(CDate(Stringa)) & "',102))"
     Mese_Ultimo = Stringa
     TblInput = TblInput & " ORDER BY P.DataTransazione,P.NumeroFattura,  p.idcontatto desc, P.TraIva"
     rrcd0.Open(TblInput, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)

@@ -249,9 +249,9 @@ e:
             ' Id_sedeglobale. For example, IdNum 57 at site 3 gives 57003. Only rows still without
             ' an id are touched, so this must run after RegistraPnNew. Ids stay distinct only
             ' while the site number is below 1000.
-            sql = "UPDATE partitadoppia set IdTransazione = IdNum *1000 + " & VariabiliLocali.Id_sedeglobale & " where idtransazione is null"
+            sql = "UPDATE partitadoppia set IdTransazione = IdNum *1000 + " & Variabili.Id_sedeglobale & " where idtransazione is null"
             cn.Execute(sql)
-            CalcolaScadenze.AggiornaScadenziari(NrMovimento, VariabiliLocali.Id_sedeglobale, False)
+            CalcolaScadenze.AggiornaScadenziari(NrMovimento, Variabili.Id_sedeglobale, False)
 			Me.Cursor = System.Windows.Forms.Cursors.Default
 			' After saving, the temp rows are cleared and the form is reset for the next entry.
 			' C_Valuta goes back to 0 before Visualizza_Valuta refreshes it.

@@ -718,7 +718,7 @@ EventExitSub:
 
         ' Like with no wildcard matches only the whole text.
         If DataCombo3.Text Like "euro" Then Exit Function
-        myDate = DateSerial(Year(Iddate.Text), Month(Iddate.Text), Day(Iddate.Text))
+        myDate = DateSerial(Year(Iddate.Text), Month(Iddate.Text), DateAndTime.Day(Iddate.Text))
         sql = "select * from "
         ' F_UsaUic picks which rate table is read. Both tables must have inizio, fine, isoValuta
         ' and Tasso.

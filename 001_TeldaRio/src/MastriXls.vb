@@ -101,7 +101,7 @@ Module MastriXLS
         ' and conto, covering DataComodo up to MaggioreStringaData(DateStart).
         If DateStart = F_DataEsercizio() Then
             F_StrMastriXls = Ssql
-        Elseif Day(DateStart)=1 And Month(DateStart)=1 Then
+        Elseif DateAndTime.Day(DateStart)=1 And Month(DateStart)=1 Then
             F_StrMastriXls = Ssql
         Else
 
@@ -917,7 +917,7 @@ L0:
         ' This assignment to the shared NomeContabilità outlives the call, so every later builder
         ' in the module reads the table chosen here. The fragment starts with UNION and must be
         ' appended after a SELECT with the same column layout.
-        If VariabiliComuni.Escluso Then
+        If Variabili.Escluso Then
             NomeContabilità = "PN_loco"
         Else
             NomeContabilità = "Partitadoppia"
@@ -1033,7 +1033,7 @@ L0:
     ''' UNION and needs a preceding SELECT with the same column layout.
     ''' </summary>
     Private Function F_StrAperturaCurrDebCr(ByRef DateStart As Date, ByRef DateEnd As Date) As String
-        If VariabiliComuni.Escluso Then
+        If Variabili.Escluso Then
             NomeContabilità = "PN_loco"
         Else
             NomeContabilità = "Partitadoppia"
@@ -1549,7 +1549,7 @@ L0:
         ' DateSerial rolls day 0 back to the last day of the previous month, so ni is always the
         ' day before DataInizio, even across month and year ends. It is the upper bound of the
         ' brought-forward sum.
-        Dim ni As Date = DateSerial(Year(DataInizio), Month(DataInizio), Day(DataInizio) - 1)
+        Dim ni As Date = DateSerial(Year(DataInizio), Month(DataInizio), DateAndTime.Day(DataInizio) - 1)
         On Error GoTo L0
         sql = sql + vbCrLf & " SELECT "
         sql = sql + vbCrLf & " gruppicoge.idgruppo"
@@ -1681,7 +1681,7 @@ L0:
         sql = ""
         sql = " CREATE VIEW [MastriFornitoriAcces] AS "
 
-        Dim Valididatatransazione As Date = DateSerial(Year(DataInizio), Month(DataInizio), Day(DataInizio))
+        Dim Valididatatransazione As Date = DateSerial(Year(DataInizio), Month(DataInizio), DateAndTime.Day(DataInizio))
         If DataBilancio > DataInizio Then
             DataBilancio = F_DataInizioContab(DataInizio)
         End If

@@ -256,7 +256,7 @@ Partial Module ModuleBilancioAllegati
                     sql = sql & vbCrLf & "  idprogetto=" & .Fields("IdProgetto").Value
                     sql = sql & vbCrLf & " and"
                     sql = sql & vbCrLf & " (partitadoppia.DataReport <"
-                    datarendiconto = (DateSerial(Year(DataFine), Month(DataFine), Day(DataFine) + 1))
+                    datarendiconto = (DateSerial(Year(DataFine), Month(DataFine), DateAndTime.Day(DataFine) + 1))
                     sql = sql & StringaData(datarendiconto)
                     sql = sql & vbCrLf & " )"
 
@@ -505,7 +505,7 @@ Prossimo:
                     ' Here the cut-off is the project's own DataRendiconto plus one day, not
                     ' DataFine. For example, 30/06 gives 01/07, so reports dated 30/06 are still
                     ' summed into column H.
-                    datarendiconto = (DateSerial(Year(.Fields("DataRendiconto").Value), Month(.Fields("DataRendiconto").Value), Day(.Fields("DataRendiconto").Value) + 1))
+                    datarendiconto = (DateSerial(Year(.Fields("DataRendiconto").Value), Month(.Fields("DataRendiconto").Value), DateAndTime.Day(.Fields("DataRendiconto").Value) + 1))
                     sql = sql & StringaData(datarendiconto)
                     sql = sql & vbCrLf & " )"
 
@@ -733,7 +733,7 @@ ProssimoChiusi:
                     sql = sql & vbCrLf & "  idprogetto=" & .Fields("IdProgetto").Value
                     sql = sql & vbCrLf & " and"
                     sql = sql & vbCrLf & " (partitadoppia.DataReport <"
-                    datarendiconto = (DateSerial(Year(DataFine), Month(DataFine), Day(DataFine) + 1))
+                    datarendiconto = (DateSerial(Year(DataFine), Month(DataFine), DateAndTime.Day(DataFine) + 1))
                     sql = sql & StringaData(datarendiconto)
                     sql = sql & vbCrLf & " )"
 

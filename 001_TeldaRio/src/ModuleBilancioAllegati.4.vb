@@ -39,7 +39,7 @@ Partial Module ModuleBilancioAllegati
         k1 = 0
         ' DateSerial rolls the extra day over, so the last day of a month gives the first day of
         ' the next one, and 31 December gives 1 January of the following year.
-        DataApp = DateSerial(Year(DataFine), Month(DataFine), Day(DataFine) + 1)
+        DataApp = DateSerial(Year(DataFine), Month(DataFine), DateAndTime.Day(DataFine) + 1)
 
         TblInput = "SELECT "
         TblInput &= " progetti.titolobreve, "

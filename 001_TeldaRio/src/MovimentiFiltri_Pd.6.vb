@@ -348,7 +348,7 @@ Partial Friend Class MovimentiFiltri_Pd
         End If
 
 
-        If Day(CDate(DataInizio.Text)) = 1 And Month(CDate(DataInizio.Text)) = 1 And _
+        If DateAndTime.Day(CDate(DataInizio.Text)) = 1 And Month(CDate(DataInizio.Text)) = 1 And _
             Year(CDate(DataInizio.Text)) = Year(C_DataEsercizio) Then
 
             Exit Function
@@ -468,7 +468,7 @@ Partial Friend Class MovimentiFiltri_Pd
             Exit Function
         End If
 
-        If Day(CDate(DataInizio.Text)) = 1 And Month(CDate(DataInizio.Text)) = 1 And _
+        If DateAndTime.Day(CDate(DataInizio.Text)) = 1 And Month(CDate(DataInizio.Text)) = 1 And _
             Year(CDate(DataInizio.Text)) = Year(C_DataEsercizio) Then
 
             Exit Function
@@ -476,7 +476,7 @@ Partial Friend Class MovimentiFiltri_Pd
         End If
 
 
-        If Day(CDate(DataInizio.Text)) = 1 And Month(CDate(DataInizio.Text)) = 1 Then
+        If DateAndTime.Day(CDate(DataInizio.Text)) = 1 And Month(CDate(DataInizio.Text)) = 1 Then
             Exit Function
         End If
 

@@ -341,7 +341,7 @@ Errore:
         ElencoS = New DataTable
 
 
-        If CDate(DataInizio.Text) = C_DataEsercizio Or IsNt(DataInizio.Text) Or (Month(DataInizio.Text) = 1 And Day(DataInizio.Text) = 1) Then
+        If CDate(DataInizio.Text) = C_DataEsercizio Or IsNt(DataInizio.Text) Or (Month(DataInizio.Text) = 1 And DateAndTime.Day(DataInizio.Text) = 1) Then
 
             sql = StringaSaldi()
 
@@ -607,4 +607,29 @@ Errore:
 
     End Sub
 
+    ' Fills the filter lists and starts from the current fiscal year; Activated (Ripeti) then
+    ' loads the movements.
+    Private Sub MovimentiFiltri_Pd_Load(sender As Object, e As EventArgs) Handles Me.Load
+        On Error Resume Next
+        NomeContabilità = "Partitadoppia"
+        ComboLingua.Visible = False
+        CaricaCBValute(DCValute)
+        CaricaCB(DataCombo1, "SELECT ID, TitoloBreve FROM progetti ORDER BY TitoloBreve", "TitoloBreve", "ID")
+        CaricaCB(DcTipo1, "SELECT IdTipoAnagrafica, TipoAnagrafe FROM TipoAnagrafica ORDER BY TipoAnagrafe", "TipoAnagrafe", "IdTipoAnagrafica")
+        CaricaIdFornitori()
+        CaricaPConti()
+        CaricaBItem()
+        DataInizio.Text = F_DataEsercizio()
+        Ripeti = True
+    End Sub
+
+    ' The grids take the room left below the filters (as the other list forms do).
+    Private Sub MovimentiFiltri_Pd_Resize(sender As Object, e As EventArgs) Handles Me.Resize
+        On Error Resume Next
+        For Each Griglia As DataGridView In {DataGrid1, DataGrid2}
+            Griglia.Width = Me.ClientSize.Width - Griglia.Left - 4
+            Griglia.Height = Me.ClientSize.Height - Griglia.Top - 4
+        Next
+        Label21.SetBounds(0, 0, Me.Width, 0, BoundsSpecified.X Or BoundsSpecified.Y Or BoundsSpecified.Width)
+    End Sub
 End Class

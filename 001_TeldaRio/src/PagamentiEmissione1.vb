@@ -473,7 +473,7 @@ ERRLAB:
 		' The cut-off is midnight at the start of the day after the chosen date, so instalments
 		' due at any time on that day are included. DateSerial rolls past the month end, so 31/01
 		' gives a limit of 01/02.
-		sql = sql & vbCrLf & " and datapagamento < " & StringaData(DateSerial(Year(CDate(PagamentiEmissione.Data.Text)), Month(CDate(PagamentiEmissione.Data.Text)), Day(CDate(PagamentiEmissione.Data.Text)) + 1))
+		sql = sql & vbCrLf & " and datapagamento < " & StringaData(DateSerial(Year(CDate(PagamentiEmissione.Data.Text)), Month(CDate(PagamentiEmissione.Data.Text)), DateAndTime.Day(CDate(PagamentiEmissione.Data.Text)) + 1))
 		On Error GoTo ERRLAB
 		rrcd0.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 		ProgressBar1.Visible = True

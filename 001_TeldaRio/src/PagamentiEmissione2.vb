@@ -122,10 +122,10 @@ Partial Friend Class PagamentiEmissione2
         Stringa = Replace(dirSelected, "\\", "\")
         ' The file name is the bank name from Combo1, today's year, month and day without padding,
         ' "_", the batch id in 9 digits (37 gives "000000037"), and ".txt".
-        dirSelected = Stringa & "\" & Combo1.Text & Year(Today) & Month(Today) & Day(Today) & "_" & Format(Id_Distinta, "000000000") & ".txt"
+        dirSelected = Stringa & "\" & Combo1.Text & Year(Today) & Month(Today) & DateAndTime.Day(Today) & "_" & Format(Id_Distinta, "000000000") & ".txt"
         ' This is the same name without the folder. CaricaTIRB and CaricaTIEF put its first 20
         ' characters in the header and trailer, so it must be set before Emissione.
-        StringaDistinta = Combo1.Text & Year(Today) & Month(Today) & Day(Today) & "_" & Format(Id_Distinta, "000000000") & ".txt"
+        StringaDistinta = Combo1.Text & Year(Today) & Month(Today) & DateAndTime.Day(Today) & "_" & Format(Id_Distinta, "000000000") & ".txt"
 
         ' Cancelling gives back the batch number by lowering the counter in tabellariba row 4 by
         ' one. The deletions and dates already written above stay.
@@ -161,7 +161,7 @@ Partial Friend Class PagamentiEmissione2
         NumeroPagamento = 0
         QuantePagamento = 0
         NumeroPagamentoDistinta = 0
-        DataComodo = DateSerial(Year(CDate(Data.Text)), Month(CDate(Data.Text)), Day(CDate(Data.Text)) + 1)
+        DataComodo = DateSerial(Year(CDate(Data.Text)), Month(CDate(Data.Text)), DateAndTime.Day(CDate(Data.Text)) + 1)
 
         ' This makes one payment per supplier and due date. Marked rows (emetti = 1) are grouped
         ' and summed, so negative rows reduce the payment of the same supplier and date, and
@@ -313,7 +313,7 @@ Partial Friend Class PagamentiEmissione2
         ' record.
         TPG10.R10C = TPGPG.RRBD
         TPG10.R10D = Space(6)
-        TPG10.R10E = Format(Day(rrcd1.Fields("DataScadenza").Value), "00") & Format(Month(rrcd1.Fields("DataScadenza").Value), "00") & Strings.Right(Format(Year(rrcd1.Fields("DataScadenza").Value), "0000"), 2)
+        TPG10.R10E = Format(DateAndTime.Day(rrcd1.Fields("DataScadenza").Value), "00") & Format(Month(rrcd1.Fields("DataScadenza").Value), "00") & Strings.Right(Format(Year(rrcd1.Fields("DataScadenza").Value), "0000"), 2)
         TPG10.R10F = "48000"
         On Error Resume Next
         Dim importo As Decimal
@@ -464,7 +464,7 @@ Partial Friend Class PagamentiEmissione2
         TPG60.R60F = Space(10)
         TPG60.R60G = Space(6)
         TPG60.R60H = Format(rrcd1.Fields("NumeroFattura").Value, "000000000")
-        TPG60.R60I = Format(Day(rrcd1.Fields("DataFattura").Value), "00") & Format(Month(rrcd1.Fields("DataFattura").Value), "00") & Strings.Right(Format(Year(rrcd1.Fields("DataFattura").Value), "0000"), 2)
+        TPG60.R60I = Format(DateAndTime.Day(rrcd1.Fields("DataFattura").Value), "00") & Format(Month(rrcd1.Fields("DataFattura").Value), "00") & Strings.Right(Format(Year(rrcd1.Fields("DataFattura").Value), "0000"), 2)
         TPG60.filler13 = Space(34)
         AggiungiPagamento("TPG60R")
     End Sub
@@ -511,7 +511,7 @@ Partial Friend Class PagamentiEmissione2
         TPGPG.RRBC = CStr(F_MioAbi())
         ' Today is written as DDMMYY: Format gives four year digits and Right keeps the last two.
         ' Each record 10 and the trailer reuse this date.
-        TPGPG.RRBD = Format(Day(Today), "00") & Format(Month(Today), "00") & Strings.Right(Format(Year(Today), "00"), 2)
+        TPGPG.RRBD = Format(DateAndTime.Day(Today), "00") & Format(Month(Today), "00") & Strings.Right(Format(Year(Today), "00"), 2)
         TPGPG.RRBE = Space(20)
         TPGPG.RRBE = Mid(StringaDistinta, 1, 20)
         TPGPG.RRBF = Space(6)

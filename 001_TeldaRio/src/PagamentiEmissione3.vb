@@ -1,3 +1,4 @@
+Imports System.Math
 Partial Friend Class PagamentiEmissione3
 	Inherits System.Windows.Forms.Form
 
@@ -152,7 +153,7 @@ Partial Friend Class PagamentiEmissione3
         NumeroPagamentoDistinta = 0
         ' The day after the presentation date. DateSerial rolls over months and years, for example
         ' from the last day of a month to the first of the next.
-        DataComodo = DateSerial(Year(Data.Text), Month(Data.Text), Day(Data.Text) + 1)
+        DataComodo = DateSerial(Year(Data.Text), Month(Data.Text), DateAndTime.Day(Data.Text) + 1)
 
         ' Selected rows are grouped by supplier and due date, so each group becomes one payment
         ' with its summed amount. The HAVING clause drops groups whose net amount is zero or
@@ -682,7 +683,7 @@ Partial Friend Class PagamentiEmissione3
         Dim Datacalcolo As Date
         ' Due dates strictly before the day after Data are included, so the whole day of Data is
         ' covered whatever its time part.
-        Datacalcolo = DateSerial(Year(PagamentiEmissione.Data.Text), Month(PagamentiEmissione.Data.Text), Day(PagamentiEmissione.Data.Text) + 1)
+        Datacalcolo = DateSerial(Year(PagamentiEmissione.Data.Text), Month(PagamentiEmissione.Data.Text), DateAndTime.Day(PagamentiEmissione.Data.Text) + 1)
         sql += vbCrLf & " and " & "FornitoriPagamenti.datapagamento" & " < " & StringaData(Datacalcolo)
 
         On Error GoTo Errore
@@ -778,7 +779,7 @@ Errore:
         RefreshLinks()
         Me.Cursor = Cursors.AppStarting
 
-        AccessReport(Percorso_db, "DistintaPagamentiStampa", acViewPreview)
+        AccessReport(Percorso_db, "DistintaPagamentiStampa", Microsoft.Office.Interop.Access.AcView.acViewPreview)
 
         Me.Cursor = Cursors.Default
 
@@ -927,7 +928,7 @@ Errore:
         TPG10.R10C = TPGPG.RRBD
         TPG10.R10D = Space(6)
         ' The due date as ddmmyy with a two-digit year.
-        TPG10.R10E = Format(Day(rrcd1!DataScadenza), "00") & Format(Month(rrcd1!DataScadenza), "00") & Strings.Right(Format(Year(rrcd1!DataScadenza), "0000"), 2)
+        TPG10.R10E = Format(DateAndTime.Day(rrcd1!DataScadenza), "00") & Format(Month(rrcd1!DataScadenza), "00") & Strings.Right(Format(Year(rrcd1!DataScadenza), "0000"), 2)
         TPG10.R10F = "48000"
 
 
@@ -1126,7 +1127,7 @@ Errore:
         TPG60.R60G = Space(6)
         TPG60.R60H = Format(rrcd1!NumeroFattura, "000000000")
 
-        TPG60.R60I = Format(Day(rrcd1!DataFattura), "00") & Format(Month(rrcd1!DataFattura), "00") & Strings.Right(Format(Year(rrcd1!DataFattura), "0000"), 2)
+        TPG60.R60I = Format(DateAndTime.Day(rrcd1!DataFattura), "00") & Format(Month(rrcd1!DataFattura), "00") & Strings.Right(Format(Year(rrcd1!DataFattura), "0000"), 2)
         TPG60.filler13 = Space(34)
         AggiungiPagamento("TPG60R")
 
@@ -1185,10 +1186,10 @@ Errore:
         TPGPG.filler1 = " "        '          1
         TPGPG.RRBA = "PC"        '        2-3
         TPGPG.RRBB = CodiceSia     '           4-12
-        TPGPG.RRBC = F_MioAbi  '            13-17
+        TPGPG.RRBC = Format(F_MioAbi, "00000")  '            13-17
         ' Today's date as ddmmyy. The four-digit year is cut to its last two digits. The trailer
         ' copies this value and the SIA code from the header.
-        TPGPG.RRBD = Format(Day(Today), "00") & Format(Month(Today), "00") & Strings.Right(Format(Year(Today), "00"), 2)   '        18-23
+        TPGPG.RRBD = Format(DateAndTime.Day(Today), "00") & Format(Month(Today), "00") & Strings.Right(Format(Year(Today), "00"), 2)   '        18-23
         TPGPG.RRBE = Space(20)       '         24-43
         TPGPG.RRBE = Mid(StringaDistinta, 1, 20)       '         24-43
         TPGPG.RRBF = Space(6)
@@ -1215,7 +1216,7 @@ Errore:
         TPGEF.REFE = Mid(StringaDistinta, 1, 20)       '         24-43
         TPGEF.filler17 = Space(6)
         TPGEF.REFF = Format(QuantePagamento, "0000000")           '          44-50
-        TPGEF.REFG = (0)        '          51-65
+        TPGEF.REFG = ("0")        '          51-65
         Dim Importo As Double
         Dim StringaImporto As String
         ' The batch total in cents, read from the text box, so it must already hold the sum of

@@ -18,7 +18,7 @@ Partial Module Per_ExcelBudget
 
         z = z + 1
 
-        If Not IsNothing(arrayRigheD(0)) Then
+        If Not Microsoft.VisualBasic.IsNothing(arrayRigheD(0)) Then
 
             ff = z - arrayRigheD(0)
 
@@ -41,7 +41,7 @@ Partial Module Per_ExcelBudget
 
             For i = 1 To rrD - 1
 
-                If Not IsNothing(z - arrayRigheD(i)) Then
+                If Not Microsoft.VisualBasic.IsNothing(z - arrayRigheD(i)) Then
 
                     ff = z - arrayRigheD(i)
                     arrayRigheD(i) = Nothing
@@ -72,7 +72,7 @@ Partial Module Per_ExcelBudget
         MyXl.Application.Cells(z, Col).Font.Bold = True
 
 
-        If Not IsNothing(N_revisione) Then
+        If Not Microsoft.VisualBasic.IsNothing(N_revisione) Then
             Col = Col + 1
             MyXl.Application.Cells(z, Col).Value = Stringa
             MyXl.Application.Cells(z, Col).Font.Bold = True
@@ -140,7 +140,7 @@ Partial Module Per_ExcelBudget
         MyXl.Application.Cells(z, Col).Font.Bold = True
 
 
-        If Not IsNothing(N_revisione) Then
+        If Not Microsoft.VisualBasic.IsNothing(N_revisione) Then
             Col = Col + 1
             MyXl.Application.Cells(z, Col).Value = Stringa
             MyXl.Application.Cells(z, Col).Font.Bold = True

@@ -164,9 +164,9 @@ Partial Module Per_excel
         ' The literal is built from year, month and day, so the SQL does not depend on the
         ' client's date format. Style 102 reads it as year first. BETWEEN includes both ends, but
         ' DataFine converts to midnight, so entries later on that day fall outside the range.
-        TblInput = TblInput & " CONVERT(DATETIME,'" & CStr(Year(DataInizio)) & "-" & CStr(Month(DataInizio)) & "-" & CStr(Day(DataInizio)) & "',102) "
+        TblInput = TblInput & " CONVERT(DATETIME,'" & CStr(Year(DataInizio)) & "-" & CStr(Month(DataInizio)) & "-" & CStr(DateAndTime.Day(DataInizio)) & "',102) "
         TblInput = TblInput & " and "
-        TblInput = TblInput & " CONVERT(DATETIME,  '" & CStr(Year(DataFine)) & "-" & CStr(Month(DataFine)) & "-" & CStr(Day(DataFine)) & "',102))"
+        TblInput = TblInput & " CONVERT(DATETIME,  '" & CStr(Year(DataFine)) & "-" & CStr(Month(DataFine)) & "-" & CStr(DateAndTime.Day(DataFine)) & "',102))"
         TblInput = TblInput & " GROUP BY "
         TblInput = TblInput & " OrdineBilancio.IDMacro,"
         TblInput = TblInput & " OrdineBilancio.Natura, "

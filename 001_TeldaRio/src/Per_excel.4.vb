@@ -100,7 +100,7 @@ Partial Module Per_excel
 
             ' DateSerial rolls the day over into the next month. For example, 31 Jan + 1 gives 1
             ' Feb.
-            dt = DateSerial(Year(rrcd0("IdDateProroga").Value), Month(rrcd0("IdDateProroga").Value), Day(rrcd0("IdDateProroga").Value) + 1)
+            dt = DateSerial(Year(rrcd0("IdDateProroga").Value), Month(rrcd0("IdDateProroga").Value), DateAndTime.Day(rrcd0("IdDateProroga").Value) + 1)
 
             NumerodiVoci = NumerodiVoci + 1
 

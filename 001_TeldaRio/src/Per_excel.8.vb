@@ -10,9 +10,9 @@ Partial Module Per_excel
 
         'ricalcola decorrenze
         DataInizio_fatture =
-            DateSerial(Year(DataInizio), Month(DataInizio), Day(DataInizio))
+            DateSerial(Year(DataInizio), Month(DataInizio), DateAndTime.Day(DataInizio))
         DataFine_fatture =
-            DateSerial(Year(DataFine), Month(DataFine), Day(DataFine))
+            DateSerial(Year(DataFine), Month(DataFine), DateAndTime.Day(DataFine))
 
         TblInput = ""
         MyXl.Application.Visible = True

@@ -453,9 +453,9 @@ Partial Module Per_excel_mastri
         ' The date text is built as year-month-day without zero padding. BETWEEN includes both
         ' ends, and the upper bound is midnight of DataFine, so a DataReport later on that day
         ' falls outside the range.
-        TblInput = TblInput & " CONVERT(DATETIME, '" & Year(DataInizio) & "-" & Month(DataInizio) & "-" & Day(DataInizio) & "', 102)"
+        TblInput = TblInput & " CONVERT(DATETIME, '" & Year(DataInizio) & "-" & Month(DataInizio) & "-" & DateAndTime.Day(DataInizio) & "', 102)"
         TblInput = TblInput & " And"
-        TblInput = TblInput & " CONVERT(DATETIME, '" & Year(DataFine) & "-" & Month(DataFine) & "-" & Day(DataFine) & "', 102)"
+        TblInput = TblInput & " CONVERT(DATETIME, '" & Year(DataFine) & "-" & Month(DataFine) & "-" & DateAndTime.Day(DataFine) & "', 102)"
         TblInput = TblInput & " )"
         TblInput = TblInput & " And"
         TblInput = TblInput & " ((" & " " & NomeContabilità & ".IdProgetto)=" & Id_Progetto & " )"
@@ -815,9 +815,9 @@ Partial Module Per_excel_mastri
         TblInput = TblInput & " WHERE"
         TblInput = TblInput & " ( " & NomeContabilità & ".DataReport"
         TblInput = TblInput & " Between "
-        TblInput = TblInput & " CONVERT(DATETIME, '" & Year(DataInizio) & "-" & Month(DataInizio) & "-" & Day(DataInizio) & "', 102)"
+        TblInput = TblInput & " CONVERT(DATETIME, '" & Year(DataInizio) & "-" & Month(DataInizio) & "-" & DateAndTime.Day(DataInizio) & "', 102)"
         TblInput = TblInput & " And"
-        TblInput = TblInput & " CONVERT(DATETIME, '" & Year(DataFine) & "-" & Month(DataFine) & "-" & Day(DataFine) & "', 102)"
+        TblInput = TblInput & " CONVERT(DATETIME, '" & Year(DataFine) & "-" & Month(DataFine) & "-" & DateAndTime.Day(DataFine) & "', 102)"
         TblInput = TblInput & " )"
         TblInput = TblInput & " And"
         TblInput = TblInput & " ((" & " " & NomeContabilità & ".IdProgetto)=" & Id_Progetto & " )"

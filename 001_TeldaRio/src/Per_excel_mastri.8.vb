@@ -1,3 +1,4 @@
+Imports Microsoft.Office.Interop
 Partial Module Per_excel_mastri
     Public Sub Crea_ListaData(ByRef Stringa As String, ByRef N_revisione As Integer, ByRef N_Interim As Integer, ByRef DateArray() As Date, Optional ByRef DataInizio As Date = #12:00:00 AM#, Optional ByRef DataFine As Date = #12:00:00 AM#)
         Dim NumeroFattura As String

@@ -492,9 +492,9 @@ Partial Module Per_excel_mastri
         ' midnight, so a DataReport with a later time on that day is left out. DataInizio and
         ' DataFine default to Nothing, which is year 1 and lies below the DATETIME range, so
         ' answering Yes needs both dates passed.
-        TblInput = TblInput & " CONVERT(DATETIME, '" & Year(DataInizio) & "-" & Month(DataInizio) & "-" & Day(DataInizio) & "', 102)"
+        TblInput = TblInput & " CONVERT(DATETIME, '" & Year(DataInizio) & "-" & Month(DataInizio) & "-" & DateAndTime.Day(DataInizio) & "', 102)"
         TblInput = TblInput & " And"
-        TblInput = TblInput & " CONVERT(DATETIME, '" & Year(DataFine) & "-" & Month(DataFine) & "-" & Day(DataFine) & "', 102)"
+        TblInput = TblInput & " CONVERT(DATETIME, '" & Year(DataFine) & "-" & Month(DataFine) & "-" & DateAndTime.Day(DataFine) & "', 102)"
 
         TblInput = TblInput & " )"
         TblInput = TblInput & " And"
@@ -929,9 +929,9 @@ Partial Module Per_excel_mastri
         TblInput = TblInput & " WHERE"
         TblInput = TblInput & " ( " & NomeContabilità & ".DataReport"
         TblInput = TblInput & " Between "
-        TblInput = TblInput & " CONVERT(DATETIME, '" & Year(DataInizio) & "-" & Month(DataInizio) & "-" & Day(DataInizio) & "', 102)"
+        TblInput = TblInput & " CONVERT(DATETIME, '" & Year(DataInizio) & "-" & Month(DataInizio) & "-" & DateAndTime.Day(DataInizio) & "', 102)"
         TblInput = TblInput & " And"
-        TblInput = TblInput & " CONVERT(DATETIME, '" & Year(DataFine) & "-" & Month(DataFine) & "-" & Day(DataFine) & "', 102)"
+        TblInput = TblInput & " CONVERT(DATETIME, '" & Year(DataFine) & "-" & Month(DataFine) & "-" & DateAndTime.Day(DataFine) & "', 102)"
 
         TblInput = TblInput & " )"
         TblInput = TblInput & " And"

@@ -80,8 +80,8 @@ Friend Class PreparaEstratticonti
 		' range is passed on.
 		DateStart = DateSerial(Year(DataInizio0.Text), Month(DataInizio0.Text), Microsoft.VisualBasic.DateAndTime.Day(DataInizio0.Text))
 		Dim DateMedio As Date
-		DateMedio = DateSerial(Year(DataInizio1.Text), Month(DataInizio1.Text), Day(DataInizio1.Text))
-		DateEnd = DateSerial(Year(DataFine.Text), Month(DataFine.Text), Day(DataFine.Text))
+		DateMedio = DateSerial(Year(DataInizio1.Text), Month(DataInizio1.Text), DateAndTime.Day(DataInizio1.Text))
+		DateEnd = DateSerial(Year(DataFine.Text), Month(DataFine.Text), DateAndTime.Day(DataFine.Text))
 		' The parentheses around ContoInizio and ContoFine pass copies, so even a ByRef parameter
 		' cannot change the shared range.
 		CaricaFornitoriZero(DateStart, DateMedio, DateEnd, (ContoInizio), (ContoFine))
@@ -117,9 +117,9 @@ Friend Class PreparaEstratticonti
 
 		Me.Cursor = System.Windows.Forms.Cursors.AppStarting
 		Carica_Date_Bilancio()
-		DateStart = DateSerial(Year(DataInizio0.Text), Month(DataInizio0.Text), Day(DataInizio0.Text))
-		DateMedio = DateSerial(Year(DataInizio1.Text), Month(DataInizio1.Text), Day(DataInizio1.Text))
-		DateEnd = DateSerial(Year(DataFine.Text), Month(DataFine.Text), Day(DataFine.Text))
+		DateStart = DateSerial(Year(DataInizio0.Text), Month(DataInizio0.Text), DateAndTime.Day(DataInizio0.Text))
+		DateMedio = DateSerial(Year(DataInizio1.Text), Month(DataInizio1.Text), DateAndTime.Day(DataInizio1.Text))
+		DateEnd = DateSerial(Year(DataFine.Text), Month(DataFine.Text), DateAndTime.Day(DataFine.Text))
 		ElaboraFornitoriNonZero(DateStart, DateMedio, DateEnd, (ContoInizio), (ContoFine))
 		Call RefreshLinks()
 
@@ -351,7 +351,7 @@ Friend Class PreparaEstratticonti
 		rrcd20.Open("select * from Contatorepd", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 		' The first date offered is the day after iddate. DateSerial rolls over the month and
 		' year, so 31/12/2023 gives 01/01/2024.
-		Data_Limite = DateSerial(Year(rrcd20.Fields("iddate").Value), Month(rrcd20.Fields("iddate").Value), Day(rrcd20.Fields("iddate").Value) + 1)
+		Data_Limite = DateSerial(Year(rrcd20.Fields("iddate").Value), Month(rrcd20.Fields("iddate").Value), DateAndTime.Day(rrcd20.Fields("iddate").Value) + 1)
 		DataInizio0.Text = CStr(Data_Limite)
 		DataInizio1.Text = CStr(Data_Limite)
 		DataFine.Text = CStr(Today)
@@ -370,9 +370,9 @@ vai:
 		Dim DateMedio As Date
 		Me.Cursor = System.Windows.Forms.Cursors.AppStarting
 		Carica_Date_Bilancio()
-		DateStart = DateSerial(Year(DataInizio0.Text), Month(DataInizio0.Text), Day(DataInizio0.Text))
-		DateMedio = DateSerial(Year(DataInizio1.Text), Month(DataInizio1.Text), Day(DataInizio1.Text))
-		DateEnd = DateSerial(Year(DataFine.Text), Month(DataFine.Text), Day(DataFine.Text))
+		DateStart = DateSerial(Year(DataInizio0.Text), Month(DataInizio0.Text), DateAndTime.Day(DataInizio0.Text))
+		DateMedio = DateSerial(Year(DataInizio1.Text), Month(DataInizio1.Text), DateAndTime.Day(DataInizio1.Text))
+		DateEnd = DateSerial(Year(DataFine.Text), Month(DataFine.Text), DateAndTime.Day(DataFine.Text))
 		CaricaMastri(DateStart, DateMedio, DateEnd, (ContoInizio), (ContoFine))
 		Call RefreshLinks()
 		Me.Cursor = System.Windows.Forms.Cursors.Default
@@ -382,9 +382,9 @@ vai:
 		Dim DateMedio As Date
 		Me.Cursor = System.Windows.Forms.Cursors.AppStarting
 		Carica_Date_Bilancio()
-		DateStart = DateSerial(Year(DataInizio0.Text), Month(DataInizio0.Text), Day(DataInizio0.Text))
-		DateMedio = DateSerial(Year(DataInizio1.Text), Month(DataInizio1.Text), Day(DataInizio1.Text))
-		DateEnd = DateSerial(Year(DataFine.Text), Month(DataFine.Text), Day(DataFine.Text))
+		DateStart = DateSerial(Year(DataInizio0.Text), Month(DataInizio0.Text), DateAndTime.Day(DataInizio0.Text))
+		DateMedio = DateSerial(Year(DataInizio1.Text), Month(DataInizio1.Text), DateAndTime.Day(DataInizio1.Text))
+		DateEnd = DateSerial(Year(DataFine.Text), Month(DataFine.Text), DateAndTime.Day(DataFine.Text))
 		' These locals shadow the shared names, so the shared values must be read through
 		' VariabiliComuni. Passing the locals keeps the callee from changing the shared range.
 		Dim ContoInizio As String

@@ -9,9 +9,9 @@ Partial Friend Class PreparaMastri_Acces
         Carica_Date_Bilancio()
         ' Rebuilding through DateSerial keeps only the calendar day and drops any time typed with
         ' the date.
-        DataComodo = DateSerial(Year(CDate(DataInizio0.Text)), Month(CDate(DataInizio0.Text)), Day(CDate(DataInizio0.Text)))
-        DateStart = DateSerial(Year(CDate(DataInizio1.Text)), Month(CDate(DataInizio1.Text)), Day(CDate(DataInizio1.Text)))
-        DateEnd = DateSerial(Year(CDate(DataFine.Text)), Month(CDate(DataFine.Text)), Day(CDate(DataFine.Text)))
+        DataComodo = DateSerial(Year(CDate(DataInizio0.Text)), Month(CDate(DataInizio0.Text)), DateAndTime.Day(CDate(DataInizio0.Text)))
+        DateStart = DateSerial(Year(CDate(DataInizio1.Text)), Month(CDate(DataInizio1.Text)), DateAndTime.Day(CDate(DataInizio1.Text)))
+        DateEnd = DateSerial(Year(CDate(DataFine.Text)), Month(CDate(DataFine.Text)), DateAndTime.Day(CDate(DataFine.Text)))
         '
         If Not IsNt(ContoInizio) Then
             ' When IsNt holds for ContoFine, the range becomes the single start account.

@@ -109,7 +109,7 @@ ErrorHandler:
         End If
         ' The default opening date is the day after F_DataBilancio. When that is later than the
         ' requested start, F_DataInizioContab supplies the opening date instead.
-        DataComodo = DateSerial(Year(F_DataBilancio), Month(F_DataBilancio), Day(F_DataBilancio) + 1)
+        DataComodo = DateSerial(Year(F_DataBilancio), Month(F_DataBilancio), DateAndTime.Day(F_DataBilancio) + 1)
         If DataComodo > CDate(DataInizio1.Text) Then
             DataComodo = F_DataInizioContab(CDate(DataInizio1.Text))
         End If
@@ -127,9 +127,9 @@ ErrorHandler:
 
         Carica_Date_Bilancio()
 
-        DataComodo = DateSerial(Year(DataInizio0.Text), Month(DataInizio0.Text), Day(DataInizio0.Text))
-        DateStart = DateSerial(Year(DataInizio1.Text), Month(DataInizio1.Text), Day(DataInizio1.Text))
-        DateEnd = DateSerial(Year(DataFine.Text), Month(DataFine.Text), Day(DataFine.Text))
+        DataComodo = DateSerial(Year(DataInizio0.Text), Month(DataInizio0.Text), DateAndTime.Day(DataInizio0.Text))
+        DateStart = DateSerial(Year(DataInizio1.Text), Month(DataInizio1.Text), DateAndTime.Day(DataInizio1.Text))
+        DateEnd = DateSerial(Year(DataFine.Text), Month(DataFine.Text), DateAndTime.Day(DataFine.Text))
 
         Cursor = Cursors.AppStarting
         TblInput = ""
@@ -335,7 +335,7 @@ ErrorHandler:
 ExitPoint:
         MyXl.Application.Visible = False
         ' Day and month are not zero-padded, so the name length varies with the end date.
-        NomeFile = "Mastri_Deb_Cred_" & Day(DataFine.Text) & Month(DataFine.Text) & Year(DataFine.Text)
+        NomeFile = "Mastri_Deb_Cred_" & DateAndTime.Day(DataFine.Text) & Month(DataFine.Text) & Year(DataFine.Text)
         SalvaXls(NomeFile)
         Me.Cursor = Cursors.Default
         ' Removes the per-workstation view once the workbook has been saved.

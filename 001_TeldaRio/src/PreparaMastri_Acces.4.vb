@@ -10,9 +10,9 @@ Partial Friend Class PreparaMastri_Acces
         Carica_Date_Bilancio()
 
         ' DateSerial rebuilds each date from its parts, dropping any time of day.
-        DataComodo = DateSerial(Year(CDate(DataInizio0.Text)), Month(CDate(DataInizio0.Text)), Day(CDate(DataInizio0.Text)))
-        DateStart = DateSerial(Year(CDate(DataInizio1.Text)), Month(CDate(DataInizio1.Text)), Day(CDate(DataInizio1.Text)))
-        DateEnd = DateSerial(Year(CDate(DataFine.Text)), Month(CDate(DataFine.Text)), Day(CDate(DataFine.Text)))
+        DataComodo = DateSerial(Year(CDate(DataInizio0.Text)), Month(CDate(DataInizio0.Text)), DateAndTime.Day(CDate(DataInizio0.Text)))
+        DateStart = DateSerial(Year(CDate(DataInizio1.Text)), Month(CDate(DataInizio1.Text)), DateAndTime.Day(CDate(DataInizio1.Text)))
+        DateEnd = DateSerial(Year(CDate(DataFine.Text)), Month(CDate(DataFine.Text)), DateAndTime.Day(CDate(DataFine.Text)))
 
         GestisciExcel.GetExcel(NomeFolderTemp & "\Mastri2018.xlsx")
         MyXl.Application.Visible = True
@@ -224,7 +224,7 @@ INIZIO:
         cn.Execute(sql)
         'Vecchio file esportato con data della fine
         'invertita
-        NomeFile = "Mastri_" & Day(CDate(DataFine.Text)).ToString & Month(CDate(DataFine.Text)).ToString & Year(CDate(DataFine.Text)).ToString
+        NomeFile = "Mastri_" & DateAndTime.Day(CDate(DataFine.Text)).ToString & Month(CDate(DataFine.Text)).ToString & Year(CDate(DataFine.Text)).ToString
         GestisciExcel.SalvaXls(NomeFile)
         Me.Cursor = System.Windows.Forms.Cursors.Default
         Exit Sub
@@ -243,9 +243,9 @@ L1:
         On Error Resume Next
 
         Carica_Date_Bilancio()
-        Dim DataComodo = DateSerial(Year(CDate(DataInizio0.Text)), Month(CDate(DataInizio0.Text)), Day(CDate(DataInizio0.Text)))
-        DateStart = DateSerial(Year(CDate(DataInizio1.Text)), Month(CDate(DataInizio1.Text)), Day(CDate(DataInizio1.Text)))
-        DateEnd = DateSerial(Year(CDate(DataFine.Text)), Month(CDate(DataFine.Text)), Day(CDate(DataFine.Text)))
+        Dim DataComodo = DateSerial(Year(CDate(DataInizio0.Text)), Month(CDate(DataInizio0.Text)), DateAndTime.Day(CDate(DataInizio0.Text)))
+        DateStart = DateSerial(Year(CDate(DataInizio1.Text)), Month(CDate(DataInizio1.Text)), DateAndTime.Day(CDate(DataInizio1.Text)))
+        DateEnd = DateSerial(Year(CDate(DataFine.Text)), Month(CDate(DataFine.Text)), DateAndTime.Day(CDate(DataFine.Text)))
 
         If Not IsNt(ContoInizio) Then
 

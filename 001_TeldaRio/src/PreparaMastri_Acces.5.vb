@@ -18,9 +18,9 @@ Partial Friend Class PreparaMastri_Acces
         Carica_Date_Bilancio()
         ' Rebuilding each date with DateSerial keeps only its day, month and year. The text box
         ' must hold a parseable date, or the Year call fails.
-        DataComodo = DateSerial(Year(DataInizio0.Text), Month(DataInizio0.Text), Day(DataInizio0.Text))
-        DateStart = DateSerial(Year(DataInizio1.Text), Month(DataInizio1.Text), Day(DataInizio1.Text))
-        DateEnd = DateSerial(Year(DataFine.Text), Month(DataFine.Text), Day(DataFine.Text))
+        DataComodo = DateSerial(Year(DataInizio0.Text), Month(DataInizio0.Text), DateAndTime.Day(DataInizio0.Text))
+        DateStart = DateSerial(Year(DataInizio1.Text), Month(DataInizio1.Text), DateAndTime.Day(DataInizio1.Text))
+        DateEnd = DateSerial(Year(DataFine.Text), Month(DataFine.Text), DateAndTime.Day(DataFine.Text))
         If Not IsNt(ContoInizio) = True Then
             ' If only a start account is given, the range becomes that single account.
             If IsNt(ContoFine) = True Then
@@ -65,9 +65,9 @@ Partial Friend Class PreparaMastri_Acces
     Private Sub ElaboraMastriAcces()
         ' On Error Resume Next
         Carica_Date_Bilancio()
-        DataComodo = DateSerial(Year(DataInizio0.Text), Month(DataInizio0.Text), Day(DataInizio0.Text))
-        DateStart = DateSerial(Year(DataInizio1.Text), Month(DataInizio1.Text), Day(DataInizio1.Text))
-        DateEnd = DateSerial(Year(DataFine.Text), Month(DataFine.Text), Day(DataFine.Text))
+        DataComodo = DateSerial(Year(DataInizio0.Text), Month(DataInizio0.Text), DateAndTime.Day(DataInizio0.Text))
+        DateStart = DateSerial(Year(DataInizio1.Text), Month(DataInizio1.Text), DateAndTime.Day(DataInizio1.Text))
+        DateEnd = DateSerial(Year(DataFine.Text), Month(DataFine.Text), DateAndTime.Day(DataFine.Text))
         If Not IsNt(ContoInizio) = True Then
             If IsNt(ContoFine) = True Then
                 ContoFine = ContoInizio
@@ -113,9 +113,9 @@ Partial Friend Class PreparaMastri_Acces
         ' This is a local variable, so the DataComodo field keeps its previous value here.
         Dim DataComodo As Date
 
-        DataComodo = DateSerial(Year(DataInizio0.Text), Month(DataInizio0.Text), Day(DataInizio0.Text))
-        DateStart = DateSerial(Year(DataInizio1.Text), Month(DataInizio1.Text), Day(DataInizio1.Text))
-        DateEnd = DateSerial(Year(DataFine.Text), Month(DataFine.Text), Day(DataFine.Text))
+        DataComodo = DateSerial(Year(DataInizio0.Text), Month(DataInizio0.Text), DateAndTime.Day(DataInizio0.Text))
+        DateStart = DateSerial(Year(DataInizio1.Text), Month(DataInizio1.Text), DateAndTime.Day(DataInizio1.Text))
+        DateEnd = DateSerial(Year(DataFine.Text), Month(DataFine.Text), DateAndTime.Day(DataFine.Text))
 
 
         Dim TipoSaldo As Double
@@ -171,9 +171,9 @@ Partial Friend Class PreparaMastri_Acces
 
                 Carica_Date_Bilancio()
 
-                DataComodo = DateSerial(Year(DataInizio0.Text), Month(DataInizio0.Text), Day(DataInizio0.Text))
-                DateStart = DateSerial(Year(DataInizio0.Text), Month(DataInizio0.Text), Day(DataInizio0.Text))
-                DateEnd = DateSerial(Year(DataFine.Text), Month(DataFine.Text), Day(DataFine.Text))
+                DataComodo = DateSerial(Year(DataInizio0.Text), Month(DataInizio0.Text), DateAndTime.Day(DataInizio0.Text))
+                DateStart = DateSerial(Year(DataInizio0.Text), Month(DataInizio0.Text), DateAndTime.Day(DataInizio0.Text))
+                DateEnd = DateSerial(Year(DataFine.Text), Month(DataFine.Text), DateAndTime.Day(DataFine.Text))
                 NomeTabella = NomeFolderTemp & "\Mastri2018.xlsx"
 
                 GetExcel(NomeTabella)
@@ -262,7 +262,7 @@ Partial Friend Class PreparaMastri_Acces
 
                 ' Day and month are not zero-padded. Day 5 of month 3 gives "53" followed by the
                 ' year.
-                NomeFile = "SaldiMastri_Deb_Cred_" & Day(DataFine.Text) & Month(DataFine.Text) & Year(DataFine.Text)
+                NomeFile = "SaldiMastri_Deb_Cred_" & DateAndTime.Day(DataFine.Text) & Month(DataFine.Text) & Year(DataFine.Text)
                 SalvaXls(NomeFile)
                 Cursor = Cursors.Default
 

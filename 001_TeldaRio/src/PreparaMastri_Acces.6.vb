@@ -30,9 +30,9 @@ Partial Class PreparaMastri_Acces
         Carica_Date_Bilancio()
         ' In this export the opening date and the start date both come from DataInizio0.
         ' Button5_Click_1 takes the start date from DataInizio1.
-        DataComodo = DateSerial(Year(DataInizio0.Text), Month(DataInizio0.Text), Day(DataInizio0.Text))
-        DateStart = DateSerial(Year(DataInizio0.Text), Month(DataInizio0.Text), Day(DataInizio0.Text))
-        DateEnd = DateSerial(Year(DataFine.Text), Month(DataFine.Text), Day(DataFine.Text))
+        DataComodo = DateSerial(Year(DataInizio0.Text), Month(DataInizio0.Text), DateAndTime.Day(DataInizio0.Text))
+        DateStart = DateSerial(Year(DataInizio0.Text), Month(DataInizio0.Text), DateAndTime.Day(DataInizio0.Text))
+        DateEnd = DateSerial(Year(DataFine.Text), Month(DataFine.Text), DateAndTime.Day(DataFine.Text))
         StrApp = NomeFolderTemp & "\Mastri2018.xlsx"
         GetExcel(StrApp)
         MyXl.Application.Visible = True
@@ -75,7 +75,7 @@ Partial Class PreparaMastri_Acces
         MyXl.Application.Visible = False
         ' Day, month and year are joined with no padding or separator, so day 5 of month 3 gives
         ' "53" followed by the year.
-        NomeFile = "SaldiMastri_" & Day(DataFine.Text) & Month(DataFine.Text) & Year(DataFine.Text)
+        NomeFile = "SaldiMastri_" & DateAndTime.Day(DataFine.Text) & Month(DataFine.Text) & Year(DataFine.Text)
         SalvaXls(NomeFile)
         Me.Cursor = System.Windows.Forms.Cursors.Default
 
@@ -260,9 +260,9 @@ Partial Class PreparaMastri_Acces
         Me.Cursor = System.Windows.Forms.Cursors.AppStarting
         On Error Resume Next
         Carica_Date_Bilancio()
-        DataComodo = DateSerial(Year(DataInizio0.Text), Month(DataInizio0.Text), Day(DataInizio0.Text))
-        DateStart = DateSerial(Year(DataInizio1.Text), Month(DataInizio1.Text), Day(DataInizio1.Text))
-        DateEnd = DateSerial(Year(DataFine.Text), Month(DataFine.Text), Day(DataFine.Text))
+        DataComodo = DateSerial(Year(DataInizio0.Text), Month(DataInizio0.Text), DateAndTime.Day(DataInizio0.Text))
+        DateStart = DateSerial(Year(DataInizio1.Text), Month(DataInizio1.Text), DateAndTime.Day(DataInizio1.Text))
+        DateEnd = DateSerial(Year(DataFine.Text), Month(DataFine.Text), DateAndTime.Day(DataFine.Text))
         ' This puts the range in order so the start is not greater than the end. A missing end
         ' takes the start, so a single account is loaded.
         If IsNt(ContoInizio) = False Then
@@ -376,7 +376,7 @@ Partial Class PreparaMastri_Acces
         Dim DataAppoggio As Date
         ' DateSerial carries the extra day into the next month, so day 31 of month 1 becomes day 1
         ' of month 2.
-        DataAppoggio = DateSerial(Year(LaDataDef), Month(LaDataDef), Day(LaDataDef) + 1)
+        DataAppoggio = DateSerial(Year(LaDataDef), Month(LaDataDef), DateAndTime.Day(LaDataDef) + 1)
         DataInizio0.Text = DataAppoggio
         DataInizio1.Text = DataAppoggio
         DataFine.Text = Today

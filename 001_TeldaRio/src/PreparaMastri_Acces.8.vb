@@ -13,9 +13,9 @@ Partial Class PreparaMastri_Acces
         Carica_Date_Bilancio()
         ' DateSerial drops any time of day. DataComodo comes from DataInizio0 and DateStart from
         ' DataInizio1, so the ledgers cover DataInizio1 to DataFine.
-        DataComodo = DateSerial(Year(CDate(DataInizio0.Text)), Month(CDate(DataInizio0.Text)), Day(CDate(DataInizio0.Text)))
-        DateStart = DateSerial(Year(CDate(DataInizio1.Text)), Month(CDate(DataInizio1.Text)), Day(CDate(DataInizio1.Text)))
-        DateEnd = DateSerial(Year(CDate(DataFine.Text)), Month(CDate(DataFine.Text)), Day(CDate(DataFine.Text)))
+        DataComodo = DateSerial(Year(CDate(DataInizio0.Text)), Month(CDate(DataInizio0.Text)), DateAndTime.Day(CDate(DataInizio0.Text)))
+        DateStart = DateSerial(Year(CDate(DataInizio1.Text)), Month(CDate(DataInizio1.Text)), DateAndTime.Day(CDate(DataInizio1.Text)))
+        DateEnd = DateSerial(Year(CDate(DataFine.Text)), Month(CDate(DataFine.Text)), DateAndTime.Day(CDate(DataFine.Text)))
 
         Dim myRange As String
 
@@ -229,10 +229,10 @@ MastriIQ:
 FineMastri:
         MyXl.Visible = False
 
-        DataComodo = DateSerial(Year(CDate(DataInizio0.Text)), Month(CDate(DataInizio0.Text)), Day(CDate(DataInizio0.Text)))
+        DataComodo = DateSerial(Year(CDate(DataInizio0.Text)), Month(CDate(DataInizio0.Text)), DateAndTime.Day(CDate(DataInizio0.Text)))
         ' The balances start at DataInizio0, matching the header written on this sheet.
-        DateStart = DateSerial(Year(CDate(DataInizio0.Text)), Month(CDate(DataInizio0.Text)), Day(CDate(DataInizio0.Text)))
-        DateEnd = DateSerial(Year(CDate(DataFine.Text)), Month(CDate(DataFine.Text)), Day(CDate(DataFine.Text)))
+        DateStart = DateSerial(Year(CDate(DataInizio0.Text)), Month(CDate(DataInizio0.Text)), DateAndTime.Day(CDate(DataInizio0.Text)))
+        DateEnd = DateSerial(Year(CDate(DataFine.Text)), Month(CDate(DataFine.Text)), DateAndTime.Day(CDate(DataFine.Text)))
         MyXl.Visible = True
 
         FocusSheet("saldiMastri")
@@ -264,11 +264,11 @@ FineMastri:
 
         TblInput = ""
         Carica_Date_Bilancio()
-        DataComodo = DateSerial(Year(CDate(DataInizio0.Text)), Month(CDate(DataInizio0.Text)), Day(CDate(DataInizio0.Text)))
+        DataComodo = DateSerial(Year(CDate(DataInizio0.Text)), Month(CDate(DataInizio0.Text)), DateAndTime.Day(CDate(DataInizio0.Text)))
         ' This restores DateStart to DataInizio1 for the debtor and creditor ledgers, after the
         ' balance sheet used DataInizio0.
-        DateStart = DateSerial(Year(CDate(DataInizio1.Text)), Month(CDate(DataInizio1.Text)), Day(CDate(DataInizio1.Text)))
-        DateEnd = DateSerial(Year(CDate(DataFine.Text)), Month(CDate(DataFine.Text)), Day(CDate(DataFine.Text)))
+        DateStart = DateSerial(Year(CDate(DataInizio1.Text)), Month(CDate(DataInizio1.Text)), DateAndTime.Day(CDate(DataInizio1.Text)))
+        DateEnd = DateSerial(Year(CDate(DataFine.Text)), Month(CDate(DataFine.Text)), DateAndTime.Day(CDate(DataFine.Text)))
 
 
         Me.Cursor = Cursors.AppStarting
@@ -458,9 +458,9 @@ FineMastriDC:
         sql = "Drop view EstraiMastri" & NomePc
         cn.Execute(sql)
 
-        DataComodo = DateSerial(Year(CDate(DataInizio0.Text)), Month(CDate(DataInizio0.Text)), Day(CDate(DataInizio0.Text)))
-        DateStart = DateSerial(Year(CDate(DataInizio0.Text)), Month(CDate(DataInizio0.Text)), Day(CDate(DataInizio0.Text)))
-        DateEnd = DateSerial(Year(CDate(DataFine.Text)), Month(CDate(DataFine.Text)), Day(CDate(DataFine.Text)))
+        DataComodo = DateSerial(Year(CDate(DataInizio0.Text)), Month(CDate(DataInizio0.Text)), DateAndTime.Day(CDate(DataInizio0.Text)))
+        DateStart = DateSerial(Year(CDate(DataInizio0.Text)), Month(CDate(DataInizio0.Text)), DateAndTime.Day(CDate(DataInizio0.Text)))
+        DateEnd = DateSerial(Year(CDate(DataFine.Text)), Month(CDate(DataFine.Text)), DateAndTime.Day(CDate(DataFine.Text)))
         MyXl.Visible = True
 
         FocusSheet("saldFornitori")
@@ -559,7 +559,7 @@ FineMastriDC:
                     ' The sheet ends the day before the date of the 55000th row, so no date spans
                     ' two sheets. DateSerial rolls back across months, so day 1 of a month becomes
                     ' the last day of the previous month.
-                    DatFin = DateSerial(Year(DatFin), Month(DatFin), Day(DatFin) - 1)
+                    DatFin = DateSerial(Year(DatFin), Month(DatFin), DateAndTime.Day(DatFin) - 1)
                 End If
                 .Close()
             End With
@@ -606,7 +606,7 @@ FineMastriDC:
                 ' run one more pass, because DatFin equal to DateEnd is not greater than it.
                 If DateEnd = DatFin Then Exit Do
                 ' The next sheet starts the day after the previous one ended.
-                DatIn = DateSerial(Year(DatFin), Month(DatFin), Day(DatFin) + 1)
+                DatIn = DateSerial(Year(DatFin), Month(DatFin), DateAndTime.Day(DatFin) + 1)
 
                 sql = "select TOP (55000) datatransazione from "
 
@@ -632,7 +632,7 @@ FineMastriDC:
                         If .RecordCount < 55000 Then
                             DatFin = DateEnd
                         End If
-                        If DateEnd <> DatFin Then DatFin = DateSerial(Year(DatFin), Month(DatFin), Day(DatFin) - 1)
+                        If DateEnd <> DatFin Then DatFin = DateSerial(Year(DatFin), Month(DatFin), DateAndTime.Day(DatFin) - 1)
 
                     End If
                     .Close()
@@ -642,8 +642,8 @@ FineMastriDC:
         End If
 
         ' The attachment summary also runs from DataInizio0.
-        DateStart = DateSerial(Year(CDate(DataInizio0.Text)), Month(CDate(DataInizio0.Text)), Day(CDate(DataInizio0.Text)))
-        DateEnd = DateSerial(Year(CDate(DataFine.Text)), Month(CDate(DataFine.Text)), Day(CDate(DataFine.Text)))
+        DateStart = DateSerial(Year(CDate(DataInizio0.Text)), Month(CDate(DataInizio0.Text)), DateAndTime.Day(CDate(DataInizio0.Text)))
+        DateEnd = DateSerial(Year(CDate(DataFine.Text)), Month(CDate(DataFine.Text)), DateAndTime.Day(CDate(DataFine.Text)))
 
         verofalso = False
 
@@ -701,7 +701,7 @@ FineMastriDC:
 
         ' Day, month and year are joined without padding. For example, day 5 and month 3 give "53"
         ' followed by the year.
-        NomeFile = "Bookkeeping_Full_" & Day(CDate(DataFine.Text)) & Month(CDate(DataFine.Text)) & Year(CDate(DataFine.Text))
+        NomeFile = "Bookkeeping_Full_" & DateAndTime.Day(CDate(DataFine.Text)) & Month(CDate(DataFine.Text)) & Year(CDate(DataFine.Text))
         SalvaXls(NomeFile)
 
         Me.Cursor = Cursors.Default

@@ -195,7 +195,7 @@ Partial Class PreparaMastri_Acces
         MyXl.Application.Visible = False
 
         ' The date parts are not zero-padded, so day 5 and month 3 give "53" before the year.
-        NomeFile = "Journal_" & Day((DataFine.Text)) & Month(DataFine.Text) & Year(DataFine.Text)
+        NomeFile = "Journal_" & DateAndTime.Day((DataFine.Text)) & Month(DataFine.Text) & Year(DataFine.Text)
 
 
         SalvaXls(NomeFile)
@@ -290,7 +290,7 @@ L0:
         MyXl.Application.Visible = False
 
 
-        NomeFile = "VariazioniBilancio_" & Day((DataFine.Text)) & Month(DataFine.Text) & Year(DataFine.Text)
+        NomeFile = "VariazioniBilancio_" & DateAndTime.Day((DataFine.Text)) & Month(DataFine.Text) & Year(DataFine.Text)
 
         SalvaXls(NomeFile)
 

@@ -244,8 +244,8 @@ L0:
         ' The prior-year range uses the same day and month one year back, so 01/01/2024–31/12/2024
         ' gives 01/01/2023–31/12/2023. DateSerial rolls an invalid day forward, so a start of
         ' 29/02/2024 becomes 01/03/2023.
-        PrimoGiornoEsPr = DateSerial(Year(DataI) - 1, Month(DataI), Day(DataI))
-        UltimoGiornoEsPr = DateSerial(Year(DataF) - 1, Month(DataF), Day(DataF))
+        PrimoGiornoEsPr = DateSerial(Year(DataI) - 1, Month(DataI), DateAndTime.Day(DataI))
+        UltimoGiornoEsPr = DateSerial(Year(DataF) - 1, Month(DataF), DateAndTime.Day(DataF))
 
         ' Columns are matched by position, not by name: IdQuadro goes to IDMacro, IdCodice to
         ' IdGruppi, Quadro to Natura, Ledger to Gruppi, Master to Sottogruppi and BudgetItem to

@@ -21,11 +21,11 @@ Module ProcedureBilanciETS
         Dim ultimogiorno As Date
         ' This is DataIni moved back one year, keeping the same day and month. For example, 1
         ' April gives 1 April of the year before.
-        Dim DataInizioPassato As Date = DateSerial(Year(CDate(DataIni)) - 1, Month(CDate(DataIni)), Day(CDate(DataIni)))
+        Dim DataInizioPassato As Date = DateSerial(Year(CDate(DataIni)) - 1, Month(CDate(DataIni)), DateAndTime.Day(CDate(DataIni)))
         ' This is DataFin moved back one year, keeping the same day and month. 29 February has no
         ' counterpart in the year before, and DateSerial rolls the day over to 1 March. A period
         ' ending on 29 February therefore has a prior-year span ending on 1 March.
-        ultimogiorno = DateSerial(Year(CDate(DataFin)) - 1, Month(CDate(DataFin)), Day(CDate(DataFin)))
+        ultimogiorno = DateSerial(Year(CDate(DataFin)) - 1, Month(CDate(DataFin)), DateAndTime.Day(CDate(DataFin)))
 
         Dim Sql As String = ""
         Sql = "INSERT INTO StampaBilLocale ("
@@ -406,8 +406,8 @@ L0:
         If IsNt(IsoValuta) Then IsoValuta = "Euro"
         On Error GoTo L0
         Dim ultimogiorno As Date
-        Dim DataInizioPassato As Date = DateSerial(Year(CDate(DataIni)) - 1, Month(CDate(DataIni)), Day(CDate(DataIni)))
-        ultimogiorno = DateSerial(Year(CDate(DataFin)) - 1, Month(CDate(DataFin)), Day(CDate(DataFin)))
+        Dim DataInizioPassato As Date = DateSerial(Year(CDate(DataIni)) - 1, Month(CDate(DataIni)), DateAndTime.Day(CDate(DataIni)))
+        ultimogiorno = DateSerial(Year(CDate(DataFin)) - 1, Month(CDate(DataFin)), DateAndTime.Day(CDate(DataFin)))
 
         Dim Sql As String = "INSERT INTO StampaBilLocale ("
         Sql += vbCrLf & "IsoValuta  "

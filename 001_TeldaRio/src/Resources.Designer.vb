@@ -6,6 +6,7 @@ Option Explicit On
 '''<summary>
 '''  A strongly-typed resource class, for looking up localized strings, etc.
 '''</summary>
+Namespace My.Resources
 <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "16.0.0.0"),  _
  Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
  Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute(),  _
@@ -74,3 +75,4 @@ Public Module Resources
         End Get
     End Property
 End Module
+End Namespace

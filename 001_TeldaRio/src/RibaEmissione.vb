@@ -117,7 +117,7 @@ Dim iii As Double
         ' The day after the chosen date is used with a strict "<" so that receivables due on the
         ' chosen date itself are included. DateSerial rolls over month and year ends, so the 31st
         ' of December becomes the 1st of January.
-        DataComodo = DateSerial(Year(Data.Text), Month(Data.Text), Day(Data.Text) + 1)
+        DataComodo = DateSerial(Year(Data.Text), Month(Data.Text), DateAndTime.Day(Data.Text) + 1)
 
 
         sql = "SELECT     "
@@ -284,7 +284,7 @@ prossimo:
 
         ' This uses the same day-after bound as Emissione, so the total shown covers the same
         ' receivables that issue would flag.
-        DataIpotizzata = DateSerial(Year(Data.Text), Month(Data.Text), Day(Data.Text) + 1)
+        DataIpotizzata = DateSerial(Year(Data.Text), Month(Data.Text), DateAndTime.Day(Data.Text) + 1)
 
 
         sql += vbCrLf & " and DataScadenza < " & StringaData(DataIpotizzata)

@@ -58,10 +58,10 @@ Friend Class RibaEmissione1
 
         ' Year, month and day are joined unpadded, so month 3 and day 5 give "35". The batch
         ' number is padded to six digits, so 42 becomes "000042".
-        dirSelected = Stringa & "\" & Combo1.Text & Year(Today) & Month(Today) & Day(Today) & "_" & Format(NumeroDistinta, "000000") & ".txt"
+        dirSelected = Stringa & "\" & Combo1.Text & Year(Today) & Month(Today) & DateAndTime.Day(Today) & "_" & Format(NumeroDistinta, "000000") & ".txt"
         ' This is the bare file name, without the folder. The first 20 characters identify the
         ' batch in the RB and EF records, so it must be set before Emissione runs.
-        StringaDistinta = Combo1.Text & Year(Today) & Month(Today) & Day(Today) & "_" & Format(NumeroDistinta, "000000") & ".txt"
+        StringaDistinta = Combo1.Text & Year(Today) & Month(Today) & DateAndTime.Day(Today) & "_" & Format(NumeroDistinta, "000000") & ".txt"
 
         If MsgBox("Nome Distinta:" & dirSelected, MsgBoxStyle.OkCancel) = MsgBoxResult.Ok Then
         Else
@@ -110,7 +110,7 @@ Friend Class RibaEmissione1
 
         NumeroRibaDistinta = 0
 
-        DataComodo = DateSerial(Year(Data.Text), Month(Data.Text), Day(Data.Text) + 1)
+        DataComodo = DateSerial(Year(Data.Text), Month(Data.Text), DateAndTime.Day(Data.Text) + 1)
         sql = "SELECT     "
         sql &= vbCrLf & " IdFornitore AS IdFornitore, "
         sql &= vbCrLf & " DataScadenza AS DataScadenza, "
@@ -396,7 +396,7 @@ Friend Class RibaEmissione1
         TI14.R14C = TIRB.RRBD
         TI14.R14D = Space(6)
         ' The due date is written as DDMMYY.
-        TI14.R14E = Format(Day(rrcd1.Fields("DataScadenza").Value), "00") & Format(Month(rrcd1.Fields("DataScadenza").Value), "00") & Microsoft.VisualBasic.Right(Format(Year(rrcd1.Fields("DataScadenza").Value), "0000"), 2)
+        TI14.R14E = Format(DateAndTime.Day(rrcd1.Fields("DataScadenza").Value), "00") & Format(Month(rrcd1.Fields("DataScadenza").Value), "00") & Microsoft.VisualBasic.Right(Format(Year(rrcd1.Fields("DataScadenza").Value), "0000"), 2)
         TI14.R14F = "30000"
         On Error Resume Next
         Dim impo As Decimal
@@ -540,7 +540,7 @@ Friend Class RibaEmissione1
         TI51.R51F = Space(10)
         TI51.R51G = Space(6)
         TI51.R51H = Format(rrcd1.Fields("NumeroFattura").Value, "000000000")
-        TI51.R51I = Format(Day(rrcd1.Fields("DataFattura").Value), "00") & Format(Month(rrcd1.Fields("DataFattura").Value), "00") & Microsoft.VisualBasic.Right(Format(Year(rrcd1.Fields("DataFattura").Value), "0000"), 2)
+        TI51.R51I = Format(DateAndTime.Day(rrcd1.Fields("DataFattura").Value), "00") & Format(Month(rrcd1.Fields("DataFattura").Value), "00") & Microsoft.VisualBasic.Right(Format(Year(rrcd1.Fields("DataFattura").Value), "0000"), 2)
         TI51.filler13 = Space(34)
         Aggiungi("TI51R")
 
@@ -596,7 +596,7 @@ Friend Class RibaEmissione1
         TIRB.RRBB = CodiceSia
         TIRB.RRBC = rrcd0.Fields("Abi").Value
         ' Today's date as DDMMYY. The EF record reuses it, so header and trailer always match.
-        TIRB.RRBD = Format(Day(Today), "00") & Format(Month(Today), "00") & Microsoft.VisualBasic.Right(Format(Year(Today), "00"), 2)
+        TIRB.RRBD = Format(DateAndTime.Day(Today), "00") & Format(Month(Today), "00") & Microsoft.VisualBasic.Right(Format(Year(Today), "00"), 2)
         TIRB.RRBE = Space(20)
         TIRB.RRBE = Mid((StringaDistinta), 1, 20)
         TIRB.RRBF = Space(6)

@@ -472,9 +472,9 @@ L0:
         ' Style 102 reads the text as year.month.day. Month and day are not zero-padded, so the
         ' 5th of March is written as year-3-5.
         sql = sql & vbCrLf & " (" & NomeContabilità & ".DataTransazione BETWEEN CONVERT(DATETIME, '"
-        sql = sql & Year(DateStart) & "-" & Month(DateStart) & "-" & Day(DateStart)
+        sql = sql & Year(DateStart) & "-" & Month(DateStart) & "-" & DateAndTime.Day(DateStart)
         sql = sql & vbCrLf & " ', 102) AND CONVERT(DATETIME, '"
-        sql = sql & Year(DateEnd) & "-" & Month(DateEnd) & "-" & Day(DateEnd)
+        sql = sql & Year(DateEnd) & "-" & Month(DateEnd) & "-" & DateAndTime.Day(DateEnd)
         sql = sql & vbCrLf & " ', 102))"
 
 

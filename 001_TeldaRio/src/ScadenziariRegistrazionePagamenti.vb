@@ -65,7 +65,7 @@ Friend Class ScadenziariRegistrazionePagamenti
         PosDgv1 = DataGrid1.CurrentRow.Index
         If eventArgs.KeyCode = Windows.Forms.Keys.F12 Then
             ' F12 removes the column header filters from the list.
-            Call DataGridAutoFilterColumnHeaderCell.RemoveFilter(DataGrid1)
+            Call DataGridViewAutoFilterColumnHeaderCell.RemoveFilter(DataGrid1)
             DataGrid1.RowTemplate.Height = 19
             Exit Sub
         End If

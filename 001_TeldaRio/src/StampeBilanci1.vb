@@ -992,7 +992,7 @@ NonEsiste:
         Sql = Sql + vbCrLf + " = "
         ' The date is built from its year, month and day numbers, so it does not depend on the
         ' client's date format. Day 5 of month 3 is written as Y-3-5.
-        Sql = Sql + vbCrLf + " CONVERT(DATETIME, '" & Year(DataInizio) & "-" & Month(DataInizio) & "-" & Day(DataInizio) & "', 102)"
+        Sql = Sql + vbCrLf + " CONVERT(DATETIME, '" & Year(DataInizio) & "-" & Month(DataInizio) & "-" & DateAndTime.Day(DataInizio) & "', 102)"
         Sql = Sql + vbCrLf + " And"
         Sql = Sql + vbCrLf + " (PartitaDoppia Valuta_1.idgruppo = "
         Sql = Sql & Id_GruppoApertura()
@@ -1020,7 +1020,7 @@ NonEsiste:
         Dim DataUltima As Date
         ' DateSerial rolls day 0 back into the previous month, so a DataInizio on the 1st gives
         ' the last day of the month before.
-        DataUltima = DateSerial(Year(DataInizio), Month(DataInizio), Day(DataInizio) - 1)
+        DataUltima = DateSerial(Year(DataInizio), Month(DataInizio), DateAndTime.Day(DataInizio) - 1)
 
         If IsNt(NomeContabilità) Then NomeContabilità = "Partitadoppia"
         If DataBilancio < DataInizio Then

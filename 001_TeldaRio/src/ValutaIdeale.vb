@@ -260,7 +260,7 @@ errHandler:
                     TblInput = TblInput & "-"
                     TblInput = TblInput & Month(rrcd11.Fields("maxfine").Value)
                     TblInput = TblInput & "-"
-                    TblInput = TblInput & Day(rrcd11.Fields("maxfine").Value)
+                    TblInput = TblInput & DateAndTime.Day(rrcd11.Fields("maxfine").Value)
                     TblInput = TblInput & "', 102) "
                     Call EseguiSqlComm(TblInput)
                 End If
@@ -361,6 +361,13 @@ errHandler:
         Exit Function
 errHandler:
         Resume Next
+    End Function
+    ''' <summary>
+    ''' The branch (idsede) of the project, as F_SedeProgetto reads it: 1 when the project is
+    ''' missing.
+    ''' </summary>
+    Public Function Sede_progetto(ByRef IdProgetto As Object) As Double
+        Sede_progetto = F_SedeProgetto(IdProgetto)
     End Function
     ''' <summary>
     ''' Ignores the argument and always returns 1001.

@@ -176,8 +176,8 @@ Friend Class S_Partita_doppia_Avere
 
 
         Else
-            VariabiliComuni.Variabile_passaggio = 0
-            VariabiliComuni.Variabile_passaggio1 = 0
+            Variabili.Variabile_passaggio = 0
+            Variabili.Variabile_passaggio1 = 0
 
             VariabiliComuni.sql = "SELECT  IdContatto, NomeSocietà  as nomesocietà  From contatti"
 

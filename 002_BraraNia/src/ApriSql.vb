@@ -141,6 +141,8 @@ Errore:
         Dim Testo_File1 As String
         Testo_File1 = LetturaTesto(Nome_File)
         Nome_Server = Testo_File1
+        ' The working database CoGeDatiTemp that Apri_Cs opens is on the same server.
+        Nome_ServerLocal = Nome_Server
     End Function
     Public Function Azienda_Aperta(ByRef C_Sede As Integer) As Integer
         C_sede_Sql = C_Sede

@@ -130,6 +130,10 @@ Module CreaCoGeAzienda
 
             Cn_Db.Execute(VariabiliComuni.sql)
 
+            ' Left empty: TeldaRio's licence check (DataLicenza.LeggiDataLicenza) reads it.
+            VariabiliComuni.sql = "CREATE TABLE ControlloLicenza (ChiaveAccesso nvarchar(255) NULL, DataDemo datetime NULL, ChiaveProgramma nvarchar(255) NULL)"
+            Cn_Db.Execute(VariabiliComuni.sql)
+
             Cn_Db.Close()
             trovato = True
         Else
@@ -165,6 +169,10 @@ Module CreaCoGeAzienda
             VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " Nometerminale nvarchar(255) null,"
             VariabiliComuni.sql = VariabiliComuni.sql & vbCrLf & " ultimo int not null default 0)"
 
+            Cn_Db.Execute(VariabiliComuni.sql)
+
+            ' Left empty: TeldaRio's licence check (DataLicenza.LeggiDataLicenza) reads it.
+            VariabiliComuni.sql = "CREATE TABLE ControlloLicenza (ChiaveAccesso nvarchar(255) NULL, DataDemo datetime NULL, ChiaveProgramma nvarchar(255) NULL)"
             Cn_Db.Execute(VariabiliComuni.sql)
 
             Cn_Db.Close()

@@ -25,6 +25,12 @@ Module CreaDatabase
             "FILENAME = N'" & VerDb.IndirizzoDbSql & "" & Nome_db & ".ldf' , " & _
             "SIZE = 2, FILEGROWTH = 10%) COLLATE Latin1_General_CI_AS")
 
+        ' CoGeDatiTemp, the scratch database that TeldaRio's Apri_Cs opens before the company one.
+        EseguiSqlCommTmp("IF NOT EXISTS (SELECT name FROM master.dbo.sysdatabases WHERE name = N'CoGeDatiTemp') CREATE DATABASE [CoGeDatiTemp]  " & _
+            "ON (NAME = N'CoGeDatiTemp_dat', FILENAME = N'" & VerDb.IndirizzoDbSql & "CoGeDatiTemp.mdf' ,  FILEGROWTH = 10%) " & _
+            "LOG ON (NAME = N'CoGeDatiTemp_log', FILENAME = N'" & VerDb.IndirizzoDbSql & "CoGeDatiTemp.ldf' , " & _
+            "SIZE = 2, FILEGROWTH = 10%) COLLATE Latin1_General_CI_AS")
+
         ' autoclose is set only here, not for CoGeTelviRaAzienda.
         EseguiSqlCommTmp(" sp_dboption N'" & Nome_db & "', N'autoclose', N'true'")
         EseguiSqlCommTmp(" sp_dboption N'" & Nome_db & "', N'bulkcopy', N'true'")

@@ -43,6 +43,7 @@ Partial Module CreaTabelle
         ' Rows written without a delivery note get 0 here, not NULL, so a filter of the form
         ' idBolla IS NULL never matches them.
         Ssql = Ssql & vbCrLf & " ,idBolla int NOT NULL  DEFAULT (0)"
+        Ssql = Ssql & vbCrLf & " ,IdListino int NULL"
         Ssql = Ssql & vbCrLf & " )"
         ' If the table already exists the CREATE fails and Execute raises an error, so the
         ' remaining tables of this routine are not created.
@@ -174,6 +175,7 @@ Partial Module CreaTabelle
         Ssql = Ssql & vbCrLf & " ,Inizio datetime NULL"
         Ssql = Ssql & vbCrLf & " ,Fine datetime NULL"
         Ssql = Ssql & vbCrLf & " ,Tasso Decimal(18,4)   NULL"
+        Ssql = Ssql & vbCrLf & " ,IdProgetto int NULL, IdValuta int NULL, TassoCalcolato Decimal(18,6) NULL"
         Ssql = Ssql & vbCrLf & " )"
         cn_Synchro.Execute(Ssql)
         Ssql = "CREATE TABLE  CambiInfoEuro ("
@@ -242,6 +244,7 @@ Partial Module CreaTabelle
         Ssql = Ssql & vbCrLf & " ,AreaAttivita nvarchar(60) NULL"
         Ssql = Ssql & vbCrLf & " ,IdProcedura Int NULL"
         Ssql = Ssql & vbCrLf & " ,IdProceduraO Int NULL" '"IdProceduraAcquisti"
+        Ssql = Ssql & vbCrLf & " ,IdConservazione int NULL"
         Ssql = Ssql & vbCrLf & " )"
         cn_Synchro.Execute(Ssql)
 
@@ -262,6 +265,7 @@ Partial Module CreaTabelle
         Ssql = Ssql & vbCrLf & " ,Euro numeric (19,2)  NULL"
         Ssql = Ssql & vbCrLf & " ,IDCQuota int NULL"
         Ssql = Ssql & vbCrLf & " ,DataTransazione smalldatetime NULL"
+        Ssql = Ssql & vbCrLf & " ,IdConservazione int NULL"
         Ssql = Ssql & vbCrLf & " )"
         cn_Synchro.Execute(Ssql)
 
@@ -311,6 +315,7 @@ Partial Module CreaTabelle
         Ssql = Ssql & vbCrLf & " IDNum int NOT NULL  IDENTITY(1,1) "
         Ssql = Ssql & vbCrLf & " ,Descrizione nvarchar (60)  NULL"
         Ssql = Ssql & vbCrLf & " ,IdTipo int NULL"
+        Ssql = Ssql & vbCrLf & " ,IdFinanziatore int NULL, Finanziatore nvarchar (50)  NULL"
         Ssql = Ssql & vbCrLf & " )"
         cn_Synchro.Execute(Ssql)
 

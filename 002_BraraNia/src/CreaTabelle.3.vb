@@ -394,6 +394,7 @@ Errore:
         Ssql = Ssql & vbCrLf & " ,UltimoProgrLgg int NULL"
         Ssql = Ssql & vbCrLf & " ,TotaleDare int NULL"
         Ssql = Ssql & vbCrLf & " ,TotaleAvere int NULL"
+        Ssql = Ssql & vbCrLf & " ,IdDataInvio datetime NULL"
         Ssql = Ssql & vbCrLf & " )"
         cn_Synchro.Execute(Ssql)
     End Sub

@@ -36,6 +36,7 @@ Partial Module CreaTabelle
         Ssql = Ssql & vbCrLf & " ,idGruppo int NULL"
         Ssql = Ssql & vbCrLf & " ,idConto int NULL"
         Ssql = Ssql & vbCrLf & " ,idOrdineDettaglio Decimal(18,2) NULL"
+        Ssql = Ssql & vbCrLf & " ,PrezzoUnitario Decimal(18,2) NULL"
         Ssql = Ssql & vbCrLf & " )"
         cn_Synchro.Execute(Ssql)
         Ssql = "CREATE TABLE  FatturaIntestazione ("
@@ -323,6 +324,7 @@ Errore:
         Ssql = Ssql & vbCrLf & " ,riba bit NOT NULL  DEFAULT (0)"
         Ssql = Ssql & vbCrLf & " ,Presentata bit NOT NULL  DEFAULT (0)"
         Ssql = Ssql & vbCrLf & " ,Seleziona bit NOT NULL  DEFAULT ('0')"
+        Ssql = Ssql & vbCrLf & " ,IdProgetto int NULL"
         Ssql = Ssql & vbCrLf & " )"
         cn_Synchro.Execute(Ssql)
         ' This table has the same columns as FornitoriEmettiPagamenti except NumeroDistinta and

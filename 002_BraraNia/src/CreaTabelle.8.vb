@@ -55,6 +55,7 @@ Partial Module CreaTabelle
         Ssql = Ssql & vbCrLf & " ,Spese12  Decimal (18,2)  null"
         Ssql = Ssql & vbCrLf & " ,SpeseP  Decimal (18,2)  null"
         Ssql = Ssql & vbCrLf & " ,SpeseD  Decimal (18,2)  null"
+        Ssql = Ssql & vbCrLf & " ,IdSedeCompetenza int NULL"
         Ssql = Ssql & vbCrLf & " )"
         cn_Synchro.Execute(Ssql)
 

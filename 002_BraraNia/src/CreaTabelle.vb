@@ -117,6 +117,18 @@ Partial Module CreaTabelle
         Avvio.PictureBox2.Refresh()
         Valute()
         Avvio.PictureBox2.Refresh()
+        SediEBanche()
+        Avvio.PictureBox2.Refresh()
+        PagamentiDistinte()
+        Avvio.PictureBox2.Refresh()
+        Donazioni()
+        Avvio.PictureBox2.Refresh()
+        PersonaleBuste()
+        Avvio.PictureBox2.Refresh()
+        ProgettiBudget()
+        Avvio.PictureBox2.Refresh()
+        BilanciLavoro()
+        Avvio.PictureBox2.Refresh()
         CaricaStartBilanci()
         Avvio.PictureBox2.Refresh()
         CaricaStartAltreTabelle()
@@ -429,6 +441,7 @@ L0:
         Ssql += vbCrLf & " ,A_Progetta bit NOT NULL "
         Ssql += vbCrLf & " ,Disabilita bit NOT NULL "
         Ssql += vbCrLf & " ,Idcontatto int NOT NULL  DEFAULT (0)"
+        Ssql += vbCrLf & " ,A_ArchivioStoria bit NOT NULL  DEFAULT (0)"
         Ssql += vbCrLf & " )"
         cn_Synchro.Execute(Ssql)
         '-------------------------------------------------------------------------------------

@@ -388,14 +388,14 @@ L1:
             Else
                 ' DateSerial rolls an overflowing day into the next month, so a note dated the
                 ' last day of a month gets the first of the next.
-                LeggiDataNotaDebito = DateSerial([Year](DataNota), Month(DataNota), [Day](DataNota) + 1)
+                LeggiDataNotaDebito = DateSerial([Year](DataNota), Month(DataNota), DateAndTime.Day(DataNota) + 1)
             End If
             rrcd30.Close()
 
             Exit Function
         End If
         If IsNt(LeggiDataNotaDebito) = True Then
-            LeggiDataNotaDebito = DateSerial([Year](Today), [Month](Today), [Day](Today))
+            LeggiDataNotaDebito = DateSerial([Year](Today), [Month](Today), DateAndTime.Day(Today))
         End If
         Err.Clear()
         rrcd30.Open("select * from contatoreND where anno =" & Year(DataNota), cn, 1, 2)

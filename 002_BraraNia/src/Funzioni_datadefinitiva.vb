@@ -128,7 +128,7 @@ Module Funzioni_datadefinitiva
             DataL = LaDataDefProgetto(C_Progetto)
             ' One day is added so that the later "<" tests flag any date on or before the
             ' project's locked date, not only dates strictly before it.
-            DataL = DateSerial(Year(DataL), Month(DataL), Day(DataL) + 1)
+            DataL = DateSerial(Year(DataL), Month(DataL), DateAndTime.Day(DataL) + 1)
             DataReg = Rs.Fields("dataTransazione").Value
             If Not IsNt(Rs.Fields("Correzione").Value) Then F_RegDef = True
             If DataReg < DataR Then F_RegDef = True
@@ -261,7 +261,7 @@ Module Funzioni_datadefinitiva
         If IsNt(C_Progetto) = True Then Exit Function
         If Not IsDate(data) Then Exit Function
         Rs = New ADODB.Recordset
-        F_DataInterimPrima = DateSerial(Year(LaDataDefProgetto(C_Progetto)), Month(LaDataDefProgetto(C_Progetto)), Day(LaDataDefProgetto(C_Progetto)) + 1)
+        F_DataInterimPrima = DateSerial(Year(LaDataDefProgetto(C_Progetto)), Month(LaDataDefProgetto(C_Progetto)), DateAndTime.Day(LaDataDefProgetto(C_Progetto)) + 1)
 
         comando = "Select max(iddata) as iddata from datereport"
         comando = comando & " where"
@@ -383,17 +383,17 @@ Module Funzioni_datadefinitiva
     ''' depend on the client's date format.
     ''' </summary>
     Public Function DataStartElaborazione() As String
-        DataStartElaborazione = " CONVERT(DATETIME, '" & Year(LaDataDef) & "-" & Month(LaDataDef) & "-" & Day(LaDataDef) & "', 102)"
+        DataStartElaborazione = " CONVERT(DATETIME, '" & Year(LaDataDef) & "-" & Month(LaDataDef) & "-" & DateAndTime.Day(LaDataDef) & "', 102)"
         If IsNt(Id_Progetto) Then Exit Function
         ' As a side effect this overwrites the global DataDef with the project's locked date, even
         ' when that is earlier than LaDataDef.
         DataDef = Replace(LaDataDefProgetto(Id_Progetto), ".", "/")
-        DataStartElaborazione = " CONVERT(DATETIME, '" & Year(DataDef) & "-" & Month(DataDef) & "-" & Day(DataDef) & "', 102)"
+        DataStartElaborazione = " CONVERT(DATETIME, '" & Year(DataDef) & "-" & Month(DataDef) & "-" & DateAndTime.Day(DataDef) & "', 102)"
     End Function
     Public Function DataStartElaborazioneCambi() As String
         Dim DataP As Date
         DataP = LaDataDef()
-        DataStartElaborazioneCambi = " CONVERT(DATETIME, '" & Year(DataP) & "-" & Month(DataP) & "-" & Day(DataP) & "', 102)"
+        DataStartElaborazioneCambi = " CONVERT(DATETIME, '" & Year(DataP) & "-" & Month(DataP) & "-" & DateAndTime.Day(DataP) & "', 102)"
     End Function
 
     ''' <summary>
@@ -520,15 +520,15 @@ PrimoA:
         End If
         Dim DataFinePeriodoext As String
 
-        DataFinePeriodoext = DateSerial(Year(Rs.Fields("IdDateProroga").Value), Month(Rs.Fields("IdDateProroga").Value), Day(Rs.Fields("IdDateProroga").Value) + 1)
+        DataFinePeriodoext = DateSerial(Year(Rs.Fields("IdDateProroga").Value), Month(Rs.Fields("IdDateProroga").Value), DateAndTime.Day(Rs.Fields("IdDateProroga").Value) + 1)
         ' A DataFinePeriodo earlier than the extension date caps the period. The extra day makes
         ' the "<" in the query include the end date itself.
-        If DataFinePeriodo < Rs.Fields("IdDateProroga").Value Then DataFinePeriodoext = DateSerial(Year(DataFinePeriodo), Month(DataFinePeriodo), Day(DataFinePeriodo) + 1)
+        If DataFinePeriodo < Rs.Fields("IdDateProroga").Value Then DataFinePeriodoext = DateSerial(Year(DataFinePeriodo), Month(DataFinePeriodo), DateAndTime.Day(DataFinePeriodo) + 1)
         'ricavo la data del contatore
         TblOutput = "SELECT ID, IdData, KindOfReport"
         TblOutput = TblOutput & " FROM DateReport"
         TblOutput = TblOutput & " WHERE id = " & Val(idprogetto)
-        TblOutput = TblOutput & " And IdData < " & "CONVERT(DATETIME, '" & Year(DataFinePeriodoext) & "-" & Month(DataFinePeriodoext) & "-" & Day(DataFinePeriodoext) & "', 102)"
+        TblOutput = TblOutput & " And IdData < " & "CONVERT(DATETIME, '" & Year(DataFinePeriodoext) & "-" & Month(DataFinePeriodoext) & "-" & DateAndTime.Day(DataFinePeriodoext) & "', 102)"
         TblOutput = TblOutput & " and KindOfReport = "
         TblOutput = TblOutput & "'Report'"
         TblOutput = TblOutput & " Order by iddata"

@@ -2,14 +2,6 @@ Imports VB = Microsoft.VisualBasic
 Imports ADODB
 Partial Module Funzioni_leggi_conto_fornitori
     ''' <summary>
-    ''' Formats numeric arguments with the invariant culture so the decimal separator is always a
-    ''' dot; for example, 12,5 under Italian settings becomes "12.5". Convert.ToDecimal throws on
-    ''' text that is not a number, so only numbers reach the SQL string.
-    ''' </summary>
-    Private Function NumeroSql(ByVal valore As Object) As String
-        Return Convert.ToDecimal(valore).ToString(System.Globalization.CultureInfo.InvariantCulture)
-    End Function
-    ''' <summary>
     ''' Returns the recipient of the project's open donations, or 0 when the argument is empty or no
     ''' row has a positive recipient. Group by yields one row per distinct recipient, and only the
     ''' first row returned is used.

@@ -1,12 +1,5 @@
 Partial Module Funzioni_leggi_conto_fornitori
 
-    ''' <summary>
-    ''' Uses the invariant culture so the decimal separator in the SQL is always a dot, whatever the
-    ''' locale. CDec throws on non-numeric input.
-    ''' </summary>
-    Private Function NumeroSql(ByVal valore As Object) As String
-        Return CDec(valore).ToString(System.Globalization.CultureInfo.InvariantCulture)
-    End Function
 
 
     Function F_AreaBil(ByRef C_Progetto) As String

@@ -31,7 +31,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         Dim TempData As Date
         ' Rebuilding the date from year, month and day drops any time of day, so the loop compares
         ' whole days.
-        TempData1 = DateSerial(Year(F_DataBilancio), Month(F_DataBilancio), Day(F_DataBilancio))
+        TempData1 = DateSerial(Year(F_DataBilancio), Month(F_DataBilancio), DateAndTime.Day(F_DataBilancio))
 ' Any error from the yearly deletes jumps back here and restarts the loop from the first year, so
 ' a failed statement is retried from the start.
 PrimaParte:

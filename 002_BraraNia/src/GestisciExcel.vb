@@ -83,7 +83,7 @@ Module GestisciExcel
     ''' With no Excel running before GetExcel, the first listed Excel process is taken as ours.
     ''' Otherwise only the process whose Id ExcelProcessInit stored is ended.
     ''' </summary>
-    Private Sub ExcelProcessKill()
+    Public Sub ExcelProcessKill()
         ' interrompe solo il processo excel aperto dal programma, il resto viene interrotto da chiudi programanm login
         Dim p() As Process
         If XlsIsRunning = False Then

@@ -604,4 +604,19 @@ Partial Module ModuleTraduzioni
         End Select
         Exit Function
     End Function
+    ''' <summary>
+    ''' With no code (or ""), the language code saved on this PC, "IT" until one is chosen. With a
+    ''' code (the ComboLingua choice "EN", "ES", "FR", "IT" or "PO"), saves it for the next start
+    ''' and returns it. The callers put the result in Id_LinguaClient or show it in ComboLingua.
+    ''' </summary>
+    Public Function F_Lingua(Optional ByVal Lingua As String = "") As String
+        On Error Resume Next
+        Lingua = UCase(Trim(Lingua))
+        If Lingua = "" Then
+            F_Lingua = GetSetting(My.Application.Info.AssemblyName, "Lingua", "Id_LinguaClient", "IT")
+        Else
+            SaveSetting(My.Application.Info.AssemblyName, "Lingua", "Id_LinguaClient", Lingua)
+            F_Lingua = Lingua
+        End If
+    End Function
 End Module

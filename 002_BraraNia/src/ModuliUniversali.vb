@@ -271,7 +271,7 @@ L0:
     End Function
     Public Function StringaData(ByRef DataRicevuta As Object) As String
         Dim data As Date = DataRicevuta
-        Return " CONVERT(DATETIME, '" & Year(data) & "-" & Month(data) & "-" & Day(data) & "', 102)  "
+        Return " CONVERT(DATETIME, '" & Year(data) & "-" & Month(data) & "-" & DateAndTime.Day(data) & "', 102)  "
     End Function
     Public Function StringaDataAAMM(ByRef Campo As Object) As String
         Return "  CONVERT(nchar(6)," & Campo & ", 112)"
@@ -280,16 +280,16 @@ L0:
         Return "  CONVERT(nchar(4)," & Campo & ", 112)"
     End Function
     Public Function MinoreStringaData(ByRef DataRicevuta As Object) As String
-        Dim DataMinore As Date = DateSerial(Year(DataRicevuta), Month(DataRicevuta), Day(DataRicevuta) + 1)
-        Return " CONVERT(DATETIME, '" & Year(DataMinore) & "-" & Month(DataMinore) & "-" & Day(DataMinore) & "', 102)  "
+        Dim DataMinore As Date = DateSerial(Year(DataRicevuta), Month(DataRicevuta), DateAndTime.Day(DataRicevuta) + 1)
+        Return " CONVERT(DATETIME, '" & Year(DataMinore) & "-" & Month(DataMinore) & "-" & DateAndTime.Day(DataMinore) & "', 102)  "
     End Function
     Public Function MaggioreStringaData(ByRef DataRicevuta As Object) As String
-        Dim DataMaggiore As Date = DateSerial(Year(DataRicevuta), Month(DataRicevuta), Day(DataRicevuta) - 1)
-        Return " CONVERT(DATETIME, '" & Year(DataMaggiore) & "-" & Month(DataMaggiore) & "-" & Day(DataMaggiore) & "', 102)  "
+        Dim DataMaggiore As Date = DateSerial(Year(DataRicevuta), Month(DataRicevuta), DateAndTime.Day(DataRicevuta) - 1)
+        Return " CONVERT(DATETIME, '" & Year(DataMaggiore) & "-" & Month(DataMaggiore) & "-" & DateAndTime.Day(DataMaggiore) & "', 102)  "
     End Function
     Public Function StringaData1(ByRef DataRicevuta As Object) As String
         Dim data As Date = DataRicevuta
-        Return " CONVERT(DATETIME, ''" & Year(data) & "-" & Month(data) & "-" & Day(data) & "'', 102)  "
+        Return " CONVERT(DATETIME, ''" & Year(data) & "-" & Month(data) & "-" & DateAndTime.Day(data) & "'', 102)  "
     End Function
     Public Sub Spegni(ByRef Nome_DBase As String, ByRef Nome As String)
         On Error GoTo L0

@@ -20,7 +20,7 @@ Module Variabili
     Public trovato As Boolean, Escluso As Boolean, ValoreAdodc As Integer = 0, Val_Data As String = ""
     Public NumArr As Integer = 0, Mensile As Boolean, ScadenziarioYN As Boolean, ScadenziarioTemp As Boolean
     Public ErrArchivia As Boolean, Spuntati As Boolean
-    Public iTries As Integer = 0, Ripeti As Boolean
+    Public iTries As Integer = 0
     Public Trovata As Boolean
     Public NomeFileOrigine As String = "", NomeForm As String = "", NomeApp As String = "", NomeControl As String = ""
     Public Id_sedeGlobale As Double

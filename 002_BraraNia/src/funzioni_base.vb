@@ -103,7 +103,7 @@ Module funzioni_base
             F_DataIncrAnno = "" : Exit Function
         End If
         If Not IsDate(data) Then Exit Function
-        s = DateSerial(Year(data) + 1, Month(data), Day(data))
+        s = DateSerial(Year(data) + 1, Month(data), DateAndTime.Day(data))
         F_DataIncrAnno = s
         ' FineAnno takes precedence over FineMese.
         If FineAnno Then
@@ -125,7 +125,7 @@ Module funzioni_base
             F_DataIncrMese = "" : Exit Function
         End If
         If Not IsDate(data) Then Exit Function
-        s = DateSerial(Year(data), Month(data) + Mesi, Day(data))
+        s = DateSerial(Year(data), Month(data) + Mesi, DateAndTime.Day(data))
         F_DataIncrMese = s
         If FineMese Then
             F_DataIncrMese = DateSerial(Year(data), Month(data) + Mesi + 1, 0)

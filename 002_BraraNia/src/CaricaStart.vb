@@ -1,0 +1,170 @@
+Partial Module InserisciValoriDiBase
+    ' Base values of a new company database, loaded by Sp_CreaTabelle on cn_Synchro.
+    ' The rows that TeldaRio's code names (datiGenerali ids 8, 9 and 15, the IdGruppo values used by
+    ' CaricaStartTabelleBase, the natures "Patrimonio Attivo", "Patrimonio Passivo", "Oneri" and
+    ' "Proventi", the five balance areas, the instalment tables of ElencoFilesScadenze) follow the
+    ' code. The rest (the chart of accounts, the balance-sheet lines, payment terms, VAT treatments,
+    ' municipalities) is a SMALL SAMPLE, not a complete data set: an installation loads its own.
+
+    ''' <summary>One CaricaDati call for each row: every row holds the literals of Campi.</summary>
+    Private Sub CaricaRighe(ByVal Tabella As String, ByVal Campi As String, ByVal ParamArray Righe() As String)
+        Dim Riga As String
+        For Each Riga In Righe
+            CaricaDati(Tabella, Campi, Riga)
+        Next
+    End Sub
+
+    ''' <summary>Chart of accounts and balance-sheet structures (sample).</summary>
+    Public Sub CaricaStartBilanci()
+        Dim Tabella As String
+
+        ' IDMacroContiCoge 1 to 6 is the nature of a group (Gruppicoge.IDMacro), Ordine its place in the
+        ' printed balance.
+        CaricaRighe("OrdineBilancio", "Natura, IDMacroContiCoge, Ordine", _
+            "'Patrimonio Attivo', 1, 1", "'Patrimonio Passivo', 2, 2", "'Proventi', 3, 3", "'Oneri', 4, 4", _
+            "'Conti d''ordine', 5, 5", "'Chiusura e apertura', 6, 6")
+
+        ' Civil-code classification; IdNum follows this order (1 to 15) and Gruppicoge.IDBilCee points to it.
+        CaricaRighe("GruppiCogeRiclCee", "IDMacro, IDMacroContiCoge, IdCodice, IdGroup, IdGruppoC, Ordine, Ledger, Master, Conto", _
+            "1, 1, 'B.II', 'B.II', 'B.II', 1, 'Attivo', 'B) Immobilizzazioni', 'II - Immobilizzazioni materiali'", _
+            "1, 1, 'C.II', 'C.II', 'C.II', 2, 'Attivo', 'C) Attivo circolante', 'II - Crediti'", _
+            "1, 1, 'C.IV', 'C.IV', 'C.IV', 3, 'Attivo', 'C) Attivo circolante', 'IV - Disponibilità liquide'", _
+            "2, 2, 'A.', 'A.', 'A.', 1, 'Passivo', 'A) Patrimonio netto', 'Patrimonio netto'", _
+            "2, 2, 'B.', 'B.', 'B.', 2, 'Passivo', 'B) Fondi per rischi e oneri', 'Fondi per rischi e oneri'", _
+            "2, 2, 'D.', 'D.', 'D.', 3, 'Passivo', 'D) Debiti', 'Debiti'", _
+            "3, 3, 'A.1', 'A.1', 'A.1', 1, 'Conto economico', 'A) Valore della produzione', '1) Ricavi delle vendite e delle prestazioni'", _
+            "3, 3, 'A.5', 'A.5', 'A.5', 2, 'Conto economico', 'A) Valore della produzione', '5) Altri ricavi e proventi'", _
+            "4, 4, 'B.07', 'B.07', 'B.07', 1, 'Conto economico', 'B) Costi della produzione', '7) Per servizi'", _
+            "4, 4, 'B.09.a', 'B.09.a', 'B.09.a', 2, 'Conto economico', 'B) Costi della produzione', '9.a) Salari e stipendi'", _
+            "4, 4, 'B.09.c', 'B.09.c', 'B.09.c', 3, 'Conto economico', 'B) Costi della produzione', '9.c) Trattamento di fine rapporto'", _
+            "4, 4, 'C.17', 'C.17', 'C.17', 4, 'Conto economico', 'C) Proventi e oneri finanziari', '17) Interessi e altri oneri finanziari'", _
+            "5, 5, 'Z.99', 'Z.99', 'Z.99', 3, 'Conti d''ordine', 'Conti d''ordine', 'Conti d''ordine'", _
+            "6, 6, 'Z.99', 'Z.99', 'Z.99', 4, 'Chiusura', 'Chiusura e apertura', 'Conti d''ordine - Chiusura e apertura'", _
+            "4, 4, 'C.17.bis', 'C.17.bis', 'C.17.bis', 5, 'Conto economico', 'C) Proventi e oneri finanziari', '17-bis) Utili e perdite su cambi'")
+
+        ' The five areas of the ETS management report, in the order of Settori and of projects 101-105.
+        CaricaRighe("BilancioAreeAttETS", "IdTipo, IdArea, Capitolo, DescrArea", _
+            "1, 1, 'A', 'Attività di interesse generale'", "1, 2, 'B', 'Attività diverse'", "1, 3, 'C', 'Raccolta fondi'", _
+            "1, 4, 'D', 'Attività finanziarie e patrimoniali'", "1, 5, 'E', 'Supporto generale'")
+        CaricaRighe("AreeBilanci", "IdAreaBil, Descrizione", _
+            "1, 'Attività di interesse generale'", "2, 'Attività diverse'", "3, 'Raccolta fondi'", _
+            "4, 'Attività finanziarie e patrimoniali'", "5, 'Supporto generale'")
+
+        ' IdQuadro 1-2 balance sheet; 3 and 5 costs and revenues split by area, 4 and 6 without area.
+        CaricaRighe("BilancioQuadriETS", "Id, IdModello, DescrModello, IdQuadro, Quadro, Modello", _
+            "1, 1, 'Modello A', 1, 'Attivo', 'Stato patrimoniale'", "2, 1, 'Modello A', 2, 'Passivo', 'Stato patrimoniale'", _
+            "3, 2, 'Modello B', 3, 'Costi e oneri', 'Rendiconto gestionale'", "4, 2, 'Modello B', 4, 'Costi e oneri non ripartiti', 'Rendiconto gestionale'", _
+            "5, 2, 'Modello B', 5, 'Ricavi, rendite e proventi', 'Rendiconto gestionale'", "6, 2, 'Modello B', 6, 'Proventi non ripartiti', 'Rendiconto gestionale'")
+
+        ' Lines of the ETS statements; Gruppicoge.IDBilETS points to Id. The Conn copy is the one the
+        ' views and TeldaRio's balance jobs read.
+        For Each Tabella In New String() {"BilancioRiclETS", "BilancioRiclETSConn"}
+            CaricaRighe(Tabella, "Id, IdModello, IdQuadro, IdArea, Par1, Par2, IdGruppi, Mastro, Conto, NomeConto", _
+                "1, 1, 1, 0, 'B', 'II', 'B.II', 'B) Immobilizzazioni', 'II - Immobilizzazioni materiali', 'Immobilizzazioni materiali'", _
+                "2, 1, 1, 0, 'C', 'II', 'C.II', 'C) Attivo circolante', 'II - Crediti', 'Crediti'", _
+                "3, 1, 1, 0, 'C', 'IV', 'C.IV', 'C) Attivo circolante', 'IV - Disponibilità liquide', 'Disponibilità liquide'", _
+                "4, 1, 2, 0, 'A', 'IV', 'A.IV', 'A) Patrimonio netto', 'IV - Avanzo/disavanzo d''esercizio', 'Avanzo/disavanzo d''esercizio'", _
+                "5, 1, 2, 0, 'B', '', 'B.', 'B) Fondi per rischi e oneri', 'Fondi per rischi e oneri', 'Fondi per rischi e oneri'", _
+                "6, 1, 2, 0, 'D', '', 'D.', 'D) Debiti', 'Debiti', 'Debiti'", _
+                "7, 2, 3, 1, 'A', '2', 'A.2', 'A) Costi e oneri da attività di interesse generale', '2) Servizi', 'Servizi'", _
+                "8, 2, 3, 1, 'A', '4', 'A.4', 'A) Costi e oneri da attività di interesse generale', '4) Personale', 'Personale'", _
+                "9, 2, 4, 0, 'D', '1', 'D.1', 'D) Costi e oneri da attività finanziarie e patrimoniali', '1) Su rapporti bancari', 'Oneri finanziari'", _
+                "10, 2, 5, 2, 'B', '2', 'B.2', 'B) Ricavi, rendite e proventi da attività diverse', '2) Ricavi per prestazioni e cessioni', 'Ricavi per prestazioni e cessioni'", _
+                "11, 2, 6, 0, 'E', '', 'E.', 'Avanzo/disavanzo d''esercizio', 'Avanzo/disavanzo d''esercizio', 'Avanzo/disavanzo d''esercizio'")
+        Next
+
+        ' Groups of the chart of accounts: every IdGruppo that CaricaStartTabelleBase names, plus cash,
+        ' bank, assets and the usual costs. BudgetItem is Category.Number.
+        CaricaRighe("Gruppicoge", "IDGruppo, IDMacro, IdGruppi, IDBilCee, IDBilETS, IDAreaBil, Category, Number, BudgetItem, Gruppi, Sottogruppi, Dettagli", _
+            "10001, 1, 'B.II', 1, 1, 0, '1', 1, '1.1', 'Immobilizzazioni', 'Immobilizzazioni materiali', 'Attrezzature'", _
+            "15001, 1, 'C.II', 2, 2, 0, '2', 1, '2.1', 'Crediti', 'Crediti verso fornitori', 'Anticipi a fornitori esteri'", _
+            "36001, 1, 'C.II', 2, 2, 0, '2', 2, '2.2', 'Crediti', 'Crediti verso clienti', 'Clienti'", _
+            "37001, 1, 'C.II', 2, 2, 0, '2', 3, '2.3', 'Crediti', 'Crediti verso utenti', 'Utenti'", _
+            "41001, 1, 'C.II', 2, 2, 0, '2', 4, '2.4', 'Crediti', 'Crediti per liberalità', 'Donatori privati'", _
+            "42001, 1, 'C.II', 2, 2, 0, '2', 5, '2.5', 'Crediti', 'Crediti verso enti finanziatori', 'Donor'", _
+            "50001, 1, 'C.IV', 3, 3, 0, '3', 1, '3.1', 'Disponibilità liquide', 'Cassa', 'Cassa contanti'", _
+            "51001, 1, 'C.IV', 3, 3, 0, '3', 2, '3.2', 'Disponibilità liquide', 'Banche', 'Banca c/c'", _
+            "77001, 2, 'A.', 4, 4, 2, '4', 1, '4.1', 'Patrimonio netto', 'Avanzo/disavanzo d''esercizio', 'Avanzo attività diverse'", _
+            "78001, 2, 'A.', 4, 4, 4, '4', 2, '4.2', 'Patrimonio netto', 'Avanzo/disavanzo d''esercizio', 'Avanzo da sopravvenienze'", _
+            "79001, 2, 'A.', 4, 4, 1, '4', 3, '4.3', 'Patrimonio netto', 'Avanzo/disavanzo d''esercizio', 'Avanzo attività di interesse generale'", _
+            "80001, 2, 'A.', 4, 4, 3, '4', 4, '4.4', 'Patrimonio netto', 'Avanzo/disavanzo d''esercizio', 'Avanzo raccolta fondi'", _
+            "88001, 2, 'D.', 6, 6, 0, '5', 1, '5.1', 'Debiti', 'Debiti verso istituti di previdenza', 'INPS'", _
+            "90001, 2, 'D.', 6, 6, 0, '5', 2, '5.2', 'Debiti', 'Debiti verso dipendenti e collaboratori', 'Dipendenti e collaboratori'", _
+            "91001, 2, 'D.', 6, 6, 0, '5', 3, '5.3', 'Debiti', 'Debiti verso dipendenti e collaboratori', 'Personale locale'", _
+            "103001, 2, 'D.', 6, 6, 0, '5', 4, '5.4', 'Debiti', 'Debiti verso fornitori', 'Fornitori'", _
+            "104001, 2, 'D.', 6, 6, 0, '5', 5, '5.5', 'Debiti', 'Debiti verso fornitori', 'Consulenti'", _
+            "107001, 2, 'D.', 6, 6, 0, '5', 6, '5.6', 'Debiti', 'Debiti verso associati', 'Soci'", _
+            "108001, 2, 'D.', 6, 6, 0, '5', 7, '5.7', 'Debiti', 'Debiti verso volontari', 'Volontari'", _
+            "116001, 2, 'D.', 6, 6, 0, '5', 8, '5.8', 'Debiti', 'Debiti tributari', 'Ritenute collaborazioni'", _
+            "118001, 2, 'D.', 6, 6, 0, '5', 9, '5.9', 'Debiti', 'Debiti tributari', 'Iva vendite'", _
+            "164001, 2, 'B.', 5, 5, 0, '6', 1, '6.1', 'Fondi', 'Fondi per rischi e oneri', 'Fondo rischi su cambi'", _
+            "200001, 2, 'A.', 4, 4, 0, '4', 5, '4.5', 'Patrimonio netto', 'Avanzo/disavanzo d''esercizio', 'Avanzo d''esercizio dell''ente'", _
+            "129001, 3, 'A.1', 7, 10, 2, '7', 1, '7.1', 'Proventi', 'Ricavi per prestazioni e cessioni', 'Vendite'", _
+            "132001, 3, 'A.5', 8, 10, 2, '7', 2, '7.2', 'Proventi', 'Altri ricavi', 'Spese di incasso'", _
+            "201001, 3, 'A.5', 8, 10, 2, '7', 3, '7.3', 'Proventi', 'Altri ricavi', 'Spese di spedizione'", _
+            "203001, 3, 'A.5', 8, 10, 2, '7', 4, '7.4', 'Proventi', 'Altri ricavi', 'Spese addebitate in fattura'", _
+            "150001, 4, 'B.07', 9, 7, 1, '8', 1, '8.1', 'Oneri', 'Servizi', 'Consulenze'", _
+            "160001, 4, 'B.09.a', 10, 8, 1, '8', 2, '8.2', 'Oneri', 'Personale', 'Salari e stipendi'", _
+            "182001, 4, 'C.17.bis', 15, 9, 4, '8', 3, '8.3', 'Oneri', 'Oneri finanziari', 'Differenze di cambio'", _
+            "184001, 6, 'Z.99', 14, 11, 0, '9', 1, '9.1', 'Chiusura', 'Risultato d''esercizio', 'Utile esercizio (conto economico)'", _
+            "193001, 6, 'Z.99', 14, 11, 0, '9', 2, '9.2', 'Chiusura', 'Chiusura e apertura', 'Chiusura conti economici'", _
+            "194001, 6, 'Z.99', 14, 11, 0, '9', 3, '9.3', 'Chiusura', 'Chiusura e apertura', 'Chiusura conti patrimoniali'", _
+            "195001, 6, 'Z.99', 14, 11, 0, '9', 4, '9.4', 'Chiusura', 'Chiusura e apertura', 'Apertura conti patrimoniali'")
+    End Sub
+
+    ''' <summary>The other lookup tables TeldaRio's jobs read.</summary>
+    Public Sub CaricaStartAltreTabelle()
+        ' Switches read by id (Avvio_1 Load, F_UsaPrevisionali, F_UsaCaEconomico), all off.
+        CaricaRighe("DatiGenerali", "Id, Descrizione, Contatore", _
+            "8, 'Gestione Note di Debito', 0", "9, 'Usa Previsionali', 0", "15, 'Usa C/Transitorio Economico', 0")
+
+        ' Sede 1 is the one the projects, the VAT registers and Id_sedeGlobale use; IdStato 1 is Italy.
+        CaricaRighe("ElencoSedi", "IdSede, Città, IdStato", "1, 'Sede principale', 1")
+
+        ' The instalment tables CalcolaScadenziario reads by name.
+        Dim Nome As String
+        For Each Nome In New String() {"AltriPagamenti", "AltriDebitiPagamenti", "BudgetPagamenti", "F24Pagamenti", "FornitoriAcquistiPagamenti", _
+                "FornitoriPagamenti", "PortafoglioSbf", "PortafoglioCrediti", "MutuiRate", "ClientiIncassi", "BudgetVenditeIncassi", _
+                "ScadenzeIncassi", "ProgettiDettaglioImmobilizziPagamenti", "ProventiForfait", "ProventiPartners", "ProventiRicavi"}
+            CaricaDati("ElencoFilesScadenze", "Descrizione", "'" & Nome & "'")
+        Next
+
+        ' Payment terms (sample). Scadenza1..2 are days from the start date.
+        CaricaRighe("CondizioniPagamentoDecorrenza", "Descrizione, GiornoScadenza, GiornoScadenza1, GiornoScadenza2, GiornoScadenza3, mese1, mese2, mese3", _
+            "'Data fattura', 0, 0, 0, 0, 0, 0, 0", "'Fine mese', 31, 0, 0, 0, 0, 0, 0")
+        CaricaRighe("CondizioniPagamentoTipoIncasso", "Descrizione", "'Rimessa diretta'", "'Ri.Ba.'", "'Bonifico'")
+        CaricaRighe("CondizioniPagamento", "Descrizione, NRrate, IDDecorrenza, Scadenza1, Scadenza2, IdTipoRimessa", _
+            "'Rimessa diretta', '1', 1, 0, NULL, 1", "'Bonifico 30 gg data fattura', '1', 1, 30, NULL, 3", _
+            "'Bonifico 60 gg data fattura', '1', 1, 60, NULL, 3", "'Ri.Ba. 30/60 gg fine mese', '2', 2, 30, 60, 2")
+
+        ' VAT treatments (sample). Tipo joins IvaTipoTrattamento; IdNum 1 is the document total row (TraIva = 1).
+        CaricaRighe("IvaTipoTrattamento", "Sigla, Tipo, Descrizione, DetrazioneIva", _
+            "'TOT', 1, 'Totale documento', 0", "'IMP', 2, 'Imponibile', 1", "'NI', 3, 'Non imponibile', 0", _
+            "'ES', 4, 'Esente', 0", "'FC', 5, 'Fuori campo IVA', 0")
+        CaricaRighe("IvaTrattamento", "Sigla, Tipo, Articolo, Aliquota, Descrizione, DetrazioneIva, QuotaDetrazione, Code", _
+            "'TOT', 1, '', 0, 'Totale documento', 0, 0, ''", "'22', 2, '', 22, 'Iva 22%', 1, 100, ''", _
+            "'10', 2, '', 10, 'Iva 10%', 1, 100, ''", "'4', 2, '', 4, 'Iva 4%', 1, 100, ''", _
+            "'NI8', 3, 'Art. 8', 0, 'Non imponibile art. 8', 0, 0, 'N3'", "'ES10', 4, 'Art. 10', 0, 'Esente art. 10', 0, 0, 'N4'", _
+            "'FC2', 5, 'Art. 2', 0, 'Fuori campo art. 2', 0, 0, 'N2'")
+        CaricaRighe("IvaAliquotaStandard", "idtipo, aliquota, Sigla, detrazione", "2, 22, '22', 100", "2, 10, '10', 100", "2, 4, '4', 100")
+
+        ' Roles of contacts and kinds of fixed assets (sample).
+        CaricaRighe("Funzione", "DescrizioneFunzione", "'Presidente'", "'Direttore'", "'Amministrazione'", "'Coordinatore di progetto'")
+        CaricaRighe("CespitiTipoBene", "ID, Descrizione", "1, 'Beni materiali'", "2, 'Beni immateriali'")
+    End Sub
+
+    ''' <summary>Italian municipalities for the registry form: the regional capitals only (sample).</summary>
+    Public Sub CaricaStartComuni()
+        Dim Riga As String
+        ' IdStato keeps its default 1, Italy. COD_CAP is an int column, so leading zeros are not kept.
+        For Each Riga In New String() {"'Roma', 'RM', 100", "'Milano', 'MI', 20100", "'Napoli', 'NA', 80100", "'Torino', 'TO', 10100", _
+                "'Palermo', 'PA', 90100", "'Genova', 'GE', 16100", "'Bologna', 'BO', 40100", "'Firenze', 'FI', 50100", _
+                "'Bari', 'BA', 70100", "'Venezia', 'VE', 30100", "'Trieste', 'TS', 34100", "'Perugia', 'PG', 6100", _
+                "'Cagliari', 'CA', 9100", "'Ancona', 'AN', 60100", "'Trento', 'TN', 38100", "'Bolzano', 'BZ', 39100", _
+                "'Aosta', 'AO', 11100", "'Potenza', 'PZ', 85100", "'Campobasso', 'CB', 86100", "'Catanzaro', 'CZ', 88100", _
+                "'L''Aquila', 'AQ', 67100"}
+            CaricaDatiComuni("Comuni", "DES_COMUNE, DES_PROVIN, COD_CAP", Riga)
+        Next
+    End Sub
+
+End Module

@@ -1,0 +1,22 @@
+#!/usr/bin/env bash
+# The one command: installs what is missing, starts the stand-in services (MariaDB, the KDC,
+# the SQL Server stand-in), builds both programs and runs the tests. Run as root.
+set -euo pipefail
+cd "$(dirname "$0")"
+need=()
+for p in mono-complete xvfb xauth mariadb-server krb5-kdc krb5-admin-server krb5-user unixodbc odbcinst tdsodbc imagemagick xdotool; do
+  dpkg -s "$p" >/dev/null 2>&1 || need+=("$p")
+done
+if [ ${#need[@]} -gt 0 ]; then
+  apt-get update -qq
+  DEBIAN_FRONTEND=noninteractive apt-get install -y -qq "${need[@]}" >/dev/null
+fi
+bash stubs/native/build.sh
+bash stubs/native/odbc.sh >/dev/null
+bash stubs/services.sh
+source stubs/env.sh
+dotnet build 002_BraraNia/src/BraraNia.vbproj -nologo -v q
+dotnet build 001_TeldaRio/src/TeldaRio.vbproj -nologo -v q
+for t in tests/*/*.vbproj; do
+  xvfb-run -a dotnet test "$t" -nologo
+done
