@@ -4,12 +4,17 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 need=()
-for p in mono-complete xvfb xauth mariadb-server krb5-kdc krb5-admin-server krb5-user unixodbc odbcinst tdsodbc imagemagick xdotool; do
+for p in locales mono-complete xvfb xauth mariadb-server krb5-kdc krb5-admin-server krb5-user unixodbc odbcinst tdsodbc imagemagick xdotool; do
   dpkg -s "$p" >/dev/null 2>&1 || need+=("$p")
 done
 if [ ${#need[@]} -gt 0 ]; then
   apt-get update -qq
   DEBIAN_FRONTEND=noninteractive apt-get install -y -qq "${need[@]}" >/dev/null
+fi
+# The programs expect Italian regional settings (dates as dd/mm/yyyy, decimal comma).
+if ! locale -a | grep -qi '^it_IT.utf8$'; then
+  echo "it_IT.UTF-8 UTF-8" >> /etc/locale.gen
+  locale-gen >/dev/null
 fi
 bash stubs/native/build.sh
 bash stubs/native/odbc.sh >/dev/null

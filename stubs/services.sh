@@ -12,7 +12,8 @@ waitport() { for _ in $(seq 1 240); do up "$1" && return 0; kill -0 "$2" 2>/dev/
   echo "port $1 does not answer (see $W/logs)" >&2; return 1; }
 
 # MariaDB: data in work/mariadb, socket work/run/mysqld.sock, port 3306 on 127.0.0.1.
-if ! up 3306; then
+if ! mariadb-admin --socket="$W/run/mysqld.sock" -uroot ping >/dev/null 2>&1; then
+  if up 3306; then echo "port 3306 is taken by another server; stop it first" >&2; exit 1; fi
   if [ ! -d "$W/mariadb/mysql" ]; then
     mariadb-install-db --user=root --datadir="$W/mariadb" --lower-case-table-names=1 \
       --auth-root-authentication-method=normal --skip-test-db >"$W/logs/mariadb-install.log" 2>&1

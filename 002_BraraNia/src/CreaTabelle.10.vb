@@ -23,6 +23,9 @@ Partial Module CreaTabelle
         cn_Synchro.Execute(Ssql)
         Ssql = "CREATE TABLE ContattiSedi (IdNum int NOT NULL IDENTITY(1,1), IdContatto int NULL, IdSede int NULL)"
         cn_Synchro.Execute(Ssql)
+        ' Descriptions offered by the journal forms.
+        Ssql = "CREATE TABLE Descrizione (IdNum int NOT NULL IDENTITY(1,1), Description nvarchar (60) NULL)"
+        cn_Synchro.Execute(Ssql)
         Ssql = "CREATE TABLE ContattiRaggruppa (IdNum int NOT NULL IDENTITY(1,1), IdCancella int NULL, IdNuovo int NULL)"
         cn_Synchro.Execute(Ssql)
         ' The rows with ids 8, 9 and 15 are switches that TeldaRio reads by id; CaricaStartAltreTabelle
@@ -93,7 +96,7 @@ L0:
         cn_Synchro.Execute(Ssql)
         Ssql = "CREATE TABLE DonazioniInviate (IdNum int NOT NULL IDENTITY(1,1), IdDonazione int NULL, IdContatto int NULL, IdCorrispondente int NULL, DataInizio smalldatetime NULL, DataFine smalldatetime NULL, Donazione Decimal(18,2) NULL, Dono Decimal(18,2) NULL)"
         cn_Synchro.Execute(Ssql)
-        Ssql = "CREATE TABLE DonazioniIncassi (IdNum int NOT NULL IDENTITY(1,1), IdDonazioneRicevuta int NULL, IdContatto int NULL, IdBeneficiario int NULL, IdDonatore int NULL, NrRicevuta int NULL, DataDonazione smalldatetime NULL)"
+        Ssql = "CREATE TABLE DonazioniIncassi (IdNum int NOT NULL IDENTITY(1,1), IdDonazioneRicevuta int NULL, IdContatto int NULL, IdBeneficiario int NULL, IdDonatore int NULL, NrRicevuta int NULL, DataDonazione smalldatetime NULL, DataFine smalldatetime NULL)"
         cn_Synchro.Execute(Ssql)
         Ssql = "CREATE TABLE DonazioniBeneficiari (IdNum int NOT NULL IDENTITY(1,1), IdContatto int NULL)"
         cn_Synchro.Execute(Ssql)
@@ -130,7 +133,7 @@ L0:
         Ssql &= ", NumeroTransazione int NULL, Debito_Credito nvarchar (10) NULL, DataBusta smalldatetime NULL, DataReport smalldatetime NULL, DataPagamento smalldatetime NULL"
         Ssql &= ", NettoInBusta Decimal(18,2) NULL, InpsDipendente Decimal(18,2) NULL, InailDipendente Decimal(18,2) NULL, InpsDatore Decimal(18,2) NULL, InailDatore Decimal(18,2) NULL"
         Ssql &= ", AltreTrattenute Decimal(18,2) NULL, IrpefLorda Decimal(18,2) NULL, IrpefNetta Decimal(18,2) NULL, AddRegionale Decimal(18,2) NULL, AddComunale Decimal(18,2) NULL"
-        Ssql &= ", Donazione Decimal(18,2) NULL, ArrPrecedente Decimal(18,2) NULL, ArrAttuale Decimal(18,2) NULL" & Oneri & ")"
+        Ssql &= ", Donazione Decimal(18,2) NULL, ArrPrecedente Decimal(18,2) NULL, ArrAttuale Decimal(18,2) NULL, IdBustaPaga int NULL" & Oneri & ")"
         cn_Synchro.Execute(Ssql)
         Ssql = "CREATE TABLE BusteDettaglio (IdNum int NOT NULL IDENTITY(1,1), IdBusta int NULL, IdProgetto int NULL, IdGruppo int NULL, IdConto int NULL, ImportoDepositi Decimal(18,2) NULL, ImportoPrelievi Decimal(18,2) NULL, EuroDepositi Decimal(18,2) NULL, EuroPrelievi Decimal(18,2) NULL)"
         cn_Synchro.Execute(Ssql)

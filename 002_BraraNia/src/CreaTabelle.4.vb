@@ -58,7 +58,7 @@ Partial Module CreaTabelle
         Ssql = Ssql & vbCrLf & " ,RegimeFiscale nvarchar (4)  NULL"
         ' Inserts that omit StatoLiquidazione store 'LN'. An explicit NULL is rejected.
         Ssql = Ssql & vbCrLf & " ,StatoLiquidazione nvarchar (2) NOT NULL Default 'LN'"
-        Ssql = Ssql & vbCrLf & " ,Mnemo nvarchar (50)  NULL, Sesso nvarchar (1)  NULL, Badge nvarchar (20)  NULL, Banca nvarchar (100)  NULL, Cin nvarchar (5)  NULL, Iban nvarchar (50)  NULL, Bic nvarchar (12)  NULL, Intestatario nvarchar (50)  NULL"
+        Ssql = Ssql & vbCrLf & " ,Mnemo nvarchar (50)  NULL, Sesso nvarchar (1)  NULL, Badge nvarchar (20)  NULL, Banca nvarchar (100)  NULL, Cin nvarchar (5)  NULL, Iban nvarchar (50)  NULL, Bic nvarchar (12)  NULL, Intestatario nvarchar (50)  NULL, Sel bit NOT NULL  DEFAULT (0), IdTraIva int NULL"
         Ssql = Ssql & vbCrLf & " )"
         cn_Synchro.Execute(Ssql)
 
@@ -165,7 +165,7 @@ errCreaTabelle:
         ' IDENTITY(1,1) numbers rows 1, 2, 3 and so on. SQL Server assigns the value, so inserts
         ' must leave IdNum out.
         Ssql = Ssql & vbCrLf & " ,IdNum int NOT NULL  IDENTITY(1,1) "
-        Ssql = Ssql & vbCrLf & " ,IdFinanziatore int NULL, InfoEuro smallint NULL, QuotaOng Decimal(18,2) NULL, QuotaTerzi Decimal(18,2) NULL, QuotaVal Decimal(18,2) NULL"
+        Ssql = Ssql & vbCrLf & " ,IdFinanziatore int NULL, InfoEuro smallint NULL, QuotaOng Decimal(18,2) NULL, QuotaTerzi Decimal(18,2) NULL, QuotaVal Decimal(18,2) NULL, Description nvarchar (255)  NULL, Number nvarchar (20)  NULL"
         Ssql = Ssql & vbCrLf & " )"
         cn_Synchro.Execute(Ssql)
 

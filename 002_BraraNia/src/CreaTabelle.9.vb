@@ -70,6 +70,8 @@ Partial Module CreaTabelle
         Ssql &= vbCrLf & " ,TipoAnagrafe nvarchar (50)  NULL"
         Ssql &= vbCrLf & " ,IDConto int NULL"
         Ssql &= vbCrLf & " ,IdGruppo int NULL"
+        ' TeldaRio's Id_Gruppo* functions read the rows by Id; the seeded rows get Id = IdTipoAnagrafica.
+        Ssql &= vbCrLf & " ,Id int NOT NULL  IDENTITY(1,1) "
         Ssql &= vbCrLf & " )"
         cn_Synchro.Execute(Ssql)
 

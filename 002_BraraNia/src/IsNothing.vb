@@ -11,6 +11,8 @@ Module IsNothing
         If VarToTest Is Nothing Then
             Exit Function
         End If
+        ' A recordset field (rs!x, rs("x")) is tested by its value.
+        If TypeOf VarToTest Is ADODB.Field Then VarToTest = VarToTest.Value
 
         Dim sBuffer As String
         Dim t As Type = VarToTest.GetType

@@ -77,8 +77,11 @@ namespace ADODB
             var v = Value is null || Value is System.Reflection.Missing ? DBNull.Value : Value;
             switch (Type)
             {
-                case DataTypeEnum.adVarWChar: return new SqlParameter(name, SqlDbType.NVarChar, Math.Max(Size, 1)) { Value = v is DBNull ? v : Convert.ToString(v) };
-                case DataTypeEnum.adVarChar: return new SqlParameter(name, SqlDbType.VarChar, Math.Max(Size, 1)) { Value = v is DBNull ? v : Convert.ToString(v) };
+                case DataTypeEnum.adVarWChar:
+                case DataTypeEnum.adVarChar:
+                    var text = v is DBNull ? null : Convert.ToString(v);
+                    return new SqlParameter(name, Type == DataTypeEnum.adVarChar ? SqlDbType.VarChar : SqlDbType.NVarChar,
+                        Math.Max(Math.Max(Size, 1), text?.Length ?? 0)) { Value = (object)text ?? DBNull.Value };
                 case DataTypeEnum.adDouble: return new SqlParameter(name, SqlDbType.Float) { Value = v is DBNull ? v : Convert.ToDouble(v) };
                 default: return new SqlParameter(name, v);
             }

@@ -17,7 +17,8 @@ namespace ADODB
         internal static COMException Closed() => Err(3704, "Operation is not allowed when the object is closed.");
         internal static COMException IsOpen() => Err(3705, "Operation is not allowed when the object is open.");
         internal static COMException ReadOnly() => Err(3251, "Current Recordset does not support updating. This may be a limitation of the provider, or of the selected locktype.");
-        internal static COMException Wrap(Exception e) => e as COMException ?? new COMException(e.Message, E_FAIL);
+        internal static COMException Wrap(Exception e) => e as COMException
+            ?? new COMException(e is SqlException s && s.Errors.Count > 0 ? s.Errors[0].Message : e.Message, E_FAIL);
         internal static bool Missing(object o) => o is null || o is System.Reflection.Missing;
     }
 

@@ -446,6 +446,10 @@ namespace ADODB
         public static object operator ==(Field a, object b) => Operators.CompareObjectEqual(a.Snapshot, V(b), false);
         public static object operator ==(object a, Field b) => Operators.CompareObjectEqual(a, b.Snapshot, false);
         public static object operator ==(Field a, Field b) => Operators.CompareObjectEqual(a.Snapshot, b.Snapshot, false);
+        public static object operator ==(Field a, string b) => Operators.CompareObjectEqual(a.Snapshot, b, false);   // before String's own =
+        public static object operator ==(string a, Field b) => Operators.CompareObjectEqual(a, b.Snapshot, false);
+        public static object operator !=(Field a, string b) => Operators.CompareObjectNotEqual(a.Snapshot, b, false);
+        public static object operator !=(string a, Field b) => Operators.CompareObjectNotEqual(a, b.Snapshot, false);
         public static object operator !=(Field a, object b) => Operators.CompareObjectNotEqual(a.Snapshot, V(b), false);
         public static object operator !=(object a, Field b) => Operators.CompareObjectNotEqual(a, b.Snapshot, false);
         public static object operator !=(Field a, Field b) => Operators.CompareObjectNotEqual(a.Snapshot, b.Snapshot, false);

@@ -100,7 +100,7 @@ class Parser
                     if (kind == "ALTER" && kind2 == "DATABASE") break;
                     return i;
                 case "INSERT": case "UPDATE": case "DELETE":
-                    if (prev is "ON" or "FOR" or "OF" || kind is "GRANT" or "DENY" or "REVOKE" || t[i - 1].K == TK.Comma) break;
+                    if ((prev == "ON" && x.U != "INSERT" && kind != "SET") || prev is "FOR" or "OF" || kind is "GRANT" or "DENY" or "REVOKE" || t[i - 1].K == TK.Comma) break;
                     return i;
                 case "DROP": case "ALTER":
                     if (kind == "ALTER" && kind2 == "TABLE" && i + 1 < t.Count && t[i + 1].U is "COLUMN" or "CONSTRAINT" or "INDEX") break;
@@ -126,6 +126,8 @@ partial class Session
     readonly Dictionary<string, char> LocalTypes = new(StringComparer.OrdinalIgnoreCase);
     readonly Dictionary<string, object> Locals = new(StringComparer.OrdinalIgnoreCase);
     string src = "";
+    static readonly bool Trace = Environment.GetEnvironmentVariable("SQLSERVER_TRACE") == "1";
+    HashSet<string> stmtNames = new(StringComparer.OrdinalIgnoreCase);
 
     static readonly HashSet<string> Keywords = new(StringComparer.OrdinalIgnoreCase) {
         "SELECT","INSERT","UPDATE","DELETE","CREATE","ALTER","DROP","TRUNCATE","WITH","MERGE","GRANT","DENY","REVOKE","OPEN","FETCH",
@@ -134,7 +136,7 @@ partial class Session
     void InitMy()
     {
         MyExec("SET NAMES utf8mb4 COLLATE utf8mb4_uca1400_as_ci, sql_mode = 'MSSQL,NO_BACKSLASH_ESCAPES,NO_ENGINE_SUBSTITUTION', " +
-               "div_precision_increment = 6, tx_isolation = 'READ-COMMITTED'");
+               "div_precision_increment = 6, tx_isolation = 'READ-COMMITTED', wait_timeout = 31536000");
     }
 
     void MyExec(string sql) { using var c = new MySqlCommand(sql, My); c.ExecuteNonQuery(); }
@@ -159,6 +161,7 @@ partial class Session
     {
         int token = inProc ? 0xFF : 0xFD;
         status |= TdsWriter.DoneMore;
+        if (tryDepth > 0) status &= ~TdsWriter.DoneError;
         if (inTran) status |= TdsWriter.DoneInXact;
         lastDonePos = token == 0xFD ? Out.Length + 1 : -1;
         Out.Done(token, status, curCmd, count);
@@ -179,12 +182,12 @@ partial class Session
                 for (int i = 0; i < toks.Count; i++)
                     if (toks[i].K == TK.Var && pars.TryGetValue(toks[i].T, out var v))
                     { var pos = toks[i].Pos; toks[i] = Literal(v); toks[i].Pos = pos; }
-            foreach (var s in new Parser(toks).Parse()) if (!Exec(s)) break;
+            foreach (var s in new Parser(toks).Parse()) if (attention || !Exec(s)) break;
         }
         catch (SqlError e) { Error(e.Number, e.Message, e.Class); StmtDone(TdsWriter.DoneError); }
         if (!nested && !proc)
         {
-            if (lastDonePos >= 0 && lastDonePos == Out.Length - 14) Out.PatchU16(lastDonePos, Out.ReadU16(lastDonePos) & ~TdsWriter.DoneMore);
+            if (lastDonePos >= 0 && lastDonePos == Out.Length - 12) Out.PatchU16(lastDonePos, Out.ReadU16(lastDonePos) & ~TdsWriter.DoneMore);
             else Out.Done(0xFD, inTran ? TdsWriter.DoneInXact : 0, 0, 0);
         }
         inProc = wasProc; src = wasSrc;
@@ -284,6 +287,7 @@ partial class Session
 
     bool ExecSimple(List<Tok> t)
     {
+        stmtNames = new HashSet<string>(t.Where(x => x.IsName).Select(x => x.T), StringComparer.OrdinalIgnoreCase);
         string w0 = t[0].K == TK.Word ? t[0].U : "", w1 = t.Count > 1 && t[1].K == TK.Word ? t[1].U : "";
         try
         {
@@ -320,7 +324,33 @@ partial class Session
         }
         catch (SqlError e) { Error(e.Number, e.Message, e.Class); StmtDone(TdsWriter.DoneError); }
         catch (MySqlException e) { MyError(e); StmtDone(TdsWriter.DoneError); }
+        catch (Exception e) when (e is not IOException)
+        {
+            Console.WriteLine($"{DateTime.Now:s} spid {spid}: {e}");
+            Error(50000, "Internal error of the server: " + e.Message); StmtDone(TdsWriter.DoneError);
+        }
         return true;
+    }
+
+    // An attention packet that arrives while MariaDB runs a statement cancels that statement.
+    volatile bool attention;
+    readonly object attnLock = new();
+    void CheckAttention(MySqlCommand cmd)
+    {
+        lock (attnLock)
+        {
+            try
+            {
+                var b = new byte[8];
+                if (!attention && client.Available == 0 && client.Client.Poll(0, System.Net.Sockets.SelectMode.SelectRead))
+                { attention = true; cmd.Cancel(); return; }   // the client has gone
+                if (attention || client.Available < 8 || client.Client.Receive(b, 0, 1, System.Net.Sockets.SocketFlags.Peek) != 1 || b[0] != 6) return;
+                int n = 0; while (n < 8) n += net.Read(b, n, 8 - n);
+                attention = true;
+                cmd.Cancel();
+            }
+            catch (Exception) { }
+        }
     }
 
     void UseDb(string name)
@@ -409,6 +439,7 @@ partial class Session
     {
         var tr = NewTranslator();
         string sql = tr.Translate(t);
+        if (Trace) Console.WriteLine($"{DateTime.Now:s} spid {spid}: {src.Length} chars T-SQL -> {sql}");
         int curCmd = w0 switch { "SELECT" => 0xC1, "INSERT" => 0xC3, "DELETE" => 0xC4, "UPDATE" => 0xC5, _ => 0 };
         if (sql == null || (FmtOnly && w0 != "SELECT")) { StmtDone(0, curCmd); return; }
         if (tr.TopPercent >= 0)
@@ -418,7 +449,9 @@ partial class Session
         }
         if (FmtOnly && !Regex.IsMatch(sql, @"LIMIT [0-9]+\s*$")) sql += " LIMIT 0";
         bool sent = false; long rows = 0, affected;
+        Catalog.LoadViews(My, Catalog.Lower(Db));
         using (var cmd = new MySqlCommand(sql, My))
+        using (new Timer(_ => CheckAttention(cmd), null, 200, 200))
         using (var rd = cmd.ExecuteReader())
         {
             do
@@ -442,7 +475,7 @@ partial class Session
             Catalog.Invalidate(Catalog.Lower(Db));
             if (w0 != "DROP" && (w1 is "TABLE" or "VIEW"))
             {
-                var nm = t.Skip(2).TakeWhile(x => x.IsName || x.K == TK.Dot).Where(x => x.IsName).LastOrDefault();
+                var nm = t.Skip(2).TakeWhile(x => (x.IsName && !x.Is("AS")) || x.K == TK.Dot).Where(x => x.IsName).LastOrDefault();
                 if (nm != null) MyScalar("REPLACE INTO mssql_sys.objnames (db, lname, name) VALUES (DATABASE(), LOWER(@n), @n)", ("@n", nm.T));
             }
         }
@@ -460,20 +493,24 @@ partial class Session
             rows.Add(v);
         }
         var cols = new List<Col>();
-        for (int i = 0; i < n; i++) cols.Add(MapCol((MySqlDbColumn)schema[i], rows, i));
+        for (int i = 0; i < n; i++)
+        {
+            var c = (MySqlDbColumn)schema[i];
+            cols.Add(MapCol(c, rows, i, string.IsNullOrEmpty(c.BaseTableName) || Catalog.IsView(c.BaseSchemaName ?? "", c.BaseTableName)));
+        }
         Out.ColMetadata(cols);
         foreach (var r in rows) Out.Row(cols, r);
         return rows.Count;
     }
 
-    static Col MapCol(MySqlDbColumn c, List<object[]> rows, int i)
+    static Col MapCol(MySqlDbColumn c, List<object[]> rows, int i, bool expr)
     {
         var col = new Col { Name = c.ColumnName.StartsWith('~') ? "" : c.ColumnName, Identity = c.IsAutoIncrement == true };
-        bool expr = string.IsNullOrEmpty(c.BaseTableName);
         bool FitsInt() => rows.All(r => r[i] is DBNull || (decimal.TryParse(Convert.ToString(r[i], CultureInfo.InvariantCulture), NumberStyles.Float, CultureInfo.InvariantCulture, out var d) && d >= int.MinValue && d <= int.MaxValue && d == Math.Truncate(d)));
         switch (c.ProviderType)
         {
             case MySqlDbType.Bool: col.Type = SqlType.Bit; break;
+            case MySqlDbType.Guid: col.Type = SqlType.Guid; break;
             case MySqlDbType.UByte: col.Type = SqlType.TinyInt; break;
             case MySqlDbType.Byte: case MySqlDbType.Int16: case MySqlDbType.Year: col.Type = SqlType.SmallInt; break;
             case MySqlDbType.UInt16: case MySqlDbType.Int24: case MySqlDbType.UInt24: case MySqlDbType.Int32: col.Type = SqlType.Int; break;
@@ -482,7 +519,7 @@ partial class Session
             case MySqlDbType.Decimal: case MySqlDbType.NewDecimal:
                 {
                     int p = c.NumericPrecision ?? 18, s = c.NumericScale ?? 0;
-                    if (expr && s == 0 && p >= 30 && FitsInt()) { col.Type = SqlType.Int; break; }
+                    if (expr && s == 0 && p >= 30 && p < 38 && FitsInt()) { col.Type = SqlType.Int; break; }
                     col.Type = SqlType.Decimal; col.Prec = (byte)Math.Clamp(p, 1, 38); col.Scale = (byte)Math.Clamp(s, 0, col.Prec);
                     break;
                 }
@@ -515,17 +552,24 @@ partial class Session
     {
         string m = e.Message;
         string Q(int k = 0) { var ms = Regex.Matches(m, "'([^']*)'"); return ms.Count > k ? ms[k].Groups[1].Value : ""; }
-        string Obj(string s) => s.Contains('.') ? s[(s.LastIndexOf('.') + 1)..] : s;
+        string Obj(string s)
+        {
+            s = s.Contains('.') ? s[(s.LastIndexOf('.') + 1)..] : s;
+            return stmtNames.FirstOrDefault(n => n.Equals(s, StringComparison.OrdinalIgnoreCase)) ?? s;
+        }
         switch (e.Number)
         {
             case 1146: Error(208, $"Invalid object name '{Obj(Q())}'."); break;
-            case 1050: Error(2714, $"There is already an object named '{Q()}' in the database."); break;
+            case 1050: Error(2714, $"There is already an object named '{Obj(Q())}' in the database."); break;
             case 1007: Error(1801, $"Database '{Q()}' already exists. Choose a different database name."); break;
             case 1049: Error(911, $"Database '{Q()}' does not exist. Make sure that the name is entered correctly."); break;
             case 1008: Error(3701, $"Cannot drop the database '{Q()}', because it does not exist or you do not have permission."); break;
             case 1051: Error(3701, $"Cannot drop the table '{Obj(Q())}', because it does not exist or you do not have permission."); break;
             case 4092: Error(3701, $"Cannot drop the view '{Obj(Q())}', because it does not exist or you do not have permission."); break;
             case 1347: Error(3705, $"Cannot use DROP VIEW with '{Obj(Q())}' because '{Obj(Q())}' is a table. Use DROP TABLE."); break;
+            case 1072: Error(1911, $"Column name '{Q()}' does not exist in the target table or view."); break;
+            case 1109: Error(4104, $"The multi-part identifier \"{Q()}\" could not be bound."); break;
+            case 1052: Error(209, $"Ambiguous column name '{Obj(Q())}'."); break;
             case 1054: Error(207, $"Invalid column name '{Obj(Q())}'."); break;
             case 1060: Error(2705, $"Column names in each table must be unique. Column name '{Q()}' is specified more than once."); break;
             case 1061: Error(1913, $"The operation failed because an index or statistics with name '{Q()}' already exists."); break;
@@ -644,7 +688,11 @@ partial class Session
             int i = 0;
             if (t.Count > 2 && t[0].K == TK.Var && t[1].K == TK.Op && t[1].T == "=") i = 2;
             var parts = new List<string>();
-            while (i < t.Count && (t[i].IsName || t[i].K == TK.Dot)) { if (t[i].IsName) parts.Add(t[i].T); i++; }
+            while (i < t.Count && (t[i].IsName || t[i].K == TK.Dot))
+            {
+                if (t[i].IsName) { if (i > 0 && t[i - 1].IsName && parts.Count > 0) break; parts.Add(t[i].T); }
+                i++;
+            }
             if (parts.Count == 0 && i < t.Count && t[i].K == TK.Var) { name = Convert.ToString(MyScalar("SELECT " + t[i].T)); i++; }
             else name = parts.Count > 0 ? parts[^1] : "";
             args = Args(t.Skip(i).ToList());
@@ -780,7 +828,24 @@ static class Catalog
     public static string Lower(string db) => db.ToLowerInvariant();
     static readonly System.Collections.Concurrent.ConcurrentDictionary<string, Dictionary<string, List<(string table, string type)>>> cols = new();
 
-    public static void Invalidate(string db) => cols.TryRemove(db, out _);
+    public static void Invalidate(string db) { cols.TryRemove(db, out _); views.TryRemove(db, out _); }
+    static readonly System.Collections.Concurrent.ConcurrentDictionary<string, HashSet<string>> views = new();
+
+    public static bool IsView(string db, string table) =>
+        db == "mssql_sys" || (views.TryGetValue(db.ToLowerInvariant(), out var set) && set.Contains(table));
+
+    public static void LoadViews(MySqlConnection my, string db)
+    {
+        views.GetOrAdd(db.ToLowerInvariant(), d =>
+        {
+            var h = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
+            using var c = new MySqlCommand("SELECT TABLE_NAME FROM information_schema.VIEWS WHERE TABLE_SCHEMA = @d", my);
+            c.Parameters.AddWithValue("@d", d);
+            using var rd = c.ExecuteReader();
+            while (rd.Read()) h.Add(rd.GetString(0));
+            return h;
+        });
+    }
 
     public static string ColumnType(MySqlConnection my, string db, HashSet<string> names, string col)
     {
@@ -856,6 +921,7 @@ static class Catalog
             $"REPLACE INTO mssql_sys.dbs VALUES ('master','master',1,'{dataDir}master.mdf','2003-04-08 09:13:36'), ('tempdb','tempdb',2,'{dataDir}tempdb.mdf',NOW()), " +
             $"('model','model',3,'{dataDir}model.mdf','2003-04-08 09:13:36'), ('msdb','msdb',4,'{dataDir}MSDBData.mdf','2010-04-02 17:35:08')",
             "CREATE OR REPLACE FUNCTION mssql_sys.tobit(x DOUBLE) RETURNS TINYINT(1) DETERMINISTIC RETURN x <> 0",
+            "CREATE OR REPLACE FUNCTION mssql_sys.toint(x DECIMAL(65,10)) RETURNS INT DETERMINISTIC RETURN TRUNCATE(x, 0)",
             "CREATE OR REPLACE VIEW mssql_sys.sysdatabases AS SELECT d.name, d.dbid, CAST(NULL AS BINARY(85)) AS sid, CAST(0 AS SIGNED) AS mode, 65544 AS status, " +
             "1090519040 AS status2, d.crdate, d.crdate AS reserved, 0 AS category, CAST(100 AS SIGNED) AS cmptlevel, d.filename, 661 AS version " +
             "FROM mssql_sys.dbs d JOIN information_schema.SCHEMATA s ON s.SCHEMA_NAME = d.lname",
@@ -875,10 +941,18 @@ static class Catalog
             "WHEN c.COLUMN_TYPE = 'decimal(19,4)' THEN 'money' WHEN c.DATA_TYPE = 'double' THEN 'float' WHEN c.DATA_TYPE = 'float' THEN 'real' " +
             "WHEN c.DATA_TYPE = 'datetime' AND c.DATETIME_PRECISION = 0 THEN 'smalldatetime' WHEN c.DATA_TYPE = 'varchar' THEN 'nvarchar' WHEN c.DATA_TYPE = 'char' THEN 'nchar' " +
             "WHEN c.DATA_TYPE IN ('text','mediumtext','longtext') THEN 'ntext' WHEN c.DATA_TYPE IN ('blob','longblob') THEN 'image' ELSE c.DATA_TYPE END AS CHAR(30)) AS DATA_TYPE, " +
-            "CASE WHEN c.DATA_TYPE IN ('text','mediumtext','longtext','blob','longblob') THEN 1073741823 ELSE c.CHARACTER_MAXIMUM_LENGTH END AS CHARACTER_MAXIMUM_LENGTH, " +
+            "mssql_sys.toint(CASE WHEN c.DATA_TYPE IN ('text','mediumtext','longtext','blob','longblob') THEN 1073741823 ELSE c.CHARACTER_MAXIMUM_LENGTH END) AS CHARACTER_MAXIMUM_LENGTH, " +
             "c.NUMERIC_PRECISION, c.NUMERIC_SCALE, CASE WHEN c.EXTRA LIKE '%auto_increment%' THEN 1 ELSE 0 END AS is_identity " +
             "FROM information_schema.COLUMNS c LEFT JOIN mssql_sys.objnames o ON o.db = c.TABLE_SCHEMA AND o.lname = c.TABLE_NAME " +
             "LEFT JOIN mssql_sys.dbs d ON d.lname = c.TABLE_SCHEMA WHERE c.TABLE_SCHEMA = DATABASE()",
+            "CREATE OR REPLACE VIEW mssql_sys.is_table_constraints AS SELECT t.TABLE_CATALOG AS CONSTRAINT_CATALOG, 'dbo' AS CONSTRAINT_SCHEMA, " +
+            "CONVERT(CASE c.CONSTRAINT_NAME WHEN 'PRIMARY' THEN CONCAT('PK_', t.TABLE_NAME) ELSE c.CONSTRAINT_NAME END USING utf8mb4) COLLATE utf8mb4_uca1400_as_ci AS CONSTRAINT_NAME, t.TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, t.TABLE_NAME, " +
+            "CONVERT(c.CONSTRAINT_TYPE USING utf8mb4) COLLATE utf8mb4_uca1400_as_ci AS CONSTRAINT_TYPE, 'NO' AS IS_DEFERRABLE, 'NO' AS INITIALLY_DEFERRED FROM information_schema.TABLE_CONSTRAINTS c " +
+            "JOIN mssql_sys.is_tables t ON LOWER(t.TABLE_NAME) = c.TABLE_NAME WHERE c.CONSTRAINT_SCHEMA = DATABASE()",
+            "CREATE OR REPLACE VIEW mssql_sys.is_key_column_usage AS SELECT t.TABLE_CATALOG AS CONSTRAINT_CATALOG, 'dbo' AS CONSTRAINT_SCHEMA, " +
+            "CONVERT(CASE k.CONSTRAINT_NAME WHEN 'PRIMARY' THEN CONCAT('PK_', t.TABLE_NAME) ELSE k.CONSTRAINT_NAME END USING utf8mb4) COLLATE utf8mb4_uca1400_as_ci AS CONSTRAINT_NAME, t.TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, t.TABLE_NAME, " +
+            "CONVERT(k.COLUMN_NAME USING utf8mb4) COLLATE utf8mb4_uca1400_as_ci AS COLUMN_NAME, mssql_sys.toint(k.ORDINAL_POSITION) AS ORDINAL_POSITION FROM information_schema.KEY_COLUMN_USAGE k " +
+            "JOIN mssql_sys.is_tables t ON LOWER(t.TABLE_NAME) = k.TABLE_NAME WHERE k.CONSTRAINT_SCHEMA = DATABASE()",
             "CREATE OR REPLACE VIEW mssql_sys.objects AS SELECT t.TABLE_NAME AS name, CAST(CRC32(CONCAT(DATABASE(), '.', LOWER(t.TABLE_NAME))) & 2147483647 AS SIGNED) AS object_id, " +
             "1 AS schema_id, 0 AS parent_object_id, CONVERT(CASE t.TABLE_TYPE WHEN 'VIEW' THEN 'V' ELSE 'U' END USING utf8mb4) COLLATE utf8mb4_uca1400_as_ci AS type, " +
             "CONVERT(CASE t.TABLE_TYPE WHEN 'VIEW' THEN 'VIEW' ELSE 'USER_TABLE' END USING utf8mb4) COLLATE utf8mb4_uca1400_as_ci AS type_desc, NOW() AS create_date, NOW() AS modify_date, 0 AS is_ms_shipped " +

@@ -21,8 +21,8 @@ static class Program
         {
             Server = string.IsNullOrEmpty(sock) ? "127.0.0.1" : sock,
             Port = 3306, UserID = "root", Password = "", AllowUserVariables = true, ConvertZeroDateTime = true,
-            GuidFormat = MySqlGuidFormat.None, TreatTinyAsBoolean = true, CharacterSet = "utf8mb4", DefaultCommandTimeout = 0,
-            Pooling = true, MaximumPoolSize = 200, UseAffectedRows = false, AllowPublicKeyRetrieval = true,
+            GuidFormat = MySqlGuidFormat.Char36, TreatTinyAsBoolean = true, CharacterSet = "utf8mb4", DefaultCommandTimeout = 0,
+            Pooling = true, MaximumPoolSize = 200, UseAffectedRows = false, AllowPublicKeyRetrieval = true, NoBackslashEscapes = true,
         };
         if (!string.IsNullOrEmpty(sock)) b.ConnectionProtocol = MySqlConnectionProtocol.UnixSocket;
         MyConn = b.ConnectionString;
@@ -80,6 +80,8 @@ partial class Session
                     case 0x0E: TransactionManager(msg); break;
                     default: return;
                 }
+                lock (attnLock)
+                    if (attention) { attention = false; Out.Done(0xFD, TdsWriter.DoneAttn, 0, 0); }
                 Send();
             }
         }

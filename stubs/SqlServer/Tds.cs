@@ -6,7 +6,7 @@ using System.Text;
 
 namespace SqlServerStandIn;
 
-enum SqlType { Bit, TinyInt, SmallInt, Int, BigInt, Decimal, Money, Real, Float, DateTime, NVarChar, VarBinary }
+enum SqlType { Bit, TinyInt, SmallInt, Int, BigInt, Decimal, Money, Real, Float, DateTime, NVarChar, VarBinary, Guid }
 
 class Col
 {
@@ -78,7 +78,7 @@ class TdsWriter
         foreach (var c in cols)
         {
             I32(0);
-            U16(0x01 | 0x08 | (c.Identity ? 0x10 : 0));  // nullable, updatable, identity
+            U16(0x01 | 0x08 | (c.Identity ? 0x10 : 0));  // nullable (so INTN etc. keep their length byte), updatable, identity
             switch (c.Type)
             {
                 case SqlType.Bit: B(0x68); B(1); break;
@@ -93,6 +93,7 @@ class TdsWriter
                 case SqlType.DateTime: B(0x6F); B(8); break;
                 case SqlType.NVarChar: B(0xE7); U16(c.Size < 0 ? 0xFFFF : c.Size * 2); Bytes(Collation); break;
                 case SqlType.VarBinary: B(0xA5); U16(c.Size < 0 ? 0xFFFF : c.Size); break;
+                case SqlType.Guid: B(0x24); B(16); break;
             }
             BVarchar(c.Name);
         }
@@ -119,6 +120,7 @@ class TdsWriter
         switch (c.Type)
         {
             case SqlType.Bit: B(1); B(Convert.ToBoolean(v, inv) ? 1 : 0); break;
+            case SqlType.Guid: B(16); Bytes((v is Guid g ? g : Guid.Parse(Text(v))).ToByteArray()); break;
             case SqlType.TinyInt: B(1); B(Convert.ToByte(v, inv)); break;
             case SqlType.SmallInt: B(2); U16(Convert.ToInt16(v, inv)); break;
             case SqlType.Int: B(4); I32(Convert.ToInt32(v, inv)); break;

@@ -245,7 +245,7 @@ class Translator
         }
         l = Arith(l);
         Top(l, true);
-        if (w0 == "SELECT") SelectList(l);
+        if (w0 == "SELECT") { SelectList(l); UnionOrder(l); }
         l = Funcs(l);
         Hints(l);
         return Render(l);
@@ -258,6 +258,7 @@ class Translator
         ["sys.database_files"] = "database_files", ["sys.objects"] = "objects", ["sys.tables"] = "tables", ["sys.views"] = "views",
         ["sys.columns"] = "columns", ["sys.sysobjects"] = "sysobjects", ["sysobjects"] = "sysobjects", ["sys.procedures"] = "procedures",
         ["information_schema.tables"] = "is_tables", ["information_schema.columns"] = "is_columns", ["information_schema.views"] = "is_views",
+        ["information_schema.table_constraints"] = "is_table_constraints", ["information_schema.key_column_usage"] = "is_key_column_usage",
     };
 
     void Names(List<N> l)
@@ -464,7 +465,8 @@ class Translator
                 pos += 1 + fs[k + 1].Count;
             }
         }
-        if (terms.Count < 2) return seg.ToList();
+        if (terms.Count < 2)
+            return terms[0];
         var ts = terms.Select(TypeOfTerm).ToList();
         if (ops.All(o => o == "+") && ts.Any(c => c == 's') && !ts.Any(c => c is 'i' or 'n' or 'b' or 'd'))
             return L(W("CONCAT"), Call("CONCAT", terms.ToArray()));
@@ -475,7 +477,9 @@ class Translator
             var g = new List<N>(terms[0]) { Comma(), R("INTERVAL"), N.Grp(rest), R("DAY") };
             return L(W("DATE_ADD"), N.Grp(g));
         }
-        return seg.ToList();
+        var r = new List<N>(terms[0]);
+        for (int k = 0; k < ops.Count; k++) { r.Add(N.Of(new Tok(TK.Op, ops[k]))); r.AddRange(terms[k + 1]); }
+        return r;
     }
 
     // ---------------------------------------------------------------- TOP n [PERCENT] -> LIMIT
@@ -508,7 +512,7 @@ class Translator
         int s = 1;
         if (s < l.Count && (l[s].Is("DISTINCT") || l[s].Is("ALL"))) s++;
         int e = s;
-        while (e < l.Count && !(l[e].T != null && (l[e].K == TK.Raw || (l[e].K == TK.Word && (l[e].Is("FROM") || l[e].Is("INTO") || l[e].Is("WHERE") ||
+        while (e < l.Count && !(l[e].T != null && ((l[e].K == TK.Raw && (l[e].T.T.StartsWith("LIMIT") || l[e].T.T.StartsWith("/*"))) || (l[e].K == TK.Word && (l[e].Is("FROM") || l[e].Is("INTO") || l[e].Is("WHERE") ||
             l[e].Is("GROUP") || l[e].Is("ORDER") || l[e].Is("HAVING") || l[e].Is("UNION") || l[e].Is("EXCEPT") || l[e].Is("INTERSECT")))))) e++;
         var items = SplitCommas(l.GetRange(s, e - s));
         foreach (var it in items)
@@ -529,12 +533,41 @@ class Translator
         l.RemoveRange(s, e - s); l.InsertRange(s, JoinCommas(items));
     }
 
+    // ORDER BY t.col after a UNION: SQL Server matches it with the first select list, MariaDB wants the column's name there.
+    static void UnionOrder(List<N> l)
+    {
+        int u = l.FindLastIndex(n => n.Is("UNION") || n.Is("EXCEPT") || n.Is("INTERSECT"));
+        int o = l.FindLastIndex(n => n.Is("ORDER"));
+        if (u < 0 || o < u || o + 1 >= l.Count || !l[o + 1].Is("BY")) return;
+        int f = l.FindIndex(n => n.Is("FROM") || n.Is("UNION"));
+        var items = SplitCommas(l.GetRange(1, (f < 0 ? u : f) - 1)).Select(it =>
+        {
+            int a = it.FindLastIndex(n => n.Is("AS"));
+            var expr = a > 0 ? it.Take(a).ToList() : it;
+            return (key: Render(expr).ToLowerInvariant(), alias: a > 0 ? it[^1].T.T : expr.LastOrDefault()?.T?.T);
+        }).ToList();
+        int e = l.FindIndex(o, n => n.K == TK.Raw && n.T.T.StartsWith("LIMIT")); if (e < 0) e = l.Count;
+        var ord = SplitCommas(l.GetRange(o + 2, e - o - 2));
+        foreach (var it in ord)
+        {
+            int end = it.Count > 0 && (it[^1].Is("ASC") || it[^1].Is("DESC")) ? it.Count - 1 : it.Count;
+            if (!it.Take(end).Any(n => n.K == TK.Dot)) continue;
+            string key = Render(it.Take(end).ToList()).ToLowerInvariant();
+            var m = items.FirstOrDefault(x => x.key == key);
+            string name = m.alias ?? it[end - 1].T?.T;
+            if (name == null) continue;
+            it.RemoveRange(0, end); it.Insert(0, N.Of(new Tok(TK.QId, name)));
+        }
+        l.RemoveRange(o + 2, e - o - 2); l.InsertRange(o + 2, JoinCommas(ord));
+    }
+
     // ---------------------------------------------------------------- WITH (NOLOCK) and other table hints
     static void Hints(List<N> l)
     {
         for (int i = 0; i < l.Count; i++)
         {
             if (l[i].G != null) { Hints(l[i].G); continue; }
+            if (l[i].Is("COLLATE") && i + 1 < l.Count && l[i + 1].T != null) { l.RemoveRange(i, 2); i--; continue; }
             if (l[i].Is("WITH") && i + 1 < l.Count && l[i + 1].IsGrp && l[i + 1].G.Count > 0 &&
                 l[i + 1].G[0].T?.U is "NOLOCK" or "ROWLOCK" or "UPDLOCK" or "HOLDLOCK" or "READPAST" or "TABLOCK" or "TABLOCKX" or "PAGLOCK" or "READUNCOMMITTED" or "XLOCK" or "READCOMMITTED" or "SERIALIZABLE")
             { l.RemoveRange(i, 2); i--; }
@@ -595,7 +628,7 @@ class Translator
                 string g = n.T.T[2..].ToUpperInvariant();
                 string lit = g switch
                 {
-                    "IDENTITY" => "NULLIF(LAST_INSERT_ID(),0)",
+                    "IDENTITY" => "CAST(NULLIF(LAST_INSERT_ID(),0) AS DECIMAL(38,0))",
                     "VERSION" => "'" + Program.Version.Replace("'", "''") + "'",
                     "SERVERNAME" => "'" + Environment.MachineName.ToUpperInvariant() + "'",
                     "LANGUAGE" => "'us_english'", "DATEFIRST" => "7", "FETCH_STATUS" => "-1", "MAX_CONNECTIONS" => "32767",
@@ -609,8 +642,19 @@ class Translator
             { o.Add(S(Login)); continue; }
             if (!(n.K == TK.Word && i + 1 < l.Count && l[i + 1].IsGrp && (i == 0 || l[i - 1].K != TK.Dot))) { o.Add(n); continue; }
             var grp = l[i + 1];
-            var args = SplitCommas(grp.G);
             string f = n.T.U;
+            if (f == "CAST")
+            {
+                int k = grp.G.FindLastIndex(x => x.Is("AS"));
+                if (k > 0) grp.G = Funcs(grp.G.GetRange(0, k)).Concat(grp.G.Skip(k)).ToList();
+            }
+            else if (f == "CONVERT")
+            {
+                var ca = SplitCommas(grp.G);
+                grp.G = JoinCommas(ca.Select((x, k) => k == 0 ? x : Funcs(x)).ToList());
+            }
+            else grp.G = Funcs(grp.G);
+            var args = SplitCommas(grp.G);
             List<N> rep = Func(f, args, grp);
             if (rep == null) { o.Add(n); o.Add(grp); }
             else o.AddRange(rep);
@@ -637,7 +681,7 @@ class Translator
             case "COUNT_BIG": return L(W("COUNT"), grp);
             case "IIF": return L(W("IF"), grp);
             case "EOMONTH": return L(W("LAST_DAY"), grp);
-            case "SCOPE_IDENTITY": return L(R("NULLIF(LAST_INSERT_ID(),0)"));
+            case "SCOPE_IDENTITY": return L(R("CAST(NULLIF(LAST_INSERT_ID(),0) AS DECIMAL(38,0))"));
             case "DB_NAME": return a.Count == 0 ? L(S(DbName)) : null;
             case "USER_NAME": case "SUSER_SNAME": case "SUSER_NAME": return L(S(f == "USER_NAME" ? "dbo" : Login));
             case "HOST_NAME": return L(S(Host));
@@ -742,6 +786,7 @@ class Translator
     List<N> CastTo(List<N> expr, (string name, List<string> args) ts)
     {
         if (ts.name == "bit") return L(R("mssql_sys.tobit"), N.Grp(expr));
+        if (ts.name is "int" or "integer" or "smallint") return L(R("mssql_sys.toint"), N.Grp(expr));
         string ct = CastType(ts);
         if (ct == "SIGNED" && TypeOfExpr(expr) == 'n') expr = L(W("TRUNCATE"), Call("", expr, L(N.Of(new Tok(TK.Num, "0")))));
         if (ct.StartsWith("CHAR") && ts.args.Count == 0 && ts.name is "varchar" or "nvarchar" or "char" or "nchar") ct = "CHAR(30)";
@@ -833,6 +878,7 @@ class Translator
             if (x.Is("IDENTITY"))
             {
                 c.Auto = true; rest.Add("AUTO_INCREMENT");
+                if (c.Type.StartsWith("DECIMAL")) c.Type = "BIGINT";
                 if (i + 1 < d.Count && d[i + 1].IsGrp) { long.TryParse(Render(SplitCommas(d[i + 1].G)[0]), out c.Seed); i++; }
             }
             else if (x.Is("NOT") && i + 1 < d.Count && d[i + 1].Is("NULL")) { rest.Add("NOT NULL"); i++; }

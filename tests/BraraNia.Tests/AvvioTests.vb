@@ -12,4 +12,20 @@ Public Class AvvioTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub AnEmptyServerNameIsRefused()
+        Dim f As Avvio = Nothing
+        Schermo.Esegui(Sub()
+                           f = New Avvio()
+                           f.Show()
+                       End Sub)
+        Schermo.Avvia(Sub()
+                          f.Nome_SqlServer.Text = ""
+                          Schermo.Tasto(f.Nome_SqlServer, ChrW(13))
+                      End Sub)
+        Assert.Equal("Inserire il nome del Server", Schermo.Messaggio())
+        Schermo.Messaggio()
+        Schermo.Esegui(Sub() f.Close())
+    End Sub
+
 End Class

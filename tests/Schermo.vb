@@ -1,0 +1,95 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Threading
+Imports System.Windows.Forms
+
+''' <summary>
+''' Runs the program's own forms and modules on one UI thread, as the program does (its default
+''' form instances belong to the thread that makes them), from the working folder that holds
+''' C:/coge/..., and reads and answers the message boxes the code shows.
+''' </summary>
+Public Module Schermo
+
+    Private Ospite As Form
+
+    Private Sub Parti()
+        If Ospite IsNot Nothing Then Return
+        Dim lavoro As String = Path.Combine(Programma.Radice, "work")
+        Directory.CreateDirectory(Path.Combine(lavoro, "C:/coge/FilesETS"))
+        Environment.CurrentDirectory = lavoro
+        Dim pronto As New ManualResetEvent(False)
+        Dim t As New Thread(Sub()
+                                Dim f As New Form()
+                                Dim h As IntPtr = f.Handle
+                                Ospite = f
+                                pronto.Set()
+                                Application.Run()
+                            End Sub)
+        t.SetApartmentState(ApartmentState.STA)
+        t.IsBackground = True
+        t.Start()
+        pronto.WaitOne()
+    End Sub
+
+    ''' <summary>Runs the action on the UI thread and waits for it to end.</summary>
+    Public Sub Esegui(ByVal azione As Action)
+        Parti()
+        Ospite.Invoke(azione)
+    End Sub
+
+    Public Function Leggi(Of T)(ByVal f As Func(Of T)) As T
+        Parti()
+        Return CType(Ospite.Invoke(f), T)
+    End Function
+
+    ''' <summary>Starts the action on the UI thread without waiting: for one that shows a message box or a modal form.</summary>
+    Public Sub Avvia(ByVal azione As Action)
+        Parti()
+        Ospite.BeginInvoke(azione)
+    End Sub
+
+    ''' <summary>Lets the UI thread handle what is pending (posted actions, events, closing forms).</summary>
+    Public Sub Attendi()
+        Esegui(Sub() Application.DoEvents())
+    End Sub
+
+    ''' <summary>A key typed into the control, as the user types it (its KeyPress handlers run).</summary>
+    Public Sub Tasto(ByVal controllo As Control, ByVal carattere As Char)
+        GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(controllo, New Object() {New KeyPressEventArgs(carattere)})
+    End Sub
+
+    ''' <summary>
+    ''' Waits for a message box, closes it with the answer given and returns its text. This runs on
+    ''' the test's thread: a modal box's loop doesn't take the actions posted by Esegui.
+    ''' </summary>
+    Public Function Messaggio(Optional ByVal risposta As DialogResult = DialogResult.OK, Optional ByVal secondi As Integer = 60) As String
+        For n As Integer = 1 To secondi * 10
+            Dim testo As String = ChiudiMessaggio(risposta)
+            If testo IsNot Nothing Then Return testo
+            Thread.Sleep(100)
+        Next
+        Return Nothing
+    End Function
+
+    Private Function ChiudiMessaggio(ByVal risposta As DialogResult) As String
+        For Each f As Form In Application.OpenForms
+            If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible Then
+                Dim testo As Object = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
+                f.DialogResult = risposta
+                Return CStr(testo)
+            End If
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>The open form of the given type, once it is on screen (Nothing after the seconds given).</summary>
+    Public Function Aperta(Of T As Form)(Optional ByVal secondi As Integer = 60) As T
+        For n As Integer = 1 To secondi * 10
+            Dim f As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
+            If f IsNot Nothing Then Return f
+            Thread.Sleep(100)
+        Next
+        Return Nothing
+    End Function
+
+End Module
