@@ -1,4 +1,5 @@
 Imports System.Diagnostics
+Imports System.Data.SqlClient
 Imports System.IO
 
 ''' <summary>
@@ -30,6 +31,14 @@ Public Module Programma
             Threading.Thread.Sleep(500)
         Next
         Return False
+    End Function
+
+    ''' <summary>The first value a query returns on the server (trusted login, as the programs log in).</summary>
+    Public Function Valore(ByVal database As String, ByVal query As String) As Object
+        Using c As New SqlConnection("Server=localhost;database=" & database & ";Trusted_Connection = yes")
+            c.Open()
+            Return New SqlCommand(query, c).ExecuteScalar()
+        End Using
     End Function
 
 End Module

@@ -3,6 +3,9 @@ Imports System.Reflection
 Imports System.Threading
 Imports System.Windows.Forms
 
+' One UI thread and the program's globals are shared: the tests run one at a time.
+<Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Runs the program's own forms and modules on one UI thread, as the program does (its default
 ''' form instances belong to the thread that makes them), from the working folder that holds
@@ -69,6 +72,32 @@ Public Module Schermo
             Thread.Sleep(100)
         Next
         Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' Runs the action on the UI thread and waits for it to end, closing with the answer given each
+    ''' message box it shows; returns their texts. An exception of the action is thrown here.
+    ''' </summary>
+    Public Function Completa(ByVal azione As Action, Optional ByVal risposta As DialogResult = DialogResult.OK, Optional ByVal secondi As Integer = 600) As List(Of String)
+        Dim messaggi As New List(Of String)
+        Dim fatto As New ManualResetEvent(False)
+        Dim errore As Exception = Nothing
+        Avvia(Sub()
+                  Try
+                      azione()
+                  Catch ex As Exception
+                      errore = ex
+                  End Try
+                  fatto.Set()
+              End Sub)
+        Dim limite As Date = Now.AddSeconds(secondi)
+        Do Until fatto.WaitOne(100)
+            Dim testo As String = ChiudiMessaggio(risposta)
+            If testo IsNot Nothing Then messaggi.Add(testo)
+            If Now > limite Then Throw New TimeoutException(String.Join(" | ", messaggi))
+        Loop
+        If errore IsNot Nothing Then Throw errore
+        Return messaggi
     End Function
 
     Private Function ChiudiMessaggio(ByVal risposta As DialogResult) As String
