@@ -130,9 +130,11 @@ Module CreaCoGeAzienda
 
             Cn_Db.Execute(VariabiliComuni.sql)
 
-            ' Left empty: TeldaRio's licence check (DataLicenza.LeggiDataLicenza) reads it.
+            ' One row with no key and no demo date: TeldaRio's licence check (DataLicenza.LeggiDataLicenza)
+            ' starts its 20-day demo on it at the first login.
             VariabiliComuni.sql = "CREATE TABLE ControlloLicenza (ChiaveAccesso nvarchar(255) NULL, DataDemo datetime NULL, ChiaveProgramma nvarchar(255) NULL)"
             Cn_Db.Execute(VariabiliComuni.sql)
+            Cn_Db.Execute("INSERT INTO ControlloLicenza (ChiaveAccesso) VALUES (N'')")
 
             Cn_Db.Close()
             trovato = True
@@ -171,9 +173,11 @@ Module CreaCoGeAzienda
 
             Cn_Db.Execute(VariabiliComuni.sql)
 
-            ' Left empty: TeldaRio's licence check (DataLicenza.LeggiDataLicenza) reads it.
+            ' One row with no key and no demo date: TeldaRio's licence check (DataLicenza.LeggiDataLicenza)
+            ' starts its 20-day demo on it at the first login.
             VariabiliComuni.sql = "CREATE TABLE ControlloLicenza (ChiaveAccesso nvarchar(255) NULL, DataDemo datetime NULL, ChiaveProgramma nvarchar(255) NULL)"
             Cn_Db.Execute(VariabiliComuni.sql)
+            Cn_Db.Execute("INSERT INTO ControlloLicenza (ChiaveAccesso) VALUES (N'')")
 
             Cn_Db.Close()
 
