@@ -12,4 +12,12 @@ Public Class AvvioTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub TheStartOpensThisPcsLastCompanyAndTheMenuStartingTheDemo()
+        Dim menu As Avvio_1 = Azienda.Apri("ProvaAvvio")
+        Assert.True(Schermo.Leggi(Function() menu.Visible))
+        Dim demo As Date = CDate(Programma.Valore("CoGeTelviRaAzienda", "SELECT DataDemo FROM ControlloLicenza"))
+        Assert.True(demo > Today)
+    End Sub
+
 End Class
