@@ -1,7 +1,7 @@
 #!/usr/bin/env bash
 # Starts one program: ./run.sh TeldaRio | ./run.sh BraraNia (built by ./test.sh).
 # It runs from work/, which holds the C:/coge/... folders the code expects, on $DISPLAY,
-# or on a new Xvfb display (:99) when none is attached.
+# or on a new Xvfb display (:99, with a window manager) when none is attached.
 set -euo pipefail
 root="$(cd "$(dirname "$0")" && pwd)"
 case "${1:-}" in
@@ -13,9 +13,10 @@ bash "$root/stubs/services.sh"
 source "$root/stubs/env.sh"
 cd "$root/work"
 mkdir -p C:/coge/FilesETS C:/coge/Sedi C:/coge/Backup C:/Temp output
+cp -n "$root"/001_TeldaRio/src/FilesETS/* C:/coge/FilesETS/   # the report templates
 [ -s C:/coge/FilesETS/NomeServer.txt ] || echo localhost > C:/coge/FilesETS/NomeServer.txt
 if [ -z "${DISPLAY:-}" ]; then
   export DISPLAY=:99
-  pgrep -f "Xvfb :99" >/dev/null || { Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 & sleep 1; }
+  pgrep -f "Xvfb :99" >/dev/null || { Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 & sleep 1; openbox >/dev/null 2>&1 & }
 fi
 exec mono "$exe"

@@ -4,7 +4,7 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 need=()
-for p in locales mono-complete xvfb xauth mariadb-server krb5-kdc krb5-admin-server krb5-user unixodbc odbcinst tdsodbc imagemagick xdotool; do
+for p in locales mono-complete xvfb xauth openbox mariadb-server krb5-kdc krb5-admin-server krb5-user unixodbc odbcinst tdsodbc imagemagick xdotool; do
   dpkg -s "$p" >/dev/null 2>&1 || need+=("$p")
 done
 if [ ${#need[@]} -gt 0 ]; then
@@ -22,6 +22,9 @@ bash stubs/services.sh
 source stubs/env.sh
 dotnet build 002_BraraNia/src/BraraNia.vbproj -nologo -v q
 dotnet build 001_TeldaRio/src/TeldaRio.vbproj -nologo -v q
+mkdir -p work/C:/coge/FilesETS work/output
+cp -n 001_TeldaRio/src/FilesETS/* work/C:/coge/FilesETS/   # the report templates
 for t in tests/*/*.vbproj; do
-  xvfb-run -a dotnet test "$t" -nologo
+  # on a display of its own, with a window manager: forms get activated as on a desktop
+  xvfb-run -a -s "-screen 0 1280x1024x24" bash -c 'openbox >/dev/null 2>&1 & sleep 1; dotnet test "$0" -nologo' "$t"
 done

@@ -22,7 +22,7 @@ if ! mariadb-admin --socket="$W/run/mysqld.sock" -uroot ping >/dev/null 2>&1; th
     --port=3306 --bind-address=127.0.0.1 --lower-case-table-names=1 --pid-file="$W/run/mariadb.pid" \
     --character-set-server=utf8mb4 --collation-server=utf8mb4_uca1400_as_ci \
     --log-error="$W/logs/mariadb.err" --innodb-buffer-pool-size=256M --max-connections=500 \
-    --skip-name-resolve --innodb-strict-mode=0 >/dev/null 2>&1 </dev/null &
+    --skip-name-resolve --innodb-strict-mode=0 --table-definition-cache=12000 --table-open-cache=8000 >/dev/null 2>&1 </dev/null &
   waitport 3306 $!
 fi
 

@@ -8,27 +8,36 @@ Imports System.IO
 ''' </summary>
 Public Module Programma
 
-    Public ReadOnly Radice As String = TrovaRadice(AppDomain.CurrentDomain.BaseDirectory)
+    ''' <summary>The project's folder: above the tests' build folder, else above the current folder.</summary>
+    Public ReadOnly Radice As String = If(TrovaRadice(AppDomain.CurrentDomain.BaseDirectory), TrovaRadice(Environment.CurrentDirectory))
 
     Private Function TrovaRadice(ByVal cartella As String) As String
-        Do Until File.Exists(Path.Combine(cartella, "run.sh"))
-            cartella = Path.GetDirectoryName(cartella.TrimEnd("/"c))
+        Do Until cartella Is Nothing OrElse File.Exists(Path.Combine(cartella, "run.sh"))
+            cartella = If(cartella.TrimEnd("/"c) = "", Nothing, Path.GetDirectoryName(cartella.TrimEnd("/"c)))
         Loop
         Return cartella
     End Function
 
+    Private Prima As String() = {}
+
+    ''' <summary>Starts the program with its start command; the windows already on the display are not its own.</summary>
     Public Function Avvia(ByVal nome As String) As Process
+        Prima = Finestre("")
         Return Process.Start(New ProcessStartInfo("bash", Path.Combine(Radice, "run.sh") & " " & nome) With {.UseShellExecute = False})
     End Function
 
-    ''' <summary>True as soon as a window with this exact text is on the display, within the seconds given.</summary>
+    Private Function Finestre(ByVal testo As String) As String()
+        Dim x As Process = Process.Start(New ProcessStartInfo("xdotool", "search --name ""^" & testo & If(testo = "", "", "$") & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim trovate As String = x.StandardOutput.ReadToEnd()
+        x.WaitForExit()
+        Return trovate.Split({ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
+    End Function
+
+    ''' <summary>True as soon as the started program has a window with this exact text, within the seconds given.</summary>
     Public Function Finestra(ByVal testo As String, ByVal secondi As Integer) As Boolean
-        For n As Integer = 1 To secondi * 2
-            Dim x As Process = Process.Start(New ProcessStartInfo("xdotool", "search --name ""^" & testo & "$""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-            Dim trovate As String = x.StandardOutput.ReadToEnd()
-            x.WaitForExit()
-            If trovate.Trim() <> "" Then Return True
-            Threading.Thread.Sleep(500)
+        For n As Integer = 1 To secondi * 4
+            If Finestre(testo).Except(Prima).Any() Then Return True
+            Threading.Thread.Sleep(250)
         Next
         Return False
     End Function

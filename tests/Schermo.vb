@@ -21,17 +21,24 @@ Public Module Schermo
         Directory.CreateDirectory(Path.Combine(lavoro, "C:/coge/FilesETS"))
         Environment.CurrentDirectory = lavoro
         Dim pronto As New ManualResetEvent(False)
+        Dim errore As Exception = Nothing
         Dim t As New Thread(Sub()
-                                Dim f As New Form()
-                                Dim h As IntPtr = f.Handle
-                                Ospite = f
-                                pronto.Set()
-                                Application.Run()
+                                Try
+                                    Dim f As New Form()
+                                    Dim h As IntPtr = f.Handle
+                                    Ospite = f
+                                Catch ex As Exception
+                                    errore = ex
+                                Finally
+                                    pronto.Set()
+                                End Try
+                                If errore Is Nothing Then Application.Run()
                             End Sub)
         t.SetApartmentState(ApartmentState.STA)
         t.IsBackground = True
         t.Start()
         pronto.WaitOne()
+        If errore IsNot Nothing Then Throw New InvalidOperationException("The UI thread did not start", errore)
     End Sub
 
     ''' <summary>Runs the action on the UI thread and waits for it to end.</summary>
@@ -113,7 +120,7 @@ Public Module Schermo
 
     ''' <summary>The open form of the given type, once it is on screen (Nothing after the seconds given).</summary>
     Public Function Aperta(Of T As Form)(Optional ByVal secondi As Integer = 60) As T
-        For n As Integer = 1 To secondi * 10
+        For n As Integer = 0 To secondi * 10
             Dim f As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
             If f IsNot Nothing Then Return f
             Thread.Sleep(100)

@@ -46,7 +46,7 @@ Friend Class About
             Stringa = "Driver=SQL Server;" & "Server=" & NomePc & ";" & "ID utente=;Password=;"
             ScritturaTesto(Percorso, Stringa)
         End If
-        IdsedeGlobale = Id_sedeglobale
+        IdsedeGlobale = IdSedeGlobal()
         
         TxtPassword.Visible = True
 		PswLabels0.Text = "Password :"

@@ -409,7 +409,7 @@ ED:
 		Else
 			C_Stato = DataCombo2.SelectedValue
 			' The box shows the chosen item's text, while C_Stato keeps its idStato.
-			DataCombo2.Text = DataCombo2.SelectedItem.ToString
+			DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
 			telefonoufficio.Focus()
 		End If
 	End Sub

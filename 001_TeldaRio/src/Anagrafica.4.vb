@@ -401,7 +401,7 @@ Errore:
         Else
             ' SelectedValue becomes the type id; with no selected value the previous type is kept.
             C_tipo_contatto = DataTipoAnagr.SelectedValue
-            DataTipoAnagr.Text = DataTipoAnagr.SelectedItem.ToString
+            DataTipoAnagr.Text = DataTipoAnagr.GetItemText(DataTipoAnagr.SelectedItem)
             Nomesocietà.Focus()
         End If
 

@@ -155,7 +155,7 @@ Partial Friend Class Anagrafica
 	Private Sub DataConti_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles DataConti.SelectionChangeCommitted
 		If DataConti.SelectedValue Is Nothing Then Exit Sub
 		C_IdGruppo = DataConti.SelectedValue
-		DataConti.Text = DataConti.SelectedItem.ToString
+		DataConti.Text = DataConti.GetItemText(DataConti.SelectedItem)
 		Abi.Focus()
 	End Sub
 
@@ -171,7 +171,7 @@ Partial Friend Class Anagrafica
 	Private Sub DataPagamto_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles DataPagamto.SelectionChangeCommitted
 		If DataPagamto.SelectedValue Is Nothing Then Exit Sub
 		C_Pagamento = DataPagamto.SelectedValue
-		DataPagamto.Text = DataPagamto.SelectedItem.ToString
+		DataPagamto.Text = DataPagamto.GetItemText(DataPagamto.SelectedItem)
 		Codice_fiscale.Focus()
 	End Sub
 

@@ -69,7 +69,7 @@ Friend Class Anagrafica_Nato
             Exit Sub
         Else
             C_Id = DataCombo1.SelectedValue
-            DataCombo1.Text = DataCombo1.SelectedItem.ToString
+            DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
             statooprovincia.Focus()
         End If
 

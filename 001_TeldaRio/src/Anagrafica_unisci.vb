@@ -420,7 +420,7 @@ Err_Renamed:
             Exit Sub
         End If
         C_Tipoanagrafica = DataCombo1.SelectedValue
-        DataCombo1.Text = DataCombo1.SelectedItem.ToString
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
 
         Cursor = Cursors.AppStarting
         Ridimensiona()
@@ -437,7 +437,7 @@ Err_Renamed:
             Exit Sub
         End If
         C_Stato = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
 
         Ridimensiona()
     End Sub
@@ -478,7 +478,7 @@ Err_Renamed:
     Private Sub DcContatti_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DCContatti.SelectionChangeCommitted
         If DCContatti.SelectedValue Is Nothing Then Exit Sub
         C_fornitore = DCContatti.SelectedValue
-        DCContatti.Text = DCContatti.SelectedItem.ToString
+        DCContatti.Text = DCContatti.GetItemText(DCContatti.SelectedItem)
         ' A value of 0 keeps focus in the list instead of moving to the merge button.
         If C_fornitore = 0 Then Exit Sub
         Command1.Focus()

@@ -90,6 +90,7 @@ Partial Friend Class Avvia_Bilanci
         Do
             ImportoDare = 0
             ImportoAvere = 0
+            VarMemIdquadro = i
             sql = "select * from BilancioSezioniContraContaRighe where " & _
                    " IdAreaBil =" & i
 
@@ -128,7 +129,7 @@ Partial Friend Class Avvia_Bilanci
                 rrcd1.MoveNext()
             Loop
             rrcd1.Close()
-            rrcd1 = Nothing
+            rrcd1 = New ADODB.Recordset
             ' Ties go to the credit side: with 4 on each side CaricaAvereBilLocale runs. Area 0 is
             ' always loaded as quadro 4 (debit) or 6 (credit). Other areas use 3 on the debit side
             ' and, on the credit side, the last idquadro read.
@@ -167,7 +168,7 @@ Partial Friend Class Avvia_Bilanci
                 rrcd1.Close()
                 CaricaAvereBSC(i)
             End If
-            rrcd1 = Nothing
+            rrcd1 = New ADODB.Recordset
             i = i + 1
         Loop While i <= 5
 

@@ -64,7 +64,7 @@ Partial Friend Class Avvia_Bilanci
         On Error Resume Next
 
         NomeContabilità = "Partitadoppia"
-        CreaTabellaBilanci()
+        CreaTutte()
 
         On Error Resume Next
 

@@ -101,6 +101,7 @@ Partial Friend Class Avvia_Bilanci
 			sql = "select * from BilancioSezioniContraContaRighe where  IdAreaBil =" & i
 			iDareAreaBil = 0
 			iAvereAreaBil = 0
+			idareabil = i
 			
 			rrcd1.Open(sql, cn, 1, 2)
 			Do While Not rrcd1.EOF

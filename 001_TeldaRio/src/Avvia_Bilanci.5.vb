@@ -209,6 +209,7 @@ Friend Partial Class Avvia_Bilanci
         ' Areas 0 through 5 are processed, one pass per IdAreaBil value.
         i = 0
 Ricomincio:
+        MemId = i
         sql = "select * from BilancioSezioniContraContaRighe where  IdAreaBil =" & i
         ImportoSottoconto = 0
         ImportoConto = 0

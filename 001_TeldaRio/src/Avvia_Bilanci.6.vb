@@ -68,6 +68,7 @@ Partial Class Avvia_Bilanci
             " IdAreaBil =" & i
             cp = 0
             CS = 0
+            ci = i
             rsd = rrcd1
             rsd.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             Do While Not rsd.EOF

@@ -81,6 +81,7 @@ Partial Class Avvia_Bilanci
         ' quadro 5 with 5 and 2 gives ImportoD 5.
         For i = 0 To 5
             sql = "select * from BilancioSezioniContraContaRighe where " & " IdAreaBil =" & i
+            memIdArea = i
             Dim ImportoC As Double
             Dim ImportoD As Double
 

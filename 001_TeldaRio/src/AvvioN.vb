@@ -49,6 +49,8 @@ Friend Class AvvioN
         ProgressBar1.Value = 60
 
         Apri_Sede(Id_DataBase)
+        ' The forms build their SqlCommands on cs as they are made.
+        Apri_Cs()
         ProgressBar1.Value = ProgressBar1.Maximum
         Label1.Text = Nome_Azienda
         Me.Refresh()

@@ -14,7 +14,8 @@ Partial Class Avvio_Anagrafica
 
         ' Inner joins drop any account whose title or Quadro has no matching row, so such accounts
         ' never reach the extract.
-        sql = "Select"
+        EseguiSqlComm("DROP VIEW EstraiBudget")
+        sql = sql & vbCrLf & "Select"
         sql = sql & vbCrLf & "  Progetti.TitoloBreve"
         sql = sql & vbCrLf & ",  Conti.ANNO"
         sql = sql & vbCrLf & ",  BilancioQuadriETS.Quadro"
@@ -137,7 +138,7 @@ Partial Class Avvio_Anagrafica
     Private Sub DcProg1_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DcProg1.SelectionChangeCommitted
         If DcProg1.SelectedValue Is Nothing Then Exit Sub
         Id_Progetto = DcProg1.SelectedValue
-        DcProg1.Text = DcProg1.SelectedItem.ToString
+        DcProg1.Text = DcProg1.GetItemText(DcProg1.SelectedItem)
         AnnoC.Focus()
     End Sub
 

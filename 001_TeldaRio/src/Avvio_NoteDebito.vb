@@ -85,7 +85,7 @@ Friend Class Avvio_NoteDebito
         Else
             Id_Progetto = Nothing
             Id_Progetto = DataCombo3.SelectedValue
-            DataCombo3.Text = DataCombo3.SelectedItem.ToString
+            DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
 
             Command8.Focus()
 

@@ -114,7 +114,7 @@ ErrGest:
 		
 		On Error Resume Next		
 		C_Conto = DataCombo3.SelectedValue
-		DataCombo3.Text = DataCombo3.SelectedItem.ToString
+		DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
 		
 		If IsNt(Descrizione.Text) Then Exit Sub
 		Salvataggio()

@@ -112,7 +112,7 @@ Friend Class BaseTabellaContiUtili
         ' Selecting an item saves straight away when a row is loaded; there is no separate confirm
         ' step.
         C_Conto = DataCombo3.SelectedValue
-        DataCombo3.Text = DataCombo3.SelectedItem.ToString()
+        DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
         '
         If IsNothing.IsNt(Descrizione.Text) = True Then Exit Sub
         '

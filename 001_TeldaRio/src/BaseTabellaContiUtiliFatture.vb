@@ -108,7 +108,7 @@ Err_P:
         On Error Resume Next
         C_Conto = DataCombo3.SelectedValue
 
-        DataCombo3.Text = DataCombo3.SelectedItem.ToString()
+        DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
 
         ' With no row loaded, a pick only stores C_Conto and nothing is written.
         If IsNothing.IsNt(Descrizione.Text) Then Exit Sub

@@ -90,7 +90,7 @@ Friend Class BaseTabellaContiUtiliIva
         If DataCombo3.SelectedValue Is Nothing Then Exit Sub
         On Error Resume Next
         C_Conto = DataCombo3.SelectedValue
-        DataCombo3.Text = DataCombo3.SelectedItem.ToString
+        DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
     
         ' Descrizione is only filled by Visualizza, so an empty box means no row is loaded and
         ' nothing is saved.

@@ -47,6 +47,7 @@ Friend Class Cambi_ApplicaUic
             sql = sql & vbCrLf & " >  " & StringaData(Esercizio)
             sql = sql & vbCrLf & ")"
         End If
+        sql = sql & vbCrLf & ")" ' closes the EXISTS
         sql = sql & vbCrLf & " GROUP BY "
 
         sql = sql & vbCrLf & " valute.id, "

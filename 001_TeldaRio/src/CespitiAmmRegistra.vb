@@ -135,7 +135,7 @@ Friend Class CespitiAmmRegistra
         rrcd4.AddNew()
         rrcd4.Fields("idconto").Value = DataGrid1.Rows(C_rig).Cells("idcquota").Value
         rrcd4.Fields("idContatto").Value = 0
-        rrcd4.Fields("IdGruppo").Value = Conto_Collegato(rrcd4.Fields("idGruppo").Value)
+        rrcd4.Fields("IdGruppo").Value = Conto_Collegato(rrcd4.Fields("idconto").Value)
         rrcd4.Fields("idprogetto").Value = Progetto_Collegato(rrcd4.Fields("idconto").Value)
         rrcd4.Fields("IdValuta").Value = DataGrid1.Rows(C_rig).Cells("IdValuta").Value
         rrcd4.Fields("Spunta").Value = 0

@@ -151,11 +151,11 @@ Partial Class CespitiInserimento
         rrcd4.Fields("NumerofatturaAcquisto").Value = NumeroFattura.Text
         rrcd4.Fields("DataFattura").Value = DataInstallazione.Text
         rrcd4.Fields("idContatto").Value = 0
-        rrcd4.Fields("idconto").Value = C_Conto
+        rrcd4.Fields("idconto").Value = 0
 
 
 
-        rrcd4.Fields("IdGruppo").Value = Conto_Collegato(rrcd4.Fields("idGruppo").Value)
+        rrcd4.Fields("IdGruppo").Value = C_Conto
         ' The project is looked up from the account set on the line above, so these two
         ' assignments must stay in this order.
         rrcd4.Fields("idprogetto").Value = Progetto_Collegato(rrcd4.Fields("idconto").Value)

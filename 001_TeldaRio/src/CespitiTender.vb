@@ -133,7 +133,7 @@ Friend Class CespitiTender
         ' The value member is DescrArea, so C_finanziatore holds the area name, and that text is
         ' what gets saved in the finanziatore column.
         C_finanziatore = DCFinanziatore.SelectedValue
-        DCFinanziatore.Text = DCFinanziatore.SelectedItem.ToString
+        DCFinanziatore.Text = DCFinanziatore.GetItemText(DCFinanziatore.SelectedItem)
         If Not IsNothing.IsNt(C_finanziatore) = True Then
             Ridimensiona()
             DCTipoAcq.Focus()

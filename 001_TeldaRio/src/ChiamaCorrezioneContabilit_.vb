@@ -97,8 +97,8 @@ Module ChiamaCorrezioneContabilità
         rs.Open(sql, cn, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
 
 
-        cODvALUTALOC = ReadSetting(versione & "CD_ValutaLoc", "Cambio")
-        CodValuta = ReadSetting(versione & "CD_Valuta", "Cambio")
+        cODvALUTALOC = Val(ReadSetting(versione & "CD_ValutaLoc", "Cambio"))
+        CodValuta = Val(ReadSetting(versione & "CD_Valuta", "Cambio"))
 
         With rs
 

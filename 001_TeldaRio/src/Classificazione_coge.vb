@@ -1110,7 +1110,7 @@ ERR_Renamed:
 
         If DcCapitolo1.SelectedValue Is Nothing Then Exit Sub
         C_Par1 = DcCapitolo1.SelectedValue
-        DcCapitolo1.Text = DcCapitolo1.SelectedItem.ToString
+        DcCapitolo1.Text = DcCapitolo1.GetItemText(DcCapitolo1.SelectedItem)
         DcCapitolo2.Enabled = True
         DcCapitolo2.Focus()
 
@@ -1174,7 +1174,7 @@ ERR_Renamed:
 
         If DcCapitolo2.SelectedValue Is Nothing Then Exit Sub
         C_Par2 = DcCapitolo2.SelectedValue
-        DcCapitolo2.Text = DcCapitolo2.SelectedItem.ToString
+        DcCapitolo2.Text = DcCapitolo2.GetItemText(DcCapitolo2.SelectedItem)
         DcCapitolo3.Enabled = True
         DcCapitolo3.Focus()
     End Sub
@@ -1259,7 +1259,7 @@ ERR_Renamed:
 
         If DcCapitolo3.SelectedValue Is Nothing Then Exit Sub
         C_IdBilEts = DcCapitolo3.SelectedValue
-        DcCapitolo3.Text = DcCapitolo3.SelectedItem.ToString
+        DcCapitolo3.Text = DcCapitolo3.GetItemText(DcCapitolo3.SelectedItem)
         DcCee.Enabled = True
         DcCee.Focus()
     End Sub
@@ -1619,7 +1619,7 @@ ERR_Renamed:
 
         If DcCee.SelectedValue Is Nothing Then Exit Sub
         C_Cee = DcCee.SelectedValue
-        DcCee.Text = DcCee.SelectedItem.ToString
+        DcCee.Text = DcCee.GetItemText(DcCee.SelectedItem)
         If IsNt(C_Cee) = False Then
             DcCee.Text = CaricaValore("GruppiCogeRiclCee", "Conto", "IdNum", C_Cee)
             DataCombo1.Enabled = True
@@ -1658,7 +1658,7 @@ ERR_Renamed:
 
         If DCQuadroBil.SelectedValue Is Nothing Then Exit Sub
         C_Quadro = DCQuadroBil.SelectedValue
-        DCQuadroBil.Text = DCQuadroBil.SelectedItem.ToString
+        DCQuadroBil.Text = DCQuadroBil.GetItemText(DCQuadroBil.SelectedItem)
         If IsNt(C_Quadro) = False Then
             DCQuadroBil.Text = CaricaValore("BilancioQuadriETS", "Quadro", "Id", C_Quadro)
             DcCapitolo1.Enabled = True

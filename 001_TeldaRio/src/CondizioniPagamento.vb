@@ -465,7 +465,7 @@ Partial Friend Class CondizioniPagamento
             ' C_Decorrenza changes only on a committed pick from the list. Typing into the combo
             ' alters the text but not the saved id.
             C_Decorrenza = IDDecorrenza.SelectedValue
-            IDDecorrenza.Text = IDDecorrenza.SelectedItem.ToString
+            IDDecorrenza.Text = IDDecorrenza.GetItemText(IDDecorrenza.SelectedItem)
             RataAnticipo.Focus()
         End If
     End Sub

@@ -107,9 +107,8 @@ Friend Class PagamentiEmissione
         sql = sql & vbCrLf & " where bloccata =0"
         sql = sql & vbCrLf & " group by Datapagamento"
         sql = sql & vbCrLf & " having "
-        ' A null sum never satisfies <> 0, so only groups with a non-null, non-zero balance are
-        ' returned.
-        sql = sql & vbCrLf & " sum(importopagamento-P.importopagato) <>0"
+        ' An instalment with no payment yet counts for its whole amount.
+        sql = sql & vbCrLf & " sum(importopagamento-coalesce(P.importopagato,0)) <>0"
         ' The date is tested on the grouped Datapagamento, and dates equal to AppoggioData are
         ' excluded.
         sql = sql & vbCrLf & " and Datapagamento < " & MinoreStringaData(AppoggioData)
@@ -195,7 +194,7 @@ Friend Class PagamentiEmissione
         sql = sql & vbCrLf & " GROUP BY "
         sql = sql & vbCrLf & " idcontatto, "
         sql = sql & vbCrLf & " NomeSocietà"
-        sql = sql & vbCrLf & " having sum(importopagamento-P.importopagato)<>0"
+        sql = sql & vbCrLf & " having sum(importopagamento-coalesce(P.importopagato,0))<>0"
         sql = sql & vbCrLf & " order by nomesocietà"
         Apri_Cs()
         Elenco = New DataTable
@@ -241,7 +240,7 @@ Friend Class PagamentiEmissione
         sql = sql & vbCrLf & " where bloccata =0"
         sql = sql & vbCrLf & " group by Datapagamento"
         sql = sql & vbCrLf & " having "
-        sql = sql & vbCrLf & " sum(importopagamento-P.importopagato) <>0"
+        sql = sql & vbCrLf & " sum(importopagamento-coalesce(P.importopagato,0)) <>0"
         sql = sql & vbCrLf & " order by Datapagamento"
         Apri_Cs()
         Portafoglio = New DataTable

@@ -27,7 +27,7 @@ Partial Friend Class Find_error
             sql = sql & vbCrLf & " E.DataTransazione,"
             sql = sql & vbCrLf & " E.NumeroTransazione,"
             sql = sql & vbCrLf & " sum(E.eurodepositi-E.europrelievi) as differenza,"
-            sql = sql & vbCrLf & " valute.Descrizione as Valuta"
+            sql = sql & vbCrLf & " valute.Descrizione as Valuta, E.IdSede"
             sql = sql & vbCrLf & " FROM PartitaDoppia as E "
             sql = sql & vbCrLf & " LEFT JOIN valute  "
             sql = sql & vbCrLf & " ON valute.id = E.IdValuta "
@@ -42,7 +42,7 @@ Partial Friend Class Find_error
             sql = sql & vbCrLf & " E.NumeroTransazione,"
             ' Currency description is a grouping key, so a transaction with lines in two
             ' currencies shows as two rows, each tested for balance on its own.
-            sql = sql & vbCrLf & " valute.Descrizione"
+            sql = sql & vbCrLf & " valute.Descrizione, E.IdSede"
             sql = sql & vbCrLf & " having"
             ' Nonzero test: deposits 100 and withdrawals 90 give differenza 10, so the row is
             ' listed. A group whose sums are all null fails both terms and is dropped.

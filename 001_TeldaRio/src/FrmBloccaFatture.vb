@@ -38,7 +38,8 @@ Friend Class FrmBloccaFatture
     ''' </summary>
     Private Sub DataGrid1_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DataGrid1.DoubleClick
         'modifica lo stato della fattura
-        If IsNt(C_fornitore) Then Exit Sub
+        ' C_fornitore is never set on this form: the contact type chosen is what fills the grid.
+        If IsNt(tipo) Then Exit Sub
 
 
         If IsNt(DataGrid1.Rows.Count) Then Exit Sub

@@ -52,7 +52,7 @@ Friend Class FrmComuni
 		If DataCombo1.SelectedValue Is Nothing Then
 		Else
 			C_Stato = DataCombo1.SelectedValue
-			DataCombo1.Text = DataCombo1.SelectedItem.ToString
+			DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
 			CmdSave.Focus()
 		End If
 		

@@ -219,7 +219,7 @@ Partial Class FrmDatiAzienda
         End If
         C_incasso = DCPagamento1.SelectedValue
         ' The text is set from the chosen item so the box shows the committed choice.
-        DCPagamento1.Text = DCPagamento1.SelectedItem.ToString
+        DCPagamento1.Text = DCPagamento1.GetItemText(DCPagamento1.SelectedItem)
         DCPagamento2.Focus()
     End Sub
 
@@ -270,7 +270,7 @@ Partial Class FrmDatiAzienda
         ' C_Pagamento takes the committed value. Focus then goes to the tax code, which ends the
         ' payment chain.
         C_Pagamento = DCPagamento2.SelectedValue
-        DCPagamento2.Text = DCPagamento2.SelectedItem.ToString
+        DCPagamento2.Text = DCPagamento2.GetItemText(DCPagamento2.SelectedItem)
         Codice_fiscale.Focus()
     End Sub
 

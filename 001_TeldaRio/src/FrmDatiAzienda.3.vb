@@ -41,7 +41,7 @@ Partial Friend Class FrmDatiAzienda
         C_Id = 0
         C_Id = DataCombo1.SelectedValue
         ' The list item's text is shown in place of whatever was typed.
-        DataCombo1.Text = DataCombo1.SelectedItem.ToString
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
         Cap.Focus()
 
     End Sub
@@ -80,7 +80,7 @@ Partial Friend Class FrmDatiAzienda
             With rs
                 ' C_Id is set only when a list item is committed. Typed text that was never picked
                 ' from the list looks up the previous id, or 0 after start-up.
-                sql = "select * from comuni where idautonumber =" & C_Id
+                sql = "select * from comuni where IdNum =" & C_Id
                 .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
                 ' With no matching town, postcode, province and country are left as they were.
@@ -153,7 +153,7 @@ Partial Friend Class FrmDatiAzienda
         ' previous code.
         On Error Resume Next
         C_Stato = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
         IdPaese.Text = CaricaValoriControlli.CaricaValore("stati", "Code", "idstato", C_Stato)
         IdPaese.Focus()
     End Sub
@@ -168,7 +168,7 @@ Partial Friend Class FrmDatiAzienda
         ' Tax regimes show Nome and carry Code as their value.
         CaricaValoriControlli.CaricaCB(DcFisco, "SELECT Code, Nome FROM  FE_RegimeFiscale  order by Code", "Nome", "Code")
         On Error Resume Next
-        CaricaValoriControlli.CaricaCB(DataCombo1, "SELECT * from comuni order by des_comune", "des_comune", "idautonumber")
+        CaricaValoriControlli.CaricaCB(DataCombo1, "SELECT * from comuni order by des_comune", "des_comune", "IdNum")
         On Error Resume Next
         Visualizza()
 
@@ -324,6 +324,14 @@ Partial Friend Class FrmDatiAzienda
         rrcd1.Fields("Attivita").Value = Attivita.Text
         rrcd1.Fields("Sedi").Value = Sedi.Text
         rrcd1.Fields("PEC").Value = PEC.Text
+        rrcd1.Fields("OrganoGoverno").Value = OrganoGoverno.Text
+        rrcd1.Fields("RappresentanteLegale").Value = RappresentanteLegale.Text
+        rrcd1.Fields("CFRappresentanteLegale").Value = CFRappresentanteLegale.Text
+        rrcd1.Fields("CapitaleSociale").Value = IIf(IsNothing.IsNt(CapitaleSociale.Text), 0, CapitaleSociale.Text)
+        rrcd1.Fields("SocioUnico").Value = SocioUnico.CheckState
+        rrcd1.Fields("SezioneRU").Value = SezioneRU.Text
+        rrcd1.Fields("NumeroREA").Value = NumeroREA.Text
+        rrcd1.Fields("IdPaese").Value = IdPaese.Text
         rrcd1.Update()
         rrcd1.Close()
         Close_rrcd()

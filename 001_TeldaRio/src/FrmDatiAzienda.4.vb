@@ -411,7 +411,7 @@ Partial Class FrmDatiAzienda
     If DcFisco.SelectedValue Is Nothing Then Exit Sub
     ' The code is stored before the lookup, since RegimeFisco is looked up from it.
     C_RegimeFiscale = DcFisco.SelectedValue
-    DcFisco.Text = DcFisco.SelectedItem.ToString()
+    DcFisco.Text = DcFisco.GetItemText(DcFisco.SelectedItem)
     RegimeFisco.Text = CaricaLikeValore("FE_RegimeFiscale", "Nome", "Code", C_RegimeFiscale)
     Attivita.Focus()
   End Sub

@@ -13,8 +13,8 @@ Friend Class FrmFornitoriDebiti_C
 
     Dim C_TipoAnagrafica As Double
 
-    ' The supplier kinds of CaricaDebitiScad.
-    Private Const TipiFornitori As String = "(3, 4, 5, 10, 19)"
+    ' The supplier kinds of CaricaDebitiScad's payments, with the set-up's Fornitori (2, 9).
+    Private Const TipiFornitori As String = "(2, 3, 4, 5, 9, 10, 19)"
 
     Private Sub FrmFornitoriDebiti_C_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         CaricaCB(DataCombo2, "SELECT C.IdContatto, NomeSocietà From contatti C where idtipoanagrafica in " & TipiFornitori & " and exists (select idcontatto from PartitaDoppia P where P.idcontatto = C.idcontatto) ORDER BY NomeSocietà", "nomesocietà", "idcontatto")

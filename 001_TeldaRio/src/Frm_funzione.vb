@@ -194,9 +194,9 @@ Partial Friend Class Frm_funzione
     ''' Rows without a description are removed before the form closes.
     ''' </summary>
     Private Sub Command4_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Command4.Click
-        TblInput = "delete from Funzioni where Descrizionefunzione is null"
+        TblInput = "delete from Funzione where Descrizionefunzione is null"
         EseguiSqlComm(TblInput)
-        TblInput = "delete from Funzioni where Descrizionefunzione Tipo >''"
+        TblInput = "delete from Funzione where not Descrizionefunzione >''"
         EseguiSqlComm(TblInput)
 
         Call Close_rrcd()

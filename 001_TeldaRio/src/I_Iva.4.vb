@@ -151,7 +151,7 @@ fine:
         ' SelectedValue is the idcontatto of the chosen supplier. The supplier's default payment
         ' terms are then loaded.
         C_Creditore = C_intesta.SelectedValue
-        C_intesta.Text = C_intesta.SelectedItem.ToString
+        C_intesta.Text = C_intesta.GetItemText(C_intesta.SelectedItem)
         C_Pagamento = CaricaValore("contatti", "idpagamento", "idcontatto", C_Creditore)
         ComboBox1.Text = CaricaValore("condizionipagamento ", "Descrizione", "Idpagamento", C_Pagamento)
         ComboBox1.Focus()

@@ -397,7 +397,7 @@ ErrGestione:
 			
 		Else
 			Sezionale_Iva = DCSezionale.SelectedValue
-			DCSezionale.Text = DCSezionale.SelectedItem.ToString
+			DCSezionale.Text = DCSezionale.GetItemText(DCSezionale.SelectedItem)
 			If Not IsNothing.IsNt(Sezionale_Iva) Then
 				Call CaricaDataReg()
 				' A date before C_DataDef moves to the first day of the following month;

@@ -105,7 +105,7 @@ Partial Friend Class I_Iva
         If DCIvaTrattamento.SelectedValue Is Nothing Then Exit Sub
         'prende il valore della lista
         C_traiva = CDbl(DCIvaTrattamento.SelectedValue)
-        DCIvaTrattamento.Text = DCIvaTrattamento.SelectedItem.ToString
+        DCIvaTrattamento.Text = DCIvaTrattamento.GetItemText(DCIvaTrattamento.SelectedItem)
         If C_traiva = 1 Then
             C_traiva = 0
             VisualizzaTrattamentoIva()
@@ -164,7 +164,7 @@ Partial Friend Class I_Iva
         If ComboBox1.SelectedValue Is Nothing Then Exit Sub
         'prende il valore della lista
         C_Pagamento = CDbl(ComboBox1.SelectedValue)
-        ComboBox1.Text = ComboBox1.SelectedItem.ToString
+        ComboBox1.Text = ComboBox1.GetItemText(ComboBox1.SelectedItem)
         DataFattura.Focus()
     End Sub
     Private Sub ComboBox1_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ComboBox1.KeyUp
@@ -190,7 +190,7 @@ Partial Friend Class I_Iva
         If DCBItem.SelectedValue Is Nothing Then Exit Sub
         'prende il valore della lista
         C_Conto = DCBItem.SelectedValue
-        DCBItem.Text = DCBItem.SelectedItem.ToString
+        DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
         If IsNothing.IsNt(C_Conto) = True Then Exit Sub
         If RadioButton1.Checked = True Then
             If IsNothing.IsNt(C_Conto) = False Then
@@ -252,7 +252,7 @@ Errore:
         If DcProgetto.SelectedValue Is Nothing Then Exit Sub
         'prende il valore della lista
         C_Progetto = CDbl(DcProgetto.SelectedValue)
-        DcProgetto.Text = DcProgetto.SelectedItem.ToString
+        DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
         ' A missing currency falls back to id 1001, the same default set after posting.
         If IsNothing.IsNt(C_Valuta) Then C_Valuta = 1001
         DataCombo3.Text = CaricaValoriControlli.CaricaValore("valute", "descrizione", "id", C_Valuta)

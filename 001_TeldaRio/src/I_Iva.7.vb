@@ -64,7 +64,7 @@ Partial Friend Class I_Iva
             On Error Resume Next
             C_Contatto = cBox.SelectedValue
 
-            cBox.Text = cBox.SelectedItem.ToString
+            cBox.Text = cBox.GetItemText(cBox.SelectedItem)
             Descrizione.Focus()
         End If
 
@@ -124,7 +124,7 @@ Partial Friend Class I_Iva
 L0:
         C_Valuta = cBox.SelectedValue
 
-        cBox.Text = cBox.SelectedItem.ToString
+        cBox.Text = cBox.GetItemText(cBox.SelectedItem)
 
         Call EseguiSqlComm("update templgg" & NomePc & " set idValuta = " & C_Valuta)
 

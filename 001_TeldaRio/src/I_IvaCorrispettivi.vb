@@ -305,7 +305,7 @@ Friend Class I_IvaCorrispettivi
         'valorizzare le variaibli
 
         C_Progetto = DCProgetto.SelectedValue
-        DCProgetto.Text = DCProgetto.SelectedItem.ToString()
+        DCProgetto.Text = DCProgetto.GetItemText(DCProgetto.SelectedItem)
         'FINE inserimento 30/08/2021
 
 
@@ -480,7 +480,7 @@ Friend Class I_IvaCorrispettivi
         'valorizzare le variaibli
 
         C_Valuta = DCValute.SelectedValue
-        DCValute.Text = DCValute.SelectedItem.ToString()
+        DCValute.Text = DCValute.GetItemText(DCValute.SelectedItem)
         'FINE inserimento 30/08/2021
 
 
@@ -611,7 +611,7 @@ Friend Class I_IvaCorrispettivi
         'valorizzare le variaibli
 
         C_Conto = DCBItem.SelectedValue
-        DCBItem.Text = DCBItem.SelectedItem.ToString()
+        DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
         'FINE inserimento 30/08/2021
 
 
@@ -653,7 +653,7 @@ Friend Class I_IvaCorrispettivi
         'valorizzare le variaibli
 
         C_ContoR = DCBitem1.SelectedValue
-        DCBitem1.Text = DCBitem1.SelectedItem.ToString()
+        DCBitem1.Text = DCBitem1.GetItemText(DCBitem1.SelectedItem)
         'FINE inserimento 30/08/2021
 
 
@@ -745,7 +745,7 @@ Friend Class I_IvaCorrispettivi
         'valorizzare le variaibli
 
         C_traiva = DCTraiva.SelectedValue
-        DCTraiva.Text = DCTraiva.SelectedItem.ToString()
+        DCTraiva.Text = DCTraiva.GetItemText(DCTraiva.SelectedItem)
         'FINE inserimento 30/08/2021
 
 
@@ -1107,7 +1107,7 @@ Friend Class I_IvaCorrispettivi
         'valorizzare le variaibli
 
         Sezionale_Iva = DCSezionale.SelectedValue
-        DCSezionale.Text = DCSezionale.SelectedItem.ToString()
+        DCSezionale.Text = DCSezionale.GetItemText(DCSezionale.SelectedItem)
         'FINE inserimento 30/08/2021
 
 

@@ -281,7 +281,7 @@ uscita:
     Private Sub DcProgetto_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DCProgetto.SelectionChangeCommitted
         If DCProgetto.SelectedValue Is Nothing Then Exit Sub
         C_Progetto = DCProgetto.SelectedValue
-        DCProgetto.Text = DCProgetto.SelectedItem.ToString
+        DCProgetto.Text = DCProgetto.GetItemText(DCProgetto.SelectedItem)
         If IsNt(C_Progetto) Then Exit Sub
         DCProgetto.Text = CaricaValore("progetti", "titolobreve", "id", C_Progetto)
         DCBitem1.Focus()
@@ -498,7 +498,7 @@ uscita:
     Private Sub DCValute_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DCValute.SelectionChangeCommitted
         If DCValute.SelectedValue Is Nothing Then Exit Sub
         C_Valuta = DCValute.SelectedValue
-        DCValute.Text = DCValute.SelectedItem.ToString
+        DCValute.Text = DCValute.GetItemText(DCValute.SelectedItem)
         If Not (IsNt(C_Valuta)) Then Eurodepositi.Focus()
 
     End Sub
@@ -611,7 +611,7 @@ uscita:
     Private Sub DCBItem_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DCBItem.SelectionChangeCommitted
         If DCBItem.SelectedValue Is Nothing Then Exit Sub
         C_Conto = DCBItem.SelectedValue
-        DCBItem.Text = DCBItem.SelectedItem.ToString
+        DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
         If Not (IsNt(C_Conto)) Then
             DCBItem.Text = CaricaValore("Gruppicoge", "BudgetItem + ' ' + Dettagli", "idGruppo", C_Conto)
             DCProgetto.Focus()
@@ -641,7 +641,7 @@ uscita:
     Private Sub DCBItem1_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DCBitem1.SelectionChangeCommitted
         If DCBitem1.SelectedValue Is Nothing Then Exit Sub
         C_ContoR = DCBitem1.SelectedValue
-        DCBitem1.Text = DCBitem1.SelectedItem.ToString
+        DCBitem1.Text = DCBitem1.GetItemText(DCBitem1.SelectedItem)
         If Not (IsNt(C_ContoR)) Then Descrizione.Focus()
 
     End Sub
@@ -709,7 +709,7 @@ uscita:
             Exit Sub
         End If
         C_traiva = DCTraiva.SelectedValue
-        DCTraiva.Text = DCTraiva.SelectedItem.ToString
+        DCTraiva.Text = DCTraiva.GetItemText(DCTraiva.SelectedItem)
         If Not (IsNt(C_traiva)) Then
             AlIva.Text = FormatNumber(F_AliquotaIva(C_traiva), 2)
             Quota.Text = FormatNumber(F_QuotaDetr(C_traiva), 2)

@@ -219,7 +219,7 @@ Friend Class I_TrattamentoIva
         If Combo4.Text Is Nothing Then Exit Sub
         ' C_tipo takes the selected value; Load passes "Tipo" as the value column.
         C_tipo = Combo4.SelectedValue
-        Combo4.Text = Combo4.SelectedItem.ToString
+        Combo4.Text = Combo4.GetItemText(Combo4.SelectedItem)
 
         Aliquota.Focus()
     End Sub

@@ -121,7 +121,7 @@ EndProc:
         If DCSezionale.SelectedValue Is Nothing Then
         Else
             C_Sezionale_Iva = DCSezionale.SelectedValue
-            DCSezionale.Text = DCSezionale.SelectedItem.ToString
+            DCSezionale.Text = DCSezionale.GetItemText(DCSezionale.SelectedItem)
             If IsNothing.IsNt(C_Sezionale_Iva) = False Then
                 Numero_Ricerca.Focus()
             End If

@@ -389,7 +389,7 @@ Friend Class I_iva_stamparegistri
       Exit Sub
     End If
     C_Sezionale_Iva = DCSezionale.SelectedValue
-    DCSezionale.Text = DCSezionale.SelectedItem.ToString
+    DCSezionale.Text = DCSezionale.GetItemText(DCSezionale.SelectedItem)
 
     If Not IsNothing.IsNt(C_Sezionale_Iva) Then
       Mese.Focus()

@@ -259,7 +259,7 @@ Errore_Handler:
     Private Sub DCIvaTrattamento_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DCIvaTrattamento.SelectionChangeCommitted
         If DCIvaTrattamento.SelectedValue Is Nothing Then Exit Sub
         C_traiva = DCIvaTrattamento.SelectedValue
-        DCIvaTrattamento.Text = DCIvaTrattamento.SelectedItem.ToString()
+        DCIvaTrattamento.Text = DCIvaTrattamento.GetItemText(DCIvaTrattamento.SelectedItem)
 
         ' Treatment 1 clears the VAT display and leaves focus where it is.
         If C_traiva = 1 Then
@@ -342,7 +342,7 @@ Errore_Handler:
     Private Sub ComboBox1_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles ComboBox1.SelectionChangeCommitted
         If ComboBox1.SelectedValue Is Nothing Then Exit Sub
         C_Pagamento = ComboBox1.SelectedValue
-        ComboBox1.Text = ComboBox1.SelectedItem.ToString()
+        ComboBox1.Text = ComboBox1.GetItemText(ComboBox1.SelectedItem)
 
         DataFattura.Focus()
 
@@ -380,7 +380,7 @@ Errore_Handler:
     Private Sub DCBitem_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles DCBItem.SelectionChangeCommitted
         If DCBItem.SelectedValue Is Nothing Then Exit Sub
         C_Conto = DCBItem.SelectedValue
-        DCBItem.Text = DCBItem.SelectedItem.ToString()
+        DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
         If IsNt(C_Conto) Then Exit Sub
         On Error GoTo errSelectionChange
         If RadioButton1.Checked Then

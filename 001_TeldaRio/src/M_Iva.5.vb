@@ -38,7 +38,7 @@ Partial Friend Class M_Iva
 			Exit Sub
 		End If
 		C_Progetto = DcProgetto.SelectedValue
-		DcProgetto.Text = DcProgetto.SelectedItem.ToString
+		DcProgetto.Text = DcProgetto.GetItemText(DcProgetto.SelectedItem)
 
 
 		' When IsNt reports the currency, it defaults to 1001.
@@ -113,6 +113,9 @@ Partial Friend Class M_Iva
 			Exit Sub
 		End If
 		' The form closes only after the payment schedules have been updated.
+		' Lines saved here were given NumeroFattura 0: they take back the invoice's register number.
+		EseguiSqlComm("Update " & NomeTemp & " set NumeroFattura = " & CDbl(C_fattura))
+		AggiornaPn()
 		AggiornaScadenziari(N_transizione, Sede_Passaggio, False)
 		Me.Close()
 		Exit Sub
@@ -189,7 +192,7 @@ Err_Dimenticato:
 		End If
 		On Error Resume Next
 		C_Contatto = ComboBox2.SelectedValue
-		ComboBox2.Text = ComboBox2.SelectedItem.ToString
+		ComboBox2.Text = ComboBox2.GetItemText(ComboBox2.SelectedItem)
 		Descrizione.Focus()
 
 	End Sub
@@ -235,7 +238,7 @@ Err_Dimenticato:
 		On Error GoTo EndProc
 NextStep:
 		C_Valuta = DataCombo3.SelectedValue
-		DataCombo3.Text = DataCombo3.SelectedItem.ToString
+		DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
 		' The chosen currency is written to every row of the temp table named with NomePc, the
 		' same name Load builds for NomeTemp.
 		EseguiSqlComm("update templgg" & NomePc & " set idValuta = " & C_Valuta)

@@ -377,16 +377,16 @@ Partial Class M_Iva
 			' IsNumeric is False for a null field. A numeric credit overwrites the debit shown, so
 			' the totals show whichever side the row holds, and credit wins if both are set.
 			If IsNumeric(rs!eurodepositi) = True Then
-				TotFEuro.Text = FormatNumber(rs!eurodepositi, 2)
+				TotFEuro.Text = FormatNumber(rs!eurodepositi.Value, 2)
 			End If
 			If IsNumeric(rs!europrelievi) = True Then
-				TotFEuro.Text = FormatNumber(rs!europrelievi, 2)
+				TotFEuro.Text = FormatNumber(rs!europrelievi.Value, 2)
 			End If
 			If IsNumeric(rs!importodepositi) = True Then
-				TotFValuta.Text = FormatNumber(rs!importodepositi, 2)
+				TotFValuta.Text = FormatNumber(rs!importodepositi.Value, 2)
 			End If
 			If IsNumeric(rs!importoprelievi) = True Then
-				TotFValuta.Text = FormatNumber(rs!importoprelievi, 2)
+				TotFValuta.Text = FormatNumber(rs!importoprelievi.Value, 2)
 			End If
 			C_Progetto = 0
 			C_Valuta = rs!idValuta

@@ -119,7 +119,7 @@ Partial Friend Class M_Iva
 		If C_intesta.SelectedValue Is Nothing Then Exit Sub
 		On Error Resume Next
 		C_Creditore = C_intesta.SelectedValue
-		C_intesta.Text = C_intesta.SelectedItem.ToString
+		C_intesta.Text = C_intesta.GetItemText(C_intesta.SelectedItem)
 		' The contact's own payment terms are proposed.
 		C_Pagamento = CaricaValore("contatti", "idpagamento", "idcontatto", C_Creditore)
 		ComboBox1.Text = CaricaValore("condizionipagamento ", "Descrizione", "Idpagamento", C_Pagamento)

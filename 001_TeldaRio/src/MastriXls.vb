@@ -1568,7 +1568,7 @@ L0:
         sql = sql + vbCrLf & ", DataTransazione"
         sql = sql + vbCrLf & ", DataFattura "
         sql = sql + vbCrLf & ", NumeroFatturaAcquisto "
-        sql = sql + vbCrLf & ", Description"
+        sql = sql + vbCrLf & ", P.Description"
         sql = sql + vbCrLf & ", Ref_Nr"
         sql = sql + vbCrLf & ",  P.ImportoDepositi AS ImportoDepositi"
         sql = sql + vbCrLf & ",  P.ImportoPrelievi AS importoprelievi"

@@ -468,7 +468,7 @@ ERRLAB:
 		sql = sql & vbCrLf & " contatti.Cab, "
 		sql = sql & vbCrLf & " contatti.CCorrente"
 		sql = sql & vbCrLf & " HAVING     "
-		sql = sql & vbCrLf & " NOT sum(importopagamento-P.importopagato) = 0"
+		sql = sql & vbCrLf & " NOT sum(importopagamento-coalesce(P.importopagato,0)) = 0"
 		
 		' The cut-off is midnight at the start of the day after the chosen date, so instalments
 		' due at any time on that day are included. DateSerial rolls past the month end, so 31/01

@@ -114,7 +114,7 @@ ErrDb1:
         If DcAreaBil.SelectedValue Is Nothing Then Exit Sub
 
         C_Area = DcAreaBil.SelectedValue
-        DcAreaBil.Text = DcAreaBil.SelectedItem.ToString
+        DcAreaBil.Text = DcAreaBil.GetItemText(DcAreaBil.SelectedItem)
         AxDataCombo1.Focus()
 
     End Sub
@@ -169,7 +169,7 @@ ErrDb1:
         If AxDataCombo1.SelectedValue Is Nothing Then Exit Sub
 
         C_settore = AxDataCombo1.SelectedValue
-        AxDataCombo1.Text = AxDataCombo1.SelectedItem.ToString
+        AxDataCombo1.Text = AxDataCombo1.GetItemText(AxDataCombo1.SelectedItem)
         Command1.Enabled = True
         Command1.Focus()
 
@@ -197,7 +197,7 @@ ErrDb1:
         If DataComboStato.SelectedValue Is Nothing Then Exit Sub
 
         C_Stato = DataComboStato.SelectedValue
-        DataComboStato.Text = DataComboStato.SelectedItem.ToString
+        DataComboStato.Text = DataComboStato.GetItemText(DataComboStato.SelectedItem)
         ProjectLocation.Focus()
 
     End Sub

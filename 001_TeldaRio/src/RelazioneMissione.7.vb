@@ -186,7 +186,7 @@ Partial Public Class RelazioneMissione
         End With
 
         rrcd2.Close()
-        rrcd2 = Nothing
+        rrcd2 = New ADODB.Recordset
 
         WDVaiAllaFine()
         WdAddSpazio()

@@ -61,7 +61,7 @@ Partial Friend Class Ric_anagrafica
         ' SelectedValue is the idTipoAnagrafica value member. With Option Strict Off it converts
         ' implicitly to Integer.
         C_Tipoanagrafica = DataCombo1.SelectedValue
-        DataCombo1.Text = DataCombo1.SelectedItem.ToString()
+        DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem)
         Me.Cursor = System.Windows.Forms.Cursors.AppStarting
 
         Ridimensiona()
@@ -76,7 +76,7 @@ Partial Friend Class Ric_anagrafica
         If DataCombo2.SelectedValue Is Nothing Then Exit Sub
         ' SelectedValue is the idstato value member. Picking a status runs the search at once.
         C_Stato = DataCombo2.SelectedValue
-        DataCombo2.Text = DataCombo2.SelectedItem.ToString()
+        DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem)
         Ridimensiona()
     End Sub
 

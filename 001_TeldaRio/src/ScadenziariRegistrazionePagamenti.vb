@@ -359,7 +359,7 @@ Friend Class ScadenziariRegistrazionePagamenti
         ' The bank combo lists GruppiCoge rows with IdMacro 1 and IdGruppi starting with C.IV. It
         ' shows Dettagli and returns idGruppo as its value.
         sql += vbCrLf & " (IdMacro=1 )  and IdGruppi like ('C.IV%')"
-        sql += vbCrLf & " ORDER BY nomeconto"
+        sql += vbCrLf & " ORDER BY Dettagli"
         CaricaCB(DCBItem, sql, "Dettagli", "idGruppo")
 
         On Error Resume Next
@@ -974,6 +974,8 @@ ErrorHandler:
             rrcd4.Fields("DValuta").Value = rrcd4.Fields("importodepositi").Value * 0
             rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
             rrcd4.Update()
+            ' IdTransazione as the other journal writers give it (IdNum * 1000 + branch).
+            rrcd4.Fields("idtransazione").Value = rrcd4.Fields("IdNum").Value * 1000 + Id_sedeglobale
             ' The payment row copies idtransazione from the ledger row saved just above. Keep
             ' rrcd4.Update before this read.
             rrcd25.AddNew()
@@ -1001,6 +1003,7 @@ ErrorHandler:
         ' The loop only writes a bank line when the supplier changes, so the last supplier's line
         ' is written here.
         If Not IsNt(Importo) Then Aggiorna_pn(Importo, C_Progetto, C_Contatto)
+        EseguiSqlComm("UPDATE partitadoppia set IdTransazione = IdNum *1000 + " & Id_sedeglobale & " where idtransazione is null")
         Close_rrcd()
         Exit Sub
 ' Any error in the posting loop resumes at the statement after the failing one, so the loop

@@ -67,7 +67,7 @@ Friend Class TraivaCorrispettivi
 	Private Sub DCTraiva_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DCTraiva.SelectionChangeCommitted
 		If DCTraiva.SelectedValue Is Nothing Then Exit Sub
         C_traiva = DCTraiva.SelectedValue
-		DCTraiva.Text = DCTraiva.SelectedItem.ToString()
+		DCTraiva.Text = DCTraiva.GetItemText(DCTraiva.SelectedItem)
 		
 		
         If IsNothing.IsNt(C_traiva) = False Then

@@ -40,7 +40,7 @@ Module VariabiliComuni
 
     ' The VAT entry picked in a list: register type ("C", "A", "V" ...), journal, invoice, dates.
     Public C_TipoIva As String = ""
-    Public C_Sezionale_Iva As Object, C_fattura As Object, Data_fattura As Object, Data_Nota As Object
+    Public C_Sezionale_Iva As Double, C_fattura As Object, Data_fattura As Object, Data_Nota As Object
 
     ' Account range of the ledger (mastri) reports.
     Public ContoInizio As String = "", ContoFine As String = ""

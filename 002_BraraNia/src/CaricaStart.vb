@@ -72,6 +72,13 @@ Partial Module InserisciValoriDiBase
                 "10, 2, 5, 2, 'B', '2', 'B.2', 'B) Ricavi, rendite e proventi da attività diverse', '2) Ricavi per prestazioni e cessioni', 'Ricavi per prestazioni e cessioni'", _
                 "11, 2, 6, 0, 'E', '', 'E.', 'Avanzo/disavanzo d''esercizio', 'Avanzo/disavanzo d''esercizio', 'Avanzo/disavanzo d''esercizio'")
         Next
+        ' The code of each cost and revenue line (quadri 3 and 5) in each of the five areas: the views
+        ' of the ETS statements reach it from BilancioRiclETSConn.IdEcon and the project's area.
+        cn_Synchro.Execute("UPDATE BilancioRiclETSConn SET IdEcon = Id WHERE IdQuadro IN (3, 5)")
+        CaricaRighe("BilRendicontoGestionaleConn", "IdEcon, NomeConto, IdGruppi_1, NomeConto_1, IdGruppi_2, NomeConto_2, IdGruppi_3, NomeConto_3, IdGruppi_4, NomeConto_4, IdGruppi_5, NomeConto_5", _
+            "7, 'Servizi', 'A.2', 'Servizi', 'B.2', 'Servizi', 'C.2', 'Servizi', 'D.2', 'Servizi', 'E.2', 'Servizi'", _
+            "8, 'Personale', 'A.4', 'Personale', 'B.4', 'Personale', 'C.4', 'Personale', 'D.4', 'Personale', 'E.4', 'Personale'", _
+            "10, 'Ricavi per prestazioni e cessioni', 'A.2', 'Ricavi per prestazioni e cessioni', 'B.2', 'Ricavi per prestazioni e cessioni', 'C.2', 'Ricavi per prestazioni e cessioni', 'D.2', 'Ricavi per prestazioni e cessioni', 'E.2', 'Ricavi per prestazioni e cessioni'")
 
         ' Groups of the chart of accounts: every IdGruppo that CaricaStartTabelleBase names, plus cash,
         ' bank, assets and the usual costs. BudgetItem is Category.Number.
@@ -80,6 +87,7 @@ Partial Module InserisciValoriDiBase
             "15001, 1, 'C.II', 2, 2, 0, '2', 1, '2.1', 'Crediti', 'Crediti verso fornitori', 'Anticipi a fornitori esteri'", _
             "36001, 1, 'C.II', 2, 2, 0, '2', 2, '2.2', 'Crediti', 'Crediti verso clienti', 'Clienti'", _
             "37001, 1, 'C.II', 2, 2, 0, '2', 3, '2.3', 'Crediti', 'Crediti verso utenti', 'Utenti'", _
+            "38001, 1, 'C.II', 2, 2, 0, '2', 6, '2.6', 'Crediti', 'Crediti tributari', 'Iva acquisti'", _
             "41001, 1, 'C.II', 2, 2, 0, '2', 4, '2.4', 'Crediti', 'Crediti per liberalità', 'Donatori privati'", _
             "42001, 1, 'C.II', 2, 2, 0, '2', 5, '2.5', 'Crediti', 'Crediti verso enti finanziatori', 'Donor'", _
             "50001, 1, 'C.IV', 3, 3, 0, '3', 1, '3.1', 'Disponibilità liquide', 'Cassa', 'Cassa contanti'", _
@@ -138,14 +146,24 @@ Partial Module InserisciValoriDiBase
             "'Bonifico 60 gg data fattura', '1', 1, 60, NULL, 3", "'Ri.Ba. 30/60 gg fine mese', '2', 2, 30, 60, 2")
 
         ' VAT treatments (sample). Tipo joins IvaTipoTrattamento; IdNum 1 is the document total row (TraIva = 1).
+        ' DetrazioneIva marks VAT that is not deductible (I_TrattamentoIva's "Iva Non Deducibile"); QuotaDetrazione is the deductible %.
         CaricaRighe("IvaTipoTrattamento", "Sigla, Tipo, Descrizione, DetrazioneIva", _
             "'TOT', 1, 'Totale documento', 0", "'IMP', 2, 'Imponibile', 1", "'NI', 3, 'Non imponibile', 0", _
             "'ES', 4, 'Esente', 0", "'FC', 5, 'Fuori campo IVA', 0")
         CaricaRighe("IvaTrattamento", "Sigla, Tipo, Articolo, Aliquota, Descrizione, DetrazioneIva, QuotaDetrazione, Code", _
-            "'TOT', 1, '', 0, 'Totale documento', 0, 0, ''", "'22', 2, '', 22, 'Iva 22%', 1, 100, ''", _
-            "'10', 2, '', 10, 'Iva 10%', 1, 100, ''", "'4', 2, '', 4, 'Iva 4%', 1, 100, ''", _
+            "'TOT', 1, '', 0, 'Totale documento', 0, 0, ''", "'22', 2, '', 22, 'Iva 22%', 0, 100, ''", _
+            "'10', 2, '', 10, 'Iva 10%', 0, 100, ''", "'4', 2, '', 4, 'Iva 4%', 0, 100, ''", _
             "'NI8', 3, 'Art. 8', 0, 'Non imponibile art. 8', 0, 0, 'N3'", "'ES10', 4, 'Art. 10', 0, 'Esente art. 10', 0, 0, 'N4'", _
             "'FC2', 5, 'Art. 2', 0, 'Fuori campo art. 2', 0, 0, 'N2'")
+        ' The VAT rows invoice entry posts: tipo 99 deductible, 98 non-deductible, 97 partly deductible
+        ' (Tipo_Iva, Tipo_IvaND, Tipo_IvaPD), with IdNum equal to tipo, as I_Iva's "traiva > 97" reads them.
+        CaricaRighe("IvaTipoTrattamento", "Sigla, Tipo, Descrizione, DetrazioneIva", "'IVAPD', 97, 'Iva parz. detraibile', 0", "'IVAND', 98, 'Iva non detraibile', 0", "'IVA', 99, 'Iva detraibile', 1")
+        cn_Synchro.Execute("SET IDENTITY_INSERT IvaTrattamento ON")
+        CaricaRighe("IvaTrattamento", "IdNum, Sigla, Tipo, Articolo, Aliquota, Descrizione, DetrazioneIva, QuotaDetrazione, Code", _
+            "97, 'IVAPD', 97, '', 0, 'Iva parz. detraibile', 0, 0, ''", "98, 'IVAND', 98, '', 0, 'Iva non detraibile', 1, 0, ''", "99, 'IVA', 99, '', 0, 'Iva detraibile', 0, 100, ''")
+        cn_Synchro.Execute("SET IDENTITY_INSERT IvaTrattamento OFF")
+        ' The VAT accounts invoice entry needs (Avvio_Iva refuses it without them): id 1 purchases, id 2 sales.
+        CaricaRighe("IvaTabellaContiUtili", "ID, Description, IDConto, IDGruppo", "1, 'Conto Iva Acquisti', 0, 38001", "2, 'Conto Iva Vendite', 0, 118001")
         CaricaRighe("IvaAliquotaStandard", "idtipo, aliquota, Sigla, detrazione", "2, 22, '22', 100", "2, 10, '10', 100", "2, 4, '4', 100")
 
         ' Roles of contacts and kinds of fixed assets (sample).

@@ -300,6 +300,9 @@ L0:
         sql += vbCrLf & ")"
         Avvio.PictureBox2.Refresh()
         cn_Synchro.Execute(sql)
+        ' Both halves together, as TeldaRio's CreaTutte makes them: the postings read an account's model from it.
+        sql = "Create View EstraiBilancioTutto AS (SELECT * FROM EstraiBilancioNoExp UNION SELECT * FROM EstraiBilancioExp)"
+        cn_Synchro.Execute(sql)
         Exit Sub
 L0:
         MsgBox(Err.Description)
@@ -434,7 +437,7 @@ L0:
         Ssql += vbCrLf & " ,A_Iva bit NOT NULL "
         Ssql += vbCrLf & " ,A_Bilancio bit NOT NULL "
         Ssql += vbCrLf & " ,A_Personale bit NOT NULL "
-        Ssql += vbCrLf & " ,A_Budget bit NOT NULL "
+        Ssql += vbCrLf & " ,A_Budget bit NOT NULL  DEFAULT (0)"
         Ssql += vbCrLf & " ,A_PFinanza bit NOT NULL "
         Ssql += vbCrLf & " ,A_Synchro bit NOT NULL "
         Ssql += vbCrLf & " ,A_EmettiPagamenti bit NOT NULL "

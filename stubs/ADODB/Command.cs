@@ -11,11 +11,16 @@ namespace ADODB
 {
     public class Command
     {
-        object connection;
+        object connection; Connection own;
         public object ActiveConnection
         {
             get => connection;
-            set { if (value is string s) { var c = new Connection(); c.Open(s); connection = c; } else connection = value; }
+            set
+            {
+                if (own != null && own.State == 1) own.Close();   // the command's own connection, from a string
+                own = null;
+                if (value is string s) { var c = new Connection(); c.Open(s); connection = own = c; } else connection = value;
+            }
         }
         public string CommandText { get; set; } = "";
         public CommandTypeEnum CommandType { get; set; } = CommandTypeEnum.adCmdUnknown;

@@ -39,6 +39,9 @@ namespace ADODB
             Sql = c;
         }
 
+        // A Connection the program drops unclosed is closed when it is collected, as ADO's COM object is when released.
+        ~Connection() { try { Sql?.Dispose(); } catch (Exception) { } }
+
         public void Close()
         {
             if (Sql is null) throw Ado.Closed();

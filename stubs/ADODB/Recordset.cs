@@ -40,9 +40,12 @@ namespace ADODB
         public int State => table is null ? 0 : 1;
         public object ActiveConnection { get => conn; set => let_ActiveConnection(value); }
 
+        Connection own;   // opened from a connection string: the recordset's own, closed with it
         public void let_ActiveConnection(object pvar)
         {
-            if (pvar is string s) { var c = new Connection(); c.Open(s); conn = c; }
+            if (own != null && own.State == 1) own.Close();
+            own = null;
+            if (pvar is string s) { var c = new Connection(); c.Open(s); conn = own = c; }
             else conn = pvar as Connection;
         }
 
@@ -66,6 +69,7 @@ namespace ADODB
             }
             else text = source as string ?? throw Ado.Err(3001, "Arguments are of the wrong type, are out of acceptable range, or are in conflict with one another.");
             if (conn is null) throw Ado.Err(3709, "The connection cannot be used to perform this operation. It is either closed or invalid in this context.");
+            if (conn == own && own.State == 0) own.Open();   // reopened from the same string after Close
             text = text.Trim();
             baseTable = null;
             if (Options == (int)CommandTypeEnum.adCmdStoredProc) text = "EXEC " + text;
@@ -168,11 +172,12 @@ namespace ADODB
         {
             Live();
             table = null; view = null; edit = 0; changed.Clear(); baseColumns = null; keys = null; identity = null;
+            if (own != null && own.State == 1) own.Close();
         }
 
         internal int FieldCount { get { Live(); return names.Length; } }
         internal string Name(int i) => names[i];
-        internal object Get(int i) => Current[i];
+        internal object Get(int i) => edit == 2 && !changed.Contains(i) ? (OnRow ? null : Current[i]) : Current[i];   // a new row's field reads Empty until set
 
         internal int Ordinal(object index)
         {
@@ -194,7 +199,7 @@ namespace ADODB
                 try { v = Conversions.ChangeType(v, type); }
                 catch (Exception) { throw new COMException("Multiple-step operation generated errors. Check each status value.", -2147217887); }
             }
-            if (Equals(row[i], v)) return;
+            if (Equals(row[i], v) && edit != 2) return;
             if (LockType == LockTypeEnum.adLockReadOnly) throw Ado.ReadOnly();
             if (edit == 0) { original = row.ItemArray; changed.Clear(); edit = 1; }
             row[i] = v;
@@ -319,13 +324,11 @@ namespace ADODB
                         if (ident is null && (Flag(c, "IsIdentity") || Flag(c, "IsAutoIncrement"))) ident = n;
                     }
                 }
-                using (var cmd = conn.Command("SELECT DISTINCT K.COLUMN_NAME FROM INFORMATION_SCHEMA.TABLE_CONSTRAINTS T"
-                    + " INNER JOIN INFORMATION_SCHEMA.KEY_COLUMN_USAGE K ON K.CONSTRAINT_NAME = T.CONSTRAINT_NAME"
-                    + " AND K.TABLE_NAME = T.TABLE_NAME AND K.TABLE_SCHEMA = T.TABLE_SCHEMA"
-                    + " WHERE T.CONSTRAINT_TYPE = 'PRIMARY KEY' AND T.TABLE_NAME = @table"))
+                using (var cmd = conn.Command("sp_pkeys"))   // the key, as the ODBC driver's SQLPrimaryKeys reads it
                 {
-                    cmd.Parameters.AddWithValue("@table", baseTable.Split('.').Last().Trim('[', ']'));
-                    try { using (var r = cmd.ExecuteReader()) while (r.Read()) pk.Add(r.GetString(0)); }
+                    cmd.CommandType = CommandType.StoredProcedure;
+                    cmd.Parameters.AddWithValue("@table_name", baseTable.Split('.').Last().Trim('[', ']'));
+                    try { using (var r = cmd.ExecuteReader()) while (r.Read()) pk.Add((string)r["COLUMN_NAME"]); }
                     catch (SqlException) { pk.Clear(); }
                 }
             }
@@ -396,7 +399,8 @@ namespace ADODB
         public string ToString(string format, IFormatProvider provider) => Snapshot is IFormattable f ? f.ToString(format, provider) : ToString();
         public int CompareTo(object obj) => Operators.CompareObject(Snapshot, V(obj), false);
 
-        public TypeCode GetTypeCode() => Convert.GetTypeCode(Snapshot);
+        // An Empty value (a new row's unset field) converts as Nothing does.
+        public TypeCode GetTypeCode() => Snapshot is null ? TypeCode.String : Convert.GetTypeCode(Snapshot);
         public bool ToBoolean(IFormatProvider p) => C.ToBoolean(p);
         public char ToChar(IFormatProvider p) => C.ToChar(p);
         public sbyte ToSByte(IFormatProvider p) => C.ToSByte(p);
@@ -411,7 +415,7 @@ namespace ADODB
         public double ToDouble(IFormatProvider p) => C.ToDouble(p);
         public decimal ToDecimal(IFormatProvider p) => C.ToDecimal(p);
         public DateTime ToDateTime(IFormatProvider p) => C.ToDateTime(p);
-        public string ToString(IFormatProvider p) => C.ToString(p);
+        public string ToString(IFormatProvider p) => Snapshot is null ? null : C.ToString(p);
         public object ToType(Type t, IFormatProvider p) => C.ToType(t, p);
 
         // Widening conversions that VB's late binder uses to pick an overload (UCase, Math.Round ...).

@@ -126,8 +126,9 @@ partial class Session
     readonly Dictionary<string, char> LocalTypes = new(StringComparer.OrdinalIgnoreCase);
     readonly Dictionary<string, object> Locals = new(StringComparer.OrdinalIgnoreCase);
     string src = "";
-    static readonly bool Trace = Environment.GetEnvironmentVariable("SQLSERVER_TRACE") == "1";
-    HashSet<string> stmtNames = new(StringComparer.OrdinalIgnoreCase);
+    static readonly bool Trace = Environment.GetEnvironmentVariable("SQLSERVER_TRACE") == "1";   // "errors": the errors alone
+    static readonly bool TraceErrors = Trace || Environment.GetEnvironmentVariable("SQLSERVER_TRACE") == "errors";
+    HashSet<string> stmtNames = new(StringComparer.OrdinalIgnoreCase), stmtTables = new(StringComparer.OrdinalIgnoreCase);
 
     static readonly HashSet<string> Keywords = new(StringComparer.OrdinalIgnoreCase) {
         "SELECT","INSERT","UPDATE","DELETE","CREATE","ALTER","DROP","TRUNCATE","WITH","MERGE","GRANT","DENY","REVOKE","OPEN","FETCH",
@@ -135,10 +136,23 @@ partial class Session
 
     void InitMy()
     {
-        MyExec("SET NAMES utf8mb4 COLLATE utf8mb4_uca1400_as_ci, sql_mode = 'MSSQL,NO_BACKSLASH_ESCAPES,NO_ENGINE_SUBSTITUTION', " +
+        My.InfoMessage += (_, e) => warnings.AddRange(e.Errors);
+        MyExec("SET NAMES utf8mb4 COLLATE utf8mb4_uca1400_as_ci, sql_mode = 'MSSQL,NO_BACKSLASH_ESCAPES,NO_ENGINE_SUBSTITUTION,ERROR_FOR_DIVISION_BY_ZERO', " +
                "div_precision_increment = 6, tx_isolation = 'READ-COMMITTED', wait_timeout = 31536000");
     }
 
+    readonly List<MySqlError> warnings = new();
+    string identityInsert;   // the table SET IDENTITY_INSERT .. ON names
+    List<(string name, bool ident)> TableCols(string table)
+    {
+        var r = new List<(string, bool)>();
+        using var c = new MySqlCommand("SELECT COLUMN_NAME, EXTRA LIKE '%auto_increment%' FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = DATABASE() AND TABLE_NAME = LOWER(@t) ORDER BY ORDINAL_POSITION", My);
+        c.Parameters.AddWithValue("@t", table);
+        using var rd = c.ExecuteReader();
+        while (rd.Read()) r.Add((rd.GetString(0), rd.GetInt32(1) == 1));
+        return r;
+    }
+    static char MyTypeChar(string t) => t is "varchar" or "char" or "text" or "longtext" or "mediumtext" or "tinytext" ? 's' : '?';
     void MyExec(string sql) { using var c = new MySqlCommand(sql, My); c.ExecuteNonQuery(); }
     object MyScalar(string sql, params (string, object)[] ps)
     {
@@ -151,6 +165,7 @@ partial class Session
     void Error(int number, string msg, int cls = 16)
     {
         errors++; lastError = number; lastErrorMsg = msg;
+        if (TraceErrors) Console.WriteLine($"{DateTime.Now:s} spid {spid}: error {number} {msg} <- {(src.Length > 2000 ? src[..2000] : src).ReplaceLineEndings(" ")}");
         if (tryDepth > 0) return;
         Out.Message(true, number, cls, msg, Environment.MachineName.ToUpperInvariant(), "", 1);
     }
@@ -260,6 +275,8 @@ partial class Session
         var tr = new Translator { DbName = Db, Login = login, Host = host };
         foreach (var kv in LocalTypes) tr.VarTypes[kv.Key] = kv.Value;
         tr.ColumnType = (names, col) => Catalog.ColumnType(My, Catalog.Lower(Db), names, col);
+        tr.TableCols = TableCols; tr.IdentityInsert = identityInsert;
+        tr.Nullable = (t, col) => MyScalar("SELECT IS_NULLABLE FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = DATABASE() AND TABLE_NAME = LOWER(@t) AND COLUMN_NAME = @c", ("@t", t), ("@c", col)) as string == "YES";
         tr.Global = g => g switch
         {
             "ROWCOUNT" => lastRowCount.ToString(), "ERROR" => lastError.ToString(), "TRANCOUNT" => inTran ? "1" : "0",
@@ -288,6 +305,7 @@ partial class Session
     bool ExecSimple(List<Tok> t)
     {
         stmtNames = new HashSet<string>(t.Where(x => x.IsName).Select(x => x.T), StringComparer.OrdinalIgnoreCase);
+        stmtTables = new HashSet<string>(t.Where((x, i) => x.IsName && (i + 1 == t.Count || t[i + 1].K != TK.Dot)).Select(x => x.T), StringComparer.OrdinalIgnoreCase);
         string w0 = t[0].K == TK.Word ? t[0].U : "", w1 = t.Count > 1 && t[1].K == TK.Word ? t[1].U : "";
         try
         {
@@ -379,6 +397,15 @@ partial class Session
         {
             case "NOCOUNT": NoCount = on; break;
             case "FMTONLY": FmtOnly = on; break;
+            case "IDENTITY_INSERT":
+                {
+                    string tb = t.Take(t.Count - 1).Last(x => x.IsName).T;
+                    if (!TableCols(tb).Any(c => c.ident)) throw new SqlError(8106, $"Table '{tb}' does not have the identity property. Cannot perform SET operation.");
+                    if (on && identityInsert != null && !identityInsert.Equals(tb, StringComparison.OrdinalIgnoreCase))
+                        throw new SqlError(8107, $"IDENTITY_INSERT is already ON for table '{Db}.dbo.{identityInsert}'. Cannot perform SET operation for table '{tb}'.");
+                    if (on) identityInsert = tb; else if (identityInsert?.Equals(tb, StringComparison.OrdinalIgnoreCase) == true) identityInsert = null;
+                    break;
+                }
             case "TRANSACTION":
                 if (!t.Any(x => x.Is("SNAPSHOT"))) MyExec("SET SESSION " + string.Join(" ", t.Skip(1).Select(x => x.T)));
                 break;
@@ -450,6 +477,13 @@ partial class Session
         if (FmtOnly && !Regex.IsMatch(sql, @"LIMIT [0-9]+\s*$")) sql += " LIMIT 0";
         bool sent = false; long rows = 0, affected;
         Catalog.LoadViews(My, Catalog.Lower(Db));
+        // INSERT/UPDATE: what MariaDB only warns about (a string cut short, a missing NOT NULL value, a number out of
+        // range or not a number) is an error that undoes the statement on SQL Server.
+        bool dml = curCmd is 0xC3 or 0xC5 && !FmtOnly, open = dml;
+        if (dml) MyExec(inTran ? "SAVEPOINT mssql_stmt" : "START TRANSACTION");
+        warnings.Clear();
+        void Undo() { if (!open) return; open = false; try { MyExec(inTran ? "ROLLBACK TO SAVEPOINT mssql_stmt" : "ROLLBACK"); } catch (MySqlException) { } }
+        try {
         using (var cmd = new MySqlCommand(sql, My))
         using (new Timer(_ => CheckAttention(cmd), null, 200, 200))
         using (var rd = cmd.ExecuteReader())
@@ -464,6 +498,26 @@ partial class Session
             rd.Close();
             affected = rd.RecordsAffected;
         }
+        if (dml)
+        {
+            foreach (var w in warnings.Where(w => w.Level == "Warning"))
+            {
+                string col = Regex.Match(w.Message, @"column [`']?(?:[^`'\s]+[`']?\.[`']?)*([^`'\s]+)[`']? at row|^Field '([^']*)'").Groups.Values.Skip(1).FirstOrDefault(g => g.Success)?.Value ?? "", val = Regex.Match(w.Message, "value: '([^']*)'").Groups[1].Value;
+                SqlError err = w.Code switch
+                {
+                    1265 or 1406 when MyTypeChar(tr.ColumnType(stmtNames, col)) == 's' => new SqlError(8152, "String or binary data would be truncated."),
+                    1265 or 1366 when val.Trim().Length > 0 || w.Code == 1265 => new SqlError(245, $"Conversion failed when converting the value to the data type of column '{col}'."),
+                    1364 => new SqlError(515, $"Cannot insert the value NULL into column '{col}', table '{Db}.dbo.{t.Skip(1).First(x => x.IsName && !x.Is("INTO")).T}'; column does not allow nulls. INSERT fails."),
+                    1365 => new SqlError(8134, "Divide by zero error encountered."),
+                    1264 => new SqlError(8115, $"Arithmetic overflow error converting expression to the data type of column '{col}'."),
+                    _ => null
+                };
+                if (err != null) { Undo(); throw err; }
+            }
+            if (!inTran) MyExec("COMMIT");
+            open = false;
+        }
+        } catch (Exception) { Undo(); throw; }
         if (!sent)
         {
             if (curCmd is 0xC3 or 0xC4 or 0xC5 && affected >= 0) { rows = affected; StmtDone(NoCount ? 0 : TdsWriter.DoneCount, curCmd, affected); }
@@ -570,7 +624,10 @@ partial class Session
             case 1072: Error(1911, $"Column name '{Q()}' does not exist in the target table or view."); break;
             case 1109: Error(4104, $"The multi-part identifier \"{Q()}\" could not be bound."); break;
             case 1052: Error(209, $"Ambiguous column name '{Obj(Q())}'."); break;
-            case 1054: Error(207, $"Invalid column name '{Obj(Q())}'."); break;
+            case 1054:
+                if (Q().Contains('.') && !stmtTables.Contains(Q()[..Q().LastIndexOf('.')])) Error(4104, $"The multi-part identifier \"{Q()}\" could not be bound.");
+                else Error(207, $"Invalid column name '{Obj(Q())}'.");
+                break;
             case 1060: Error(2705, $"Column names in each table must be unique. Column name '{Q()}' is specified more than once."); break;
             case 1061: Error(1913, $"The operation failed because an index or statistics with name '{Q()}' already exists."); break;
             case 1062:
@@ -588,6 +645,8 @@ partial class Session
             case 1205: Error(1222, "Lock request time out period exceeded."); break;
             case 1292: case 1366: Error(245, $"Conversion failed: {m}"); break;
             case 1406: Error(8152, "String or binary data would be truncated."); break;
+            case 1136: Error(213, "Column name or number of supplied values does not match table definition."); break;
+            case 1222: Error(205, "All queries combined using a UNION, INTERSECT or EXCEPT operator must have an equal number of expressions in their target lists."); break;
             case 1170: Error(1919, $"Column '{Q()}' in table is of a type that is invalid for use as a key column in an index."); break;
             default: Error(50000, $"{m} (MariaDB error {e.Number})"); break;
         }
@@ -737,6 +796,12 @@ partial class Session
                       "ORDINAL_POSITION, IS_NULLABLE FROM mssql_sys.is_columns WHERE TABLE_NAME LIKE @n AND COLUMN_NAME LIKE @c ORDER BY TABLE_NAME, ORDINAL_POSITION",
                       ("@n", A(0, "@table_name") as string ?? "%"), ("@c", A(4, "@column_name") as string ?? "%"));
                 return;
+            case "sp_pkeys":   // what ODBC's SQLPrimaryKeys asks: one table's key, read from that table alone
+                Query("SELECT d.name AS TABLE_QUALIFIER, 'dbo' AS TABLE_OWNER, @n AS TABLE_NAME, CONVERT(k.COLUMN_NAME USING utf8mb4) AS COLUMN_NAME, " +
+                      "CAST(k.ORDINAL_POSITION AS SIGNED) AS KEY_SEQ, CONCAT('PK_', @n) AS PK_NAME FROM information_schema.KEY_COLUMN_USAGE k JOIN mssql_sys.dbs d ON d.lname = k.TABLE_SCHEMA " +
+                      "WHERE k.TABLE_SCHEMA = @d AND k.TABLE_NAME = LOWER(@n) AND k.CONSTRAINT_NAME = 'PRIMARY' ORDER BY k.ORDINAL_POSITION",
+                      ("@n", TdsWriter.Text(A(0, "@table_name"))), ("@d", Catalog.Lower(Db)));
+                return;
             case "sp_databases":
                 Query("SELECT name AS DATABASE_NAME, 10240 AS DATABASE_SIZE, CAST(NULL AS CHAR(254)) AS REMARKS FROM mssql_sys.sysdatabases ORDER BY name");
                 return;
@@ -852,7 +917,7 @@ static class Catalog
         var map = cols.GetOrAdd(db, d =>
         {
             var m = new Dictionary<string, List<(string, string)>>(StringComparer.OrdinalIgnoreCase);
-            using var c = new MySqlCommand("SELECT TABLE_NAME, COLUMN_NAME, DATA_TYPE FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = @d", my);
+            using var c = new MySqlCommand("SELECT TABLE_NAME, COLUMN_NAME, IF(COLUMN_TYPE LIKE 'tinyint(1)%', 'bit', DATA_TYPE) FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = @d", my);
             c.Parameters.AddWithValue("@d", d);
             using var rd = c.ExecuteReader();
             while (rd.Read())

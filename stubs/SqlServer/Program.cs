@@ -201,7 +201,7 @@ partial class Session
     {
         if (inTran) { try { MyExec("ROLLBACK"); } catch { } inTran = false; }
         if (!Db.Equals(loginDb, StringComparison.OrdinalIgnoreCase)) { try { MyExec($"USE `{Catalog.Lower(loginDb)}`"); Db = loginDb; } catch { } }
-        NoCount = false; Locals.Clear(); LocalTypes.Clear();
+        NoCount = false; Locals.Clear(); LocalTypes.Clear(); identityInsert = null;
         Out.EnvChangeBytes(18, Array.Empty<byte>(), Array.Empty<byte>());
     }
 

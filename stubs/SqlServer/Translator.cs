@@ -120,6 +120,9 @@ class Translator
 {
     static readonly StringComparer CI = StringComparer.OrdinalIgnoreCase;
     public Func<HashSet<string>, string, string> ColumnType = (_, _) => null;   // MariaDB DATA_TYPE of a column
+    public Func<string, string, bool> Nullable = (_, _) => false;                 // (table, column) of the database allows NULL
+    public Func<string, List<(string name, bool ident)>> TableCols = _ => new();   // a table's columns in order
+    public string IdentityInsert;                                                  // the table IDENTITY_INSERT is ON for
     public Dictionary<string, char> VarTypes = new(CI);
     public Func<string, string> Global = _ => null;                              // @@NAME -> SQL literal
     public string DbName = "master", Login = "sa", Host = "";
@@ -225,7 +228,7 @@ class Translator
     // ---------------------------------------------------------------- entry point
     public string Translate(List<Tok> toks)
     {
-        foreach (var t in toks) if (t.IsName) names.Add(t.T);
+        foreach (var t in toks) if (t.IsName) names.Add(t.T); else if (t.K == TK.Op && t.T == "?") throw new SqlError(102, "Incorrect syntax near '?'.");
         var l = Tree(toks);
         if (l.Count == 0) return null;
         Names(l);
@@ -243,9 +246,12 @@ class Translator
             int w = l.FindIndex(n => n.Is("WITH"));
             if (w > 0 && a > w) l.RemoveRange(w, a - w);
         }
-        l = Arith(l);
         Top(l, true);
+        if (w0 == "INSERT") Identity(l);
+        BitAssign(l);
+        l = Arith(l);
         if (w0 == "SELECT") { SelectList(l); UnionOrder(l); }
+        UnionTypes(l);
         l = Funcs(l);
         Hints(l);
         return Render(l);
@@ -439,7 +445,8 @@ class Translator
             }
             bool boundary = n.K == TK.Comma || n.K == TK.Semi || n.K == TK.Raw ||
                 (n.K == TK.Op && n.T.T is "=" or "<" or ">" or "<=" or ">=" or "<>" or "!=" or "!<" or "!>" or ":=" or "||") ||
-                (n.K == TK.Word && Boundary.Contains(n.T.T) && !((n.Is("LEFT") || n.Is("RIGHT")) && i + 1 < l.Count && l[i + 1].IsGrp));
+                (n.K == TK.Word && Boundary.Contains(n.T.T) && !((n.Is("LEFT") || n.Is("RIGHT")) && i + 1 < l.Count && l[i + 1].IsGrp)) ||
+                (n.T != null && n.T.IsName && seg.Count > 0 && (seg[^1].G != null || seg[^1].T.K is TK.Str or TK.Num or TK.QId or TK.Var or TK.Word));   // expr alias
             if (boundary) { outL.AddRange(Segment(seg)); seg.Clear(); outL.Add(n); }
             else seg.Add(n);
         }
@@ -531,6 +538,93 @@ class Translator
             if (!simple && !aliased) { it.Add(W("AS")); it.Add(N.Of(new Tok(TK.QId, "~" + (++aliasNo)))); }
         }
         l.RemoveRange(s, e - s); l.InsertRange(s, JoinCommas(items));
+    }
+
+    // INSERT and the identity column: given only under SET IDENTITY_INSERT ON, else left out of a statement without a column list.
+    void Identity(List<N> l)
+    {
+        int i = l.Count > 1 && l[1].Is("INTO") ? 2 : 1, e = i;
+        while (e < l.Count && (l[e].T?.IsName == true || l[e].K == TK.Dot) && !(l[e].Is("VALUES") || l[e].Is("SELECT") || l[e].Is("DEFAULT") || l[e].Is("EXEC") || l[e].Is("EXECUTE") || l[e].Is("OUTPUT"))) e++;
+        var tb = l.Skip(i).Take(e - i).LastOrDefault(x => x.T?.IsName == true)?.T.T;
+        if (tb == null) return;
+        var cols = TableCols(tb); var id = cols.FirstOrDefault(c => c.ident).name;
+        if (id == null) return;
+        bool on = tb.Equals(IdentityInsert, StringComparison.OrdinalIgnoreCase);
+        if (e < l.Count && l[e].IsGrp)
+        {
+            if (!on && l[e].G.Any(x => x.T?.IsName == true && x.T.T.Equals(id, StringComparison.OrdinalIgnoreCase)))
+                throw new SqlError(544, $"Cannot insert explicit value for identity column in table '{tb}' when IDENTITY_INSERT is set to OFF.");
+        }
+        else if (on) throw new SqlError(8101, $"An explicit value for the identity column in table '{tb}' can only be specified when a column list is used and IDENTITY_INSERT is ON.");
+        else if (e < l.Count && !l[e].Is("DEFAULT"))
+            l.Insert(e, N.Grp(JoinCommas(cols.Where(c => !c.ident).Select(c => L(N.Of(new Tok(TK.QId, c.name)))).ToList())));
+    }
+
+    // A value stored into a bit column becomes 0 or 1 (SET b = -1 stores 1), a decimal stored into an int column is
+    // truncated (1.9 stores 1), as SQL Server converts them.
+    void BitAssign(List<N> l)
+    {
+        string Ct(N col) => col?.T != null && col.T.IsName ? ColumnType(names, col.T.T) : null;
+        bool Bit(N col) => Ct(col) is "bit" or "int" or "smallint" or "bigint";
+        List<N> ToBit(N col, List<N> e) => e.Count == 1 && e[0].K == TK.Num && e[0].T.T is "0" or "1" || e.Count == 1 && e[0].Is("NULL") ? e
+            : Ct(col) == "bit" ? L(R("mssql_sys.tobit"), N.Grp(e)) : TypeOfExpr(e) == 'n' ? L(R("TRUNCATE"), N.Grp(e.Append(Comma()).Append(N.Of(new Tok(TK.Num, "0"))).ToList())) : e;
+        if (l.Count > 0 && l[0].Is("UPDATE"))
+        {
+            int s = l.FindIndex(n => n.Is("SET")); if (s < 0) return;
+            int e = l.FindIndex(s, n => n.Is("WHERE") || n.Is("FROM") || n.Is("OPTION")); if (e < 0) e = l.Count;
+            var items = SplitCommas(l.GetRange(s + 1, e - s - 1));
+            for (int k = 0; k < items.Count; k++)
+            {
+                int eq = items[k].FindIndex(n => n.Op("="));
+                if (eq > 0 && Bit(items[k][eq - 1])) items[k] = items[k].Take(eq + 1).Concat(ToBit(items[k][eq - 1], items[k].Skip(eq + 1).ToList())).ToList();
+            }
+            l.RemoveRange(s + 1, e - s - 1); l.InsertRange(s + 1, JoinCommas(items));
+        }
+        else if (l.Count > 0 && l[0].Is("INSERT"))
+        {
+            int c = l.FindIndex(n => n.IsGrp), v = l.FindIndex(n => n.Is("VALUES"));
+            if (c < 0 || v < c) return;
+            var cols = SplitCommas(l[c].G).Select(x => x.LastOrDefault()).ToList();
+            for (int i = v + 1; i < l.Count && (l[i].IsGrp || l[i].K == TK.Comma); i++)
+            {
+                if (!l[i].IsGrp) continue;
+                var vals = SplitCommas(l[i].G);
+                if (vals.Count != cols.Count) continue;
+                l[i].G = JoinCommas(vals.Select((x, k) => Bit(cols[k]) ? ToBit(cols[k], x) : x).ToList());
+            }
+        }
+    }
+
+    // A UNION column takes the type of highest precedence among its selects: a string literal facing a datetime
+    // (or an int) is converted to it, as SQL Server converts it ('' is 1900-01-01, or 0).
+    void UnionTypes(List<N> l)
+    {
+        foreach (var n in l) if (n.G != null) UnionTypes(n.G);
+        var branches = new List<List<List<N>>>();
+        for (int i = l.FindIndex(n => n.Is("SELECT")); i >= 0 && i < l.Count && l[i].Is("SELECT");)
+        {
+            int j = i + 1; if (j < l.Count && (l[j].Is("DISTINCT") || l[j].Is("ALL"))) j++;
+            int e = j;
+            while (e < l.Count && !(l[e].K == TK.Raw || l[e].Is("FROM") || l[e].Is("INTO") || l[e].Is("WHERE") || l[e].Is("GROUP") || l[e].Is("ORDER") || l[e].Is("HAVING") || l[e].Is("UNION") || l[e].Is("EXCEPT") || l[e].Is("INTERSECT"))) e++;
+            branches.Add(SplitCommas(l.GetRange(j, e - j)));
+            int u = l.FindIndex(e, n => n.Is("UNION"));
+            if (u < 0) break;
+            i = u + 1 < l.Count && l[u + 1].Is("ALL") ? u + 2 : u + 1;
+        }
+        if (branches.Count < 2 || branches.Any(b => b.Count != branches[0].Count)) return;
+        for (int c = 0; c < branches[0].Count; c++)
+        {
+            var items = branches.Select(b => b[c]).ToList();
+            bool Lit(List<N> it) => it.Count > 0 && it[0].K == TK.Str && (it.Count == 1 || it[1].Is("AS") || (it.Count == 2 && it[1].T?.IsName == true));
+            var types = items.Where(it => !Lit(it)).Select(it => { int a = it.FindIndex(x => x.Is("AS")); return TypeOfExpr(a > 0 ? it.Take(a).ToList() : it); }).ToList();
+            char to = types.Contains('d') ? 'd' : types.Count > 0 && types.All(t => t == 'i') ? 'i' : '\0';
+            if (to == '\0') continue;
+            foreach (var it in items.Where(Lit))
+            {
+                string v = it[0].T.T.Trim();
+                it[0].T = to == 'i' ? new Tok(TK.Num, v.Length == 0 ? "0" : v) : new Tok(TK.Raw, v.Length == 0 ? "CAST('1900-01-01' AS DATETIME(3))" : "CAST('" + v.Replace("'", "''") + "' AS DATETIME(3))");
+            }
+        }
     }
 
     // ORDER BY t.col after a UNION: SQL Server matches it with the first select list, MariaDB wants the column's name there.
@@ -738,6 +832,7 @@ class Translator
                     var amount = a[1];
                     if (u == "MILLISECOND") { u = "MICROSECOND"; amount = L(N.Grp(a[1]), R("* 1000")); }
                     if (u == "WEEKDAY") u = "DAY";
+                    if (TypeOfExpr(a[2]) != 'd') a[2] = L(W("CAST"), N.Grp(a[2].Concat(L(W("AS"), R("DATETIME(3)"))).ToList()));   // a datetime, as SQL Server returns
                     return L(W("DATE_ADD"), N.Grp(a[2].Concat(L(Comma(), R("INTERVAL"), N.Grp(amount), R(u))).ToList()));
                 }
             case "DATEPART":
@@ -834,7 +929,9 @@ class Translator
         }
     }
 
-    class ColDef { public string Name, Type, Rest; public int Bytes; public bool Auto, Keyed; public long Seed = 1; }
+    class ColDef { public string Name, Type, Rest; public int Bytes; public bool Auto, Keyed, Null, Pk; public long Seed = 1; }
+    List<string> pkCols = new(); string tableName;
+    static SqlError NullPk(string table) => new(8111, $"Cannot define PRIMARY KEY constraint on nullable column in table '{table}'.");
 
     // One column definition or table constraint; returns null for a constraint (text in cons).
     ColDef Column(List<N> d, List<string> cons, List<string> alterDefaults = null)
@@ -855,6 +952,7 @@ class Translator
                 string kind = d[i].Is("PRIMARY") ? "PRIMARY KEY" : "UNIQUE";
                 var g = d.Skip(i).FirstOrDefault(x => x.IsGrp);
                 cons.Add($"{kind} ({Render(g.G)})");
+                if (kind == "PRIMARY KEY") pkCols = g.G.Where(x => x.T?.IsName == true && !x.Is("ASC") && !x.Is("DESC")).Select(x => x.T.T).ToList();
             }
             else if (d[i].Is("INDEX"))
             {
@@ -882,7 +980,7 @@ class Translator
                 if (i + 1 < d.Count && d[i + 1].IsGrp) { long.TryParse(Render(SplitCommas(d[i + 1].G)[0]), out c.Seed); i++; }
             }
             else if (x.Is("NOT") && i + 1 < d.Count && d[i + 1].Is("NULL")) { rest.Add("NOT NULL"); i++; }
-            else if (x.Is("NULL")) rest.Add("NULL");
+            else if (x.Is("NULL")) { rest.Add("NULL"); c.Null = true; }
             else if (x.Is("CONSTRAINT")) i++;
             else if (x.Is("COLLATE")) i++;
             else if (x.Is("DEFAULT"))
@@ -895,7 +993,7 @@ class Translator
             }
             else if (x.Is("PRIMARY") || x.Is("UNIQUE"))
             {
-                rest.Add(x.Is("PRIMARY") ? "PRIMARY KEY" : "UNIQUE"); c.Keyed = true;
+                rest.Add(x.Is("PRIMARY") ? "PRIMARY KEY" : "UNIQUE"); c.Keyed = true; c.Pk |= x.Is("PRIMARY");
                 if (x.Is("PRIMARY")) i++;
                 while (i + 1 < d.Count && (d[i + 1].Is("CLUSTERED") || d[i + 1].Is("NONCLUSTERED"))) i++;
                 if (i + 2 < d.Count && d[i + 1].Is("WITH") && d[i + 2].IsGrp) i += 2;
@@ -906,6 +1004,7 @@ class Translator
             else throw new SqlError(102, $"Incorrect syntax near '{x.T?.T}'.");
         }
         c.Rest = string.Join(" ", rest);
+        if (c.Pk && c.Null) throw NullPk(tableName);
         return c;
     }
 
@@ -927,8 +1026,10 @@ class Translator
         int g = l.FindIndex(n => n.IsGrp);
         if (g < 0) throw new SqlError(102, "Incorrect syntax near the keyword 'TABLE'.");
         string name = Render(l.GetRange(2, g - 2));
+        tableName = l[g - 1].T?.T;
         var cons = new List<string>(); var cols = new List<ColDef>();
         foreach (var d in SplitCommas(l[g].G)) { var c = Column(d, cons); if (c != null) cols.Add(c); }
+        if (pkCols.Any(k => cols.Any(c => c.Null && c.Name.Trim('`').Equals(k, StringComparison.OrdinalIgnoreCase)))) throw NullPk(tableName);
         // MariaDB allows at most 65535 bytes of declared row: the longest texts go off-row.
         while (cols.Sum(c => c.Bytes) > 65000)
         {
@@ -950,6 +1051,7 @@ class Translator
         while (i < l.Count && (l[i].T?.IsName == true || l[i].K == TK.Dot) && !(l[i].K == TK.Word && l[i].T.U is "ADD" or "ALTER" or "DROP" or "WITH" or "NOCHECK" or "CHECK" or "SET" or "SWITCH" or "REBUILD" or "ENABLE" or "DISABLE"))
             nameNodes.Add(l[i++]);
         string name = Render(nameNodes);
+        tableName = nameNodes.LastOrDefault()?.T?.T;
         if (i + 1 < l.Count && l[i].Is("WITH") && (l[i + 1].Is("NOCHECK") || l[i + 1].Is("CHECK"))) i += 2;
         if (i >= l.Count) throw new SqlError(102, "Incorrect syntax near the keyword 'TABLE'.");
         var act = l[i]; var rest = l.Skip(i + 1).ToList();
@@ -964,6 +1066,7 @@ class Translator
                 specs.Add($"ADD COLUMN {c.Name} {c.Type} {c.Rest}".TrimEnd());
                 if (c.Auto && !c.Keyed) specs.Add($"ADD KEY ({c.Name})");
             }
+            if (pkCols.Any(k => Nullable(tableName, k))) throw NullPk(tableName);
             specs.AddRange(cons.Select(k => "ADD " + k)); specs.AddRange(defaults);
         }
         else if (act.Is("ALTER") && rest.Count > 1 && rest[0].Is("COLUMN"))

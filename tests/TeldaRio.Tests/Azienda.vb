@@ -38,7 +38,9 @@ Friend Module Azienda
                          "INSERT INTO link_programmaTerminale (Nometerminale, Ultimo) VALUES (N'" & pc & "', " & Id(nome) & ")")
         If Schermo.Leggi(Function() TeldaRio.ApriSql.Nome_Azienda) <> nome OrElse Schermo.Aperta(Of Avvio_1)(0) Is Nothing Then
             Schermo.Completa(Sub()
-                                 If TeldaRio.My.MyProject.Forms.Avvio_1.Visible Then TeldaRio.My.MyProject.Forms.Avvio_1.Hide()
+                                 For Each f As Avvio_1 In Application.OpenForms.OfType(Of Avvio_1)().ToList()
+                                     f.Hide()
+                                 Next
                                  TeldaRio.My.MyProject.Forms.AvvioN.Show()
                              End Sub)
         End If

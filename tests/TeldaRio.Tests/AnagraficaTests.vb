@@ -1,0 +1,592 @@
+Imports Xunit
+Imports System.Reflection
+Imports System.Windows.Forms
+
+''' <summary>The jobs of the menu Anagrafiche di base (Avvio_Anagrafica) and of the Utilities menu.</summary>
+Public Class AnagraficaTests
+
+    Private Const Ditta As String = "ProvaAnagrafica"
+    Private Const Db As String = "CogeETSProvaAnagrafica"
+
+    ''' <summary>The start menu's "Anagrafiche di base", as the user opens it.</summary>
+    Private Function MenuAnagrafica() As Avvio_Anagrafica
+        Dim menu As Avvio_1 = Azienda.Apri(Ditta)
+        Schermo.Completa(Sub() menu.Command1.PerformClick())
+        Return Schermo.Aperta(Of Avvio_Anagrafica)()
+    End Function
+
+    ''' <summary>The user picks the item with this text in a combo (its SelectionChangeCommitted handlers run) and leaves it.</summary>
+    Private Shared Sub Scegli(ByVal combo As ComboBox, ByVal testo As String)
+        combo.Focus()
+        combo.SelectedIndex = -1
+        combo.SelectedIndex = combo.FindStringExact(testo)
+        Evento(combo, "OnSelectionChangeCommitted")
+        Evento(combo, "OnLeave")
+    End Sub
+
+    ''' <summary>The user opens the menu's tab that holds the button and clicks it.</summary>
+    Private Shared Sub Clicca(ByVal b As Button)
+        Dim c As Control = b
+        Do Until c Is Nothing
+            If TypeOf c Is TabPage Then CType(c.Parent, TabControl).SelectedTab = CType(c, TabPage)
+            c = c.Parent
+        Loop
+        b.PerformClick()
+    End Sub
+
+    Private Shared Sub Evento(ByVal c As Control, ByVal nome As String)
+        c.GetType().GetMethod(nome, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {EventArgs.Empty})
+    End Sub
+
+    <Fact>
+    Public Sub ASupplierIsCreatedEditedAndDeletedThroughTheRegistryForm()
+        Dim menu As Avvio_Anagrafica = MenuAnagrafica()
+        Programma.Valore(Db, "DELETE FROM contatti WHERE nomesocietà LIKE N'Forniture Prova%'")
+        Schermo.Completa(Sub() Clicca(menu.Command8))
+        Dim f As Anagrafica = Schermo.Aperta(Of Anagrafica)()
+        Schermo.Completa(Sub()
+                             f.Nomesocietà.Text = "Forniture Prova Srl"
+                             f.Indirizzo.Text = "Via Roma 1"
+                             Scegli(f.DataCombo1, "Roma")
+                             Scegli(f.DataTipoAnagr, "Fornitori")
+                             f.Command9.PerformClick()
+                         End Sub)
+        Dim id As Object = Programma.Valore(Db, "SELECT idcontatto FROM contatti WHERE nomesocietà = N'Forniture Prova Srl' AND Idtipoanagrafica = 2 AND Città = N'Roma' AND Indirizzo = N'Via Roma 1'")
+        Assert.NotNull(id)
+        Schermo.Completa(Sub()
+                             f.Indirizzo.Text = "Via Milano 2"
+                             f.Command9.PerformClick()
+                         End Sub)
+        Assert.Equal("Via Milano 2", Programma.Valore(Db, "SELECT Indirizzo FROM contatti WHERE idcontatto = " & id.ToString()))
+        Dim messaggi As List(Of String) = Schermo.Completa(Sub() f.Command5.PerformClick(), DialogResult.Yes)
+        Assert.Single(messaggi)
+        Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM contatti WHERE idcontatto = " & id.ToString())))
+        Assert.NotNull(Schermo.Aperta(Of Avvio_Anagrafica)())
+    End Sub
+
+    ''' <summary>The user clicks the grid row whose column has this value (the grid's current row).</summary>
+    Private Shared Sub Riga(ByVal grid As DataGridView, ByVal colonna As String, ByVal valore As Object)
+        For Each r As DataGridViewRow In grid.Rows
+            If Object.Equals(CStr(r.Cells(colonna).Value), CStr(valore)) Then grid.CurrentCell = r.Cells.Cast(Of DataGridViewCell)().First(Function(c) c.Visible) : Return
+        Next
+        Throw New Xunit.Sdk.XunitException("no row " & colonna & "=" & CStr(valore))
+    End Sub
+
+    <Fact>
+    Public Sub AnAccountIsDuplicatedSavedAndDeletedInTheChartOfAccounts()
+        Dim menu As Avvio_Anagrafica = MenuAnagrafica()
+        Programma.Valore(Db, "DELETE FROM gruppicoge WHERE dettagli = N'Clienti esteri'")
+        Schermo.Completa(Sub() Clicca(menu.Button4))
+        Dim f As Classificazione_coge = Schermo.Aperta(Of Classificazione_coge)()
+        Schermo.Completa(Sub()
+                             Riga(f.DataGrid1, "IDGruppo", 36001)
+                             f.Command2.PerformClick()
+                             f.Dettagli.Text = "Clienti esteri"
+                             f.Number1.Text = "9"
+                             Schermo.Tasto(f.Number1, ChrW(13))
+                             f.Command4.PerformClick()
+                         End Sub)
+        Dim idnum As Object = Programma.Valore(Db, "SELECT IdNum FROM gruppicoge WHERE dettagli = N'Clienti esteri' AND gruppi = N'Crediti' AND IdMacro = 1 AND IDGruppo = IdNum * 1000 + 1")
+        Assert.NotNull(idnum)
+        Assert.Equal(1, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM gruppicoge WHERE budgetitem = (SELECT budgetitem FROM gruppicoge WHERE IdNum = " & idnum.ToString() & ")")))
+        Dim messaggi As List(Of String) = Schermo.Completa(Sub()
+                                                               Riga(f.DataGrid1, "IdNum", idnum)
+                                                               f.Command3.PerformClick()
+                                                           End Sub, DialogResult.Yes)
+        Assert.Single(messaggi)
+        Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM gruppicoge WHERE IdNum = " & idnum.ToString())))
+        Schermo.Completa(Sub() f.Close())
+    End Sub
+
+    <Fact>
+    Public Sub ASystemAccountIsMappedToALedgerAccount()
+        Dim menu As Avvio_Anagrafica = MenuAnagrafica()
+        Programma.Valore(Db, "UPDATE TabellaContiUtili SET IdGruppo = 164001 WHERE ID = 26")
+        Schermo.Completa(Sub() Clicca(menu.Button3))
+        Dim f As BaseTabellaContiUtili = Schermo.Aperta(Of BaseTabellaContiUtili)()
+        Schermo.Completa(Sub()
+                             Riga(f.DataGrid2, "Id", 26)
+                             Evento(f.DataGrid2, "OnDoubleClick")
+                             Scegli(f.DataCombo3, "Clienti")
+                         End Sub)
+        Assert.Equal(36001, CInt(Programma.Valore(Db, "SELECT IdGruppo FROM TabellaContiUtili WHERE ID = 26")))
+        Schermo.Completa(Sub() f.Command4.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub AProjectIsCreated()
+        Dim menu As Avvio_Anagrafica = MenuAnagrafica()
+        Programma.Valore(Db, "DELETE FROM progetti WHERE titolobreve = N'Pozzi Prova'")
+        Schermo.Completa(Sub() Clicca(menu.Button6))
+        Dim f As Project = Schermo.Aperta(Of Project)()
+        Schermo.Completa(Sub()
+                             f.Tipo.Text = "Progetto"
+                             f.titolobreve.Text = "Pozzi Prova"
+                             f.Iddatestart.Text = "01/01/2030"
+                             f.Iddateend.Text = "31/12/2030"
+                             f.IdDateProroga.Text = "31/12/2030"
+                             Scegli(f.DataComboStato, "Italy")
+                             f.DcAreaBil.Focus()
+                             f.DcAreaBil.SelectedIndex = 0
+                             Evento(f.DcAreaBil, "OnSelectionChangeCommitted")
+                             f.Command1.PerformClick()
+                         End Sub)
+        Dim id As Object = Programma.Valore(Db, "SELECT id FROM progetti WHERE titolobreve = N'Pozzi Prova' AND Type = N'Progetto' AND IdSTato = 1 AND id = IdNum * 100 + 1 AND YEAR(IdDateEnd) = 2030")
+        Assert.NotNull(id)
+        Schermo.Completa(Sub() f.Command13.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub TheUtilitiesMenuBacksUpTheCompanyDatabaseToAFile()
+        Dim menu As Avvio_1 = Azienda.Apri(Ditta)
+        Dim file As String = IO.Path.Combine(Programma.Radice, "work/C:/coge/Backup/Bck" & Db & ".bak")
+        IO.File.Delete(file)
+        Schermo.Completa(Sub() menu.Command6.PerformClick())
+        Dim u As Avvio_utilities = Schermo.Aperta(Of Avvio_utilities)()
+        Schermo.Completa(Sub() u.Command1.PerformClick())
+        Dim b As backup_dati = Schermo.Aperta(Of backup_dati)()
+        Assert.Equal({"Done!!"}, Schermo.Completa(Sub() b.Command1.PerformClick()))
+        Assert.Contains("CREATE TABLE `contatti`", IO.File.ReadAllText(file))
+        Schermo.Completa(Sub() b.Command4.PerformClick())
+        Assert.NotNull(Schermo.Aperta(Of Avvio_utilities)())
+        Schermo.Completa(Sub() u.Command7.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub TheRegistryRefusesARecordWithoutAType()
+        Dim menu As Avvio_Anagrafica = MenuAnagrafica()
+        Schermo.Completa(Sub() Clicca(menu.Command8))
+        Dim f As Anagrafica = Schermo.Aperta(Of Anagrafica)()
+        Dim messaggi As List(Of String) = Schermo.Completa(Sub()
+                                                               f.Nomesocietà.Text = "Senza Tipo Srl"
+                                                               Scegli(f.DataCombo1, "Milano")
+                                                               f.Command9.PerformClick()
+                                                           End Sub)
+        Assert.Equal({TeldaRio.S_NonCompleto()}, messaggi)
+        Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM contatti WHERE nomesocietà = N'Senza Tipo Srl'")))
+        Schermo.Completa(Sub() f.Close())
+    End Sub
+
+    ''' <summary>The user clicks the cell of this column in the grid's current row.</summary>
+    Private Shared Sub ClickCella(ByVal grid As DataGridView, ByVal colonna As String)
+        Dim c As Integer = grid.Columns(colonna).Index
+        grid.CurrentCell = grid.CurrentRow.Cells(c)
+        grid.GetType().GetMethod("OnCellMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, New Object() {New DataGridViewCellMouseEventArgs(c, grid.CurrentRow.Index, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))})
+    End Sub
+
+    <Fact>
+    Public Sub TwoDuplicateRecordsAreMergedIntoOne()
+        Dim menu As Avvio_Anagrafica = MenuAnagrafica()
+        Programma.Valore(Db, "DELETE FROM contatti WHERE nomesocietà LIKE N'Doppione Prova%' DELETE FROM ContattiSedi WHERE IdContatto IN (900001, 900002) " &
+                         "INSERT INTO contatti (IdContatto, nomesocietà, Idtipoanagrafica, idstato) VALUES (900001, N'Doppione Prova A', 2, 1), (900002, N'Doppione Prova B', 2, 1) " &
+                         "INSERT INTO ContattiSedi (IdContatto, IdSede) VALUES (900002, 1)")
+        Schermo.Completa(Sub() Clicca(menu.Command40))
+        Dim f As Anagrafica_unisci = Schermo.Aperta(Of Anagrafica_unisci)()
+        Dim messaggi As List(Of String) = Schermo.Completa(Sub()
+                                                               f.Nome.Text = "Doppione Prova"
+                                                               Schermo.Tasto(f.Nome, ChrW(13))
+                                                               Riga(f.DataGrid1, "IdContatto", 900001)
+                                                               ClickCella(f.DataGrid1, "Sel")
+                                                               Riga(f.DataGrid1, "IdContatto", 900002)
+                                                               ClickCella(f.DataGrid1, "Sel")
+                                                               Scegli(f.DCContatti, "Doppione Prova A")
+                                                               f.Command1.PerformClick()
+                                                           End Sub, DialogResult.Yes)
+        Assert.Equal({TeldaRio.S_Sicuro()}, messaggi)
+        Assert.Equal("Doppione Prova A", Programma.Valore(Db, "SELECT MAX(nomesocietà) FROM contatti WHERE nomesocietà LIKE N'Doppione Prova%' HAVING COUNT(*) = 1"))
+        Assert.Equal(900001, CInt(Programma.Valore(Db, "SELECT IdContatto FROM ContattiSedi WHERE IdSede = 1 AND IdContatto IN (900001, 900002)")))
+        Assert.Equal(900001, CInt(Programma.Valore(Db, "SELECT IdNuovo FROM ContattiRaggruppa WHERE IdCancella = 900002")))
+        Schermo.Completa(Sub() f.Command4.PerformClick())
+    End Sub
+
+    ''' <summary>A new supplier typed in the registry form (not yet saved).</summary>
+    Private Function NuovoFornitore(ByVal menu As Avvio_Anagrafica, ByVal nome As String) As Anagrafica
+        Programma.Valore(Db, "DELETE FROM contatti WHERE nomesocietà = N'" & nome & "'")
+        Schermo.Completa(Sub() Clicca(menu.Command8))
+        Dim f As Anagrafica = Schermo.Aperta(Of Anagrafica)()
+        Schermo.Completa(Sub()
+                             f.Nomesocietà.Text = nome
+                             Scegli(f.DataCombo1, "Roma")
+                             Scegli(f.DataTipoAnagr, "Fornitori")
+                         End Sub)
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub ThePersonsBirthDataAreStored()
+        Dim f As Anagrafica = NuovoFornitore(MenuAnagrafica(), "Mario Nascita Prova")
+        Schermo.Completa(Sub() f.Command8.PerformClick())
+        Dim n As Anagrafica_Nato = Schermo.Aperta(Of Anagrafica_Nato)()
+        Schermo.Completa(Sub()
+                             n.Data_report.Text = "5/3/1980"
+                             Schermo.Tasto(n.Data_report, ChrW(13))
+                             n.Sesso.Text = "M"
+                             Scegli(n.DataCombo1, "Milano")
+                             n.Command1.PerformClick()
+                         End Sub)
+        Assert.Equal("Milano|MI|M|1980-03-05", Programma.Valore(Db, "SELECT CONCAT(NatoA, '|', ProvinciaNascita, '|', Sesso, '|', CONVERT(varchar(10), Il, 120)) FROM contatti WHERE nomesocietà = N'Mario Nascita Prova'"))
+        Schermo.Completa(Sub() f.Close())
+    End Sub
+
+    <Fact>
+    Public Sub AContactPersonIsAddedWhenTheNoteIsLeft()
+        Dim f As Anagrafica = NuovoFornitore(MenuAnagrafica(), "Persone Prova Srl")
+        Schermo.Completa(Sub()
+                             f.Nome.Text = "Anna"
+                             f.Cognome.Text = "Bianchi"
+                             f.C_telefono_ufficio.Text = "06 123456"
+                             Evento(f.Note_contatto, "OnLeave")
+                         End Sub)
+        Assert.Equal("Bianchi|06 123456", Programma.Valore(Db, "SELECT CONCAT(p.Cognome, '|', p.TelefonoUfficio) FROM contattidaelenco p JOIN contatti c ON c.IdContatto = p.IDContatto WHERE c.nomesocietà = N'Persone Prova Srl' AND p.Nome = N'Anna'"))
+        Schermo.Completa(Sub() Riga(f.DataGrid1, "Cognome", "Bianchi"))
+        Schermo.Completa(Sub() f.Close())
+    End Sub
+
+    ''' <summary>The user retypes the cell of this column in the grid's current row and leaves it.</summary>
+    Private Shared Sub Riscrivi(ByVal grid As DataGridView, ByVal colonna As String, ByVal testo As String)
+        grid.CurrentCell = grid.CurrentRow.Cells(colonna)
+        grid.BeginEdit(True)
+        grid.EditingControl.Text = testo
+        grid.EndEdit()
+    End Sub
+
+    <Fact>
+    Public Sub ACountrysCurrencyIsChangedAndTheCurrencyAdded()
+        Dim menu As Avvio_Anagrafica = MenuAnagrafica()
+        Programma.Valore(Db, "UPDATE stati SET IsoValuta = N'ALL' WHERE IdStato = 2 DELETE FROM valute WHERE Descrizione = N'XAL'")
+        Schermo.Completa(Sub() Clicca(menu.Command1))
+        Dim f As Stati = Schermo.Aperta(Of Stati)()
+        Schermo.Completa(Sub()
+                             Riga(f.DataGrid1, "IdStato", 2)
+                             Evento(f.DataGrid1, "OnDoubleClick")
+                             f.IsoValuta.Text = "XAL"
+                             Schermo.Tasto(f.IsoValuta, ChrW(13))
+                         End Sub)
+        Assert.Equal("XAL", Programma.Valore(Db, "SELECT IsoValuta FROM stati WHERE IdStato = 2 AND DescStato = N'Albania'"))
+        Assert.Equal(1, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM valute WHERE Descrizione = N'XAL' AND IdSede = 1 AND Id > 1008")))
+        Programma.Valore(Db, "UPDATE stati SET IsoValuta = N'ALL' WHERE IdStato = 2")
+        Schermo.Completa(Sub() f.Command4.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub AMunicipalityIsAddedAndARenameToAnExistingNameRefused()
+        Dim menu As Avvio_Anagrafica = MenuAnagrafica()
+        Programma.Valore(Db, "DELETE FROM comuni WHERE DES_COMUNE = N'Borgo Prova'")
+        Schermo.Completa(Sub() Clicca(menu.Command2))
+        Dim f As FrmComuni = Schermo.Aperta(Of FrmComuni)()
+        Schermo.Completa(Sub()
+                             f.Command1.PerformClick()
+                             f.DES_COMUNE.Text = "Borgo Prova"
+                             f.DES_PROVIN.Text = "PV"
+                             f.COD_CAP.Text = "270109"
+                             f.CmdSave.PerformClick()
+                         End Sub)
+        Assert.Equal("PV|27010|1", Programma.Valore(Db, "SELECT CONCAT(DES_PROVIN, '|', COD_CAP, '|', IdStato) FROM comuni WHERE DES_COMUNE = N'Borgo Prova'"))
+        Dim messaggi As List(Of String) = Schermo.Completa(Sub()
+                                                               Riga(f.DataGrid1, "DES_COMUNE", "Borgo Prova")
+                                                               Evento(f.DataGrid1, "OnDoubleClick")
+                                                               f.DES_COMUNE.Text = "Milano"
+                                                               f.CmdSave.PerformClick()
+                                                           End Sub)
+        Assert.Equal({TeldaRio.S_DoubledData()}, messaggi)
+        Assert.Equal(1, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM comuni WHERE DES_COMUNE = N'Milano'")))
+        Schermo.Completa(Sub() f.Command4.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub ACurrencyIsAdded()
+        Dim menu As Avvio_Anagrafica = MenuAnagrafica()
+        Programma.Valore(Db, "DELETE FROM valute WHERE Descrizione = N'JPY'")
+        Schermo.Completa(Sub() Clicca(menu.Command5))
+        Dim f As InsValute = Schermo.Aperta(Of InsValute)()
+        Dim messaggi As List(Of String) = Schermo.Completa(Sub()
+                                                               f.Descrizione.Text = "JPY"
+                                                               Schermo.Tasto(f.Descrizione, ChrW(13))
+                                                           End Sub, DialogResult.Yes)
+        Assert.Equal({TeldaRio.S_Salvo()}, messaggi)
+        Assert.Equal(1, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM valute WHERE Descrizione = N'JPY' AND IdSede = 1")))
+        Schermo.Completa(Sub() f.Command4.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub APaymentTermAndAStartRuleAreSaved()
+        Dim menu As Avvio_Anagrafica = MenuAnagrafica()
+        Programma.Valore(Db, "DELETE FROM CondizioniPagamento WHERE Scadenza2 = 65 DELETE FROM CondizioniPagamentoDecorrenza WHERE Mese1 = 8")
+        Schermo.Completa(Sub() Clicca(menu.Command12))
+        Dim f As CondizioniPagamento = Schermo.Aperta(Of CondizioniPagamento)()
+        Schermo.Completa(Sub()
+                             Scegli(f.IdTipoRimessa, "Bonifico")
+                             Scegli(f.IDDecorrenza, "Fine mese")
+                             f.Scadenza1.Text = "35"
+                             f.Scadenza2.Text = "65"
+                             f.Descrizione.Text = ""
+                             Evento(f.Descrizione, "OnEnter")
+                             Schermo.Tasto(f.Descrizione, ChrW(13))
+                         End Sub)
+        Assert.Equal("Bonifico a 35-65 Fine mese|2|2|3", Programma.Valore(Db, "SELECT CONCAT(Descrizione, '|', NRrate, '|', IDDecorrenza, '|', IdTipoRimessa) FROM CondizioniPagamento WHERE Scadenza1 = 35 AND Scadenza2 = 65"))
+        Schermo.Completa(Sub() f.IDDecorrenza.GetType().GetMethod("OnKeyUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.IDDecorrenza, New Object() {New KeyEventArgs(Keys.F3)}))
+        Dim d As CondizioniPagamentoDecorrenza = Schermo.Aperta(Of CondizioniPagamentoDecorrenza)()
+        Schermo.Completa(Sub()
+                             d.GiornoScadenza.Text = "10"
+                             d.Mese1.Text = "8"
+                             d.Descrizione.Text = "x"
+                             Evento(d.Descrizione, "OnEnter")
+                             Schermo.Tasto(d.Descrizione, ChrW(13))
+                         End Sub)
+        Assert.Equal("Sc.il 10 del mese escluso Agosto", Programma.Valore(Db, "SELECT Descrizione FROM CondizioniPagamentoDecorrenza WHERE GiornoScadenza = 10 AND Mese1 = 8"))
+        Schermo.Completa(Sub() d.Chiudi.PerformClick())
+        Schermo.Completa(Sub() Schermo.Aperta(Of CondizioniPagamento)().Chiudi.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub AJobFunctionIsRenamedAndBlankOnesPurgedOnClosing()
+        Dim menu As Avvio_Anagrafica = MenuAnagrafica()
+        Programma.Valore(Db, "DELETE FROM Funzione WHERE DescrizioneFunzione LIKE N'Tesoriere%' INSERT INTO Funzione (DescrizioneFunzione) VALUES (N''), (N'Tesoriere')")
+        Schermo.Completa(Sub() Clicca(menu.Command13))
+        Dim f As Frm_funzione = Schermo.Aperta(Of Frm_funzione)()
+        Schermo.Completa(Sub()
+                             Riga(f.DataGrid1, "DescrizioneFunzione", "Tesoriere")
+                             Riscrivi(f.DataGrid1, "DescrizioneFunzione", "Tesoriere Prova")
+                         End Sub)
+        Assert.Equal(1, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM Funzione WHERE DescrizioneFunzione LIKE N'Tesoriere%' HAVING MAX(DescrizioneFunzione) = N'Tesoriere Prova'")))
+        Schermo.Completa(Sub() f.Command4.PerformClick())
+        Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM Funzione WHERE DescrizioneFunzione = N''")))
+    End Sub
+
+    <Fact>
+    Public Sub AContactTypeIsLinkedToALedgerAccount()
+        Dim menu As Avvio_Anagrafica = MenuAnagrafica()
+        Programma.Valore(Db, "UPDATE tipoanagrafica SET IdGruppo = 107001 WHERE IdTipoAnagrafica = 10")
+        Schermo.Completa(Sub() Clicca(menu.Command30))
+        Dim f As BaseContatti = Schermo.Aperta(Of BaseContatti)()
+        Schermo.Completa(Sub()
+                             Riga(f.DataGrid2, "IdTipoAnagrafica", 10)
+                             Evento(f.DataGrid2, "OnDoubleClick")
+                             Scegli(f.DataCombo3, "Clienti")
+                         End Sub)
+        Assert.Equal(36001, CInt(Programma.Valore(Db, "SELECT IdGruppo FROM tipoanagrafica WHERE IdTipoAnagrafica = 10")))
+        Programma.Valore(Db, "UPDATE tipoanagrafica SET IdGruppo = 107001 WHERE IdTipoAnagrafica = 10")
+        Schermo.Completa(Sub() f.Command4.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub TheOrganisationDataAreSavedAndAMissingNameRefused()
+        Dim menu As Avvio_Anagrafica = MenuAnagrafica()
+        Schermo.Completa(Sub() Clicca(menu.Button1))
+        Dim f As FrmDatiAzienda = Schermo.Aperta(Of FrmDatiAzienda)()
+        Dim messaggi As List(Of String) = Schermo.Completa(Sub()
+                                                               f.Nomesocietà.Text = ""
+                                                               f.CmdCancel.PerformClick()
+                                                           End Sub)
+        Assert.Equal({TeldaRio.S_WrongData()}, messaggi)
+        Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM DatiAzienda WHERE nome IS NULL OR nome = N''")))
+        Schermo.Completa(Sub()
+                             f.Nomesocietà.Text = "Associazione Prova"
+                             f.Indirizzo.Text = "Via Prova 9"
+                             Scegli(f.DataCombo1, "Napoli")
+                             f.statooprovincia.Text = "NA"
+                             Scegli(f.DcFisco, "Ordinario")
+                             f.RappresentanteLegale.Text = "Anna Rossi"
+                             f.CmdCancel.PerformClick()
+                         End Sub)
+        Assert.Equal("Via Prova 9|Napoli (NA)|RF01|Anna Rossi", Programma.Valore(Db, "SELECT CONCAT(Via, '|', città, '|', RegimeFiscale, '|', RappresentanteLegale) FROM DatiAzienda WHERE nome = N'Associazione Prova'"))
+        Schermo.Completa(Sub() Clicca(Schermo.Aperta(Of Avvio_Anagrafica)().Button1))
+        f = Schermo.Aperta(Of FrmDatiAzienda)()
+        Assert.Equal("Anna Rossi", Schermo.Leggi(Function() f.RappresentanteLegale.Text))
+        Schermo.Completa(Sub() f.Command4.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub AnActivitySectorIsRenamed()
+        Dim menu As Avvio_Anagrafica = MenuAnagrafica()
+        Programma.Valore(Db, "DELETE FROM settori WHERE Tipo LIKE N'Settore Prova%' INSERT INTO settori (Tipo) VALUES (N'Settore Prova')")
+        Schermo.Completa(Sub() Clicca(menu.Button7))
+        Dim f As FrmSettori = Schermo.Aperta(Of FrmSettori)()
+        Schermo.Completa(Sub()
+                             Riga(f.DataGrid1, "Tipo", "Settore Prova")
+                             Riscrivi(f.DataGrid1, "Tipo", "Settore Prova Bis")
+                         End Sub)
+        Assert.Equal("Settore Prova Bis", Programma.Valore(Db, "SELECT MAX(Tipo) FROM settori WHERE Tipo LIKE N'Settore Prova%' HAVING COUNT(*) = 1"))
+        Schermo.Completa(Sub() f.Command4.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub TheErrorSearchListsAccountsWithADuplicatedCode()
+        Dim menu As Avvio_Anagrafica = MenuAnagrafica()
+        Programma.Valore(Db, "DELETE FROM gruppicoge WHERE dettagli = N'Clienti doppio' " &
+                         "INSERT INTO gruppicoge (IDGruppo, IdMacro, gruppi, sottogruppi, dettagli, category, number, number1, budgetitem, IDBilETS, IDBilCee) " &
+                         "SELECT 999001, IdMacro, gruppi, sottogruppi, N'Clienti doppio', category, number, number1, budgetitem, IDBilETS, IDBilCee FROM gruppicoge WHERE IDGruppo = 36001")
+        Schermo.Completa(Sub() Clicca(menu.Button4))
+        Dim f As Classificazione_coge = Schermo.Aperta(Of Classificazione_coge)()
+        Schermo.Completa(Sub()
+                             Evento(f.Check1, "OnClick")
+                         End Sub)
+        Dim conti As String() = Schermo.Leggi(Function() f.DataGrid1.Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells("Sottoconto").Value)).OrderBy(Function(x) x).ToArray())
+        Assert.Equal({"Clienti", "Clienti doppio"}, conti)
+        Programma.Valore(Db, "DELETE FROM gruppicoge WHERE dettagli = N'Clienti doppio'")
+        Schermo.Completa(Sub() f.Close())
+    End Sub
+
+    <Fact>
+    Public Sub FinalisingTheChartPadsTheCodesAndMakesTheProjectsBudgets()
+        Dim menu As Avvio_Anagrafica = MenuAnagrafica()
+        Dim anno As Integer = Year(Today)
+        Programma.Valore(Db, "DELETE FROM conti WHERE Anno = " & anno & " DELETE FROM contititoli DELETE FROM gruppicoge WHERE dettagli = N'Clienti nuovo' " &
+                         "INSERT INTO gruppicoge (IDGruppo, IdMacro, gruppi, sottogruppi, dettagli, category, number, number1, budgetitem, IDBilETS, IDBilCee) VALUES (0, 1, N'Crediti', N'Crediti verso clienti', N'Clienti nuovo', N'2', 2, 9, N'2.2.9', 2, 2)")
+        Schermo.Completa(Sub() Clicca(menu.Button4))
+        Dim f As Classificazione_coge = Schermo.Aperta(Of Classificazione_coge)()
+        Schermo.Completa(Sub() f.Command13.PerformClick())
+        Assert.Equal("02.02.0009", Programma.Valore(Db, "SELECT budgetitem FROM gruppicoge WHERE dettagli = N'Clienti nuovo' AND IDGruppo = IdNum * 1000 + 1"))
+        Assert.True(CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM progetti WHERE YEAR(IdDateStart) <= " & anno & " AND YEAR(IdDateProroga) >= " & anno & " AND IdAreaBil BETWEEN 1 AND 5")) > 0)
+        Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM progetti p WHERE YEAR(IdDateStart) <= " & anno & " AND YEAR(IdDateProroga) >= " & anno & " AND IdAreaBil BETWEEN 1 AND 5 AND NOT EXISTS (SELECT * FROM conti c WHERE c.IdProgetto = p.id AND c.Anno = " & anno & ")")))
+        Assert.NotNull(Programma.Valore(Db, "SELECT TOP 1 budgetitem FROM contititoli"))
+        Programma.Valore(Db, "DELETE FROM gruppicoge WHERE dettagli = N'Clienti nuovo'")
+        Assert.NotNull(Schermo.Aperta(Of Avvio_Anagrafica)())
+    End Sub
+
+    <Fact>
+    Public Sub TheBudgetAccountsOfAYearAreMadeForTheRunningProjects()
+        Dim menu As Avvio_Anagrafica = MenuAnagrafica()
+        Programma.Valore(Db, "DELETE FROM conti WHERE Anno = 2030 DELETE FROM progetti WHERE titolobreve = N'Budget Prova' " &
+                         "INSERT INTO progetti (id, titolobreve, Type, IdDateStart, IdDateEnd, IdDateProroga, IdAreaBil, IdSTato) VALUES (99901, N'Budget Prova', N'Progetto', '20300101', '20301231', '20301231', 1, 1)")
+        Schermo.Completa(Sub()
+                             menu.AnnoB.Text = "2030"
+                             Clicca(menu.Button8)
+                         End Sub)
+        Assert.True(CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM conti WHERE Anno = 2030 AND IdProgetto = 99901 AND IdGruppo > 0")) > 0)
+    End Sub
+
+    <Fact>
+    Public Sub TheVatAndInvoicingSystemAccountsAreMapped()
+        Dim menu As Avvio_Anagrafica = MenuAnagrafica()
+        Schermo.Completa(Sub() Clicca(menu.Button10))
+        Dim iva As BaseTabellaContiUtiliIva = Schermo.Aperta(Of BaseTabellaContiUtiliIva)()
+        Schermo.Completa(Sub()
+                             Riga(iva.DataGrid2, "Id", 2)
+                             Evento(iva.DataGrid2, "OnDoubleClick")
+                             Scegli(iva.DataCombo3, "Iva acquisti")
+                         End Sub)
+        Assert.Equal(38001, CInt(Programma.Valore(Db, "SELECT IdGruppo FROM IvaTabellaContiUtili WHERE ID = 2")))
+        Programma.Valore(Db, "UPDATE IvaTabellaContiUtili SET IdGruppo = 118001 WHERE ID = 2")
+        Schermo.Completa(Sub() iva.Command4.PerformClick())
+        Schermo.Completa(Sub() Clicca(Schermo.Aperta(Of Avvio_Anagrafica)().Button11))
+        Dim fatture As BaseTabellaContiUtiliFatture = Schermo.Aperta(Of BaseTabellaContiUtiliFatture)()
+        Schermo.Completa(Sub()
+                             Riga(fatture.DataGrid2, "Id", 7)
+                             Evento(fatture.DataGrid2, "OnDoubleClick")
+                             Scegli(fatture.DataCombo3, "Dipendenti e collaboratori")
+                         End Sub)
+        Assert.Equal(90001, CInt(Programma.Valore(Db, "SELECT IdGruppo FROM TabellaContiUtiliFatture WHERE ID = 7")))
+        Programma.Valore(Db, "UPDATE TabellaContiUtiliFatture SET IdGruppo = 88001 WHERE ID = 7")
+        Schermo.Completa(Sub() fatture.Command4.PerformClick())
+    End Sub
+
+    Private Shared Function Controlli(ByVal c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(Controlli(x)))
+    End Function
+
+    ''' <summary>Runs the action, which ends in the Save As dialog of SalvaXls: the user types a path of the output folder and clicks Save. Returns the path.</summary>
+    Private Shared Function Salva(ByVal azione As Action, ByVal nome As String) As String
+        Dim file As String = IO.Path.Combine(Programma.Radice, "work", "output", nome & ".xlsx")
+        If IO.File.Exists(file) Then IO.File.Delete(file)
+        Dim fatto As Boolean = False
+        Schermo.Avvia(Sub()
+                          azione()
+                          fatto = True
+                      End Sub)
+        For k = 1 To 600
+            If fatto Then Exit For
+            Schermo.Esegui(Sub()
+                               Dim d As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Visible AndAlso x.GetType().Name = "DialogForm")
+                               If d Is Nothing Then Return
+                               Controlli(d).OfType(Of ComboBox)().First(Function(x) x.Text.EndsWith(".xlsx")).Text = file
+                               Controlli(d).OfType(Of Button)().First(Function(x) x.Text.Replace("&", "") = "Save" OrElse x.Text.Replace("&", "") = "Salva").PerformClick()
+                           End Sub)
+            Schermo.Messaggio(DialogResult.OK, 0)
+            Threading.Thread.Sleep(200)
+        Next
+        Return file
+    End Function
+
+    <Fact>
+    Public Sub TheProjectListByAreaIsExportedToExcel()
+        Dim menu As Avvio_Anagrafica = MenuAnagrafica()
+        Assert.True(IO.File.Exists(Salva(Sub() Clicca(menu.Button5), "ElencoProgettiProva")))
+    End Sub
+
+    <Fact>
+    Public Sub TheRegistrySearchAndTheChartOfAccountsAreExportedToExcel()
+        Dim menu As Avvio_Anagrafica = MenuAnagrafica()
+        Schermo.Completa(Sub() Clicca(menu.Command9))
+        Dim r As Ric_anagrafica = Schermo.Aperta(Of Ric_anagrafica)()
+        Assert.True(IO.File.Exists(Salva(Sub() r.Command8.PerformClick(), "RicAnagraficaProva")))
+        Schermo.Completa(Sub() r.Close())
+        Schermo.Completa(Sub() Clicca(Schermo.Aperta(Of Avvio_Anagrafica)().Button4))
+        Dim c As Classificazione_coge = Schermo.Aperta(Of Classificazione_coge)()
+        Assert.True(IO.File.Exists(Salva(Sub() c.Command8.PerformClick(), "PianoContiProva")))
+        Schermo.Completa(Sub() c.Close())
+    End Sub
+
+    <Fact>
+    Public Sub AProjectIsClosedReopenedAndEdited()
+        Programma.Valore(Db, "DELETE FROM progetti WHERE id = 99902 " &
+                         "INSERT INTO progetti (id, titolobreve, Type, IdDateStart, IdDateEnd, IdDateProroga, IdAreaBil, IdSTato, Chiuso) VALUES (99902, N'Pozzi Vecchi', N'Progetto', '20300101', '20301231', '20301231', 1, 1, 0)")
+        Dim menu As Avvio_Anagrafica = MenuAnagrafica()
+        Schermo.Completa(Sub()
+                             Evento(menu, "OnActivated")
+                             Riga(menu.DataGrid1, "ID", 99902)
+                             ClickCella(menu.DataGrid1, "Chiuso")
+                         End Sub)
+        Assert.NotEqual(0, CInt(Programma.Valore(Db, "SELECT Chiuso FROM progetti WHERE id = 99902")))
+        Schermo.Completa(Sub()
+                             Riga(menu.DataGrid1, "ID", 99902)
+                             ClickCella(menu.DataGrid1, "Chiuso")
+                         End Sub)
+        Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT Chiuso FROM progetti WHERE id = 99902")))
+        Schermo.Completa(Sub()
+                             Riga(menu.DataGrid1, "ID", 99902)
+                             Evento(menu.DataGrid1, "OnDoubleClick")
+                         End Sub)
+        Dim f As Project = Schermo.Aperta(Of Project)()
+        Assert.Equal("Pozzi Vecchi", Schermo.Leggi(Function() f.titolobreve.Text))
+        Schermo.Completa(Sub()
+                             f.titolobreve.Text = "Pozzi Nuovi"
+                             f.Command1.PerformClick()
+                         End Sub)
+        Assert.Equal("Pozzi Nuovi", Programma.Valore(Db, "SELECT titolobreve FROM progetti WHERE id = 99902"))
+        Schermo.Completa(Sub() f.Command13.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub AProjectsBudgetIsRefreshedEditedAndPrinted()
+        Programma.Valore(Db, "DELETE FROM conti WHERE IdProgetto = 99903 DELETE FROM progetti WHERE id = 99903 " &
+                         "INSERT INTO progetti (id, titolobreve, Type, IdDateStart, IdDateEnd, IdDateProroga, IdAreaBil, IdSTato, Chiuso) VALUES (99903, N'Budget Stampa', N'Progetto', '20310101', '20311231', '20311231', 1, 1, 0)")
+        Dim menu As Avvio_Anagrafica = MenuAnagrafica()
+        Schermo.Completa(Sub()
+                             menu.AnnoB.Text = "2031"
+                             Clicca(menu.Button8)
+                             Evento(menu, "OnActivated")
+                             Riga(menu.DataGrid1, "ID", 99903)
+                             Evento(menu.DataGrid1, "OnDoubleClick")
+                         End Sub)
+        Schermo.Completa(Sub() Schermo.Aperta(Of Project)().Close())
+        Schermo.Completa(Sub()
+                             menu.AnnoC.Text = "2031"
+                             Clicca(menu.Command7)
+                         End Sub)
+        Dim b As Gestione_budget = Schermo.Aperta(Of Gestione_budget)()
+        Dim idnum As Object = Programma.Valore(Db, "SELECT MIN(idNum) FROM conti WHERE IdProgetto = 99903 AND Anno = 2031")
+        Schermo.Completa(Sub()
+                             Riga(b.DataGrid1, "idNum", idnum)
+                             Riscrivi(b.DataGrid1, "Budget1", "1500")
+                         End Sub)
+        Assert.Equal(1500D, CDec(Programma.Valore(Db, "SELECT Budget1 FROM conti WHERE idNum = " & idnum.ToString())))
+        Schermo.Completa(Sub() b.Command4.PerformClick())
+        Dim log As String = IO.Path.Combine(Programma.Radice, "work", "output", "access.log")
+        Dim prima As Integer = If(IO.File.Exists(log), IO.File.ReadAllLines(log).Length, 0)
+        Schermo.Completa(Sub() Clicca(Schermo.Aperta(Of Avvio_Anagrafica)().ComBudget22))
+        Assert.Contains(vbTab & "Budget" & vbTab, String.Join(vbLf, IO.File.ReadAllLines(log).Skip(prima)))
+        Assert.Equal("Budget Stampa", Programma.Valore(Db, "SELECT DISTINCT TitoloBreve FROM EstraiBudget WHERE ANNO = 2031"))
+    End Sub
+
+End Class

@@ -1,0 +1,232 @@
+Imports Xunit
+Imports System.Reflection
+Imports System.Windows.Forms
+
+''' <summary>Fixed assets, budget and exchange rates: their jobs, as the user reaches them from the menu.</summary>
+Public Class CespitiBudgetCambiTests
+
+    Private Const Ditta As String = "ProvaCespiti"
+    Private Const Db As String = "CogeETSProvaCespiti"
+
+    ' A combo's pick as the user makes it: the item whose text holds the words, then SelectionChangeCommitted.
+    Private Shared Sub Scegli(ByVal cb As ComboBox, ByVal testo As String)
+        cb.Focus()
+        For i As Integer = 0 To cb.Items.Count - 1
+            If cb.GetItemText(cb.Items(i)).Contains(testo) Then cb.SelectedIndex = i : Exit For
+        Next
+        GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(cb, New Object() {EventArgs.Empty})
+    End Sub
+
+    Private Shared Sub Scrivi(ByVal c As Control, ByVal testo As String)
+        c.Focus()
+        c.Text = testo
+        Schermo.Tasto(c, ChrW(13))
+    End Sub
+
+    ' The part of the chart the asset jobs need, as Classificazione_coge and the project budget make it:
+    ' an asset account and its fund (balance sheet B.II), the depreciation charge (macro 5) in project 101's accounts, and a supplier.
+    Private Shared Sub PianoCespiti()
+        Programma.Valore(Db, "DELETE FROM gruppicoge WHERE IdGruppo IN (11001, 12001, 170001) " &
+            "INSERT INTO gruppicoge (IdGruppo, IdMacro, IdGruppi, IDBilETS, BudgetItem, Gruppi, Sottogruppi, Dettagli, Category, Number) VALUES " &
+            "(11001, 1, 'B.II.2', 1, '1.2', 'Immobilizzazioni', 'Immobilizzazioni materiali', 'Macchine ufficio', 1, 2), " &
+            "(12001, 1, 'B.II.9', 1, '1.3', 'Immobilizzazioni', 'Immobilizzazioni materiali', 'Fondo amm. macchine', 1, 3), " &
+            "(170001, 5, 'B.10', 7, '8.5', 'Oneri', 'Ammortamenti', 'Ammortamenti', 8, 5) " &
+            "DELETE FROM conti WHERE IdGruppo = 170001 " &
+            "INSERT INTO conti (IdConto, IdGruppo, IDMacro, IdGruppi, IdProgetto, ANNO, ContoReport, NomeConto) VALUES (17000101, 170001, 5, '8.5', 101, " & Year(Today) & ", '8.5', 'Ammortamenti') " &
+            "DELETE FROM contatti WHERE IdContatto = 9001 " &
+            "INSERT INTO contatti (IdContatto, NomeSocietà, IdTipoAnagrafica, IdSede) VALUES (9001, N'Fornitore Cespiti', 2, 1)")
+    End Sub
+
+    <Fact>
+    Public Sub AnAssetEnteredIsPostedInTheJournalAndDepreciated()
+        Dim menu As Avvio_1 = Azienda.Apri(Ditta)
+        PianoCespiti()
+        Programma.Valore(Db, "DELETE FROM cespiti DELETE FROM cespitiammortamenti")
+        Schermo.Completa(Sub() menu.Button1.PerformClick())
+        Dim av As Avvio_Cespiti = Schermo.Aperta(Of Avvio_Cespiti)()
+        Schermo.Completa(Sub() av.Command10.PerformClick())
+        Dim ric As Ric_Cespiti = Schermo.Aperta(Of Ric_Cespiti)()
+        Schermo.Completa(Sub() ric.Command1.PerformClick())
+        Dim f As CespitiInserimento = Schermo.Aperta(Of CespitiInserimento)()
+        Dim oggi As String = Today.ToString("dd/MM/yyyy")
+        Dim m As List(Of String) = Schermo.Completa(
+            Sub()
+                Scrivi(f.Titolo, "Computer portatile")
+                Scrivi(f.Marca, "Acme")
+                Scrivi(f.Descrizione, "Portatile per l'ufficio")
+                Scegli(f.DCStato, "Italia")
+                Scegli(f.DCContatti, "Fornitore Cespiti")
+                Scrivi(f.NumeroFattura, "F-12")
+                Scrivi(f.DataInstallazione, oggi)
+                Scrivi(f.DataTransazione, oggi)
+                Scegli(f.DcProgettoL, "Struttura")
+                f.Prezzo.Focus()
+                Scegli(f.DCValute, "Euro")
+                Scrivi(f.Prezzo, "1200")
+                Scrivi(f.Quantita, "1")
+                Scrivi(f.QuotaAmm, "20")
+                Scegli(f.DCBItem, "Macchine ufficio")
+                Scegli(f.DcBItemFondo, "Fondo amm. macchine")
+                Scegli(f.DcBItemQuota, "Ammortamenti")
+                f.Command2.PerformClick()
+            End Sub, DialogResult.Yes)
+        Assert.Equal(1200D, CDec(Programma.Valore(Db, "SELECT Euro FROM cespiti WHERE Titolo = N'Computer portatile'")))
+        Dim n As Integer = CInt(Programma.Valore(Db, "SELECT NumeroTransazione FROM cespiti WHERE Titolo = N'Computer portatile'"))
+        Assert.Equal(2, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM partitadoppia WHERE numerotransazione = " & n)))
+        Assert.Equal(1200D, CDec(Programma.Valore(Db, "SELECT eurodepositi FROM partitadoppia WHERE numerotransazione = " & n & " AND IdGruppo = 11001")))
+        ' The year's depreciation: 20% of the asset, from the fund to the charge of the project.
+        Schermo.Completa(Sub() f.Command4.PerformClick())
+        Schermo.Completa(Sub() ric.Command3.PerformClick())
+        Dim a As CespitiAmmRegistra = Schermo.Aperta(Of CespitiAmmRegistra)()
+        Dim fine As String = New Date(Today.Year, 12, 31).ToString("dd/MM/yyyy")
+        m = Schermo.Completa(Sub()
+                                 Scrivi(a.DataTransazione, fine)
+                                 a.Command3.PerformClick()
+                             End Sub, DialogResult.Yes)
+        Assert.Equal(240D, CDec(Programma.Valore(Db, "SELECT Euro FROM cespitiammortamenti")))
+        n = CInt(Programma.Valore(Db, "SELECT NumeroTransazione FROM cespitiammortamenti"))
+        Assert.Equal(240D, CDec(Programma.Valore(Db, "SELECT europrelievi FROM partitadoppia WHERE numerotransazione = " & n & " AND IdGruppo = 12001")))
+        Assert.Equal(240D, CDec(Programma.Valore(Db, "SELECT eurodepositi FROM partitadoppia WHERE numerotransazione = " & n & " AND IdConto = 17000101 AND IdGruppo = 170001")))
+    End Sub
+
+    <Fact>
+    Public Sub AMonthlyRateEnteredByHandConvertsAnAmountInTheQuery()
+        Dim menu As Avvio_1 = Azienda.Apri(Ditta)
+        Dim inizio As String = New Date(Today.Year, Today.Month, 1).ToString("dd/MM/yyyy")
+        Dim fine As String = New Date(Today.Year, Today.Month, 1).AddMonths(1).AddDays(-1).ToString("dd/MM/yyyy")
+        Programma.Valore(Db, "DELETE FROM CambiUic WHERE IsoValuta = 'USD'")
+        Schermo.Completa(Sub() menu.Command1.PerformClick())
+        Dim an As Avvio_Anagrafica = Schermo.Aperta(Of Avvio_Anagrafica)()
+        Schermo.Completa(Sub()
+                             an.SSTab1.SelectedTab = an.TabPage2
+                             an.Command31.PerformClick()
+                         End Sub)
+        Dim c As CambiUic = Schermo.Aperta(Of CambiUic)()
+        Schermo.Completa(Sub()
+                             Scegli(c.DCValute, "USD")
+                             Scrivi(c.Inizio, inizio)
+                             Scrivi(c.Fine, fine)
+                             Scrivi(c.Tasso, "1,1")
+                         End Sub)
+        Assert.Equal(1.1D, CDec(Programma.Valore(Db, "SELECT Tasso FROM CambiUic WHERE IsoValuta = 'USD' AND Inizio = '" & New Date(Today.Year, Today.Month, 1).ToString("yyyy-MM-dd") & "'")))
+        Schermo.Completa(Sub() c.Command35.PerformClick())
+        an = Schermo.Aperta(Of Avvio_Anagrafica)()
+        Schermo.Completa(Sub()
+                             an.SSTab1.SelectedTab = an.TabPage2
+                             an.Command29.PerformClick()
+                         End Sub)
+        Dim q As CambiUICInterroga = Schermo.Aperta(Of CambiUICInterroga)()
+        Schermo.Completa(Sub()
+                             Scegli(q.DCValute, "USD")
+                             Scrivi(q.Inizio, inizio)
+                             Scrivi(q.Importo, "110")
+                         End Sub)
+        Assert.Equal("100,00", Schermo.Leggi(Function() q.ImportoEuro.Text))
+        Schermo.Completa(Sub() q.Command35.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub AProjectBudgetEnteredIsSavedBesideTheYearsSpending()
+        Dim menu As Avvio_1 = Azienda.Apri(Ditta)
+        PianoCespiti()
+        Dim anno As Integer = Year(Today)
+        Dim speso As Decimal = CDec(Programma.Valore(Db, "SELECT COALESCE(SUM(eurodepositi - europrelievi), 0) FROM partitadoppia WHERE IdConto = 17000101 AND YEAR(DataTransazione) = " & anno & " AND MONTH(DataTransazione) = 12"))
+        Schermo.Completa(Sub() menu.Command1.PerformClick())
+        Dim an As Avvio_Anagrafica = Schermo.Aperta(Of Avvio_Anagrafica)()
+        ' The menu loads its lists when it becomes the active window (no window manager activates it here).
+        Schermo.Esegui(Sub()
+                           GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(an, New Object() {EventArgs.Empty})
+                           an.SSTab1.SelectedTab = an.Progetti
+                       End Sub)
+        Schermo.Completa(Sub()
+                             Scegli(an.DcProg1, "Struttura")
+                             an.AnnoC.Text = CStr(anno)
+                             an.Command7.PerformClick()
+                         End Sub)
+        Dim b As Gestione_budget = Schermo.Aperta(Of Gestione_budget)()
+        Dim letto As Object = Nothing
+        Schermo.Completa(Sub()
+                             Dim r As DataGridViewRow = b.DataGrid1.Rows.Cast(Of DataGridViewRow)().First(Function(x) CStr(x.Cells("ContoReport").Value) = "8.5")
+                             letto = r.Cells("Speso12").Value
+                             b.DataGrid1.CurrentCell = r.Cells("Budget12")
+                             b.DataGrid1.BeginEdit(True)
+                             b.DataGrid1.EditingControl.Text = "300"
+                             b.DataGrid1.EndEdit()
+                         End Sub)
+        Assert.Equal(speso, CDec(letto))
+        Assert.Equal(300D, CDec(Programma.Valore(Db, "SELECT Budget12 FROM conti WHERE IdConto = 17000101")))
+        Assert.Equal(300D, CDec(Programma.Valore(Db, "SELECT FirstBudget FROM conti WHERE IdConto = 17000101")))
+    End Sub
+
+    <Fact>
+    Public Sub AConditionStateIsSavedOnceAndItsDuplicateRefused()
+        Dim menu As Avvio_1 = Azienda.Apri(Ditta)
+        Programma.Valore(Db, "DELETE FROM CespitiConservazione WHERE Descrizione = N'Ottimo stato'")
+        Schermo.Completa(Sub() menu.Button1.PerformClick())
+        Dim av As Avvio_Cespiti = Schermo.Aperta(Of Avvio_Cespiti)()
+        Schermo.Completa(Sub() av.Command35.PerformClick())
+        Dim f As CespitiConservazione = Schermo.Aperta(Of CespitiConservazione)()
+        Assert.Empty(Schermo.Completa(Sub() Scrivi(f.tipo, "Ottimo stato")))
+        Assert.Equal(1, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM CespitiConservazione WHERE Descrizione = N'Ottimo stato'")))
+        Dim m As List(Of String) = Schermo.Completa(Sub() Scrivi(f.tipo, "Ottimo stato"))
+        Assert.Equal(Schermo.Leggi(Function() TeldaRio.ModuleTraduzioni.S_WarnDescription), m.Single())
+        Assert.Equal(1, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM CespitiConservazione WHERE Descrizione = N'Ottimo stato'")))
+        Schermo.Completa(Sub() f.Close())
+    End Sub
+
+    <Fact>
+    Public Sub APurchaseProcedureThresholdIsSavedForItsAreaAndType()
+        Dim menu As Avvio_1 = Azienda.Apri(Ditta)
+        Programma.Valore(Db, "DELETE FROM CespitiProceduraAcquisti WHERE Descrizione = N'Affidamento diretto'")
+        Schermo.Completa(Sub() menu.Button1.PerformClick())
+        Dim av As Avvio_Cespiti = Schermo.Aperta(Of Avvio_Cespiti)()
+        Schermo.Completa(Sub() av.Command36.PerformClick())
+        Dim f As CespitiTender = Schermo.Aperta(Of CespitiTender)()
+        Schermo.Completa(Sub()
+                             Scegli(f.DCFinanziatore, "Supporto generale")
+                             Scegli(f.DCTipoAcq, "Beni materiali")
+                             Scrivi(f.tipo, "Affidamento diretto")
+                             Scrivi(f.Minimo, "0")
+                             Scrivi(f.Massimo, "5000")
+                         End Sub)
+        Assert.Equal(5000D, CDec(Programma.Valore(Db, "SELECT Massimo FROM CespitiProceduraAcquisti WHERE Descrizione = N'Affidamento diretto' AND Finanziatore = N'Supporto generale' AND IdTipo = 1")))
+        Schermo.Completa(Sub() f.Close())
+    End Sub
+
+    <Fact>
+    Public Sub TheMonthsUicRateConvertsAProjectsDollarEntriesToEuro()
+        Dim menu As Avvio_1 = Azienda.Apri(Ditta)
+        Dim inizio As String = New Date(Today.Year, Today.Month, 1).ToString("yyyy-MM-dd")
+        Dim fine As String = New Date(Today.Year, Today.Month, 1).AddMonths(1).AddDays(-1).ToString("yyyy-MM-dd")
+        ' A rate of this month (as CambiUic saves it) and an entry of project 103 in dollars, not yet final.
+        Programma.Valore(Db, "DELETE FROM CambiUic WHERE IsoValuta = 'USD' " &
+            "INSERT INTO CambiUic (IsoValuta, Inizio, Fine, Tasso) VALUES ('USD', '" & inizio & "', '" & fine & "', 1.25) " &
+            "DELETE FROM partitadoppia WHERE NumeroTransazione = 9901 " &
+            "INSERT INTO partitadoppia (NumeroTransazione, IdSede, IdProgetto, IdConto, IdGruppo, IdValuta, DataTransazione, DataReport, Definito, SezIva, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi) " &
+            "VALUES (9901, 1, 103, 0, 150001, 1003, '" & inizio & "', '" & inizio & "', 0, 0, 125, 0, 0, 0)")
+        Schermo.Completa(Sub() menu.Command1.PerformClick())
+        Dim an As Avvio_Anagrafica = Schermo.Aperta(Of Avvio_Anagrafica)()
+        Schermo.Esegui(Sub() an.SSTab1.SelectedTab = an.TabPage2)
+        Schermo.Completa(Sub() an.Command14.PerformClick())
+        Dim f As Cambi_ApplicaUic = Schermo.Aperta(Of Cambi_ApplicaUic)()
+        Schermo.Completa(Sub()
+                             Scegli(f.DcProgettoL1, "accessorie")
+                             f.Command1.PerformClick()
+                         End Sub)
+        Assert.Equal(100D, CDec(Programma.Valore(Db, "SELECT EuroDepositi FROM partitadoppia WHERE NumeroTransazione = 9901")))
+        Schermo.Completa(Sub() f.Close())
+    End Sub
+
+    <Fact>
+    Public Sub TheAssetsRegisterIsAskedOfAccess()
+        Dim menu As Avvio_1 = Azienda.Apri(Ditta)
+        Dim log As String = IO.Path.Combine(Programma.Radice, "work/output/access.log")
+        Dim prima As Integer = If(IO.File.Exists(log), IO.File.ReadAllLines(log).Length, 0)
+        Schermo.Completa(Sub() menu.Button1.PerformClick())
+        Dim av As Avvio_Cespiti = Schermo.Aperta(Of Avvio_Cespiti)()
+        Schermo.Completa(Sub() av.Stampa6.PerformClick())
+        Assert.Contains(IO.File.ReadAllLines(log).Skip(prima), Function(r) r.Contains("OpenReport") AndAlso r.Contains(vbTab & "CespitiRegistro" & vbTab))
+        Schermo.Completa(Sub() av.Close())
+    End Sub
+
+End Class
