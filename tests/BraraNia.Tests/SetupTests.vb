@@ -41,7 +41,8 @@ Public Class SetupTests
         Schermo.Esegui(Sub() f.Close())
         Assert.Empty(messaggi)
         Assert.Equal(nome, Programma.Valore("CoGeTelviRaAzienda", "SELECT NomeAzienda FROM link_programma WHERE dbname = 'CogeETS" & nome & "'"))
-        Assert.Equal(0, Programma.Valore("CoGeTelviRaAzienda", "SELECT COUNT(*) FROM ControlloLicenza"))
+        ' the licence table holds one row with no key, on which TeldaRio starts its demo
+        Assert.Equal(1, Programma.Valore("CoGeTelviRaAzienda", "SELECT COUNT(*) FROM ControlloLicenza WHERE ChiaveAccesso = N''"))
         Assert.True(Programma.Valore("CogeETS" & nome, "SELECT COUNT(*) FROM GruppiCoge") > 0)
         Assert.True(Programma.Valore("CogeETS" & nome, "SELECT COUNT(*) FROM Comuni") > 0)
         Assert.Equal(1, Programma.Valore("CogeETS" & nome, "SELECT COUNT(*) FROM ContatorePd WHERE Id = 1"))

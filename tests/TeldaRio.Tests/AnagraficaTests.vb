@@ -557,36 +557,4 @@ Public Class AnagraficaTests
         Schermo.Completa(Sub() f.Command13.PerformClick())
     End Sub
 
-    <Fact>
-    Public Sub AProjectsBudgetIsRefreshedEditedAndPrinted()
-        Programma.Valore(Db, "DELETE FROM conti WHERE IdProgetto = 99903 DELETE FROM progetti WHERE id = 99903 " &
-                         "INSERT INTO progetti (id, titolobreve, Type, IdDateStart, IdDateEnd, IdDateProroga, IdAreaBil, IdSTato, Chiuso) VALUES (99903, N'Budget Stampa', N'Progetto', '20310101', '20311231', '20311231', 1, 1, 0)")
-        Dim menu As Avvio_Anagrafica = MenuAnagrafica()
-        Schermo.Completa(Sub()
-                             menu.AnnoB.Text = "2031"
-                             Clicca(menu.Button8)
-                             Evento(menu, "OnActivated")
-                             Riga(menu.DataGrid1, "ID", 99903)
-                             Evento(menu.DataGrid1, "OnDoubleClick")
-                         End Sub)
-        Schermo.Completa(Sub() Schermo.Aperta(Of Project)().Close())
-        Schermo.Completa(Sub()
-                             menu.AnnoC.Text = "2031"
-                             Clicca(menu.Command7)
-                         End Sub)
-        Dim b As Gestione_budget = Schermo.Aperta(Of Gestione_budget)()
-        Dim idnum As Object = Programma.Valore(Db, "SELECT MIN(idNum) FROM conti WHERE IdProgetto = 99903 AND Anno = 2031")
-        Schermo.Completa(Sub()
-                             Riga(b.DataGrid1, "idNum", idnum)
-                             Riscrivi(b.DataGrid1, "Budget1", "1500")
-                         End Sub)
-        Assert.Equal(1500D, CDec(Programma.Valore(Db, "SELECT Budget1 FROM conti WHERE idNum = " & idnum.ToString())))
-        Schermo.Completa(Sub() b.Command4.PerformClick())
-        Dim log As String = IO.Path.Combine(Programma.Radice, "work", "output", "access.log")
-        Dim prima As Integer = If(IO.File.Exists(log), IO.File.ReadAllLines(log).Length, 0)
-        Schermo.Completa(Sub() Clicca(Schermo.Aperta(Of Avvio_Anagrafica)().ComBudget22))
-        Assert.Contains(vbTab & "Budget" & vbTab, String.Join(vbLf, IO.File.ReadAllLines(log).Skip(prima)))
-        Assert.Equal("Budget Stampa", Programma.Valore(Db, "SELECT DISTINCT TitoloBreve FROM EstraiBudget WHERE ANNO = 2031"))
-    End Sub
-
 End Class

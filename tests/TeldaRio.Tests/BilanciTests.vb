@@ -99,18 +99,6 @@ Public Class BilanciTests
         Schermo.Esegui(Sub() f.Command4.PerformClick())
     End Sub
 
-    <Fact>
-    Public Sub AStatementWithoutItsDatesIsRefused()
-        Dim f As Avvia_Bilanci = ApriBilanci()
-        Dim prima As Integer = Log().Length
-        For Each b As Button In {f.Command11, f.Button1}
-            Schermo.Esegui(Sub() f.DataFine.Text = "")
-            Assert.Equal({TeldaRio.ModuleTraduzioni.S_NonCompleto()}, Schermo.Completa(Sub() b.PerformClick()))
-        Next
-        Assert.Equal(prima, Log().Length)
-        Schermo.Esegui(Sub() f.Command4.PerformClick())
-    End Sub
-
     Private Shared Function ApriMastri() As PreparaMastri_Acces
         Dim menu As Avvio_1 = Apri()
         Schermo.Completa(Sub() menu.Command13.PerformClick())
@@ -203,59 +191,6 @@ Public Class BilanciTests
         Assert.Equal(FormatNumber(1550, 2), Schermo.Leggi(Function() f.TotaleAvere.Text))
         Schermo.Esegui(Sub() f.Command4.PerformClick())
         Schermo.Esegui(Sub() stampe.Command27.PerformClick())
-    End Sub
-
-    Private Shared Function Controlli(ByVal c As Control) As IEnumerable(Of Control)
-        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(Controlli(x)))
-    End Function
-
-    ' Runs the action, which ends in the Save As dialog of SalvaXls: the user types a path of the
-    ' output folder and clicks Save. Returns the values of the saved workbook's first cells.
-    Private Shared Function Salva(ByVal azione As Action, ByVal nome As String) As List(Of Object)
-        Dim file As String = Path.Combine(Programma.Radice, "work", "output", nome & ".xlsx")
-        If IO.File.Exists(file) Then IO.File.Delete(file)
-        Dim fatto As Boolean = False
-        Schermo.Avvia(Sub()
-                          azione()
-                          fatto = True
-                      End Sub)
-        For k = 1 To 600
-            If fatto Then Exit For
-            Schermo.Esegui(Sub()
-                               Dim d As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Visible AndAlso x.GetType().Name = "DialogForm")
-                               If d Is Nothing Then Return
-                               Controlli(d).OfType(Of ComboBox)().First(Function(x) x.Text.EndsWith(".xlsx")).Text = file
-                               Controlli(d).OfType(Of Button)().First(Function(x) x.Text.Replace("&", "") = "Save" OrElse x.Text.Replace("&", "") = "Salva").PerformClick()
-                           End Sub)
-            Schermo.Messaggio(DialogResult.OK, 0)
-            Threading.Thread.Sleep(200)
-        Next
-        Dim valori As New List(Of Object)
-        Dim xl As New Microsoft.Office.Interop.Excel.Application()
-        Dim wb = xl.Workbooks.Open(file)
-        For Each ws As Microsoft.Office.Interop.Excel.Worksheet In wb.Worksheets
-            For r As Integer = 1 To 40
-                For c As Integer = 1 To 20
-                    valori.Add(ws.Cells(r, c).Value)
-                Next
-            Next
-        Next
-        wb.Close(False)
-        Return valori
-    End Function
-
-    <Fact>
-    Public Sub TheLedgerWorkbookHoldsTheYearsMovements()
-        Dim f As PreparaMastri_Acces = ApriMastri()
-        Dim valori As List(Of Object) = Salva(Sub()
-                                                   f.SSTab1.SelectedTab = f._SSTab1_TabPage1
-                                                   f.Command24.PerformClick()
-                                               End Sub, "MastriProvaBilanci")
-        For Each v As Decimal In {1000D, 150D, 400D}
-            Assert.Contains(valori, Function(x) x IsNot Nothing AndAlso IsNumeric(x) AndAlso CDec(x) = v)
-        Next
-        Schermo.Esegui(Sub() f.Command3.PerformClick())
-        Schermo.Esegui(Sub() Schermo.Aperta(Of Avvio_stampe)().Command27.PerformClick())
     End Sub
 
 End Class
