@@ -481,33 +481,6 @@ Public Class AnagraficaTests
         Schermo.Completa(Sub() fatture.Command4.PerformClick())
     End Sub
 
-    Private Shared Function Controlli(ByVal c As Control) As IEnumerable(Of Control)
-        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(Controlli(x)))
-    End Function
-
-    ''' <summary>Runs the action, which ends in the Save As dialog of SalvaXls: the user types a path of the output folder and clicks Save. Returns the path.</summary>
-    Private Shared Function Salva(ByVal azione As Action, ByVal nome As String) As String
-        Dim file As String = IO.Path.Combine(Programma.Radice, "work", "output", nome & ".xlsx")
-        If IO.File.Exists(file) Then IO.File.Delete(file)
-        Dim fatto As Boolean = False
-        Schermo.Avvia(Sub()
-                          azione()
-                          fatto = True
-                      End Sub)
-        For k = 1 To 600
-            If fatto Then Exit For
-            Schermo.Esegui(Sub()
-                               Dim d As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Visible AndAlso x.GetType().Name = "DialogForm")
-                               If d Is Nothing Then Return
-                               Controlli(d).OfType(Of ComboBox)().First(Function(x) x.Text.EndsWith(".xlsx")).Text = file
-                               Controlli(d).OfType(Of Button)().First(Function(x) x.Text.Replace("&", "") = "Save" OrElse x.Text.Replace("&", "") = "Salva").PerformClick()
-                           End Sub)
-            Schermo.Messaggio(DialogResult.OK, 0)
-            Threading.Thread.Sleep(200)
-        Next
-        Return file
-    End Function
-
     <Fact>
     Public Sub TheProjectListByAreaIsExportedToExcel()
         Dim menu As Avvio_Anagrafica = MenuAnagrafica()

@@ -29,36 +29,6 @@ Public Class ContabilitaTests
         GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {EventArgs.Empty})
     End Sub
 
-    Private Shared Function Controlli(ByVal c As Control) As IEnumerable(Of Control)
-        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(Controlli(x)))
-    End Function
-
-    ''' <summary>
-    ''' Runs the action, which saves a workbook through the Save As dialog (SalvaXls): types the
-    ''' output folder's path for the proposed name and clicks Save, as the user does. Returns the path.
-    ''' </summary>
-    Private Shared Function Salva(ByVal azione As Action, ByVal nome As String) As String
-        Dim file As String = IO.Path.Combine(Programma.Radice, "work", "output", nome & ".xlsx")
-        If IO.File.Exists(file) Then IO.File.Delete(file)
-        Dim fatto As Boolean = False
-        Schermo.Avvia(Sub()
-                          azione()
-                          fatto = True
-                      End Sub)
-        For k = 1 To 600
-            If fatto Then Exit For
-            Schermo.Esegui(Sub()
-                               Dim d As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Visible AndAlso x.GetType().Name = "DialogForm")
-                               If d Is Nothing Then Return
-                               Controlli(d).OfType(Of ComboBox)().First(Function(x) x.Text.EndsWith(".xlsx")).Text = file
-                               Controlli(d).OfType(Of Button)().First(Function(x) x.Text.Replace("&", "") = "Save" OrElse x.Text.Replace("&", "") = "Salva").PerformClick()
-                           End Sub)
-            Schermo.Messaggio(DialogResult.OK, 0)
-            Threading.Thread.Sleep(200)
-        Next
-        Return file
-    End Function
-
     Private Shared Function Contabilita() As Avvio_contabilita
         Dim menu As Avvio_1 = Azienda.Apri("ProvaContabilita")
         Schermo.Completa(Sub() menu.Command4.PerformClick())
