@@ -189,7 +189,7 @@ Public Class StartTests
     Public Sub TheMenuDoesItsHousekeepingOnLoadAndItsExitEndsTheProgram()
         Const Db2 As String = "CogeETSProvaLogin2"
         Azienda.Crea("ProvaLogin2")
-        Programma.Valore(Db2, "UPDATE contatorepd SET Contatore = NULL INSERT INTO conti (IdGruppo) VALUES (1) DROP TABLE ElencoTabelle")
+        Programma.Valore(Db2, "UPDATE contatorepd SET Contatore = NULL INSERT INTO conti (IdGruppo) VALUES (1) IF OBJECT_ID('ElencoTabelle') IS NOT NULL DROP TABLE ElencoTabelle")
         Dim p As Process = Avvia()
         Try
             Dim menu As String = Finestra("Npw ", 60)
