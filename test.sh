@@ -25,10 +25,11 @@ dotnet build 001_TeldaRio/src/TeldaRio.vbproj -nologo -v q
 mkdir -p work/C:/coge/FilesETS work/output
 cp -n 001_TeldaRio/src/FilesETS/* work/C:/coge/FilesETS/   # the report templates
 # each test class in a test host of its own, on a display of its own with a window manager
-# (forms get activated as on a desktop)
+# (forms get activated as on a desktop), in the test host's own application domain (Mono's unload
+# of a second domain that held forms can spin or crash after the last test)
 for t in tests/*/*.vbproj; do
   dotnet build "$t" -nologo -v q
   for c in $(grep -ho '^Public Class [A-Za-z]*Tests' "$(dirname "$t")"/*.vb | cut -d' ' -f3); do
-    xvfb-run -a -s "-screen 0 1280x1024x24" bash -c 'openbox >/dev/null 2>&1 & sleep 1; dotnet test "$0" --no-build -nologo --filter "FullyQualifiedName~.$1"' "$t" "$c"
+    xvfb-run -a -s "-screen 0 1280x1024x24" bash -c 'openbox >/dev/null 2>&1 & sleep 1; dotnet test "$0" --no-build -nologo --filter "FullyQualifiedName~.$1" -- xUnit.AppDomain=denied' "$t" "$c"
   done
 done
