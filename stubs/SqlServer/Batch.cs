@@ -967,12 +967,14 @@ static class Catalog
 
     public static void Init()
     {
-        using var my = new MySqlConnection(Program.MyConn);
+        MySqlConnection my;
         for (int i = 0; ; i++)
         {
+            my = new MySqlConnection(Program.MyConn);   // a failed Open leaves its connection unusable
             try { my.Open(); break; }
-            catch (MySqlException) when (i < 60) { Thread.Sleep(500); }
+            catch (Exception e) when (i < 60 && e is MySqlException or InvalidOperationException) { my.Dispose(); Thread.Sleep(500); }
         }
+        using var _ = my;
         const string dataDir = @"C:\Program Files\Microsoft SQL Server\MSSQL10_50.MSSQLSERVER\MSSQL\DATA\";
         string[] setup =
         {
