@@ -294,7 +294,7 @@ Partial Friend Class I_partita_doppia_ConValuta
         ' as a chosen currency.
         C_Valuta = 0
 
-        Ripeti = False
+        Dim Copia As Boolean = Ripeti : Ripeti = False
 
         Data.Text = Today
 
@@ -326,8 +326,8 @@ Partial Friend Class I_partita_doppia_ConValuta
         DataCombo2.Text = CaricaValore("contatti", "NomeSocietà", "idcontatto", C_Contatto)
 
         ' The temporary table for this computer is emptied before the first line is prepared, so
-        ' totals start from zero.
-        Call Elimina_tmp()
+        ' totals start from zero; a copy the movements view prepared (Ctrl+J, Ctrl+L) is kept.
+        If Not Copia Then Call Elimina_tmp()
 
         Call Prepara_inserimento()
 

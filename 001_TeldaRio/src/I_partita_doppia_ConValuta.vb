@@ -315,9 +315,9 @@ L1:
 			PosDgv1 = 0
             PosDgv1 = DataGrid1.CurrentRow.Index
 			
-			' Only the row whose idtransazione is in the first cell of the current grid row is
+			' Only the row whose IDNum is in the first cell of the current grid row is
 			' deleted.
-			sql = "delete  from templgg" & NomePc & " where idtransazione=" & DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells(0).Value
+			sql = "delete  from templgg" & NomePc & " where IDNum=" & DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells(0).Value
 			Call EseguiSqlComm(sql)
 			
 			On Error Resume Next

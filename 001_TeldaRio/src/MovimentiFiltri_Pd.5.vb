@@ -194,13 +194,13 @@ Partial Friend Class MovimentiFiltri_Pd
         End If
 
 
-        ' Ctrl+J copies the entry into a new entry. The guard tests N_riga, not the grid row.
+        ' Ctrl+J copies the entry into a new entry. The guard tests the row's IdTransazione.
         If eventArgs.KeyCode = 74 Then 'J
 
             Dim C_idTransazione As Double
             C_idTransazione = DataGrid1.Rows.Item(DataGrid1.CurrentRow.Index).Cells("idTransazione").Value
 
-            If IsNothing.IsNt(N_riga) Then
+            If IsNothing.IsNt(C_idTransazione) Then
                 N_transizione = 0
                 Sede_Passaggio = 0
                 Exit Sub
@@ -257,7 +257,7 @@ Partial Friend Class MovimentiFiltri_Pd
             sImp = SaldoV.Text
             sEur = SaldoE.Text
 
-            If IsNothing.IsNt(N_riga) Then
+            If IsNothing.IsNt(idTransazione) Then
                 N_transizione = 0
                 Sede_Passaggio = 0
                 Exit Sub

@@ -116,6 +116,7 @@ Public Class ContabilitaTests
         Assert.Equal(70D, CDec(cassa.Cells("Euro").Value))
         Dim file As String = Salva(Sub() f.Command8.PerformClick(), "MovimentiFiltri_Pd")
         Assert.True(IO.File.Exists(file))
+        Schermo.Completa(Sub() f.Command18.PerformClick())
     End Sub
 
     <Fact>
@@ -141,6 +142,336 @@ Public Class ContabilitaTests
                                                             GetType(Control).GetMethod("OnKeyUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.DataGrid1, New Object() {New KeyEventArgs(Keys.Control Or Keys.D)})
                                                         End Sub, DialogResult.Yes)
         Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM partitadoppia WHERE NumeroTransazione = " & n)))
+    End Sub
+
+    <Fact>
+    Public Sub AWrongLineIsDeletedFromTheEntryAndTheRestPosted()
+        Dim m As Avvio_contabilita = Contabilita()
+        Dim prima As Integer = CInt(Programma.Valore(Db, "SELECT COALESCE(MAX(NumeroTransazione), 0) FROM partitadoppia"))
+        Schermo.Completa(Sub() m.Command5.PerformClick())
+        Dim f As I_partita_doppia_ConValuta = Schermo.Aperta(Of I_partita_doppia_ConValuta)()
+        Schermo.Completa(Sub()
+                             f.Data.Focus() : f.Data.Text = "15/03/" & Year(Today) : Schermo.Tasto(f.Data, ChrW(13))
+                             f.DataFattura.Focus() : f.DataFattura.Text = f.Data.Text : Schermo.Tasto(f.DataFattura, ChrW(13))
+                             Riga(f, 50001, "Versamento", "40", "")
+                             Riga(f, 50001, "Riga errata", "5", "")
+                             Riga(f, 51001, "Versamento", "", "40")
+                             f.DataGrid1.CurrentCell = f.DataGrid1.Rows.Cast(Of DataGridViewRow)().First(Function(r) CDec(r.Cells("euroDepositi").Value) = 5D).Cells("Description")
+                         End Sub)
+        Schermo.Completa(Sub() f.Command3.PerformClick(), DialogResult.Yes)
+        Schermo.Completa(Sub() f.Command4.PerformClick())
+        Dim n As Integer = CInt(Programma.Valore(Db, "SELECT MAX(NumeroTransazione) FROM partitadoppia"))
+        Assert.True(n > prima)
+        Assert.Equal(2, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM partitadoppia WHERE NumeroTransazione = " & n)))
+        Assert.Equal(40D, Somma("EuroDepositi", n))
+        Assert.Equal(40D, Somma("EuroPrelievi", n))
+    End Sub
+
+    <Fact>
+    Public Sub ADollarEntryKeepsItsDollarAndEuroAmounts()
+        Dim n As Integer = Registra(Contabilita(), "100", 1003, "110")
+        Assert.Equal(110D, Somma("ImportoDepositi", n))
+        Assert.Equal(110D, Somma("ImportoPrelievi", n))
+        Assert.Equal(100D, Somma("EuroDepositi", n))
+        Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM partitadoppia WHERE IdValuta <> 1003 AND NumeroTransazione = " & n)))
+    End Sub
+
+    ''' <summary>A sale of 200 cashed in 2021, the year after the company's last closed one (31/12/2020), on a project of area 1.</summary>
+    Private Shared Function Chiusura(ByVal m As Avvio_contabilita) As ChiusuraBilancio
+        ' The closing marks its date as the last closed one (contatorepd.IdDate): 2021 is opened again.
+        Programma.Valore(Db, "UPDATE contatorepd SET IdDate = '20201231' DELETE FROM partitadoppia WHERE DataTransazione < '20220102' " &
+                         "INSERT INTO partitadoppia (NumeroTransazione, DataTransazione, DataFattura, IDGruppo, IdConto, IdProgetto, IDMacro, IDAreaBil, IDGruppi, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, IDSede, IdContatto, Description) VALUES " &
+                         "(8001, '20210630', '20210630', 50001, 0, 0, 1, 0, 'C.IV', 1001, 200, 0, 200, 0, 1, 0, N'Vendita'), " &
+                         "(8001, '20210630', '20210630', 129001, 0, 102, 3, 1, 'A.1', 1001, 0, 200, 0, 200, 1, 0, N'Vendita')")
+        Schermo.Completa(Sub() m.Command63.PerformClick())
+        Dim c As ChiusuraBilancio = Schermo.Aperta(Of ChiusuraBilancio)()
+        Schermo.Completa(Sub()
+                             c.DataDefinitiva.Focus() : c.DataDefinitiva.Text = "31/12/2021" : Schermo.Tasto(c.DataDefinitiva, ChrW(13))
+                         End Sub)
+        Return c
+    End Function
+
+    Private Shared Function Saldo(ByVal gruppo As Integer, ByVal fino As String) As Decimal
+        Return CDec(Programma.Valore(Db, "SELECT COALESCE(SUM(EuroDepositi - EuroPrelievi), 0) FROM partitadoppia WHERE IdGruppo = " & gruppo & " AND DataTransazione <= '" & fino & "'"))
+    End Function
+
+    <Fact>
+    Public Sub TheYearIsClosedAndItsAssetsReopenedTheNextDay()
+        Dim c As ChiusuraBilancio = Chiusura(Contabilita())
+        Schermo.Completa(Sub() c.Command6.PerformClick())
+        Assert.Equal(2, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM Chiusura" & Schermo.Leggi(Function() NomePc))))
+        Schermo.Completa(Sub() c.Command7.PerformClick(), DialogResult.Yes)
+        Assert.Equal(0D, Saldo(50001, "20211231"))
+        Assert.Equal(0D, Saldo(129001, "20211231"))
+        Assert.Equal(200D, Saldo(50001, "20220101"))
+        Assert.Equal(0D, Saldo(129001, "20220101"))
+        Assert.Equal(New Date(2021, 12, 31), CDate(Programma.Valore(Db, "SELECT IdDate FROM contatorepd")))
+        Schermo.Completa(Sub() c.Command1.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub TheYearsResultIsPostedToTheAreasEquity()
+        Programma.Valore(Db, "DELETE FROM conti WHERE ANNO = 2021 " &
+                         "INSERT INTO conti (IdConto, IdGruppo, IDMacro, IdProgetto, ANNO, NomeConto) VALUES (902101, 184001, 6, 102, 2021, N'Utile 2021')")
+        Dim c As ChiusuraBilancio = Chiusura(Contabilita())
+        Schermo.Completa(Sub() c.Command4.PerformClick())
+        Schermo.Completa(Sub() c.Command13.PerformClick(), DialogResult.Yes)
+        Assert.Equal(200D, Saldo(184001, "20211231"))
+        Assert.Equal(-200D, Saldo(79001, "20211231"))
+        Schermo.Completa(Sub() c.Command1.PerformClick())
+    End Sub
+
+    ''' <summary>Numbers in the grid of the error search.</summary>
+    Private Shared Function Numeri(ByVal g As DataGridView) As List(Of Integer)
+        Return Schermo.Leggi(Function() g.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CInt(r.Cells("NumeroTransazione").Value)).ToList())
+    End Function
+
+    <Fact>
+    Public Sub TheErrorSearchFindsEachKindOfFaultAndExportsItsList()
+        Dim a As String = Year(Today) & "0316"
+        Dim c As String = "(NumeroTransazione, DataTransazione, DataFattura, IDGruppo, IdConto, IdProgetto, IdContatto, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, IDSede, Description) VALUES "
+        Programma.Valore(Db, "DELETE FROM partitadoppia WHERE NumeroTransazione BETWEEN 7001 AND 7009 DELETE FROM conti WHERE IdConto = 902601 " &
+                         "INSERT INTO conti (IdConto, IdGruppo, IDMacro, IdProgetto, ANNO, NomeConto) VALUES (902601, 150001, 4, 102, " & Year(Today) & ", N'Consulenze 102') " &
+                         "INSERT INTO partitadoppia " & c &
+                         "(7001, '" & a & "', '" & a & "', 50001, 0, 0, 0, 1003, 110, 0, 100, 0, 1, N'Dollari'), (7001, '" & a & "', '" & a & "', 51001, 0, 0, 0, 1003, 0, 100, 0, 100, 1, N'Dollari'), " &
+                         "(7002, '" & a & "', '" & a & "', 0, 0, 0, 0, 1001, 20, 0, 20, 0, 1, N'Senza gruppo'), (7002, '" & a & "', '" & a & "', 50001, 0, 0, 0, 1001, 0, 20, 0, 20, 1, N'Senza gruppo'), " &
+                         "(7003, '" & a & "', '" & a & "', 150001, 902601, 103, 0, 1001, 30, 0, 30, 0, 1, N'Altro progetto'), (7003, '" & a & "', '" & a & "', 50001, 0, 0, 0, 1001, 0, 30, 0, 30, 1, N'Altro progetto'), " &
+                         "(7004, '" & a & "', '" & a & "', 103001, 0, 0, 0, 1001, 0, 40, 0, 40, 1, N'Senza fornitore'), (7004, '" & a & "', '" & a & "', 50001, 0, 0, 0, 1001, 40, 0, 40, 0, 1, N'Senza fornitore'), " &
+                         "(7005, '" & a & "', '" & a & "', 50001, 0, 0, 1, 1001, 50, 0, 50, 0, 1, N'Contatto'), (7005, '" & a & "', '" & a & "', 51001, 0, 0, 0, 1001, 0, 50, 0, 50, 1, N'Contatto')")
+        Dim m As Avvio_contabilita = Contabilita()
+        Schermo.Completa(Sub() m.Command9.PerformClick())
+        Dim f As Find_error = Schermo.Aperta(Of Find_error)()
+        Dim attese = New List(Of Tuple(Of CheckBox, DataGridView, Integer)) From {
+            Tuple.Create(f.Check2, f.DataGrid2, 7001), Tuple.Create(f.Check3, f.DataGrid3, 7002), Tuple.Create(f.Check4, f.DataGrid4, 7003),
+            Tuple.Create(f.Check5, f.DataGrid5, 7003), Tuple.Create(f.Check6, f.DataGrid6, 7004), Tuple.Create(f.Check7, f.DataGrid7, 7005),
+            Tuple.Create(f.Check9, f.DataGrid9, 7002), Tuple.Create(f.Check10, f.DataGrid10, 7002)}
+        For Each t In attese
+            Schermo.Completa(Sub() Clic(t.Item1))
+            Assert.Contains(t.Item3, Numeri(t.Item2))
+        Next
+        Assert.DoesNotContain(7001, Numeri(f.DataGrid10))
+        Assert.True(IO.File.Exists(Salva(Sub() f.Command8.PerformClick(), "Find_error")))
+        Dim m2 As List(Of String) = Schermo.Completa(Sub() f.Button2.PerformClick())
+        Assert.Equal("Fatto!!!", m2.Single())
+        Assert.Equal(2, CInt(Programma.Valore(Db, "SELECT IDMacro FROM partitadoppia WHERE NumeroTransazione = 7004 AND IdGruppo = 103001")))
+        Assert.Equal(4, CInt(Programma.Valore(Db, "SELECT IDMacro FROM partitadoppia WHERE NumeroTransazione = 7003 AND IdConto = 902601")))
+        Schermo.Completa(Sub() f.Command4.PerformClick())
+    End Sub
+
+    ''' <summary>
+    ''' Runs the action, which opens a file through the Open dialog: types the file's path and
+    ''' clicks Open, as the user does; answers Yes to the messages shown; returns their texts.
+    ''' </summary>
+    Private Shared Function ApriFile(ByVal azione As Action, ByVal file As String) As List(Of String)
+        Dim messaggi As New List(Of String)
+        Dim fatto As Boolean = False
+        Schermo.Avvia(Sub()
+                          azione()
+                          fatto = True
+                      End Sub)
+        For k = 1 To 600
+            If fatto Then Exit For
+            Schermo.Avvia(Sub()
+                              Dim d As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Visible AndAlso x.GetType().Name = "DialogForm")
+                              If d Is Nothing Then Return
+                              Schermo.Controlli(d).OfType(Of ComboBox)().First(Function(x) x.DropDownStyle = ComboBoxStyle.DropDown).Text = file
+                              Schermo.Controlli(d).OfType(Of Button)().First(Function(x) x.Text.Replace("&", "") = "Open" OrElse x.Text.Replace("&", "") = "Apri").PerformClick()
+                          End Sub)
+            Dim t As String = Schermo.Messaggio(DialogResult.Yes, 1)
+            If t IsNot Nothing Then messaggi.Add(t)
+            Threading.Thread.Sleep(200)
+        Next
+        Return messaggi
+    End Function
+
+    <Fact>
+    Public Sub JournalRowsAreImportedFromASpreadsheetAndTheWrongOnesGoBackToExcel()
+        Dim file As String = IO.Path.Combine(Programma.Radice, "work", "output", "PrimaNotaProva.xlsx")
+        Dim x As New Microsoft.Office.Interop.Excel.Application()
+        Dim w As Object = x.Workbooks.Add()
+        Dim s As Object = w.Worksheets(1)
+        Dim righe As Object()() = {
+            New Object() {1, "10/04/" & Year(Today), "10/04/" & Year(Today), "", "3.1", "", "", "Import prova", "R1", "Euro", 25, 25, 25, 25, "", "3.2", "", ""},
+            New Object() {2, "11/04/" & Year(Today), "11/04/" & Year(Today), "", "3.1", "", "", "Import errata", "R2", "XYZ", 9, 9, 9, 9, "", "3.2", "", ""}}
+        For r = 0 To 1
+            For c = 0 To 17
+                If CStr(righe(r)(c)) <> "" Then s.Cells(r + 2, c + 1).Value = righe(r)(c)
+            Next
+        Next
+        w.SaveCopyAs(file)
+        x.Quit()
+        Programma.Valore(Db, "DELETE FROM partitadoppia WHERE Description IN (N'Import prova', N'Import errata')")
+        Dim m As Avvio_contabilita = Contabilita()
+        ApriFile(Sub() m.Button1.PerformClick(), file)
+        Dim f As ContabilizzaXlsPn = Schermo.Aperta(Of ContabilizzaXlsPn)()
+        Assert.Equal(2, Schermo.Leggi(Function() f.DataGrid2.Rows.Count))
+        Dim t As List(Of String) = Schermo.Completa(Sub() f.Command1.PerformClick(), DialogResult.Yes)
+        Assert.StartsWith("Registrazioni tra in Nr.", t.Last())
+        Assert.Equal(25D, CDec(Programma.Valore(Db, "SELECT SUM(EuroDepositi) FROM partitadoppia WHERE Description = N'Import prova' AND IdGruppo = 50001")))
+        Assert.Equal(25D, CDec(Programma.Valore(Db, "SELECT SUM(EuroPrelievi) FROM partitadoppia WHERE Description = N'Import prova' AND IdGruppo = 51001")))
+        Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM partitadoppia WHERE Description = N'Import errata'")))
+        Assert.Equal(1, Schermo.Leggi(Function() f.DataGrid2.Rows.Count))
+        Assert.True(IO.File.Exists(Salva(Sub() f.Command4.PerformClick(), "ErroriImportazione")))
+    End Sub
+
+    <Fact>
+    Public Sub TheJournalTemplateIsFilledWithTheLookupListsOfTheYear()
+        Dim m As Avvio_contabilita = Contabilita()
+        Threading.Tasks.Task.Run(Sub()
+                                     For k = 1 To 600
+                                         Try
+                                             Dim i As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Visible AndAlso x.Text = "Anno da elaborare")
+                                             If i IsNot Nothing Then i.DialogResult = DialogResult.OK : Return
+                                         Catch ex As InvalidOperationException
+                                         End Try
+                                         Threading.Thread.Sleep(100)
+                                     Next
+                                 End Sub)
+        Assert.True(IO.File.Exists(Salva(Sub() m.Button2.PerformClick(), "PrimaNota_Std_" & Year(Today))))
+    End Sub
+
+    ''' <summary>Posts a cash withdrawal of the amount and opens the movements view on its number.</summary>
+    Private Shared Function Movimenti(ByVal euro As String, ByRef n As Integer) As MovimentiFiltri_Pd
+        Dim menu As Avvio_1 = Azienda.Apri("ProvaContabilita")
+        Schermo.Completa(Sub() menu.Command4.PerformClick())
+        Dim m As Avvio_contabilita = Schermo.Aperta(Of Avvio_contabilita)()
+        Dim k As Integer = Registra(m, euro)
+        n = k
+        Schermo.Completa(Sub() m.Command33.PerformClick())
+        Schermo.Completa(Sub() menu.Command7.PerformClick())
+        Schermo.Completa(Sub() Schermo.Aperta(Of Avvio_contabilita_Visualizzazioni)().Command14.PerformClick())
+        Dim f As MovimentiFiltri_Pd = Schermo.Aperta(Of MovimentiFiltri_Pd)()
+        Schermo.Completa(Sub()
+                             f.Check13.Checked = False
+                             f.N_Inizio.Text = CStr(k) : f.N_Fine.Text = CStr(k)
+                             f.Command2.PerformClick()
+                         End Sub)
+        Return f
+    End Function
+
+    ''' <summary>Ctrl and the key typed on the movements grid, on the row of the group given.</summary>
+    Private Shared Sub Ctrl(ByVal f As MovimentiFiltri_Pd, ByVal gruppo As Integer, ByVal tasto As Keys)
+        f.DataGrid1.CurrentCell = f.DataGrid1.Rows.Cast(Of DataGridViewRow)().First(Function(r) CInt(r.Cells("IdGruppo").Value) = gruppo).Cells("Description")
+        GetType(Control).GetMethod("OnKeyUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.DataGrid1, New Object() {New KeyEventArgs(Keys.Control Or tasto)})
+    End Sub
+
+    <Fact>
+    Public Sub TheMovementsViewTicksALineShowsTheTickedOnesAndUnticksThemAll()
+        Dim n As Integer
+        Dim f As MovimentiFiltri_Pd = Movimenti("80", n)
+        Schermo.Completa(Sub()
+                             Dim r As DataGridViewRow = f.DataGrid1.Rows.Cast(Of DataGridViewRow)().First(Function(x) CInt(x.Cells("IdGruppo").Value) = 50001)
+                             f.DataGrid1.CurrentCell = r.Cells("Spunta")
+                             GetType(DataGridView).GetMethod("OnCellMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.DataGrid1, New Object() {New DataGridViewCellMouseEventArgs(r.Cells("Spunta").ColumnIndex, r.Index, 1, 1, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))})
+                         End Sub)
+        Assert.Equal(1, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM partitadoppia WHERE Spunta <> 0 AND NumeroTransazione = " & n)))
+        Schermo.Completa(Sub()
+                             f.Check3.Checked = True
+                             f.Command2.PerformClick()
+                         End Sub)
+        Assert.Equal(1, Schermo.Leggi(Function() f.DataGrid1.Rows.Count))
+        Assert.Equal(80D, Schermo.Leggi(Function() CDec(f.SaldoE.Text)))
+        Schermo.Completa(Sub() Ctrl(f, 50001, Keys.X), DialogResult.Yes)
+        Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM partitadoppia WHERE Spunta <> 0 AND NumeroTransazione = " & n)))
+        Schermo.Completa(Sub()
+                             f.Check3.Checked = False
+                             f.Command18.PerformClick()
+                         End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FromTheMovementsViewAnEntryIsShownPrintedOpenedAndDeleted()
+        Dim n As Integer
+        Dim f As MovimentiFiltri_Pd = Movimenti("90", n)
+        Schermo.Completa(Sub()
+                             f.DataGrid1.CurrentCell = f.DataGrid1.Rows(0).Cells("Description")
+                             f.Command4.PerformClick()
+                         End Sub)
+        Dim s As Sm_Conti = Schermo.Aperta(Of Sm_Conti)()
+        Assert.Equal(90D, Schermo.Leggi(Function() CDec(s.Eurodare.Text)))
+        Assert.Equal(90D, Schermo.Leggi(Function() CDec(s.Euroavere.Text)))
+        Schermo.Completa(Sub() s.Command1.PerformClick())
+        f = Schermo.Aperta(Of MovimentiFiltri_Pd)()
+        Dim log As String = IO.Path.Combine(Programma.Radice, "work", "output", "access.log")
+        Dim prima As Long = If(IO.File.Exists(log), New IO.FileInfo(log).Length, 0)
+        Schermo.Completa(Sub() Ctrl(f, 50001, Keys.P))
+        Assert.Contains("StampaRicevutaTabella", IO.File.ReadAllText(log).Substring(CInt(prima)))
+        Schermo.Completa(Sub()
+                             f.DataGrid1.CurrentCell = f.DataGrid1.Rows(0).Cells("Description")
+                             GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.DataGrid1, New Object() {EventArgs.Empty})
+                         End Sub)
+        Dim c As M_Partitadoppia_Errori = Schermo.Aperta(Of M_Partitadoppia_Errori)()
+        Assert.Equal(2, Schermo.Leggi(Function() c.DataGrid1.Rows.Count))
+        Schermo.Completa(Sub() c.Command4.PerformClick())
+        f = Schermo.Aperta(Of MovimentiFiltri_Pd)()
+        Schermo.Completa(Sub() Ctrl(f, 50001, Keys.D), DialogResult.Yes)
+        Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM partitadoppia WHERE NumeroTransazione = " & n)))
+        Schermo.Completa(Sub() f.Command18.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub TheBankAndCashReconciliationWorkbooksAreMadeForAnAccount()
+        ' The account list holds the groups with a sub-account number (Number1), which the chart's finalising sets.
+        Programma.Valore(Db, "UPDATE gruppicoge SET Number1 = 1 WHERE IDGruppo = 51001 AND Number1 IS NULL")
+        Dim n As Integer
+        Dim f As MovimentiFiltri_Pd = Movimenti("60", n)
+        Schermo.Completa(Sub()
+                             Scegli(f.DataConti, 51001)
+                             f.DataInizio.Text = "01/01/" & Year(Today)
+                             f.DataFine.Text = "31/12/" & Year(Today)
+                             f.TabControl1.SelectedTab = f.TabPage6
+                         End Sub)
+        Dim nome As String = Schermo.Leggi(Function() "Riconciliazione_" & TeldaRio.ModuliUniversali.Controlla_stringa(Mid(f.DataConti.Text, 1, 40)) & f.DCValute.Text)
+        Assert.True(IO.File.Exists(Salva(Sub() f.Command24.PerformClick(), nome)))
+        Assert.True(IO.File.Exists(Salva(Sub() f.Button3.PerformClick(), nome)))
+        Schermo.Completa(Sub() f.Command18.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub TheSuppliersLedgerShowsItsEntriesAndBalance()
+        Dim a As String = Year(Today) & "0320"
+        Dim c As String = "(IDTransazione, NumeroTransazione, DataTransazione, DataFattura, IDGruppo, IdConto, IdProgetto, IdSedeCompetenza, IdContatto, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, IDSede, Description) VALUES "
+        Programma.Valore(Db, "DELETE FROM contatti WHERE IdContatto = 915001 DELETE FROM fornitoridebiti WHERE IDFornitore = 915001 DELETE FROM partitadoppia WHERE IdContatto = 915001 " &
+                         "INSERT INTO contatti (IdContatto, NomeSocietà, IdTipoAnagrafica) VALUES (915001, N'Fornitore Partitario', 2) " &
+                         "INSERT INTO fornitoridebiti (IDFornitore, idTransazione, DataEmissione, ImportoDebito, numerofattura) VALUES (915001, 7101001, '" & a & "', 100, N'F1') " &
+                         "INSERT INTO partitadoppia " & c & "(7101001, 7101, '" & a & "', '" & a & "', 103001, 0, 101, 1, 915001, 1001, 0, 100, 0, 100, 1, N'Fattura F1'), " &
+                         "(7102001, 7102, '" & a & "', '" & a & "', 103001, 0, 101, 1, 915001, 1001, 40, 0, 40, 0, 1, N'Pagamento F1')")
+        Dim menu As Avvio_1 = Azienda.Apri("ProvaContabilita")
+        Schermo.Completa(Sub() menu.Command16.PerformClick())
+        Dim s As Avvio_Scadenziario = Schermo.Aperta(Of Avvio_Scadenziario)()
+        Schermo.Completa(Sub() s.Command13.PerformClick())
+        Dim f As Scegli_Fatture = Schermo.Aperta(Of Scegli_Fatture)()
+        Schermo.Completa(Sub()
+                             f.Check1.Checked = False
+                             Scegli(f.DataCombo1, 915001)
+                             f.Command2.PerformClick()
+                         End Sub)
+        Dim p As Partitario = Schermo.Aperta(Of Partitario)()
+        Assert.Equal({7101, 7102}, Schermo.Leggi(Function() p.DataGrid1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CInt(r.Cells("NumeroTransazione").Value)).ToArray()))
+        Assert.Equal(-60D, Schermo.Leggi(Function() CDec(p.s_euro.Text)))
+        Schermo.Completa(Sub()
+                             p.Command18.PerformClick()
+                             f.Command4.PerformClick()
+                         End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheEntryFormRefusesADateOfAClosedYearAndALineWithoutDescription()
+        Dim m As Avvio_contabilita = Contabilita()
+        Schermo.Completa(Sub() m.Command5.PerformClick())
+        Dim f As I_partita_doppia_ConValuta = Schermo.Aperta(Of I_partita_doppia_ConValuta)()
+        Dim t As List(Of String) = Schermo.Completa(Sub()
+                                                        f.Data.Focus() : f.Data.Text = "15/03/2019" : Schermo.Tasto(f.Data, ChrW(13))
+                                                    End Sub)
+        Assert.Equal({TeldaRio.S_WrongDate()}, t)
+        t = Schermo.Completa(Sub()
+                                 f.Data.Focus() : f.Data.Text = "15/03/" & Year(Today) : Schermo.Tasto(f.Data, ChrW(13))
+                                 f.DataFattura.Focus() : f.DataFattura.Text = f.Data.Text : Schermo.Tasto(f.DataFattura, ChrW(13))
+                                 Riga(f, 50001, "", "10", "")
+                             End Sub)
+        Assert.Equal({TeldaRio.S_NonCompleto()}, t)
+        Assert.Equal(0, Schermo.Leggi(Function() f.DataGrid1.Rows.Count))
+        Schermo.Completa(Sub() f.Command4.PerformClick())
     End Sub
 
 End Class
