@@ -294,7 +294,8 @@ Partial Module CalcolaScadenze
         ' A ledger transaction is recorded as a payment only once, checked by IdTransazione alone.
         sql = sql & vbCrLf & "                     WHERE IdTransazione = P.idTransazione)"
         sql = sql & vbCrLf & "            AND Exists (Select IdContatto from contatti where idcontatto = p.idcontatto"
-        sql = sql & vbCrLf & "                      AND  (idtipoanagrafica = 3"
+        ' The payments are read for the same contact types as the debts above (every type but the customers').
+        sql = sql & vbCrLf & "                      AND  (idtipoanagrafica NOT IN (1, 6, 8, 12, 13)"
         sql = sql & vbCrLf & "                              OR idtipoanagrafica = 4"
         sql = sql & vbCrLf & "                              OR idtipoanagrafica = 5"
         sql = sql & vbCrLf & "                              OR idtipoanagrafica = 10"

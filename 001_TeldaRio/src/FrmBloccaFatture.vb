@@ -111,10 +111,10 @@ Friend Class FrmBloccaFatture
 
             If tipo = 1 Then
                 sql = sql & vbCrLf & " where IDFornitore = " & CLng(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idFornitore").Value)
-                sql1 = sql1 & " where iddebito = " & CLng(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idFornitore").Value)
+                sql1 = sql1 & " where idfornitore = " & CLng(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idFornitore").Value)
             Else
                 sql = sql & vbCrLf & " where IDFornitore = " & CLng(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idFornitore").Value)
-                sql1 = sql1 & " where iddebito = " & CLng(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idFornitore").Value)
+                sql1 = sql1 & " where idfornitore = " & CLng(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idFornitore").Value)
             End If
 
 
@@ -142,10 +142,10 @@ Friend Class FrmBloccaFatture
 
             If tipo = 1 Then
                 sql = sql & vbCrLf & " where IDFornitore = " & CLng(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idFornitore").Value)
-                sql1 = sql1 & " where iddebito = " & CLng(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idFornitore").Value)
+                sql1 = sql1 & " where idfornitore = " & CLng(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idFornitore").Value)
             Else
                 sql = sql & vbCrLf & " where IDFornitore = " & CLng(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idFornitore").Value)
-                sql1 = sql1 & " where iddebito = " & CLng(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idFornitore").Value)
+                sql1 = sql1 & " where idfornitore = " & CLng(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idFornitore").Value)
             End If
 
             EseguiSqlComm(sql)
@@ -204,7 +204,7 @@ Friend Class FrmBloccaFatture
             sql = sql & vbCrLf & " ClientiIncassi.ImportoPagato AS Pagato,"
             sql = sql & vbCrLf & " ClientiCrediti.IdPagamento, "
             sql = sql & vbCrLf & " CondizioniPagamento.Descrizione AS ModoPagamento, clienticrediti.bloccata,"
-            sql = sql & vbCrLf & " contatti.nomesocietà"
+            sql = sql & vbCrLf & " contatti.nomesocietà, contatti.IdContatto AS idFornitore"
             sql = sql & vbCrLf & " FROM  "
             sql = sql & vbCrLf & " contatti "
             sql = sql & vbCrLf & " inner join ClientiCrediti "
@@ -235,7 +235,7 @@ Friend Class FrmBloccaFatture
             sql = sql & vbCrLf & " FornitoriPagamenti.ImportoPagato AS Pagato,"
             sql = sql & vbCrLf & " FornitoriDebiti.IdPagamento, "
             sql = sql & vbCrLf & " CondizioniPagamento.Descrizione AS ModoPagamento, FornitoriDebiti.bloccata,"
-            sql = sql & vbCrLf & " contatti.nomesocietà"
+            sql = sql & vbCrLf & " contatti.nomesocietà, contatti.IdContatto AS idFornitore"
             sql = sql & vbCrLf & " FROM  "
             sql = sql & vbCrLf & " contatti "
             sql = sql & vbCrLf & " inner join FornitoriDebiti "

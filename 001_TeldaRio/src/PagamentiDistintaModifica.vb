@@ -207,6 +207,8 @@ pippo:
 
     Private Sub Command2_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command2.Click
         If IsNt(Id_Distinta) = True Then Exit Sub
+        ' The amount presented is the batch's, as PagamentiEmissione hands its own to PagamentiEmissione1.
+        PagamentiEmissione2.ImportoEmissione.Text = FormatNumber(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("Importo").Value, 2)
         LoadForm("PagamentiEmissione2", True)
         Me.Hide()
     End Sub
@@ -230,6 +232,8 @@ pippo:
         ' The chosen batch number is taken from the current row; the buttons are enabled only when
         ' it is set.
         Id_Distinta = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("NumeroDistinta").Value
+        ' The batch's own bank, which PagamentiEmissione2 issues it through.
+        Id_banca = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("IDBanca").Value
         N_transizione = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("NumeroTransazione").Value
         If IsNt(Id_Distinta) = True Then
             Command1.Enabled = False

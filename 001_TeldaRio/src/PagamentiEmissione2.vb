@@ -322,11 +322,11 @@ Partial Friend Class PagamentiEmissione2
         ' Int drops any fraction left after rounding.
         importo = Int(Math.Round(rrcd1.Fields("ImportoPagamento").Value, 2) * 100)
         testoImporto = importo
-        TPG10.R10G = Format(testoImporto, "0000000000000")
+        TPG10.R10G = Format(Val(testoImporto), "0000000000000")
         TPG10.R10H = "-"
-        TPG10.R10I = Format(CodAbi, "00000")
-        TPG10.R10L = Format(CodCab, "00000")
-        TPG10.R10M = Format(ccorrente, "000000000000")
+        TPG10.R10I = Format(Val(CodAbi), "00000")
+        TPG10.R10L = Format(Val(CodCab), "00000")
+        TPG10.R10M = Format(Val(ccorrente), "000000000000")
         TPG10.R10N = Format(rrcd0.Fields("Abi").Value, "00000")
         TPG10.R10O = Format(rrcd0.Fields("Cab").Value, "00000")
         TPG10.R10P = Space(12)
@@ -335,7 +335,7 @@ Partial Friend Class PagamentiEmissione2
         If Not IsNt(CodiceSia) Then
             TPG10.R10U = "4"
         End If
-        TPG10.R10Q = Format(idCliente, "0000000000000000")
+        TPG10.R10Q = Format(Val(idCliente), "0000000000000000")
         TPG10.R10S = Space(6)
         TPG10.R10R = "E"
         AggiungiPagamento("TPG10R")
@@ -490,7 +490,7 @@ Partial Friend Class PagamentiEmissione2
         CodCab = Replace(CodCab, ".", "")
         CodAbi = Replace(CodAbi, " ", "0")
         CodCab = Replace(CodCab, " ", "0")
-        ccorrente = Format(rrcd0.Fields("ccorrente").Value, "000000000000")
+        ccorrente = Format(Val(rrcd0.Fields("ccorrente").Value), "000000000000")
         ccorrente = Replace(ccorrente, ".", "")
         ccorrente = Replace(ccorrente, " ", "0")
 
@@ -542,12 +542,12 @@ Partial Friend Class PagamentiEmissione2
         Dim totale As Double = Int(CDbl(TotaleDistinta.Text) * 100)
         Dim testoTotale As String = totale
         TPGEF.REFG = "000000000000000"
-        TPGEF.REFH = Format(testoTotale, "000000000000000")
+        TPGEF.REFH = Format(Val(testoTotale), "000000000000000")
         ' The trailer's record count is 2 + 8 × payments: header and trailer plus eight records
         ' per payment (10, 16, 17, 20, 30, 40, 50, 70). For 3 payments this gives 26. Adding or
         ' dropping a CaricaTI call in the Emissione loop must change the 8.
         testoTotale = 2 + QuantePagamento * 8
-        TPGEF.REFI = Format(testoTotale, "0000000")
+        TPGEF.REFI = Format(Val(testoTotale), "0000000")
         TPGEF.filler18 = Space(14)
         TPGEF.REFJ = "E"
         TPGEF.filler19 = Space(16)

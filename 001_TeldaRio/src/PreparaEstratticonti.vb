@@ -41,7 +41,7 @@ Friend Class PreparaEstratticonti
 		' when the table is empty.
 		sql3 = "select * from DateBilancio"
 		' A keyset cursor with pessimistic locking lets the row be edited and updated in place.
-		rrcd20.Open(sql3, cnn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+		rrcd20.Open(sql3, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 		If rrcd20.EOF Then
 			rrcd20.AddNew()
 		Else
@@ -352,6 +352,8 @@ Friend Class PreparaEstratticonti
 		' The first date offered is the day after iddate. DateSerial rolls over the month and
 		' year, so 31/12/2023 gives 01/01/2024.
 		Data_Limite = DateSerial(Year(rrcd20.Fields("iddate").Value), Month(rrcd20.Fields("iddate").Value), DateAndTime.Day(rrcd20.Fields("iddate").Value) + 1)
+		' Closed here, so that the prints can open it again on DateBilancio.
+		rrcd20.Close()
 		DataInizio0.Text = CStr(Data_Limite)
 		DataInizio1.Text = CStr(Data_Limite)
 		DataFine.Text = CStr(Today)

@@ -30,7 +30,7 @@ Public Class ScadenziarioTests
             "DELETE FROM fornitoripagamenti DELETE FROM fornitoridebiti DELETE FROM fornitoriratepagamenti DELETE FROM FornitoriEmettiPagamenti " &
             "INSERT INTO contatti (IdContatto, NomeSocietà, IdTipoAnagrafica, IdSede, IdPagamento, ABI, CAB, CCORRENTE, Iban, Intestatario, Banca, StatoLiquidazione, Sel) " &
             "VALUES (900001, N'Fornitore Prova', 2, 1, 1, 3069, 1600, N'000012345678', N'IT60X0306901600000012345678', N'Fornitore Prova', N'Banca Uno', N'', 0) " &
-            "INSERT INTO contatti (IdContatto, NomeSocietà, IdSede, StatoLiquidazione, Sel) VALUES (51002, N'Banca Prova', 1, N'', 0) " &
+            "INSERT INTO contatti (IdContatto, NomeSocietà, IdSede, ABI, CAB, CCORRENTE, Iban, StatoLiquidazione, Sel) VALUES (51002, N'Banca Prova', 1, 5034, 11701, N'000000001234', N'IT02L0503411701000000001234', N'', 0) " &
             "INSERT INTO conti (IdConto, IdGruppo, IDMacro, IdGruppi, IdProgetto, ContoReport, NomeConto, Seleziona) VALUES (51002, 51001, 3, N'C.IV', 1, N'3.2.1', N'Banca Prova', 0) " &
             "INSERT INTO partitadoppia (IDTransazione, NumeroTransazione, DataTransazione, DataFattura, IDGruppo, IDConto, IDContatto, Description, IdValuta, EuroDepositi, EuroPrelievi, ImportoDepositi, ImportoPrelievi, Spunta, Correzione, Definito, NumeroFatturaAcquisto, IdProgetto, IdPagamento, Loco, ReportLocked, Seleziona, IDSede, IdSedeCompetenza) " &
             "VALUES (900001, 9001, '20261110', '20261110', 103001, 0, 900001, N'Fattura 77 Fornitore Prova', 1001, 0, 122, 0, 122, 0, 0, 0, N'77', 1, 1, 0, 0, 0, 1, 1)")
@@ -85,6 +85,7 @@ Public Class ScadenziarioTests
                              r.Ref_Nr.Text = "Distinta 1"
                          End Sub)
         Assert.Equal("122,00", Schermo.Leggi(Function() r.TotalePagamento.Text))
+        Assert.True(IO.File.Exists(Salva(Sub() r.Command8.PerformClick(), "ScadenziariRegistrazionePagamenti")))
         m = Schermo.Completa(Sub() r.Command1.PerformClick())
         Assert.Contains("Fornitore Prova", String.Join(" | ", m))
         Assert.Equal("122.00", CDec(Programma.Valore(Db, "SELECT SUM(R.ImportoPagato) FROM fornitoriratepagamenti R INNER JOIN fornitoripagamenti F ON F.ID = R.IdRata WHERE F.IdFornitore = 900001")).ToString("0.00", Globalization.CultureInfo.InvariantCulture))
@@ -148,9 +149,14 @@ Public Class ScadenziarioTests
     End Sub
 
     <Fact>
-    Public Sub BloccaFattureBlocksAndFreesAnInvoiceWithItsInstalments()
+    Public Sub BloccaFattureBlocksAndFreesAnInvoiceOrAllOfASupplierWithTheirInstalments()
         Dim s As Avvio_Scadenziario = Menu()
         Dati()
+        ' A second supplier (900003) with its invoice 10 of 50.00, listed after the first.
+        Programma.Valore(Db, "DELETE FROM contatti WHERE IdContatto = 900003 " &
+            "INSERT INTO contatti (IdContatto, NomeSocietà, IdTipoAnagrafica, IdSede, IdPagamento, StatoLiquidazione, Sel) VALUES (900003, N'Fornitore Zeta', 2, 1, 1, N'', 0) " &
+            "INSERT INTO partitadoppia (IDTransazione, NumeroTransazione, DataTransazione, DataFattura, IDGruppo, IDConto, IDContatto, Description, IdValuta, EuroDepositi, EuroPrelievi, ImportoDepositi, ImportoPrelievi, Spunta, Correzione, Definito, NumeroFatturaAcquisto, IdProgetto, IdPagamento, Loco, ReportLocked, Seleziona, IDSede, IdSedeCompetenza) " &
+            "VALUES (900006, 9006, '20261110', '20261110', 103001, 0, 900003, N'Fattura 10 Fornitore Zeta', 1001, 0, 50, 0, 50, 0, 0, 0, N'10', 1, 1, 0, 0, 0, 1, 1)")
         Schermo.Completa(Sub() s.Command9.PerformClick(), DialogResult.Yes)
         Schermo.Completa(Sub() s.Command3.PerformClick())
         Dim b As FrmBloccaFatture = Schermo.Aperta(Of FrmBloccaFatture)()
@@ -167,7 +173,290 @@ Public Class ScadenziarioTests
         Assert.Equal(2, CInt(Programma.Valore(Db, Bloccate)))
         Schermo.Completa(Blocca)
         Assert.Equal(0, CInt(Programma.Valore(Db, Bloccate)))
+        ' Z blocks every invoice of the current row's supplier with their instalments, X frees them; the other supplier stays free.
+        Schermo.Completa(Sub() Evento(b.DataGrid1, "OnKeyUp", New KeyEventArgs(Keys.Z)))
+        Assert.Equal(2, CInt(Programma.Valore(Db, Bloccate)))
+        Assert.Equal(0, CInt(Programma.Valore(Db, Bloccate.Replace("900001", "900003"))))
+        Schermo.Completa(Sub() Evento(b.DataGrid1, "OnKeyUp", New KeyEventArgs(Keys.X)))
+        Assert.Equal(0, CInt(Programma.Valore(Db, Bloccate)))
         Schermo.Completa(Sub() b.Command4.PerformClick())
+    End Sub
+
+    ''' <summary>
+    ''' Customer 900002 with its invoice V12 of 244.00 (journal number 9002, 10/11/2026) and a collection of
+    ''' 100.00 (9003, 20/11/2026) in the ledger; the customers' schedules emptied.
+    ''' </summary>
+    Private Shared Sub DatiClienti()
+        Programma.Valore(Db, "DELETE FROM partitadoppia WHERE IdContatto = 900002 DELETE FROM contatti WHERE IdContatto = 900002 " &
+            "DELETE FROM clienticrediti DELETE FROM clientiincassi DELETE FROM clientirateincassi " &
+            "INSERT INTO contatti (IdContatto, NomeSocietà, IdTipoAnagrafica, IdSede, IdPagamento, StatoLiquidazione, Sel) VALUES (900002, N'Cliente Prova', 1, 1, 1, N'', 0)")
+        Registra(900002, 9002, "20261110", 244, 0, "Fattura V12 Cliente Prova")
+        Registra(900003, 9003, "20261120", 0, 100, "Incasso V12 Cliente Prova")
+    End Sub
+
+    ''' <summary>A ledger row of the customer 900002: what it owes (dare) or pays (avere).</summary>
+    Private Shared Sub Registra(ByVal id As Integer, ByVal numero As Integer, ByVal data As String, ByVal dare As Decimal, ByVal avere As Decimal, ByVal descrizione As String)
+        Programma.Valore(Db, "INSERT INTO partitadoppia (IDTransazione, NumeroTransazione, DataTransazione, DataFattura, IDGruppo, IDConto, IDContatto, Description, IdValuta, EuroDepositi, EuroPrelievi, ImportoDepositi, ImportoPrelievi, Spunta, Correzione, Definito, NumeroFatturaAcquisto, IdProgetto, IdPagamento, Loco, ReportLocked, Seleziona, IDSede, IdSedeCompetenza) " &
+            String.Format(Globalization.CultureInfo.InvariantCulture, "VALUES ({0}, {1}, '{2}', '{2}', 36001, 0, 900002, N'{3}', 1001, {4}, {5}, {4}, {5}, 0, 0, 0, N'V12', 101, 1, 0, 0, 0, 1, 1)", id, numero, data, descrizione, dare, avere))
+    End Sub
+
+    ''' <summary>The customer schedules form (Gestione scadenze, customers' tab) on customer 900002.</summary>
+    Private Shared Function Crediti(ByVal s As Avvio_Scadenziario) As FrmClientiCrediti_C
+        Schermo.Completa(Sub()
+                             s.SSTab1.SelectedIndex = 1
+                             s.Command2.PerformClick()
+                             s.SSTab1.SelectedIndex = 0
+                         End Sub)
+        Dim c As FrmClientiCrediti_C = Schermo.Aperta(Of FrmClientiCrediti_C)()
+        Schermo.Completa(Sub()
+                             c.DataCombo2.SelectedValue = 900002
+                             Evento(c.DataCombo2, "OnSelectionChangeCommitted", EventArgs.Empty)
+                         End Sub)
+        Return c
+    End Function
+
+    Private Shared Function Cella(ByVal g As DataGridView, ByVal riga As Integer, ByVal colonna As String) As Decimal
+        Return Schermo.Leggi(Function() CDec(g.Rows(riga).Cells(colonna).Value))
+    End Function
+
+    <Fact>
+    Public Sub ACustomersScheduleShowsItsCollectionsGoesToExcelAndIsRebuilt()
+        Dim s As Avvio_Scadenziario = Menu()
+        DatiClienti()
+        Schermo.Completa(Sub() s.Command9.PerformClick(), DialogResult.Yes)
+        Dim c As FrmClientiCrediti_C = Crediti(s)
+        Assert.Equal(1, Schermo.Leggi(Function() c.DataGrid3.Rows.Count))
+        Assert.Equal(244D, Cella(c.DataGrid3, 0, "Scadenze"))
+        Assert.Equal(100D, Cella(c.DataGrid3, 0, "Pagamenti"))
+        Assert.Equal(144D, Cella(c.DataGrid3, 0, "Saldo"))
+        ' Pagamenti: the collection is freed from its instalment and assigned to it again.
+        Schermo.Completa(Sub() c.Command3.PerformClick())
+        Dim r As FrmClientiCreditiRate = Schermo.Aperta(Of FrmClientiCreditiRate)()
+        Assert.Equal("144,00", Schermo.Leggi(Function() r.Residuo.Text))
+        Schermo.Completa(Sub() r.Command2.PerformClick())
+        Assert.Equal("244,00", Schermo.Leggi(Function() r.Residuo.Text))
+        Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT IdRata FROM clientirateincassi WHERE IdFornitore = 900002")))
+        Schermo.Completa(Sub() r.Command1.PerformClick())
+        Assert.Equal("144,00", Schermo.Leggi(Function() r.Residuo.Text))
+        Schermo.Completa(Sub() r.Command4.PerformClick())
+        ' Visualizza: the instalment with its collection, then the list in Excel.
+        c = Schermo.Aperta(Of FrmClientiCrediti_C)()
+        Schermo.Completa(Sub() c.Command2.PerformClick())
+        Dim v As ClientiScadenziarioVisualizza = Schermo.Aperta(Of ClientiScadenziarioVisualizza)()
+        Assert.Equal(100D, Cella(v.DataGrid1, 0, "Incasso"))
+        Assert.True(IO.File.Exists(Salva(Sub() v.Command8.PerformClick(), "ClientiScadenziarioVisualizza")))
+        Schermo.Completa(Sub() v.CmdClose.PerformClick())
+        ' Ricostruisci 1 F.: a second collection in the ledger settles the customer.
+        c = Schermo.Aperta(Of FrmClientiCrediti_C)()
+        Registra(900005, 9005, "20261125", 0, 144, "Saldo V12 Cliente Prova")
+        Schermo.Completa(Sub() c.Command9.PerformClick(), DialogResult.Yes)
+        ' Settled, it leaves the open schedules the form lists first for the closed ones.
+        Assert.Equal(0, Schermo.Leggi(Function() c.DataGrid3.Rows.Count))
+        Schermo.Completa(Sub() Evento(c.Check11, "OnClick", EventArgs.Empty))
+        Assert.Equal(0D, Cella(c.DataGrid3, 0, "Saldo"))
+        Schermo.Completa(Sub() c.Command4.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub ACustomersInstalmentIsCorrectedAndDeletedAndThenItsInvoice()
+        Dim s As Avvio_Scadenziario = Menu()
+        DatiClienti()
+        Schermo.Completa(Sub() s.Command9.PerformClick(), DialogResult.Yes)
+        Dim c As FrmClientiCrediti_C = Crediti(s)
+        Schermo.Completa(Sub() c.Command1.PerformClick())
+        Dim f As FrmClientiCrediti = Schermo.Aperta(Of FrmClientiCrediti)()
+        Dim Rata As Action = Sub()
+                                 f.DataGrid2.CurrentCell = f.DataGrid2.Rows(0).Cells(f.DataGrid2.Columns.Cast(Of DataGridViewColumn).First(Function(x) x.Visible).Index)
+                                 Evento(f.DataGrid2, "OnDoubleClick", EventArgs.Empty)
+                             End Sub
+        Schermo.Completa(Sub()
+                             Rata()
+                             f.DataScadenza.Text = "31/12/2026"
+                             f.ImportoRata.Text = "200"
+                             f.Command5.PerformClick()
+                         End Sub)
+        Assert.Equal("200.00 2026-12-31", Programma.Valore(Db, "SELECT CONCAT(CAST(ImportoPagamento AS DECIMAL(18,2)), ' ', CAST(DataPagamento AS DATE)) FROM clientiincassi WHERE IdFornitore = 900002"))
+        ' Scadenza: the instalment removed after the confirmation.
+        Schermo.Completa(Sub()
+                             Rata()
+                             f.Command1.PerformClick()
+                         End Sub, DialogResult.Yes)
+        Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM clientiincassi WHERE IdFornitore = 900002")))
+        ' Fattura: the invoice picked in its grid removed after the confirmation.
+        Schermo.Completa(Sub()
+                             f.DataGrid1.CurrentCell = f.DataGrid1.Rows(0).Cells(f.DataGrid1.Columns.Cast(Of DataGridViewColumn).First(Function(x) x.Visible).Index)
+                             Evento(f.DataGrid1, "OnDoubleClick", EventArgs.Empty)
+                             f.Command3.PerformClick()
+                         End Sub, DialogResult.Yes)
+        Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM clienticrediti WHERE IdFornitore = 900002")))
+        Schermo.Completa(Sub() f.Command4.PerformClick())
+        Schermo.Completa(Sub() Schermo.Aperta(Of FrmClientiCrediti_C)().Command4.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub ACustomersStatementListsItsOpenInvoicesAndGoesToExcel()
+        Dim s As Avvio_Scadenziario = Menu()
+        DatiClienti()
+        Schermo.Completa(Sub() s.Command9.PerformClick(), DialogResult.Yes)
+        Schermo.Completa(Sub()
+                             s.SSTab1.SelectedIndex = 1
+                             s.Command8.PerformClick()
+                             s.SSTab1.SelectedIndex = 0
+                         End Sub)
+        Dim f As Scegli_Fatture = Schermo.Aperta(Of Scegli_Fatture)()
+        Schermo.Completa(Sub()
+                             f.DataCombo1.SelectedValue = 900002
+                             Evento(f.DataCombo1, "OnSelectionChangeCommitted", EventArgs.Empty)
+                         End Sub)
+        Assert.Equal(100D, Cella(f.DataGrid1, 0, "Pagato"))
+        Assert.Equal("144,00", Schermo.Leggi(Function() f.TotaleResiduo.Text))
+        Assert.True(IO.File.Exists(Salva(Sub() f.Command1.PerformClick(), "EstrattoContoClienti")))
+        Schermo.Completa(Sub() f.Command4.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub TheStatementsOfTheChosenContactsArePreparedForAccess()
+        Dim s As Avvio_Scadenziario = Menu()
+        DatiClienti()
+        Dim log As String = IO.Path.Combine(Programma.Radice, "work", "output", "access.log")
+        Dim prima As Long = If(IO.File.Exists(log), New IO.FileInfo(log).Length, 0)
+        Schermo.Completa(Sub()
+                             s.SSTab1.SelectedIndex = 1
+                             s.Command11.PerformClick()
+                             s.SSTab1.SelectedIndex = 0
+                         End Sub)
+        Dim p As PreparaEstratticonti = Schermo.Aperta(Of PreparaEstratticonti)()
+        Schermo.Completa(Sub()
+                             p.DataInizio1.Text = "01/01/2026"
+                             Evento(p.DataInizio1, "OnLeave", EventArgs.Empty)
+                             p.DataFine.Text = "31/12/2026"
+                             Evento(p.DataCombo5, "OnEnter", EventArgs.Empty)
+                             p.DataCombo5.SelectedValue = "Cliente Prova"
+                             Evento(p.DataCombo5, "OnSelectionChangeCommitted", EventArgs.Empty)
+                             p.Command27.PerformClick()
+                             p.Command4.PerformClick()
+                             p.Command7.PerformClick()
+                             p.Command2.PerformClick()
+                         End Sub)
+        Dim nuovo As String = IO.File.ReadAllText(log).Substring(CInt(prima))
+        For Each r As String In New String() {"ContiSottocontiFornitori5", "EstrattiMovimentiNonZero", "ContiSottocontiBaseSaldiFornitori5", "SaldiFornitori"}
+            Assert.Contains(vbTab & r & vbTab, nuovo)
+        Next
+        ' Stampa saldi <>0: the chosen customer's balance of the period.
+        Assert.Equal(144D, CDec(Programma.Valore(Db, "SELECT EuroPrelievi FROM MastriFornitoriAcces WHERE IDContatto = 900002")))
+        Schermo.Completa(Sub() p.Command3.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub EmettiPagamentiWritesTheBankFileOfABatchInANewSession()
+        Dim s As Avvio_Scadenziario = Menu()
+        Dati()
+        Distinta(s)
+        ' The company's data the file heads with (its SIA code), as the company's form keeps them.
+        Programma.Valore(Db, "DELETE FROM datiazienda INSERT INTO datiazienda (Nome, Città, CodiceSia, ABI, CAB, CCORRENTE, ModuloFattura, SocioUnico, StatoLiquidazione, OrganoGoverno) VALUES (N'Ente Prova', N'Roma', N'A1B2C', 3069, 1600, N'000099999999', 0, 0, N'LN', N'LN')")
+        ' As after a new start: no bank chosen in this session.
+        Schermo.Esegui(Sub() Id_banca = 0)
+        Dim cartella As String = IO.Path.Combine(Programma.Radice, "work", "output")
+        Dim file As String = IO.Path.Combine(cartella, "Banca Prova" & Year(Today) & Month(Today) & Today.Day & "_" & CInt(Programma.Valore(Db, "SELECT MAX(NumeroDistinta) FROM FornitoriEmettiPagamenti")).ToString("000000000") & ".txt")
+        If IO.File.Exists(file) Then IO.File.Delete(file)
+        Environment.SetEnvironmentVariable("BROWSE_FOLDER", cartella)
+        s = Schermo.Aperta(Of Avvio_Scadenziario)()
+        Schermo.Completa(Sub() s.Command14.PerformClick())
+        Dim d As PagamentiDistintaModifica = Schermo.Aperta(Of PagamentiDistintaModifica)()
+        Schermo.Completa(Sub()
+                             d.DataGrid1.CurrentCell = d.DataGrid1.Rows(0).Cells(d.DataGrid1.Columns.Cast(Of DataGridViewColumn).First(Function(c) c.Visible).Index)
+                             Evento(d.DataGrid1, "OnDoubleClick", EventArgs.Empty)
+                             d.Command2.PerformClick()
+                         End Sub)
+        Dim e As PagamentiEmissione2 = Schermo.Aperta(Of PagamentiEmissione2)()
+        Dim m As List(Of String) = Schermo.Completa(Sub()
+                                                        e.Data.Text = "15/12/2026"
+                                                        e.DataValuta.Text = "16/12/2026"
+                                                        e.Command2.PerformClick()
+                                                    End Sub)
+        Assert.Contains("Nome Distinta:", String.Join(" | ", m))
+        ' Its payment record (10): due date, amount in cents, the bank's and the supplier's ABI/CAB; the supplier's IBAN (17).
+        Dim testo As String = IO.File.ReadAllText(file)
+        Assert.Contains("101126480000000000012200-050341170100000000123403069016", testo)
+        Assert.Contains("17IT60X0306901600000012345678", testo)
+        Assert.Equal(1, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM FornitoriEmettiPagamenti WHERE IdFornitore = 900001 AND DataValuta = '20261216'")))
+        ' The batch printed: the report's view holds it.
+        Assert.Equal(122D, CDec(Programma.Valore(Db, "SELECT SUM(ImportoPagamento) FROM Estrazionepagamentidistinta WHERE IdFornitore = 900001")))
+        Schermo.Completa(Sub() Schermo.Aperta(Of PagamentiDistintaModifica)().Command4.PerformClick())
+    End Sub
+
+    ''' <summary>The supplier schedules form (Gestione scadenze, suppliers' tab) on supplier 900001, its schedule rebuilt first.</summary>
+    Private Shared Function Debiti(ByVal s As Avvio_Scadenziario) As FrmFornitoriDebiti_C
+        Schermo.Completa(Sub() s.Command9.PerformClick(), DialogResult.Yes)
+        Schermo.Completa(Sub() s.Command12.PerformClick())
+        Dim g As FrmFornitoriDebiti_C = Schermo.Aperta(Of FrmFornitoriDebiti_C)()
+        Schermo.Completa(Sub()
+                             g.DataCombo2.SelectedValue = 900001
+                             Evento(g.DataCombo2, "OnSelectionChangeCommitted", EventArgs.Empty)
+                         End Sub)
+        Return g
+    End Function
+
+    <Fact>
+    Public Sub ASuppliersScheduleGoesToExcelAndIsRebuiltWithItsLedgerPayment()
+        Dim s As Avvio_Scadenziario = Menu()
+        Dati()
+        Dim g As FrmFornitoriDebiti_C = Debiti(s)
+        Schermo.Completa(Sub() g.Command2.PerformClick())
+        Dim v As FornitoriScadenziarioVisualizza = Schermo.Aperta(Of FornitoriScadenziarioVisualizza)()
+        Assert.Contains(Schermo.Leggi(Function() v.DataGrid1.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join(" ", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) Convert.ToString(c.Value))))), Function(r) r.Contains("Fattura 77 Fornitore Prova"))
+        Assert.True(IO.File.Exists(Salva(Sub() v.Command8.PerformClick(), "FornitoriScadenziarioVisualizza")))
+        Schermo.Completa(Sub() v.CmdClose.PerformClick())
+        ' Ricostruisci 1 F.: the payment registered in the ledger settles the instalment.
+        g = Schermo.Aperta(Of FrmFornitoriDebiti_C)()
+        Programma.Valore(Db, "INSERT INTO partitadoppia (IDTransazione, NumeroTransazione, DataTransazione, DataFattura, IDGruppo, IDConto, IDContatto, Description, IdValuta, EuroDepositi, EuroPrelievi, ImportoDepositi, ImportoPrelievi, Spunta, Correzione, Definito, NumeroFatturaAcquisto, IdProgetto, IdPagamento, Loco, ReportLocked, Seleziona, IDSede, IdSedeCompetenza) " &
+            "VALUES (900004, 9004, '20261201', '20261201', 103001, 0, 900001, N'Pagamento fattura 77', 1001, 122, 0, 122, 0, 0, 0, 0, N'', 1, 1, 0, 0, 0, 1, 1)")
+        Schermo.Completa(Sub() g.Command9.PerformClick(), DialogResult.Yes)
+        Assert.Equal("122.00", CDec(Programma.Valore(Db, "SELECT ImportoPagato FROM fornitoripagamenti WHERE IdFornitore = 900001")).ToString("0.00", Globalization.CultureInfo.InvariantCulture))
+        Schermo.Completa(Sub() g.Command4.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub ASuppliersInstalmentIsCorrectedAndItsDebtDeleted()
+        Dim s As Avvio_Scadenziario = Menu()
+        Dati()
+        Dim g As FrmFornitoriDebiti_C = Debiti(s)
+        Schermo.Completa(Sub() g.Command1.PerformClick())
+        Dim f As FrmFornitoriDebiti = Schermo.Aperta(Of FrmFornitoriDebiti)()
+        Schermo.Completa(Sub()
+                             f.DataGrid1.CurrentCell = f.DataGrid1.Rows(0).Cells(f.DataGrid1.Columns.Cast(Of DataGridViewColumn).First(Function(x) x.Visible).Index)
+                             Evento(f.DataGrid1, "OnDoubleClick", EventArgs.Empty)
+                             f.DataScadenza.Text = "31/12/2026"
+                             f.Command5.PerformClick()
+                         End Sub)
+        Assert.Equal(#12/31/2026#, CDate(Programma.Valore(Db, "SELECT DataPagamento FROM fornitoripagamenti WHERE IdFornitore = 900001")))
+        ' Elimina debito: gone, and kept out of the next rebuild.
+        Schermo.Completa(Sub()
+                             Evento(f.DataGrid1, "OnDoubleClick", EventArgs.Empty)
+                             f.Command3.PerformClick()
+                         End Sub, DialogResult.Yes)
+        Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT (SELECT COUNT(*) FROM fornitoridebiti WHERE IdFornitore = 900001) + (SELECT COUNT(*) FROM fornitoripagamenti WHERE IdFornitore = 900001)")))
+        Assert.NotEqual(0, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM ScadenziarioChiuso WHERE NumeroTransazione = 9001 AND IdContatto = 900001")))
+        Schermo.Completa(Sub() f.Command4.PerformClick())
+        Schermo.Completa(Sub() Schermo.Aperta(Of FrmFornitoriDebiti_C)().Command4.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub ARebuildAnsweredNoKeepsTheSchedulesAndAStatementWithoutInvoicesIsNotExported()
+        Dim s As Avvio_Scadenziario = Menu()
+        Dati()
+        Schermo.Completa(Sub() s.Command9.PerformClick(), DialogResult.Yes)
+        ' The invoice leaves the ledger, but the rebuild is not confirmed: its schedule stays.
+        Programma.Valore(Db, "DELETE FROM partitadoppia WHERE IDTransazione = 900001")
+        Dim m As List(Of String) = Schermo.Completa(Sub() s.Command9.PerformClick(), DialogResult.No)
+        Assert.Equal(Schermo.Leggi(Function() S_Sicuro() & vbCrLf & S_Distrugge()), Assert.Single(m))
+        Assert.Equal(1, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM fornitoridebiti WHERE IdFornitore = 900001")))
+        ' Partitario with no supplier chosen: nothing to export.
+        Schermo.Completa(Sub() s.Command13.PerformClick())
+        Dim f As Scegli_Fatture = Schermo.Aperta(Of Scegli_Fatture)()
+        m = Schermo.Completa(Sub() f.Command1.PerformClick())
+        Assert.Equal(Schermo.Leggi(Function() S_NoRcd()), Assert.Single(m))
+        Schermo.Completa(Sub() f.Command4.PerformClick())
     End Sub
 
 End Class
