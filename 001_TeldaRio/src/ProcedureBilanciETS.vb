@@ -1057,7 +1057,6 @@ L0:
         sql += vbCrLf & " , Mastro Nvarchar(200)  NULL"
         sql += vbCrLf & " , BudgetItem Nvarchar(25)  NULL"
         sql += vbCrLf & " , Dettagli Nvarchar(200)  NULL"
-        sql += vbCrLf & " , Saldo  decimal(18,2) NULL"
         sql += vbCrLf & " , SaldoPr  decimal(18,2) NULL"
 
         sql += vbCrLf & " , IdGruppo Int Not Null Default 0"

@@ -46,6 +46,20 @@ Partial Module InserisciValoriDiBase
         CaricaRighe("BilancioAreeAttETS", "IdTipo, IdArea, Capitolo, DescrArea", _
             "1, 1, 'A', 'Attività di interesse generale'", "1, 2, 'B', 'Attività diverse'", "1, 3, 'C', 'Raccolta fondi'", _
             "1, 4, 'D', 'Attività finanziarie e patrimoniali'", "1, 5, 'E', 'Supporto generale'")
+        ' The sections of the mission report (RelazioneMissione reads them by IdTipo 1-24 and copies them to each year).
+        CaricaRighe("BilancioRelazioneDiMissione", "IdTipo, Descrizione", _
+            "1, '1) Informazioni generali sull''ente'", "2, '2) Dati sugli associati e sulle attività svolte nei loro confronti'", _
+            "3, '3) Criteri applicati nella valutazione delle voci di bilancio'", "4, '4) Movimenti delle immobilizzazioni'", _
+            "5, '5) Costi di impianto e di ampliamento, di sviluppo'", "6, '6) Crediti e debiti di durata residua superiore a cinque anni'", _
+            "7, '7) Ratei, risconti e altri fondi'", "8, '8) Movimentazioni delle voci del patrimonio netto'", _
+            "9, '9) Fondi vincolati'", "10, '10) Debiti per erogazioni liberali condizionate'", _
+            "11, '11) Componenti del rendiconto gestionale per attività'", "12, '12) Erogazioni liberali ricevute'", _
+            "13, '13) Numero medio dei dipendenti e dei volontari'", "14, '14) Compensi agli organi'", _
+            "15, '15) Patrimoni destinati a uno specifico affare'", "16, '16) Operazioni con parti correlate'", _
+            "17, '17) Proposta di destinazione dell''avanzo'", "18, '18) Situazione dell''ente e andamento della gestione'", _
+            "19, '19) Evoluzione prevedibile della gestione'", "20, '20) Modalità di perseguimento delle finalità statutarie'", _
+            "21, '21) Attività diverse e loro carattere secondario'", "22, '22) Costi e proventi figurativi'", _
+            "23, '23) Differenza retributiva tra lavoratori dipendenti'", "24, '24) Raccolte pubbliche di fondi'")
         CaricaRighe("AreeBilanci", "IdAreaBil, Descrizione", _
             "1, 'Attività di interesse generale'", "2, 'Attività diverse'", "3, 'Raccolta fondi'", _
             "4, 'Attività finanziarie e patrimoniali'", "5, 'Supporto generale'")
@@ -148,7 +162,7 @@ Partial Module InserisciValoriDiBase
         ' VAT treatments (sample). Tipo joins IvaTipoTrattamento; IdNum 1 is the document total row (TraIva = 1).
         ' DetrazioneIva marks VAT that is not deductible (I_TrattamentoIva's "Iva Non Deducibile"); QuotaDetrazione is the deductible %.
         CaricaRighe("IvaTipoTrattamento", "Sigla, Tipo, Descrizione, DetrazioneIva", _
-            "'TOT', 1, 'Totale documento', 0", "'IMP', 2, 'Imponibile', 1", "'NI', 3, 'Non imponibile', 0", _
+            "'TOT', 1, 'Totale documento', 0", "'I', 2, 'Imponibile', 1", "'NI', 3, 'Non imponibile', 0", _
             "'ES', 4, 'Esente', 0", "'FC', 5, 'Fuori campo IVA', 0")
         CaricaRighe("IvaTrattamento", "Sigla, Tipo, Articolo, Aliquota, Descrizione, DetrazioneIva, QuotaDetrazione, Code", _
             "'TOT', 1, '', 0, 'Totale documento', 0, 0, ''", "'22', 2, '', 22, 'Iva 22%', 0, 100, ''", _
@@ -162,8 +176,8 @@ Partial Module InserisciValoriDiBase
         CaricaRighe("IvaTrattamento", "IdNum, Sigla, Tipo, Articolo, Aliquota, Descrizione, DetrazioneIva, QuotaDetrazione, Code", _
             "97, 'IVAPD', 97, '', 0, 'Iva parz. detraibile', 0, 0, ''", "98, 'IVAND', 98, '', 0, 'Iva non detraibile', 1, 0, ''", "99, 'IVA', 99, '', 0, 'Iva detraibile', 0, 100, ''")
         cn_Synchro.Execute("SET IDENTITY_INSERT IvaTrattamento OFF")
-        ' The VAT accounts invoice entry needs (Avvio_Iva refuses it without them): id 1 purchases, id 2 sales.
-        CaricaRighe("IvaTabellaContiUtili", "ID, Description, IDConto, IDGruppo", "1, 'Conto Iva Acquisti', 0, 38001", "2, 'Conto Iva Vendite', 0, 118001")
+        ' The VAT accounts invoice entry needs (Avvio_Iva refuses it without them): id 1 purchases, id 2 sales, id 4 cash takings (F_GruppoIva).
+        CaricaRighe("IvaTabellaContiUtili", "ID, Description, IDConto, IDGruppo", "1, 'Conto Iva Acquisti', 0, 38001", "2, 'Conto Iva Vendite', 0, 118001", "4, 'Conto Iva Corrispettivi', 0, 118001")
         CaricaRighe("IvaAliquotaStandard", "idtipo, aliquota, Sigla, detrazione", "2, 22, '22', 100", "2, 10, '10', 100", "2, 4, '4', 100")
 
         ' Roles of contacts and kinds of fixed assets (sample).

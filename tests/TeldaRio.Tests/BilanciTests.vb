@@ -34,7 +34,7 @@ Public Class BilanciTests
             menu = Azienda.Apri("ProvaBilanci")
         End Try
         If CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM partitadoppia")) = 0 Then
-            Esegui("INSERT INTO contatti (IdContatto, NomeSocietà, IdTipoAnagrafica, IdSede) VALUES (@p0, @p1, @p2, 1)", 7, "Studio Rossi", 2)
+            Esegui("INSERT INTO contatti (IdContatto, NomeSocietà, Città, IdStato, IdTipoAnagrafica, IdSede) VALUES (@p0, @p1, @p2, 1, @p3, 1)", 7, "Studio Rossi", "Roma", 2)
             ' account id, group, macro, ETS code, project
             Dim conti(,) As Object = {{1, 51001, 1, "C.IV", 101}, {2, 129001, 3, "A.1", 103}, {3, 182001, 4, "C.17.bis", 101},
                                       {4, 150001, 4, "B.07", 102}, {5, 103001, 2, "D.", 101}}
@@ -55,7 +55,7 @@ Public Class BilanciTests
                        righe(r, 0), CDate(righe(r, 1)), righe(r, 2), righe(r, 3), righe(r, 4), righe(r, 5), righe(r, 6), righe(r, 7), righe(r, 8))
             Next
         End If
-        Return menu
+        Return Attiva(menu)
     End Function
 
     Private Shared Function Log() As String
@@ -63,11 +63,26 @@ Public Class BilanciTests
         Return If(File.Exists(f), File.ReadAllText(f), "")
     End Function
 
+    ''' <summary>
+    ''' The form once the window manager has made it the active one and its Activated handlers have run (the start
+    ''' menu's one resets the forms' history): what a user sees before clicking.
+    ''' </summary>
+    Private Shared Function Attiva(Of T As Form)(ByVal f As T) As T
+        For n As Integer = 1 To 50
+            If Schermo.Leggi(Function() Form.ActiveForm Is f) Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Schermo.Attendi()
+        Return f
+    End Function
+
     Private Shared Function ApriBilanci() As Avvia_Bilanci
         Dim menu As Avvio_1 = Apri()
         Schermo.Completa(Sub() menu.Command10.PerformClick())
-        Dim f As Avvia_Bilanci = Schermo.Aperta(Of Avvia_Bilanci)()
+        Dim f As Avvia_Bilanci = Attiva(Schermo.Aperta(Of Avvia_Bilanci)())
+        ' The form is shown again as it was left: its first tab of jobs is chosen first.
         Schermo.Esegui(Sub()
+                           f.SSTab2.SelectedTab = f._SSTab2_TabPage0
                            f.DataInizio.Text = "01/01/2026"
                            f.DataFine.Text = "31/12/2026"
                        End Sub)
@@ -102,13 +117,14 @@ Public Class BilanciTests
     Private Shared Function ApriMastri() As PreparaMastri_Acces
         Dim menu As Avvio_1 = Apri()
         Schermo.Completa(Sub() menu.Command13.PerformClick())
-        Dim stampe As Avvio_stampe = Schermo.Aperta(Of Avvio_stampe)()
+        Dim stampe As Avvio_stampe = Attiva(Schermo.Aperta(Of Avvio_stampe)())
         Schermo.Completa(Sub()
                              stampe.SSTab1.SelectedTab = stampe._SSTab1_TabPage1
                              stampe.Command14.PerformClick()
                          End Sub)
-        Dim f As PreparaMastri_Acces = Schermo.Aperta(Of PreparaMastri_Acces)()
+        Dim f As PreparaMastri_Acces = Attiva(Schermo.Aperta(Of PreparaMastri_Acces)())
         Schermo.Esegui(Sub()
+                           f.SSTab1.SelectedTab = f._SSTab1_TabPage0
                            f.DataInizio1.Text = "01/01/2026"
                            f.DataFine.Text = "31/12/2026"
                        End Sub)
@@ -132,7 +148,7 @@ Public Class BilanciTests
     Private Shared Function ApriStampe() As Avvio_stampe
         Dim menu As Avvio_1 = Apri()
         Schermo.Completa(Sub() menu.Command13.PerformClick())
-        Return Schermo.Aperta(Of Avvio_stampe)()
+        Return Attiva(Schermo.Aperta(Of Avvio_stampe)())
     End Function
 
     <Fact>
@@ -160,20 +176,25 @@ Public Class BilanciTests
     End Sub
 
     <Fact>
-    Public Sub ThePrintsMenuAsksAccessForTheChartOfAccountsReport()
+    Public Sub ThePrintsMenuAsksAccessForEachListReport()
         Dim stampe As Avvio_stampe = ApriStampe()
-        Dim prima As Integer = Log().Length
-        Schermo.Completa(Sub()
-                             stampe.SSTab1.SelectedTab = stampe._SSTab1_TabPage0
-                             stampe.Command42.PerformClick()
-                         End Sub)
-        Assert.Contains("OpenReport" & vbTab & "C:\coge\FilesETS\", Log().Substring(prima))
-        Assert.Contains("GruppiCoge" & vbTab & "view=acViewPreview", Log().Substring(prima))
+        Dim casi(,) As Object = {{stampe.Command1, "stati"}, {stampe.Command12, "CondizioniPagamento"}, {stampe.Command2, "comuni"}, {stampe.Command20, "Contatti"},
+                                 {stampe.Command16, "ContattiCompatto"}, {stampe.Command42, "GruppiCoge"}, {stampe.Command43, "EstraiClassificazionePdC"}}
+        For i As Integer = 0 To casi.GetLength(0) - 1
+            Dim prima As Integer = Log().Length
+            Dim k As Integer = i
+            Assert.Empty(Schermo.Completa(Sub()
+                                              stampe.SSTab1.SelectedTab = stampe._SSTab1_TabPage0
+                                              casi(k, 0).PerformClick()
+                                          End Sub))
+            Assert.Contains("OpenReport" & vbTab & "C:\coge\FilesETS\Ets.accdb" & vbTab & casi(i, 1) & vbTab & "view=acViewPreview", Log().Substring(prima))
+        Next
         Schermo.Esegui(Sub() stampe.Command27.PerformClick())
     End Sub
 
     <Fact>
-    Public Sub TheJournalShowsTheYearsRowsWithTheirRunningNumberAndTotals()
+    Public Sub TheJournalIsNumberedPrintedToExcelAndItsDefinitivePrintKept()
+        Programma.Valore(Db, "UPDATE contatorepd SET UltimoProgrLgg = 0, TotaleDare = 0, TotaleAvere = 0, ultimadatalgg = NULL")
         Dim stampe As Avvio_stampe = ApriStampe()
         Schermo.Completa(Sub()
                              stampe.SSTab1.SelectedTab = stampe._SSTab1_TabPage1
@@ -189,8 +210,243 @@ Public Class BilanciTests
         Assert.Equal(6, Schermo.Leggi(Function() CInt(f.DataGrid1.Rows(5).Cells("Progr.").Value)))
         Assert.Equal(FormatNumber(1550, 2), Schermo.Leggi(Function() f.TotaleDare.Text))
         Assert.Equal(FormatNumber(1550, 2), Schermo.Leggi(Function() f.TotaleAvere.Text))
+        ' The definitive print: the workbook, then the counters moved on after a Yes.
+        Dim messaggi As New List(Of String)
+        Dim valori As List(Of Object) = Celle(SalvaCome(Sub()
+                                                            f.Check1.Checked = True
+                                                            f.Command1.PerformClick()
+                                                        End Sub, "LibroGiornale", ".xlsx", DialogResult.Yes, messaggi))
+        Assert.Equal({TeldaRio.ModuleTraduzioni.S_Sicuro(), TeldaRio.ModuleTraduzioni.S_Done()}, messaggi)
+        Assert.Contains("Studio Rossi", valori)
+        Assert.Contains(valori, Function(x) x IsNot Nothing AndAlso IsNumeric(x) AndAlso CDec(x) = 400D)
+        Assert.Equal(6, CInt(Programma.Valore(Db, "SELECT UltimoProgrLgg FROM contatorepd")))
+        Assert.Equal(1550D, CDec(Programma.Valore(Db, "SELECT TotaleDare FROM contatorepd")))
+        ' A period already printed, or one that ends before it starts, is refused.
+        For Each inizio As String In {"01/01/2026", "01/01/2028"}
+            Dim d As String = inizio
+            Assert.Equal({TeldaRio.ModuleTraduzioni.S_WrongDate()}, Schermo.Completa(Sub()
+                                                                                      f.Check1.Checked = True
+                                                                                      f.DataInizio.Text = d
+                                                                                      f.Command1.PerformClick()
+                                                                                  End Sub))
+        Next
         Schermo.Esegui(Sub() f.Command4.PerformClick())
         Schermo.Esegui(Sub() stampe.Command27.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub AStatementWithoutItsDatesIsRefused()
+        Dim f As Avvia_Bilanci = ApriBilanci()
+        Dim prima As Integer = Log().Length
+        ' The date is cleared in the same step as the click: the form's own Enter handler fills blank dates.
+        For Each b As Button In {f.Command11, f.Button1}
+            Assert.Equal({TeldaRio.ModuleTraduzioni.S_NonCompleto()}, Schermo.Completa(Sub()
+                                                                                         f.DataFine.Text = ""
+                                                                                         b.PerformClick()
+                                                                                     End Sub))
+        Next
+        ' A date that is not one is refused without a message.
+        Assert.Empty(Schermo.Completa(Sub()
+                                          f.DataFine.Text = "31/13/2026"
+                                          f.Command11.PerformClick()
+                                      End Sub))
+        Assert.DoesNotContain("OpenReport" & vbTab & "C:\coge\FilesETS\Ets.accdb" & vbTab & "Bilancio", Log().Substring(prima))
+        Schermo.Esegui(Sub() f.Command4.PerformClick())
+    End Sub
+
+    ''' <summary>The values of the first cells of every sheet of a saved workbook.</summary>
+    Private Shared Function Celle(ByVal file As String) As List(Of Object)
+        Dim valori As New List(Of Object)
+        Dim wb = New Microsoft.Office.Interop.Excel.Application().Workbooks.Open(file)
+        For Each ws As Microsoft.Office.Interop.Excel.Worksheet In wb.Worksheets
+            For r As Integer = 1 To 40
+                For c As Integer = 1 To 20
+                    valori.Add(ws.Cells(r, c).Value)
+                Next
+            Next
+        Next
+        wb.Close(False)
+        Return valori
+    End Function
+
+    <Fact>
+    Public Sub TheLedgerWorkbookHoldsTheYearsMovements()
+        Dim f As PreparaMastri_Acces = ApriMastri()
+        Dim valori As List(Of Object) = Celle(Schermo.Salva(Sub()
+                                                                 f.SSTab1.SelectedTab = f._SSTab1_TabPage1
+                                                                 f.Command24.PerformClick()
+                                                             End Sub, "Mastri_31122026"))
+        For Each v As Decimal In {1000D, 150D, 400D}
+            Assert.Contains(valori, Function(x) x IsNot Nothing AndAlso IsNumeric(x) AndAlso CDec(x) = v)
+        Next
+        Schermo.Esegui(Sub() f.Command3.PerformClick())
+        Schermo.Esegui(Sub() Schermo.Aperta(Of Avvio_stampe)().Command27.PerformClick())
+    End Sub
+
+    ''' <summary>
+    ''' As Schermo.Salva, for any extension (SalvaDoc proposes .Docx): the message boxes shown on the way are answered and
+    ''' returned in messaggi, or fail the test when no list is given.
+    ''' </summary>
+    Private Shared Function SalvaCome(ByVal azione As Action, ByVal nome As String, Optional ByVal estensione As String = ".xlsx",
+                                      Optional ByVal risposta As DialogResult = DialogResult.OK, Optional ByVal messaggi As List(Of String) = Nothing) As String
+        Dim file As String = Path.Combine(Programma.Radice, "work", "output", nome & estensione)
+        If IO.File.Exists(file) Then IO.File.Delete(file)
+        Dim fatto As Boolean = False
+        Dim visti As New List(Of String)
+        Schermo.Avvia(Sub()
+                          azione()
+                          fatto = True
+                      End Sub)
+        For k = 1 To 600
+            If fatto Then Exit For
+            Schermo.Esegui(Sub()
+                               Dim d As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Visible AndAlso x.GetType().Name = "DialogForm")
+                               If d Is Nothing Then Return
+                               Schermo.Controlli(d).OfType(Of ComboBox)().First(Function(x) x.Text.EndsWith(estensione)).Text = file
+                               Schermo.Controlli(d).OfType(Of Button)().First(Function(x) x.Text.Replace("&", "") = "Save" OrElse x.Text.Replace("&", "") = "Salva").PerformClick()
+                           End Sub)
+            visti.Add(Schermo.Messaggio(risposta, 1))
+        Next
+        If messaggi Is Nothing Then Assert.Equal("", String.Join(" | ", visti.Where(Function(m) m IsNot Nothing))) Else messaggi.AddRange(visti.Where(Function(m) m IsNot Nothing))
+        Return file
+    End Function
+
+    <Fact>
+    Public Sub TheMissionReportWritesTheYearsSectionsAndFiguresToWord()
+        Dim f As Avvia_Bilanci = ApriBilanci()
+        Schermo.Completa(Sub()
+                             f.SSTab2.SelectedTab = f.TabPage2
+                             f.Button18.PerformClick()
+                         End Sub)
+        Dim r As RelazioneMissione = Schermo.Aperta(Of RelazioneMissione)()
+        Schermo.Completa(Sub()
+                             r.AnnoB.Text = "2026"
+                             Schermo.Tasto(r.AnnoB, ChrW(13))
+                         End Sub)
+        Assert.Equal(24, Schermo.Leggi(Function() r.DataGrid2.Rows.Count))
+        ' A double click on a section shows its figures under its text.
+        Schermo.Completa(Sub()
+                             r.DataGrid2.CurrentCell = r.DataGrid2.Rows(10).Cells(3)
+                             GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(r.DataGrid2, {EventArgs.Empty})
+                         End Sub)
+        Assert.Equal("11) Componenti del rendiconto gestionale per attività", Schermo.Leggi(Function() r.TextBox1.Text))
+        Assert.Equal({-400D, 0D}, Schermo.Leggi(Function() r.DataGrid1.Rows.Cast(Of DataGridViewRow)().Select(Function(x) CDec(x.Cells("Proventi").Value)).ToArray()))
+        Dim file As String = SalvaCome(Sub() r.Button3.PerformClick(), "RelazioneMissione_2026", ".Docx")
+        Dim testo As String
+        Using d = DocumentFormat.OpenXml.Packaging.WordprocessingDocument.Open(file, False)
+            testo = String.Join("|", d.MainDocumentPart.Document.Body.Descendants(Of DocumentFormat.OpenXml.Wordprocessing.Paragraph)().Select(Function(p) p.InnerText))
+        End Using
+        ' The year's sections from the defaults, the ETS areas' figures and the year-end creditor.
+        Assert.Equal(24, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM BilancioRelazioneDiMissioneAnni WHERE Anno = 2026")))
+        Assert.Contains("|11) Componenti del rendiconto gestionale per attività|", testo)
+        Assert.Contains("|B) Ricavi, rendite e proventi da attività diverse|" & FormatNumber(-1000, 2) & "|", testo)
+        Assert.Contains("|Studio Rossi|Roma|Italy|" & FormatNumber(0, 2) & "|" & FormatNumber(0, 2) & "|" & FormatNumber(0, 2) & "|" & FormatNumber(-400, 2) & "|", testo)
+        Schermo.Esegui(Sub() r.Close())
+    End Sub
+
+    <Fact>
+    Public Sub EachStatementVariantComputesItsFiguresAndAsksAccessForItsReport()
+        Dim f As Avvia_Bilanci = ApriBilanci()
+        Const Sp As String = "SELECT COALESCE(SUM(Saldo), 0) FROM StampaBilLocale", Sc As String = "SELECT SUM(SaldoD) FROM BilancioSezioniContra"
+        ' tab, button, report, query, value: on a cash basis the unpaid consulting bill (400) is left out.
+        Dim casi(,) As Object = {
+            {f._SSTab2_TabPage0, f.Button3, "BilancioSezioniContraComp", Sc, 550}, {f._SSTab2_TabPage0, f.Button4, "BilancioNoValSPComp", Sp, 450},
+            {f._SSTab2_TabPage0, f.Button2, "BilancioGarmevexPP", Sp, -450}, {f._SSTab2_TabPage0, f.Command84, "BilancioNoval", Sp & " WHERE IdGruppo = 150001", 400},
+            {f.TabPage1, f.Button10, "BilancioSezioniContra", Sc, 150}, {f.TabPage1, f.Button7, "BilancioSezioniContraComp", Sc, 150},
+            {f.TabPage1, f.Button9, "BilancioNovalSP", Sp, 850}, {f.TabPage1, f.Button6, "BilancioNoValSPComp", Sp, 850},
+            {f.TabPage1, f.Button8, "BilancioNovalPP", Sp, -850}, {f.TabPage1, f.Button11, "BilancioNoval", Sp & " WHERE IdGruppo = 150001", 0},
+            {f.TabPage2, f.Button13, "Bilancio2018Msc", "SELECT SUM(Saldo) FROM StampaBilLocaleCee WHERE IdGruppoC = N'B.07'", 400},
+            {f.TabPage2, f.Button15, "Bilancio2018MscComp", "SELECT SUM(Saldo) FROM StampaBilLocaleCee WHERE IdGruppoC = N'C.IV'", 850}}
+        For i As Integer = 0 To casi.GetLength(0) - 1
+            Dim prima As Integer = Log().Length
+            Dim k As Integer = i
+            Assert.Empty(Schermo.Completa(Sub()
+                                              f.SSTab2.SelectedTab = casi(k, 0)
+                                              casi(k, 1).PerformClick()
+                                          End Sub))
+            Assert.Contains(vbTab & casi(i, 2) & vbTab & "view=acViewPreview", Log().Substring(prima))
+            Assert.Equal(CDec(casi(i, 4)), CDec(Programma.Valore(Db, casi(i, 3))))
+        Next
+        Schermo.Esegui(Sub() f.Command4.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub EachLedgerWorkbookHoldsItsFigures()
+        Dim f As PreparaMastri_Acces = ApriMastri()
+        ' button, proposed name, a text and a figure the workbook holds
+        Dim casi(,) As Object = {{f.Command11, "Mastri_Deb_Cred_31122026", "Studio Rossi", -400}, {f.Command9, "SaldiMastri_31122026", "Banca c/c", 850},
+                                 {f.Command12, "SaldiMastri_Deb_Cred_31122026", "Studio Rossi", -400}, {f.Command8, "SaldiMastri_Deb_Cred_31122026", "Studio Rossi", -400},
+                                 {f.Button2, "Journal_31122026", "Grand Total", 1550}, {f.Button3, "VariazioniBilancio_31122026", "Fornitori", -1400},
+                                 {f.Button1, "Bookkeeping_Full_31122026", "Differenze di cambio", 1550}}
+        For i As Integer = 0 To casi.GetLength(0) - 1
+            Dim k As Integer = i
+            Dim valori As List(Of Object) = Celle(SalvaCome(Sub()
+                                                                f.SSTab1.SelectedTab = f._SSTab1_TabPage1
+                                                                casi(k, 0).PerformClick()
+                                                            End Sub, casi(i, 1)))
+            Assert.Contains(casi(i, 2), valori)
+            Assert.Contains(valori, Function(x) x IsNot Nothing AndAlso IsNumeric(x) AndAlso CDec(x) = CDec(casi(k, 3)))
+        Next
+        Schermo.Esegui(Sub() f.Command3.PerformClick())
+        Schermo.Esegui(Sub() Schermo.Aperta(Of Avvio_stampe)().Command27.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub EachLedgerReportRebuildsItsViewAndAsksAccessForIt()
+        Dim f As PreparaMastri_Acces = ApriMastri()
+        Dim casi(,) As Object = {{f.Button4, "ContiArea2018", "SELECT SUM(eurodepositi - EuroPrelievi) FROM MastriAcces WHERE idgruppo = 150001", 400},
+                                 {f.Command2, "ContiSaldi2018", "SELECT SUM(eurodepositi - EuroPrelievi) FROM MastriAcces WHERE idgruppo = 51001", 850},
+                                 {f.Button5, "ContiSaldiArea2018", "SELECT SUM(eurodepositi - EuroPrelievi) FROM MastriAcces WHERE idgruppo = 129001", -1000},
+                                 {f.Command7, "ContiSaldi2018DebCred", "SELECT SUM(EuroDepositi - EuroPrelievi) FROM MastriFornitoriAcces WHERE IDContatto = 7", -400}}
+        For i As Integer = 0 To casi.GetLength(0) - 1
+            Dim prima As Integer = Log().Length
+            Dim k As Integer = i
+            Assert.Empty(Schermo.Completa(Sub()
+                                              f.SSTab1.SelectedTab = f._SSTab1_TabPage0
+                                              casi(k, 0).PerformClick()
+                                          End Sub))
+            Assert.Contains(vbTab & casi(i, 1) & vbTab & "view=acViewPreview", Log().Substring(prima))
+            Assert.Equal(CDec(casi(i, 3)), CDec(Programma.Valore(Db, casi(i, 2))))
+        Next
+        Schermo.Esegui(Sub() f.Command3.PerformClick())
+        Schermo.Esegui(Sub() Schermo.Aperta(Of Avvio_stampe)().Command27.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub TheFlowsJobMakesItsTableAndSavesTheFlowsWorkbook()
+        Dim f As Avvia_Bilanci = ApriBilanci()
+        ' The code fills nothing into the workbook yet: it makes the work table and saves the template.
+        Assert.True(IO.File.Exists(SalvaCome(Sub()
+                                                 f.SSTab2.SelectedTab = f._SSTab2_TabPage0
+                                                 f.ComContab3.PerformClick()
+                                             End Sub, "FinFlows")))
+        Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM Flussi" & TeldaRio.ApriSql.NomePc)))
+        Schermo.Esegui(Sub() f.Command4.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub TheClassificationsOfTheChartOfAccountsAreShownAndExported()
+        Dim menu As Avvio_1 = Apri()
+        Schermo.Completa(Sub() menu.Command1.PerformClick())
+        Dim a As Avvio_Anagrafica = Attiva(Schermo.Aperta(Of Avvio_Anagrafica)())
+        ' The civil-code classes with the groups of each, then the ETS statements' lines.
+        Schermo.Completa(Sub()
+                             a.SSTab1.SelectedTab = a.TabPage1
+                             a.Button14.PerformClick()
+                         End Sub)
+        Dim c As VisualizzaClassPdC = Attiva(Schermo.Aperta(Of VisualizzaClassPdC)())
+        Assert.Contains(Schermo.Leggi(Function() c.DataGrid1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) r.Cells("IdGruppoC").Value & " " & r.Cells("SottoConto").Value).ToList()), Function(x) x = "C.IV Banca c/c")
+        Assert.Contains("Banca c/c", Celle(SalvaCome(Sub() c.Command8.PerformClick(), "VisualizzaClassPdC")))
+        Schermo.Esegui(Sub() c.Command4.PerformClick())
+        Attiva(a)
+        Schermo.Completa(Sub()
+                             a.SSTab1.SelectedTab = a.TabPage1
+                             a.Button15.PerformClick()
+                         End Sub)
+        Dim e As VisualizzaClassEts = Schermo.Aperta(Of VisualizzaClassEts)()
+        Assert.Contains(Schermo.Leggi(Function() e.DataGrid1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) r.Cells("IdGruppoC").Value & " " & r.Cells("Cee").Value).ToList()), Function(x) x = "C.IV Attivo")
+        Schermo.Esegui(Sub() e.Command4.PerformClick())
+        Schermo.Esegui(Sub() a.Command10.PerformClick())
     End Sub
 
 End Class
