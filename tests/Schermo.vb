@@ -152,7 +152,7 @@ Public Module Schermo
                                Controlli(d).OfType(Of ComboBox)().First(Function(x) x.Text.EndsWith(".xlsx")).Text = file
                                Controlli(d).OfType(Of Button)().First(Function(x) x.Text.Replace("&", "") = "Save" OrElse x.Text.Replace("&", "") = "Salva").PerformClick()
                            End Sub)
-            Messaggio(DialogResult.OK, 0)
+            ChiudiMessaggio(DialogResult.OK)
             Threading.Thread.Sleep(200)
         Next
         Return file

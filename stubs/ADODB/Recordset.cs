@@ -21,6 +21,7 @@ namespace ADODB
         DataTable table;
         List<DataRow> view;
         string[] names;
+        int visible, hidden;   // the columns the program sees; the table's key columns read beside them
         Dictionary<string, int> ordinals;
         int pos, prevPos;
         bool deleted;          // the current row was deleted and nothing has moved since
@@ -71,15 +72,25 @@ namespace ADODB
             if (conn is null) throw Ado.Err(3709, "The connection cannot be used to perform this operation. It is either closed or invalid in this context.");
             if (conn == own && own.State == 0) own.Open();   // reopened from the same string after Close
             text = text.Trim();
-            baseTable = null;
+            baseTable = null; hidden = 0;
             if (Options == (int)CommandTypeEnum.adCmdStoredProc) text = "EXEC " + text;
             else if (Options == (int)CommandTypeEnum.adCmdTable || Options == (int)CommandTypeEnum.adCmdTableDirect
                      || Regex.IsMatch(text, @"^(\[[^\]]+\]|[\w#]+)(\.(\[[^\]]+\]|[\w#]+))*$"))
             { baseTable = text; text = "SELECT * FROM " + text; }
             else
             {
-                var m = Regex.Match(text, @"^\s*select\b.*?\bfrom\s+((\[[^\]]+\]|[\w#]+)(\.(\[[^\]]+\]|[\w#]+))*)", RegexOptions.IgnoreCase | RegexOptions.Singleline);
-                if (m.Success) baseTable = m.Groups[1].Value;
+                var m = Regex.Match(text, @"^\s*select\b.*?(?<f>\bfrom\s+)(?<t>(\[[^\]]+\]|[\w#]+)(\.(\[[^\]]+\]|[\w#]+))*)", RegexOptions.IgnoreCase | RegexOptions.Singleline);
+                if (m.Success) baseTable = m.Groups["t"].Value;
+                // As ADO's keyset, an updatable recordset finds its rows by the table's key even where the
+                // program doesn't select it: the key columns are read too, after the selected ones, hidden.
+                int f = m.Groups["f"].Index;
+                if (m.Success && this.LockType != LockTypeEnum.adLockReadOnly && !Regex.IsMatch(text.Substring(0, f), @"\(\s*select\b", RegexOptions.IgnoreCase)
+                    && !Regex.IsMatch(text, @"\b(join|distinct|union|group\s+by)\b|^\s*select\s+(top\s+\S+\s+)?\*", RegexOptions.IgnoreCase))
+                {
+                    var pk = PrimaryKey(conn, baseTable);
+                    hidden = pk.Count;
+                    if (hidden > 0) text = text.Insert(f, ", " + string.Join(", ", pk.Select(Quote)) + " ");
+                }
             }
             sql = text;
             sqlParams = ps;
@@ -111,6 +122,7 @@ namespace ADODB
                             var colName = names[i].Length == 0 || t.Columns.Contains(names[i]) ? names[i] + "~" + i : names[i];
                             t.Columns.Add(colName, r.GetFieldType(i));
                         }
+                        visible = names.Length - hidden;
                         t.BeginLoadData();
                         var values = new object[r.FieldCount];
                         while (r.Read()) { r.GetValues(values); t.LoadDataRow(values, true); }
@@ -175,7 +187,7 @@ namespace ADODB
             if (own != null && own.State == 1) own.Close();
         }
 
-        internal int FieldCount { get { Live(); return names.Length; } }
+        internal int FieldCount { get { Live(); return visible; } }
         internal string Name(int i) => names[i];
         internal object Get(int i) => edit == 2 && !changed.Contains(i) ? (OnRow ? null : Current[i]) : Current[i];   // a new row's field reads Empty until set
 
@@ -183,8 +195,8 @@ namespace ADODB
         {
             Live();
             if (index is Field f) index = f.Name;
-            if (index is string s) { if (ordinals.TryGetValue(s, out var i)) return i; }
-            else if (index != null && int.TryParse(Convert.ToString(index, CultureInfo.InvariantCulture), out var n) && n >= 0 && n < names.Length) return n;
+            if (index is string s) { if (ordinals.TryGetValue(s, out var i) && i < visible) return i; }
+            else if (index != null && int.TryParse(Convert.ToString(index, CultureInfo.InvariantCulture), out var n) && n >= 0 && n < visible) return n;
             throw Ado.Err(3265, "Item cannot be found in the collection corresponding to the requested name or ordinal.");
         }
 
@@ -324,13 +336,7 @@ namespace ADODB
                         if (ident is null && (Flag(c, "IsIdentity") || Flag(c, "IsAutoIncrement"))) ident = n;
                     }
                 }
-                using (var cmd = conn.Command("sp_pkeys"))   // the key, as the ODBC driver's SQLPrimaryKeys reads it
-                {
-                    cmd.CommandType = CommandType.StoredProcedure;
-                    cmd.Parameters.AddWithValue("@table_name", baseTable.Split('.').Last().Trim('[', ']'));
-                    try { using (var r = cmd.ExecuteReader()) while (r.Read()) pk.Add((string)r["COLUMN_NAME"]); }
-                    catch (SqlException) { pk.Clear(); }
-                }
+                pk = PrimaryKey(conn, baseTable);
             }
             catch (Exception e) { throw Ado.Wrap(e); }
             baseColumns = cols;
@@ -339,6 +345,20 @@ namespace ADODB
                 : ident != null && ordinals.ContainsKey(ident) ? new List<int> { ordinals[ident] }
                 : Enumerable.Range(0, names.Length).Where(i => cols.Contains(names[i]) && ordinals[names[i]] == i
                                                               && table.Columns[i].DataType != typeof(byte[])).ToList();
+        }
+
+        // The key, as the ODBC driver's SQLPrimaryKeys reads it.
+        static List<string> PrimaryKey(Connection c, string table)
+        {
+            var pk = new List<string>();
+            using (var cmd = c.Command("sp_pkeys"))
+            {
+                cmd.CommandType = CommandType.StoredProcedure;
+                cmd.Parameters.AddWithValue("@table_name", table.Split('.').Last().Trim('[', ']'));
+                try { using (var r = cmd.ExecuteReader()) while (r.Read()) pk.Add((string)r["COLUMN_NAME"]); }
+                catch (SqlException) { pk.Clear(); }
+            }
+            return pk;
         }
 
         static bool Flag(DataRow c, string column) => c.Table.Columns.Contains(column) && c[column] is bool b && b;

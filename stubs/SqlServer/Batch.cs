@@ -700,9 +700,14 @@ partial class Session
         foreach (var a in new[] { "-uroot", string.IsNullOrEmpty(sock) ? "-h127.0.0.1" : "--socket=" + sock, "--single-transaction", "--routines", "--result-file=" + local, Catalog.Lower(real) })
             psi.ArgumentList.Add(a);
         var sw = Stopwatch.StartNew();
-        using var p = Process.Start(psi);
-        string err = p.StandardError.ReadToEnd(); p.WaitForExit();
-        if (p.ExitCode != 0) { Error(3201, $"Cannot open backup device '{path}'. {err.Trim()}"); throw new SqlError(3013, "BACKUP DATABASE is terminating abnormally."); }
+        string err; int exit;
+        for (int i = 0; ; i++)   // a table the program drops and makes again during the dump: dump again (error 1412)
+        {
+            using var p = Process.Start(psi);
+            err = p.StandardError.ReadToEnd(); p.WaitForExit(); exit = p.ExitCode;
+            if (exit == 0 || i == 4 || !err.Contains("1412")) break;
+        }
+        if (exit != 0) { Error(3201, $"Cannot open backup device '{path}'. {err.Trim()}"); throw new SqlError(3013, "BACKUP DATABASE is terminating abnormally."); }
         long pages = new FileInfo(local).Length / 8192 + 1;
         Info(3211, "100 percent processed.");
         Info(3014, $"BACKUP DATABASE successfully processed {pages} pages in {sw.Elapsed.TotalSeconds:0.000} seconds.");
