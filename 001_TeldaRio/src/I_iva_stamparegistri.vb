@@ -951,9 +951,9 @@ Friend Class I_iva_stamparegistri
       ' used.
       If rrcd0.Fields("TraIva").Value = Tipo_Iva() Or rrcd0.Fields("TraIva").Value = Tipo_IvaPD() Then
         TblInput = "select IdNum from ivatrattamento where "
-        TblInput = TblInput & " aliquota = " & rrcd0.Fields("Aliquota").Value
+        TblInput = TblInput & " aliquota = " & Str(rrcd0.Fields("Aliquota").Value)
         TblInput = TblInput & " and "
-        TblInput = TblInput & " QuotaDetrazione = " & rrcd0.Fields("QuotaDeduzione").Value
+        TblInput = TblInput & " QuotaDetrazione = " & Str(rrcd0.Fields("QuotaDeduzione").Value)
         TblInput = TblInput & " and "
         TblInput = TblInput & " (tipo = 2"
         TblInput = TblInput & " or "
@@ -985,9 +985,9 @@ Friend Class I_iva_stamparegistri
       If rrcd0.Fields("TraIva").Value = Tipo_IvaND() Then
 
         TblInput = "select IdNum from ivatrattamento where "
-        TblInput = TblInput & " aliquota = " & rrcd0.Fields("Aliquota").Value
+        TblInput = TblInput & " aliquota = " & Str(rrcd0.Fields("Aliquota").Value)
         TblInput = TblInput & " and "
-        TblInput = TblInput & " QuotaDetrazione = " & rrcd0.Fields("QuotaDeduzione").Value
+        TblInput = TblInput & " QuotaDetrazione = " & Str(rrcd0.Fields("QuotaDeduzione").Value)
         TblInput = TblInput & " and "
         TblInput = TblInput & " ( tipo = 6"
         TblInput = TblInput & " or "

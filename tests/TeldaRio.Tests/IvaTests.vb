@@ -1,16 +1,20 @@
 Imports Xunit
 Imports System.Reflection
 Imports System.Windows.Forms
+Imports System.Data
 
 Public Class IvaTests
 
     Private Const Db As String = "CogeETSProvaIva"
 
     ''' <summary>The VAT menu of the company ProvaIva, with one supplier in its registry.</summary>
-    Private Function MenuIva() As Avvio_Iva
-        Dim menu As Avvio_1 = Azienda.Apri("ProvaIva")
-        If Programma.Valore(Db, "SELECT COUNT(*) FROM contatti WHERE IdContatto = 9001") = 0 Then
-            Programma.Valore(Db, "INSERT INTO contatti (IdContatto, NomeSocietà, IdTipoAnagrafica, IdPagamento) VALUES (9001, N'Fornitore Iva', 2, 1)")
+    Private Function MenuIva(Optional ByVal ditta As String = "ProvaIva") As Avvio_Iva
+        Dim menu As Avvio_1 = Azienda.Apri(ditta)
+        ' TeldaRio's start (Avvio_1's Load, once a process) sets a new company's journal counter to 0;
+        ' after a change of company in this process the same statement runs here.
+        Programma.Valore("CogeETS" & ditta, "UPDATE contatorepd SET Contatore = 0 WHERE Contatore IS NULL")
+        If Programma.Valore("CogeETS" & ditta, "SELECT COUNT(*) FROM contatti WHERE IdContatto = 9001") = 0 Then
+            Programma.Valore("CogeETS" & ditta, "INSERT INTO contatti (IdContatto, NomeSocietà, IdTipoAnagrafica, IdPagamento) VALUES (9001, N'Fornitore Iva', 2, 1)")
         End If
         Schermo.Completa(Sub() menu.Command14.PerformClick())
         Return Schermo.Aperta(Of Avvio_Iva)()
@@ -30,7 +34,7 @@ Public Class IvaTests
     End Sub
 
     ''' <summary>Posts, through I_Iva, a purchase invoice of 1,000 + 22% VAT dated 15/01/2026; returns its number and the messages shown.</summary>
-    Private Function Fattura(ByVal iva As Avvio_Iva, ByRef messaggi As List(Of String)) As String
+    Private Function Fattura(ByVal iva As Avvio_Iva, ByRef messaggi As List(Of String), Optional ByVal data As String = "15/01/2026") As String
         Schermo.Completa(Sub()
                              iva.SSTab1.SelectedIndex = 0
                              iva.Command1.PerformClick()
@@ -40,10 +44,10 @@ Public Class IvaTests
         Schermo.Completa(Sub()
                              f.Combo4.Focus() : f.Combo4.SelectedIndex = 0 : Schermo.Tasto(f.Combo4, ChrW(13))
                              Schermo.Tasto(f.DCSezionale, ChrW(13))
-                             Scrivi(f.Data, "15/01/2026")
+                             Scrivi(f.Data, data)
                              Scegli(f.C_intesta, 9001)
                              Scegli(f.ComboBox1, 1)
-                             Scrivi(f.DataFattura, "10/01/2026")
+                             Scrivi(f.DataFattura, data)
                              Scrivi(f.NumeroFattura, numero)
                              Scegli(f.DataCombo3, 1001)
                              Scrivi(f.TotFEuro, "1220")
@@ -147,20 +151,22 @@ Public Class IvaTests
                          End Sub)
         Dim r As I_iva_stamparegistri = Schermo.Aperta(Of I_iva_stamparegistri)()
         Dim prima As Long = Segno()
-        Schermo.Completa(Sub()
-                             r.Combo4.Focus() : r.Combo4.SelectedIndex = 0 : Schermo.Tasto(r.Combo4, ChrW(13))
-                             Scegli(r.DCSezionale, 1D)
-                             r.Anno.Text = "2026"
-                             r.Command1.PerformClick()
-                         End Sub)
+        Dim messaggi As List(Of String) = Schermo.Completa(Sub()
+                                                               r.Combo4.Focus() : r.Combo4.SelectedIndex = 0 : Schermo.Tasto(r.Combo4, ChrW(13))
+                                                               Scegli(r.DCSezionale, 1D)
+                                                               r.Anno.Text = "2026"
+                                                               r.Command1.PerformClick()
+                                                           End Sub)
+        ' Each invoice's VAT line finds its treatment by rate and deductible share: no "Errore in Iva" message.
+        Assert.DoesNotContain(messaggi, Function(m) m.StartsWith("Errore in Iva"))
         Assert.Contains(vbTab & "StampaRegistroIva" & vbTab, Rapporti(prima))
         Assert.True(CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM StampaIva WHERE Descrizione LIKE N'N.Fatt." & numero & " del %'")) > 0)
         Schermo.Esegui(Sub() r.Close())
     End Sub
 
     ''' <summary>The settlements' form (menu's second tab, "Liquidazione Periodica") for January 2026, after one more invoice.</summary>
-    Private Function Liquidazioni() As I_IvaPreparaStampe
-        Dim iva As Avvio_Iva = MenuIva()
+    Private Function Liquidazioni(Optional ByVal ditta As String = "ProvaIva") As I_IvaPreparaStampe
+        Dim iva As Avvio_Iva = MenuIva(ditta)
         Fattura(iva, Nothing)
         Schermo.Completa(Sub()
                              iva.SSTab1.SelectedIndex = 1
@@ -218,6 +224,272 @@ Public Class IvaTests
         Assert.Equal(1, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM IvaTraCorrispettivi")))
         Schermo.Completa(Sub() Schermo.Tasto(t.DCTraiva, ChrW(13)))
         Assert.False(Schermo.Leggi(Function() t.Visible))
+    End Sub
+
+    ''' <summary>The project's revenue and cost accounts of 2026, as the registry menu makes a year's budget accounts (button "Genera i Budget dell'anno").</summary>
+    Private Sub ContiDel2026()
+        Dim menu As Avvio_1 = Azienda.Apri("ProvaIva")
+        If CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM conti WHERE Anno = 2026 AND IdProgetto = 101 AND IdMacro = 3")) > 0 Then Return
+        Schermo.Completa(Sub() menu.Command1.PerformClick())
+        Dim a As Avvio_Anagrafica = Schermo.Aperta(Of Avvio_Anagrafica)()
+        Schermo.Completa(Sub()
+                             CType(a.TabPage4.Parent, TabControl).SelectedTab = a.TabPage4
+                             a.AnnoB.Text = "2026"
+                             a.Button8.PerformClick()
+                             a.Close()
+                         End Sub)
+    End Sub
+
+    ''' <summary>Posts, through I_IvaCorrispettivi, the day's cash takings of 122 at 22% dated 20/01/2026 (project 101, its first revenue account), or at the date given; returns the messages shown.</summary>
+    Private Function Corrispettivo(ByVal iva As Avvio_Iva, ByVal descrizione As String, Optional ByVal data As String = Nothing) As List(Of String)
+        Schermo.Completa(Sub()
+                             iva.SSTab1.SelectedIndex = 0
+                             iva.Command8.PerformClick()
+                         End Sub)
+        Dim c As I_IvaCorrispettivi = Schermo.Aperta(Of I_IvaCorrispettivi)()
+        Dim messaggi As List(Of String) = Schermo.Completa(Sub()
+                                                               Scegli(c.DCSezionale, 1D)
+                                                               Scrivi(c.DataCorrispettivo, "20/01/2026")
+                                                               Scegli(c.DCBItem, 50001)
+                                                               Scegli(c.DCProgetto, 101)
+                                                               c.DCBitem1.Focus()
+                                                               Scegli(c.DCBitem1, CType(c.DCBitem1.DataSource, DataTable).Rows(0)("IdConto"))
+                                                               Scrivi(c.Descrizione, descrizione)
+                                                               Scrivi(c.Eurodepositi, "122")
+                                                               Scegli(c.DCTraiva, 2)
+                                                               ' A date given is typed over the first one last, with no Enter.
+                                                               If data IsNot Nothing Then c.DataCorrispettivo.Text = data
+                                                               c.Command2.PerformClick()
+                                                               c.Close()
+                                                           End Sub)
+        Return messaggi
+    End Function
+
+    ''' <summary>T-B45: the takings are split into cash 122, revenue 100 and the takings' VAT 22 (IvaTabellaContiUtili row 4), with a takings number.</summary>
+    <Fact>
+    Public Sub TakingsArePostedWithTheirVat()
+        ContiDel2026()
+        Dim descrizione As String = "Incassi " & (Now.Ticks Mod 1000000)
+        Dim messaggi As List(Of String) = Corrispettivo(MenuIva(), descrizione)
+        Assert.Contains(messaggi, Function(m) m.StartsWith("Corrispettivo Nr."))
+        Dim righe As String = " FROM partitadoppia WHERE TipoIva = 'C' AND Description = N'" & descrizione & "'"
+        Assert.Equal(122D, CDec(Programma.Valore(Db, "SELECT EuroDepositi" & righe & " AND TraIva = 1 AND IdGruppo = 50001")))
+        Assert.Equal(100D, CDec(Programma.Valore(Db, "SELECT EuroPrelievi" & righe & " AND TraIva = 2 AND IdProgetto = 101")))
+        Assert.Equal(22D, CDec(Programma.Valore(Db, "SELECT EuroPrelievi" & righe & " AND TraIva = 99 AND IdGruppo = 118001")))
+    End Sub
+
+    ''' <summary>T-B44 and T-B46: takings whose VAT line was damaged are listed by the error search; a double-click opens them in I_IvaCorrispettiviCor, whose save rewrites them balanced.</summary>
+    <Fact>
+    Public Sub UnbalancedTakingsAreFoundAndRewritten()
+        ContiDel2026()
+        Dim descrizione As String = "Incassi " & (Now.Ticks Mod 1000000)
+        Dim iva As Avvio_Iva = MenuIva()
+        Corrispettivo(iva, descrizione)
+        Dim righe As String = " FROM partitadoppia WHERE TipoIva = 'C' AND Description = N'" & descrizione & "'"
+        Dim transazione As Integer = CInt(Programma.Valore(Db, "SELECT NumeroTransazione" & righe & " AND TraIva = 1"))
+        Programma.Valore(Db, "UPDATE partitadoppia SET EuroPrelievi = 20 WHERE TipoIva = 'C' AND TraIva = 99 AND NumeroTransazione = " & transazione)
+        Schermo.Completa(Sub()
+                             iva.SSTab1.SelectedIndex = 0
+                             iva.Command10.PerformClick()
+                         End Sub)
+        Dim f As Find_error_Iva = Schermo.Aperta(Of Find_error_Iva)()
+        ' Its list is rebuilt when the window is activated (as the user brings it to the front).
+        Schermo.Esegui(Sub() f.Activate())
+        For n As Integer = 1 To 100
+            If Schermo.Leggi(Function() f.DataGrid1.Rows.Cast(Of DataGridViewRow)().Any(Function(r) CStr(r.Cells("NumeroTransazione").Value) = CStr(transazione))) Then Exit For
+            Threading.Thread.Sleep(100)
+            Schermo.Attendi()
+        Next
+        Schermo.Completa(Sub() Riga(f.DataGrid1, "NumeroTransazione", transazione))
+        Dim c As I_IvaCorrispettiviCor = Schermo.Aperta(Of I_IvaCorrispettiviCor)()
+        Assert.Empty(Schermo.Completa(Sub() c.Command2.PerformClick()))
+        Assert.Equal(0D, CDec(Programma.Valore(Db, "SELECT SUM(EuroDepositi - EuroPrelievi)" & righe)))
+        Assert.Equal(22D, CDec(Programma.Valore(Db, "SELECT EuroPrelievi" & righe & " AND TraIva = 99")))
+    End Sub
+
+    ''' <summary>T-B48: a new treatment code (type Imponibile, 5%) is saved when its description is left; a sigla that doesn't start with its type's prefix is refused with the code's message and rebuilt.</summary>
+    <Fact>
+    Public Sub ATreatmentCodeIsSavedOnlyWithItsTypePrefix()
+        Dim iva As Avvio_Iva = MenuIva()
+        Programma.Valore(Db, "DELETE FROM IvaTrattamento WHERE Descrizione = N'Imponibile 5%'")
+        Schermo.Completa(Sub()
+                             iva.SSTab1.SelectedIndex = 0
+                             iva.Button1.PerformClick()
+                         End Sub)
+        Dim t As I_TrattamentoIva = Schermo.Aperta(Of I_TrattamentoIva)()
+        Dim messaggi As List(Of String) = Schermo.Completa(Sub()
+                                                               Scegli(t.Combo4, 2)
+                                                               Scrivi(t.Aliquota, "5")
+                                                               t.Sigla.Text = "X5"
+                                                               t.Descrizione.Focus()
+                                                               t.Combo4.Focus()
+                                                           End Sub)
+        Assert.Equal({S_WrongData}, messaggi)
+        Assert.Equal("I_5", Schermo.Leggi(Function() t.Sigla.Text))
+        Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM IvaTrattamento WHERE Descrizione = N'Imponibile 5%'")))
+        Schermo.Completa(Sub()
+                             t.Descrizione.Focus()
+                             t.Combo4.Focus()
+                         End Sub)
+        Assert.Equal(5D, CDec(Programma.Valore(Db, "SELECT Aliquota FROM IvaTrattamento WHERE Descrizione = N'Imponibile 5%' AND Sigla = N'I_5' AND Tipo = 2")))
+        Schermo.Esegui(Sub() t.Close())
+    End Sub
+
+    ''' <summary>The VAT registrations view ("Visualizzazione Sezionali Iva") lists the invoice with its total.</summary>
+    <Fact>
+    Public Sub TheRegistrationsViewListsTheInvoice()
+        Dim iva As Avvio_Iva = MenuIva()
+        Dim numero As String = Fattura(iva, Nothing)
+        Schermo.Completa(Sub()
+                             iva.SSTab1.SelectedIndex = 0
+                             iva.Command14.PerformClick()
+                         End Sub)
+        Dim v As Iva_Visualizza = Schermo.Aperta(Of Iva_Visualizza)()
+        Dim totale As Object = Schermo.Leggi(Function() v.DataGrid1.Rows.Cast(Of DataGridViewRow)().
+                                                 Where(Function(r) CStr(r.Cells("NumeroFatturaAcquisto").Value) = numero).
+                                                 Select(Function(r) r.Cells("TotaleFattura").Value).FirstOrDefault())
+        Assert.Equal(1220D, CDec(totale))
+        Schermo.Esegui(Sub() v.Close())
+    End Sub
+
+    ' The final prints move the registers' dates on: they run on a company of their own.
+    Private Const Definitivo As String = "ProvaIvaDef"
+    Private Const DbDef As String = "CogeETSProvaIvaDef"
+
+    ''' <summary>T-B51: the final periodic settlement of January 2026 stores the month's VAT balance in Ivamensile, moves the registers' last dates to 1 February and asks for its report.</summary>
+    <Fact>
+    Public Sub TheFinalPeriodicSettlementStoresTheMonthAndMovesTheRegisters()
+        Dim p As I_IvaPreparaStampe = Liquidazioni(Definitivo)
+        Programma.Valore(DbDef, "DELETE FROM Ivamensile WHERE IdData = '20260131'")
+        Dim prima As Long = Segno()
+        Assert.Equal({"Deduco il credito dell'anno precedente?"}, Schermo.Completa(Sub() p.Command9.PerformClick(), DialogResult.No))
+        Assert.Matches("\tLiquidazioneIvaEuro(ND)?\t", Rapporti(prima))
+        Assert.True(CDec(Programma.Valore(DbDef, "SELECT Credito FROM Ivamensile WHERE IdData = '20260131'")) >= 220D)
+        Assert.Equal(New Date(2026, 2, 1), CDate(Programma.Valore(DbDef, "SELECT UltimaDataAcquisti FROM ivasezionale WHERE id = 1")))
+        Assert.Equal(New Date(2026, 2, 1), CDate(Programma.Valore(DbDef, "SELECT UltimaDataCorrispettiviV FROM ivasezionale WHERE id = 1")))
+        Schermo.Esegui(Sub() p.Close())
+    End Sub
+
+    ''' <summary>T-B52: the final annual settlement of 2026 stores the year's balance at 31 December and moves the settlement date there.</summary>
+    <Fact>
+    Public Sub TheFinalAnnualSettlementStoresTheYear()
+        Dim p As I_IvaPreparaStampe = Liquidazioni(Definitivo)
+        Programma.Valore(DbDef, "DELETE FROM Ivamensile WHERE IdData = '20261231'")
+        Dim prima As Long = Segno()
+        Assert.Equal({"Deduco il credito dell'anno precedente?"}, Schermo.Completa(Sub() p.Command8.PerformClick(), DialogResult.No))
+        Assert.Matches("\tLiquidazioneIvaRiepilogoEuro(ND)?\t", Rapporti(prima))
+        Assert.True(CDec(Programma.Valore(DbDef, "SELECT Credito FROM Ivamensile WHERE IdData = '20261231'")) >= 220D)
+        Assert.Equal(New Date(2026, 12, 31), CDate(Programma.Valore(DbDef, "SELECT IdDataRiepilogativo FROM contatorepd")))
+        Schermo.Esegui(Sub() p.Close())
+    End Sub
+
+    ''' <summary>T-B54: the purchase register of the month after the last final print, printed in final: the invoice of that month is in the final register (stampaIvaOr<PC>) with its VAT, and the register's last printed date, number and page move on.</summary>
+    <Fact>
+    Public Sub TheFinalMonthRegisterMovesTheRegisterOn()
+        Dim iva As Avvio_Iva = MenuIva(Definitivo)
+        Dim ultima As Date = CDate(Programma.Valore(DbDef, "SELECT UltimaDataAcquistiR FROM ivasezionale WHERE id = 1"))
+        Dim mese As Date = DateSerial(Year(ultima), Month(ultima) + 1, 1)
+        Dim progressivo As Integer = CInt(Programma.Valore(DbDef, "SELECT UltimoProgressivoAcquisti FROM ivasezionale WHERE id = 1"))
+        Dim numero As String = Fattura(iva, Nothing, mese.AddDays(14).ToString("dd/MM/yyyy"))
+        Schermo.Completa(Sub()
+                             iva.SSTab1.SelectedIndex = 1
+                             iva.Command4.PerformClick()
+                         End Sub)
+        Dim r As I_iva_stamparegistri = Schermo.Aperta(Of I_iva_stamparegistri)()
+        Dim prima As Long = Segno()
+        ' Ticking "Stampa Definitiva" fills in the period due.
+        Schermo.Completa(Sub()
+                             r.Combo4.Focus() : r.Combo4.SelectedIndex = 0 : Schermo.Tasto(r.Combo4, ChrW(13))
+                             Scegli(r.DCSezionale, 1D)
+                             r.Check1.Focus()
+                             GetType(CheckBox).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(r.Check1, New Object() {EventArgs.Empty})
+                         End Sub)
+        Assert.Equal(CStr(mese.Month), Schermo.Leggi(Function() r.Mese.Text))
+        Assert.Empty(Schermo.Completa(Sub() r.Command6.PerformClick()))
+        Assert.Contains(vbTab & "StampaRegistroIvaOR" & vbTab, Rapporti(prima))
+        Dim stampa As String = "stampaIvaOr" & Schermo.Leggi(Function() TeldaRio.ApriSql.NomePc)
+        Assert.Equal(220D, CDec(Programma.Valore(DbDef, "SELECT IvaDeducibile FROM " & stampa & " WHERE Descrizione LIKE N'%N.Fatt. " & numero & " del %'")))
+        Assert.Equal(mese.AddMonths(1).AddDays(-1), CDate(Programma.Valore(DbDef, "SELECT UltimaDataAcquistiR FROM ivasezionale WHERE id = 1")))
+        Assert.True(CInt(Programma.Valore(DbDef, "SELECT UltimoProgressivoAcquisti FROM ivasezionale WHERE id = 1")) > progressivo)
+        Assert.True(CInt(Programma.Valore(DbDef, "SELECT UltimaPaginaAcquisti FROM ivasezionale WHERE id = 1")) > 0)
+        Schermo.Esegui(Sub() r.Close())
+    End Sub
+
+    ''' <summary>T-B42, sales: an invoice to a customer of 1,000 + 22% on the project's revenue account gets a sales number, its VAT on the sales VAT account (IvaTabellaContiUtili row 2).</summary>
+    <Fact>
+    Public Sub ASalesInvoiceIsPostedWithItsVat()
+        ContiDel2026()
+        Dim iva As Avvio_Iva = MenuIva()
+        If Programma.Valore(Db, "SELECT COUNT(*) FROM contatti WHERE IdContatto = 9002") = 0 Then
+            Programma.Valore(Db, "INSERT INTO contatti (IdContatto, NomeSocietà, IdTipoAnagrafica, IdPagamento) VALUES (9002, N'Cliente Iva', 1, 1)")
+        End If
+        Schermo.Completa(Sub()
+                             iva.SSTab1.SelectedIndex = 0
+                             iva.Command1.PerformClick()
+                         End Sub)
+        Dim f As I_Iva = Schermo.Aperta(Of I_Iva)()
+        Dim numero As String = "V-" & (Now.Ticks Mod 1000000)
+        Dim messaggi As List(Of String) = Schermo.Completa(Sub()
+                                                               f.Combo4.Focus() : f.Combo4.SelectedIndex = 2 : Schermo.Tasto(f.Combo4, ChrW(13))
+                                                               Schermo.Tasto(f.DCSezionale, ChrW(13))
+                                                               Scrivi(f.Data, "16/01/2026")
+                                                               Scegli(f.C_intesta, 9002)
+                                                               Scegli(f.ComboBox1, 1)
+                                                               Scrivi(f.DataFattura, "16/01/2026")
+                                                               Scrivi(f.NumeroFattura, numero)
+                                                               Scegli(f.DataCombo3, 1001)
+                                                               Scrivi(f.TotFEuro, "1220")
+                                                               Scegli(f.DCIvaTrattamento, 2)
+                                                               f.RadioButton2.PerformClick()
+                                                               Scegli(f.DcProgetto, 101)
+                                                               f.DCBItem.Focus()
+                                                               Scegli(f.DCBItem, CType(f.DCBItem.DataSource, DataTable).Rows(0)("IdConto"))
+                                                               Scrivi(f.Descrizione, "Vendita gennaio")
+                                                               Schermo.Tasto(f.Ref_Nr, ChrW(13))
+                                                               Scrivi(f.Eurodepositi, "0")
+                                                               Scrivi(f.Europrelievi, "1000")
+                                                           End Sub)
+        Assert.Equal("0,00", Schermo.Leggi(Function() f.SaldoEuro.Text))
+        messaggi = Schermo.Completa(Sub() f.Command1.PerformClick())
+        Schermo.Esegui(Sub() f.Close())
+        Assert.Contains(messaggi, Function(m) m.StartsWith("Fattura Nr. "))
+        Dim righe As String = " FROM partitadoppia WHERE TipoIva = 'V' AND NumeroFatturaAcquisto = N'" & numero & "'"
+        Assert.Equal(1220D, CDec(Programma.Valore(Db, "SELECT EuroDepositi" & righe & " AND TraIva = 1 AND IdContatto = 9002 AND IdGruppo = 36001")))
+        Assert.Equal(1000D, CDec(Programma.Valore(Db, "SELECT EuroPrelievi" & righe & " AND TraIva = 2 AND IdProgetto = 101 AND IdConto > 0")))
+        Assert.Equal(220D, CDec(Programma.Valore(Db, "SELECT EuroPrelievi" & righe & " AND TraIva = 99 AND IdGruppo = 118001")))
+        Assert.Equal(1, CInt(Programma.Valore(Db, "SELECT COUNT(DISTINCT NumeroFattura)" & righe & " AND NumeroFattura > 0")))
+    End Sub
+
+    ''' <summary>The refusals the VAT jobs rest on: invoice entry while a VAT account is not mapped, takings dated in a closed year, an annual settlement with no year.</summary>
+    <Fact>
+    Public Sub TheVatJobsRefuseWhatTheyCannotPost()
+        ContiDel2026()
+        Dim iva As Avvio_Iva = MenuIva()
+        Programma.Valore(Db, "UPDATE IvaTabellaContiUtili SET IdGruppo = NULL WHERE ID = 4")
+        Try
+            Assert.Equal({"Caricare i conti dell'Iva!!"}, Schermo.Completa(Sub()
+                                                                              iva.SSTab1.SelectedIndex = 0
+                                                                              iva.Command1.PerformClick()
+                                                                          End Sub))
+        Finally
+            Programma.Valore(Db, "UPDATE IvaTabellaContiUtili SET IdGruppo = 118001 WHERE ID = 4")
+        End Try
+        Assert.Null(Schermo.Aperta(Of I_Iva)(0))
+        Dim descrizione As String = "Incassi " & (Now.Ticks Mod 1000000)
+        Dim messaggi As List(Of String) = Corrispettivo(iva, descrizione, "31/12/2020")
+        Assert.NotEmpty(messaggi)
+        Assert.All(messaggi, Sub(m) Assert.Equal("Data Errata! ", m))
+        Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM partitadoppia WHERE Description = N'" & descrizione & "'")))
+        Schermo.Completa(Sub()
+                             iva.SSTab1.SelectedIndex = 1
+                             iva.Command3.PerformClick()
+                         End Sub)
+        Dim p As I_IvaPreparaStampe = Schermo.Aperta(Of I_IvaPreparaStampe)()
+        Assert.Equal({"Seleziona l'anno"}, Schermo.Completa(Sub()
+                                                                 p.Anno.Text = ""
+                                                                 p.Command7.PerformClick()
+                                                                 p.Close()
+                                                             End Sub))
     End Sub
 
 End Class
