@@ -412,6 +412,7 @@ namespace Microsoft.Office.Interop.Excel
             var w = S.W; int top = R1, last = LastRow, cEnd = LastCol, gc = C1 + GroupBy - 1;
             Func<int, bool> empty = r => Enumerable.Range(C1, cEnd - C1 + 1).All(c => w.Cells[r, c].Value == null && string.IsNullOrEmpty(w.Cells[r, c].Formula));
             Func<int, bool> sum = r => Enumerable.Range(C1, cEnd - C1 + 1).Any(c => (w.Cells[r, c].Formula ?? "").StartsWith("SUBTOTAL(", StringComparison.OrdinalIgnoreCase));
+            while (top < last && empty(top)) top++;
             while (last > top && empty(last)) last--;
             if (Xl.B(Replace)) for (int r = last; r > top; r--) if (sum(r)) { w.DeleteRow(r); last--; }
             var cols = ((IEnumerable)TotalList).Cast<object>().Select(o => C1 + Xl.I(o) - 1).ToList();
