@@ -22,7 +22,7 @@ bash stubs/services.sh
 source stubs/env.sh
 dotnet build 002_BraraNia/src/BraraNia.vbproj -nologo -v q
 dotnet build 001_TeldaRio/src/TeldaRio.vbproj -nologo -v q
-mkdir -p work/C:/coge/FilesETS work/output
+mkdir -p work/C:/coge/FilesETS work/C:/coge/cogedati work/output
 cp -u 001_TeldaRio/src/FilesETS/* work/C:/coge/FilesETS/   # the report templates
 # each test class in a test host of its own, on a display of its own with a window manager
 # (forms get activated as on a desktop), in the test host's own application domain (Mono's unload

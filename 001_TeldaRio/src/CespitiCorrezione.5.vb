@@ -73,7 +73,7 @@ Partial Friend Class CespitiCorrezione
 		C_ContoFondoAmm = C_ContoFondo
 		C_ContoQuota = rs.Fields("idcquota").Value
 		
-		C_Conto = rs.Fields("idconto").Value
+		C_Conto = rs.Fields("idGruppo").Value
 		C_Conservazione = rs.Fields("idcondizioni").Value
 		Titolo.Text = rs.Fields("Titolo").Value
 		

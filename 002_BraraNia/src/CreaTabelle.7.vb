@@ -159,7 +159,7 @@ errori:
         Ssql = Ssql & vbCrLf & " ,Seleziona bit NOT NULL  DEFAULT (0)"
         Ssql = Ssql & vbCrLf & " ,IDSede int NULL"
         Ssql = Ssql & vbCrLf & " ,DataReport datetime NULL, IsoValuta nvarchar (5) NULL, DareRendiconto Decimal(18,2) NULL, AvereRendiconto Decimal(18,2) NULL, DValuta Decimal(18,2) NULL, AValuta Decimal(18,2) NULL"
-        Ssql = Ssql & vbCrLf & " ,IdProgettoAdmin int NULL, IdSedeCompetenza int NULL, IdSedeAmm int NULL"
+        Ssql = Ssql & vbCrLf & " ,IdProgettoAdmin int NULL, IdSedeCompetenza int NULL, IdSedeAmm int NULL, Badge nvarchar (20) NULL"
         ' SQL Server allows one identity column per table. The server fills IdNum on insert, so
         ' inserts must leave it out unless IDENTITY_INSERT is switched on.
         Ssql = Ssql & vbCrLf & " ,IdNum int NOT NULL  IDENTITY(1,1) "

@@ -84,10 +84,12 @@ namespace ADODB
                 // As ADO's keyset, an updatable recordset finds its rows by the table's key even where the
                 // program doesn't select it: the key columns are read too, after the selected ones, hidden.
                 int f = m.Groups["f"].Index;
-                if (m.Success && this.LockType != LockTypeEnum.adLockReadOnly && !Regex.IsMatch(text.Substring(0, f), @"\(\s*select\b", RegexOptions.IgnoreCase)
+                if (m.Success && this.LockType != LockTypeEnum.adLockReadOnly && !Regex.IsMatch(text.Substring(0, f), @"\(\s*select\b|\b(count|sum|min|max|avg)\s*\(", RegexOptions.IgnoreCase)
+                    && !Regex.IsMatch(text.Substring(m.Index + m.Length), @"^\s*(as\s+)?\w*\s*,")
                     && !Regex.IsMatch(text, @"\b(join|distinct|union|group\s+by)\b|^\s*select\s+(top\s+\S+\s+)?\*", RegexOptions.IgnoreCase))
                 {
                     var pk = PrimaryKey(conn, baseTable);
+                    if (pk.Count == 0 && Identity(conn, baseTable) is string id) pk.Add(id);
                     hidden = pk.Count;
                     if (hidden > 0) text = text.Insert(f, ", " + string.Join(", ", pk.Select(Quote)) + " ");
                 }
@@ -359,6 +361,19 @@ namespace ADODB
                 catch (SqlException) { pk.Clear(); }
             }
             return pk;
+        }
+
+        // The table's identity column, which finds a row of a table without a key.
+        static string Identity(Connection c, string table)
+        {
+            try
+            {
+                using (var cmd = c.Command("SELECT * FROM " + table + " WHERE 1 = 0"))
+                using (var r = cmd.ExecuteReader())
+                    return r.GetSchemaTable().Rows.Cast<DataRow>().Where(x => Flag(x, "IsIdentity") || Flag(x, "IsAutoIncrement"))
+                        .Select(x => (string)x["ColumnName"]).FirstOrDefault();
+            }
+            catch (SqlException) { return null; }
         }
 
         static bool Flag(DataRow c, string column) => c.Table.Columns.Contains(column) && c[column] is bool b && b;

@@ -530,4 +530,224 @@ Public Class AnagraficaTests
         Schermo.Completa(Sub() f.Command13.PerformClick())
     End Sub
 
+    <Fact>
+    Public Sub ACurrencyIsReplacedFromADateAndTheOldBalancesCarriedOver()
+        Programma.Valore(Db, "DELETE FROM elencosedi WHERE IdSede = 7 INSERT INTO elencosedi (IdSede, Città, IdStato) VALUES (7, N'Sede Prova', 1) " &
+                         "DELETE FROM partitadoppia WHERE Description IN (N'Cambio Prova A', N'Cambio Prova B', N'Conversione Valuta ISO') DELETE FROM conti WHERE IdConto = 99003 " &
+                         "INSERT INTO conti (IdConto, IdGruppo, IDMacro, IdProgetto, ANNO, NomeConto) VALUES (99003, 129001, 3, 101, 2030, N'Vendite Prova') " &
+                         "INSERT INTO partitadoppia (NumeroTransazione, Description, IdSede, IdSedeAmm, IdSedeCompetenza, IdProgetto, IdConto, IdGruppo, IdValuta, DataTransazione, DataReport, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi) VALUES " &
+                         "(0, N'Cambio Prova A', 7, 7, 7, 101, 99003, 129001, 1008, '20310316', '20310316', 30, 0, 30, 0), (0, N'Cambio Prova B', 7, 7, 7, 101, 99003, 129001, 1008, '20300316', '20300316', 50, 0, 40, 0)")
+        Dim menu As Avvio_1 = Azienda.Apri(Ditta)
+        Schermo.Completa(Sub() menu.Command6.PerformClick())
+        Dim u As Avvio_utilities = Schermo.Aperta(Of Avvio_utilities)()
+        Schermo.Completa(Sub() u.Command2.PerformClick())
+        Dim f As CambiaIsoValuta = Schermo.Aperta(Of CambiaIsoValuta)()
+        Dim messaggi As List(Of String) = Schermo.Completa(Sub()
+                                                               Scegli(f.DCValute0, "CHF")
+                                                               Scegli(f.DCValute1, "GBP")
+                                                               Evento(f.DataInizio, "OnEnter")
+                                                               f.DataInizio.Text = "01/03/2031"
+                                                               f.Tasso.Text = "2"
+                                                               f.ListView1.Items.Cast(Of ListViewItem)().First(Function(x) x.Text = "7").Checked = True
+                                                               f.Command1.PerformClick()
+                                                           End Sub, DialogResult.Yes, 90)
+        Assert.Equal(3, messaggi.Count)
+        Assert.Equal(1002, CInt(Programma.Valore(Db, "SELECT IdValuta FROM partitadoppia WHERE Description = N'Cambio Prova A'")))
+        Assert.Equal(1008, CInt(Programma.Valore(Db, "SELECT IdValuta FROM partitadoppia WHERE Description = N'Cambio Prova B'")))
+        Dim saldo As String = "SELECT SUM(ImportoDepositi - ImportoPrelievi) FROM partitadoppia WHERE Description = N'Conversione Valuta ISO' AND IdConto = 99003 AND IdValuta = "
+        Assert.Equal(-50D, CDec(Programma.Valore(Db, saldo & "1008")))
+        Assert.Equal(25D, CDec(Programma.Valore(Db, saldo & "1002")))
+        Schermo.Completa(Sub() f.Command35.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub ASectorIsRenamedInTheTranslationTable()
+        Programma.Valore(Db, "DELETE FROM settori WHERE Tipo IN (N'Settore Tradotto', N'Settore Da Tradurre') INSERT INTO settori (Tipo) VALUES (N'Settore Da Tradurre')")
+        Dim menu As Avvio_1 = Azienda.Apri(Ditta)
+        Schermo.Completa(Sub() menu.Command6.PerformClick())
+        Dim u As Avvio_utilities = Schermo.Aperta(Of Avvio_utilities)()
+        Schermo.Completa(Sub() u.Command3.PerformClick())
+        Dim f As TraduciTabelle = Schermo.Aperta(Of TraduciTabelle)()
+        Schermo.Completa(Sub()
+                             Riga(f.DataGrid1, "Tipo", "Settore Da Tradurre")
+                             Riscrivi(f.DataGrid1, "Tipo", "Settore Tradotto")
+                         End Sub)
+        Assert.Equal("Settore Tradotto", Programma.Valore(Db, "SELECT MAX(Tipo) FROM settori WHERE Tipo IN (N'Settore Tradotto', N'Settore Da Tradurre') HAVING COUNT(*) = 1"))
+        Schermo.Completa(Sub() f.Close())
+        Assert.NotNull(Schermo.Aperta(Of Avvio_utilities)())
+        Schermo.Completa(Sub() u.Command7.PerformClick())
+    End Sub
+
+    ''' <summary>The lines the Access stand-in logged while the action ran.</summary>
+    Private Shared Function Access(ByVal azione As Action) As String()
+        Dim log As String = IO.Path.Combine(Programma.Radice, "work/output/access.log")
+        Dim prima As Integer = If(IO.File.Exists(log), IO.File.ReadAllLines(log).Length, 0)
+        Schermo.Completa(azione)
+        Return IO.File.ReadAllLines(log).Skip(prima).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub TheRegistryListsAreAskedOfAccess()
+        Dim menu As Avvio_Anagrafica = MenuAnagrafica()
+        For Each c In {Tuple.Create(menu.Command20, "Contatti"), Tuple.Create(menu.Command17, "ContattiCompatto"), Tuple.Create(menu.Command21, "ContattiTipo")}
+            Assert.Contains(Access(Sub() Clicca(c.Item1)), Function(r) r.Contains("OpenReport") AndAlso r.Contains(vbTab & c.Item2 & vbTab))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub AProjectsBudgetIsRefreshedEditedAndPrinted()
+        Programma.Valore(Db, "DELETE FROM conti WHERE Anno = 2031 DELETE FROM progetti WHERE titolobreve = N'Budget Stampa' " &
+                         "INSERT INTO progetti (id, titolobreve, Type, IdDateStart, IdDateEnd, IdDateProroga, IdAreaBil, IdSTato, Chiuso) VALUES (99903, N'Budget Stampa', N'Progetto', '20310101', '20311231', '20311231', 1, 1, 0)")
+        Dim menu As Avvio_Anagrafica = MenuAnagrafica()
+        Schermo.Completa(Sub()
+                             Evento(menu, "OnActivated")
+                             menu.AnnoB.Text = "2031"
+                             Clicca(menu.Button8)
+                             Scegli(menu.DcProg1, "Budget Stampa")
+                             menu.AnnoC.Text = "2031"
+                             Clicca(menu.Command7)
+                         End Sub)
+        Dim b As Gestione_budget = Schermo.Aperta(Of Gestione_budget)()
+        Dim conto As Object = Nothing, voce As Object = Nothing
+        Schermo.Completa(Sub()
+                             Dim r As DataGridViewRow = b.DataGrid1.Rows(0)
+                             conto = r.Cells("IdConto").Value
+                             voce = r.Cells("ContoReport").Value
+                             b.DataGrid1.CurrentCell = r.Cells("Budget3")
+                             b.DataGrid1.BeginEdit(True)
+                             b.DataGrid1.EditingControl.Text = "500"
+                             b.DataGrid1.EndEdit()
+                         End Sub)
+        Assert.Equal(500D, CDec(Programma.Valore(Db, "SELECT FirstBudget FROM conti WHERE IdProgetto = 99903 AND Anno = 2031 AND IdConto = " & CStr(conto))))
+        Assert.Equal(500D, CDec(Programma.Valore(Db, "SELECT SUM(FirstBudget) FROM conti WHERE IdProgetto = 99903 AND Anno = 2031")))   ' that cell alone
+        Schermo.Completa(Sub() b.Command4.PerformClick())
+        menu = Schermo.Aperta(Of Avvio_Anagrafica)()
+        Assert.Contains(Access(Sub() Clicca(menu.ComBudget22)), Function(r) r.Contains("OpenReport") AndAlso r.Contains(vbTab & "Budget" & vbTab))
+        ' The report's view holds the project's titled accounts of the year (titles exist once the chart is finalised, T-A30).
+        Assert.Equal(CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM conti c JOIN contititoli t ON c.IDTitolo = t.IdTitolo WHERE c.IdProgetto = 99903 AND c.Anno = 2031")),
+                     CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM EstraiBudget WHERE TitoloBreve = N'Budget Stampa' AND ANNO = 2031")))
+        ' The budget view of the project shows it too.
+        Schermo.Completa(Sub() Clicca(menu.Button12))
+        Dim v As Gestione_budgetVisualizza = Schermo.Aperta(Of Gestione_budgetVisualizza)()
+        Assert.Equal(500D, Schermo.Leggi(Function() CDec(v.DataGrid1.Rows.Cast(Of DataGridViewRow)().Single(Function(x) CStr(x.Cells("ContoReport").Value) = CStr(voce)).Cells("Budget").Value)))
+        Schermo.Completa(Sub() v.Close())
+    End Sub
+
+    ''' <summary>Runs the action, which asks for a file in the Open dialog, and picks the file given there, as the user does.</summary>
+    Private Shared Sub ApriFile(ByVal azione As Action, ByVal file As String)
+        Dim scelto As Boolean = False
+        Schermo.Avvia(azione)
+        For k = 1 To 300
+            Schermo.Esegui(Sub()
+                               Dim d As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Visible AndAlso x.GetType().Name = "DialogForm")
+                               If d Is Nothing Then Return
+                               Schermo.Controlli(d).OfType(Of ComboBox)().First(Function(x) x.DropDownStyle <> ComboBoxStyle.DropDownList).Text = file
+                               Schermo.Controlli(d).OfType(Of Button)().First(Function(x) x.Text.Replace("&", "") = "Open" OrElse x.Text.Replace("&", "") = "Apri").PerformClick()
+                               scelto = True
+                           End Sub)
+            If scelto Then Return
+            Threading.Thread.Sleep(200)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub AMonthsRatesAreImportedFromACsvFileAndAWrongCodeColumnRefused()
+        Dim csv As String = IO.Path.Combine(Programma.Radice, "work", "output", "CambiProva.csv")
+        IO.File.WriteAllLines(csv, {"Data,Paese,Valuta,ISO,Tasso,Inverso,Fonte", "01/03/2031,Stati Uniti,Dollaro,USD,1.0823,0.9240,BCE",
+                                    "01/03/2031,Regno Unito,Sterlina,GBP,0.8567891,1.1671,BCE", "01/03/2031,Area Euro,Euro,EUR,1,1,BCE"})
+        IO.Directory.CreateDirectory(IO.Path.Combine(Programma.Radice, "work", "C:", "coge", "cogedati"))
+        Programma.Valore(Db, "DELETE FROM CambiUic WHERE Inizio = '20310301' INSERT INTO CambiUic (IsoValuta, Inizio, Fine, Tasso) VALUES ('CHF', '20310301', '20310331', 0.9)")
+        Dim menu As Avvio_Anagrafica = MenuAnagrafica()
+        ApriFile(Sub() Clicca(menu.Button9), csv)
+        Dim f As CambiUicImportaCsv = Schermo.Aperta(Of CambiUicImportaCsv)()
+        Dim m As List(Of String) = Schermo.Completa(Sub()
+                                                        f.Inizio.Text = "01/03/2031"
+                                                        f.Fine.Text = "31/03/2031"
+                                                        f.CValuta.Text = "3"
+                                                        Schermo.Tasto(f.CValuta, ChrW(13))
+                                                        f.CTasso.Text = "5"
+                                                        Schermo.Tasto(f.CTasso, ChrW(13))
+                                                        f.Command1.PerformClick()
+                                                    End Sub)
+        Assert.Equal(TeldaRio.S_NoRcd(), m.Last())
+        Assert.Equal(1, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM CambiUic WHERE Inizio = '20310301'")))
+        m = Schermo.Completa(Sub()
+                                 f.CValuta.Text = "4"
+                                 Schermo.Tasto(f.CValuta, ChrW(13))
+                                 f.CTasso.Text = "5"
+                                 Schermo.Tasto(f.CTasso, ChrW(13))
+                                 f.Command1.PerformClick()
+                             End Sub)
+        Assert.Empty(m)
+        Assert.Equal("GBP 0.8568|USD 1.0823", Programma.Valore(Db, "SELECT CONCAT(MIN(CONCAT(IsoValuta, ' ', Tasso)), '|', MAX(CONCAT(IsoValuta, ' ', Tasso))) FROM CambiUic WHERE Inizio = '20310301' AND Fine = '20310331' HAVING COUNT(*) = 2"))
+    End Sub
+
+    <Fact>
+    Public Sub TheErrorSearchesSetEachContactsInvoicesAgainstItsSchedule()
+        Programma.Valore(Db, "DELETE FROM contatti WHERE IdContatto IN (900011, 900012) " &
+                         "INSERT INTO contatti (IdContatto, NomeSocietà, IdTipoAnagrafica, IdSede) VALUES (900011, N'Cliente Scadenze Prova', 1, 1), (900012, N'Fornitore Scadenze Prova', 2, 1) " &
+                         "DELETE FROM ClientiCrediti WHERE IdFornitore = 900011 DELETE FROM ClientiIncassi WHERE IdFornitore = 900011 " &
+                         "INSERT INTO ClientiCrediti (IdFornitore, ImportoDebito) VALUES (900011, 100) INSERT INTO ClientiIncassi (IdFornitore, ImportoPagamento, ImportoPagato) VALUES (900011, 60, 0) " &
+                         "DELETE FROM FornitoriPagamenti WHERE IdFornitore = 900012 DELETE FROM FornitoriDebiti WHERE IdFornitore = 900012 " &
+                         "INSERT INTO FornitoriDebiti (IdFornitore, ImportoDebito) VALUES (900012, 200) " &
+                         "INSERT INTO FornitoriPagamenti (IdFornitore, IdDebito, ImportoPagamento, ImportoPagato) SELECT 900012, MAX(IdDebito), 150, 0 FROM FornitoriDebiti WHERE IdFornitore = 900012")
+        Dim menu As Avvio_1 = Azienda.Apri(Ditta)
+        Schermo.Completa(Sub() menu.Command6.PerformClick())
+        Dim u As Avvio_utilities = Schermo.Aperta(Of Avvio_utilities)()
+        Schermo.Completa(Sub() u.Command9.PerformClick())
+        Dim c As FrmCercaErroriClienti = Schermo.Aperta(Of FrmCercaErroriClienti)()
+        Assert.Equal(40D, Schermo.Leggi(Function() CDec(c.DataGrid3.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells("NomeSocietà").Value) = "Cliente Scadenze Prova").Cells("Differenza").Value)))
+        Schermo.Completa(Sub() c.Command4.PerformClick())
+        u = Schermo.Aperta(Of Avvio_utilities)()
+        Schermo.Completa(Sub() u.Command6.PerformClick())
+        Dim f As FrmCercaErroriFornitori = Schermo.Aperta(Of FrmCercaErroriFornitori)()
+        Assert.Equal("200|150", Schermo.Leggi(Function()
+                                                  Dim r As DataGridViewRow = f.DataGrid3.Rows.Cast(Of DataGridViewRow)().Single(Function(x) CStr(x.Cells("NomeSocietà").Value) = "Fornitore Scadenze Prova")
+                                                  Return CInt(r.Cells("Debiti").Value) & "|" & CInt(r.Cells("Scadenze").Value)
+                                              End Function))
+        Schermo.Completa(Sub() f.Command4.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub ARecordFoundByItsNameIsEdited()
+        Programma.Valore(Db, "DELETE FROM contatti WHERE IdContatto = 900021 INSERT INTO contatti (IdContatto, NomeSocietà, IdTipoAnagrafica, IdStato, IdSede, Città, Indirizzo) VALUES (900021, N'Ricerca Prova Srl', 2, 1, 1, N'Roma', N'Via Vecchia 1')")
+        Dim menu As Avvio_Anagrafica = MenuAnagrafica()
+        Schermo.Completa(Sub() Clicca(menu.Command9))
+        Dim r As Ric_anagrafica = Schermo.Aperta(Of Ric_anagrafica)()
+        Schermo.Completa(Sub()
+                             r.Nome.Text = "Ricerca Prova"
+                             Schermo.Tasto(r.Nome, ChrW(13))
+                             Riga(r.DataGrid1, "IdContatto", 900021)
+                             Evento(r.DataGrid1, "OnDoubleClick")
+                         End Sub)
+        Dim f As Anagrafica = Schermo.Aperta(Of Anagrafica)()
+        Assert.Equal("Via Vecchia 1", Schermo.Leggi(Function() f.Indirizzo.Text))
+        Schermo.Completa(Sub()
+                             f.Indirizzo.Text = "Via Nuova 2"
+                             f.Command9.PerformClick()
+                         End Sub)
+        Assert.Equal("Via Nuova 2", Programma.Valore(Db, "SELECT Indirizzo FROM contatti WHERE IdContatto = 900021"))
+        Schermo.Completa(Sub() f.Close())
+        r = Schermo.Aperta(Of Ric_anagrafica)()
+        Schermo.Completa(Sub() r.Close())
+    End Sub
+
+    <Fact>
+    Public Sub TheFirstUserMustBeAnAdministrator()
+        ' (a user with every right is made through this screen by StartTests; none is left here, so the company keeps its open login)
+        Programma.Valore(Db, "DELETE FROM AbilitazioneAccessi")
+        Dim menu As Avvio_Anagrafica = MenuAnagrafica()
+        Schermo.Completa(Sub() Clicca(menu.Button2))
+        Dim f As Login = Schermo.Aperta(Of Login)()
+        Dim messaggi As List(Of String) = Schermo.Completa(Sub()
+                                                               f.txtNomeUtente.Text = "Utente Prova"
+                                                               Schermo.Tasto(f.txtNomeUtente, ChrW(13))
+                                                               f.txtA_Inserisci.CheckState = CheckState.Checked
+                                                               f.cmdUpdate.PerformClick()
+                                                           End Sub)
+        Assert.Equal({"Occorre inserire almeno un amministratore di sistema! Operazione annullata"}, messaggi)
+        Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM AbilitazioneAccessi")))
+        Schermo.Completa(Sub() f.Close())
+    End Sub
+
 End Class

@@ -70,6 +70,7 @@ Public Class CespitiBudgetCambiTests
                 Scegli(f.DcBItemQuota, "Ammortamenti")
                 f.Command2.PerformClick()
             End Sub, DialogResult.Yes)
+        Assert.Equal({TeldaRio.S_SalvoPn()}, m)
         Assert.Equal(1200D, CDec(Programma.Valore(Db, "SELECT Euro FROM cespiti WHERE Titolo = N'Computer portatile'")))
         Dim n As Integer = CInt(Programma.Valore(Db, "SELECT NumeroTransazione FROM cespiti WHERE Titolo = N'Computer portatile'"))
         Assert.Equal(2, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM partitadoppia WHERE numerotransazione = " & n)))
@@ -201,9 +202,9 @@ Public Class CespitiBudgetCambiTests
         ' A rate of this month (as CambiUic saves it) and an entry of project 103 in dollars, not yet final.
         Programma.Valore(Db, "DELETE FROM CambiUic WHERE IsoValuta = 'USD' " &
             "INSERT INTO CambiUic (IsoValuta, Inizio, Fine, Tasso) VALUES ('USD', '" & inizio & "', '" & fine & "', 1.25) " &
-            "DELETE FROM partitadoppia WHERE NumeroTransazione = 9901 " &
-            "INSERT INTO partitadoppia (NumeroTransazione, IdSede, IdProgetto, IdConto, IdGruppo, IdValuta, DataTransazione, DataReport, Definito, SezIva, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi) " &
-            "VALUES (9901, 1, 103, 0, 150001, 1003, '" & inizio & "', '" & inizio & "', 0, 0, 125, 0, 0, 0)")
+            "DELETE FROM partitadoppia WHERE Description = N'Dollari Prova' " &
+            "INSERT INTO partitadoppia (NumeroTransazione, Description, IdSede, IdProgetto, IdConto, IdGruppo, IdValuta, DataTransazione, DataReport, Definito, SezIva, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi) " &
+            "VALUES (0, N'Dollari Prova', 1, 103, 0, 150001, 1003, '" & inizio & "', '" & inizio & "', 0, 0, 125, 0, 0, 0)")
         Schermo.Completa(Sub() menu.Command1.PerformClick())
         Dim an As Avvio_Anagrafica = Schermo.Aperta(Of Avvio_Anagrafica)()
         Schermo.Esegui(Sub() an.SSTab1.SelectedTab = an.TabPage2)
@@ -213,7 +214,7 @@ Public Class CespitiBudgetCambiTests
                              Scegli(f.DcProgettoL1, "accessorie")
                              f.Command1.PerformClick()
                          End Sub)
-        Assert.Equal(100D, CDec(Programma.Valore(Db, "SELECT EuroDepositi FROM partitadoppia WHERE NumeroTransazione = 9901")))
+        Assert.Equal(100D, CDec(Programma.Valore(Db, "SELECT EuroDepositi FROM partitadoppia WHERE Description = N'Dollari Prova'")))
         Schermo.Completa(Sub() f.Close())
     End Sub
 
@@ -227,6 +228,83 @@ Public Class CespitiBudgetCambiTests
         Schermo.Completa(Sub() av.Stampa6.PerformClick())
         Assert.Contains(IO.File.ReadAllLines(log).Skip(prima), Function(r) r.Contains("OpenReport") AndAlso r.Contains(vbTab & "CespitiRegistro" & vbTab))
         Schermo.Completa(Sub() av.Close())
+    End Sub
+
+    ' An asset as the entry form saves it (see the test above), not yet posted when NumeroTransazione is -1.
+    Private Shared Sub Cespite(ByVal id As Integer, ByVal titolo As String, ByVal numero As Integer)
+        Programma.Valore(Db, "DELETE FROM cespiti WHERE IdCespite = " & id & " DELETE FROM cespitiammortamenti WHERE IdCespite = " & id & " " &
+            "INSERT INTO cespiti (IdCespite, NumeroTransazione, IdSede, IdOrigine, DataInstallazione, IdProgetto, IDGruppo, IDContatto, Marca, Descrizione, IdValuta, PrezzoUnitario, Quantità, QuotaAmm, Importo, Euro, IDFondo, DataTransazione, NumeroFattura, Titolo, IDCondizioni, IDCQuota, IdTipo, IdProcedura, IdProceduraO) " &
+            "VALUES (" & id & ", " & numero & ", 1, 46, '" & Today.ToString("yyyyMMdd") & "', 101, 11001, 9001, N'Acme', N'Per la sede', 1001, 400, 1, 20, 400, 400, 12001, '" & Today.ToString("yyyyMMdd") & "', N'F-7', N'" & titolo & "', 1, 170001, 0, 0, 0)")
+    End Sub
+
+    <Fact>
+    Public Sub AnAssetCorrectedIsSavedAndPostedAgain()
+        Dim menu As Avvio_1 = Azienda.Apri(Ditta)
+        PianoCespiti()
+        Cespite(100091, "Stampante Prova", -1)
+        Schermo.Completa(Sub() menu.Button1.PerformClick())
+        Dim av As Avvio_Cespiti = Schermo.Aperta(Of Avvio_Cespiti)()
+        Schermo.Completa(Sub() av.Command10.PerformClick())
+        Dim ric As Ric_Cespiti = Schermo.Aperta(Of Ric_Cespiti)()
+        Schermo.Completa(Sub()
+                             Dim r As DataGridViewRow = ric.DataGrid1.Rows.Cast(Of DataGridViewRow)().First(Function(x) CStr(x.Cells("Titolo").Value) = "Stampante Prova")
+                             ric.DataGrid1.CurrentCell = r.Cells("Titolo")
+                             GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ric.DataGrid1, New Object() {EventArgs.Empty})
+                             ric.Command2.PerformClick()
+                         End Sub)
+        Dim f As CespitiCorrezione = Schermo.Aperta(Of CespitiCorrezione)()
+        Assert.Equal("Acme", Schermo.Leggi(Function() f.Marca.Text))
+        Dim m As List(Of String) = Schermo.Completa(Sub()
+                                                        Scrivi(f.Quantita, "2")
+                                                        f.Command2.PerformClick()
+                                                    End Sub, DialogResult.Yes)
+        Assert.Equal({TeldaRio.S_SalvoPn()}, m)
+        Assert.Equal(800D, CDec(Programma.Valore(Db, "SELECT Euro FROM cespiti WHERE IdCespite = 100091")))
+        Dim n As Integer = CInt(Programma.Valore(Db, "SELECT NumeroTransazione FROM cespiti WHERE IdCespite = 100091"))
+        Assert.True(n > 0)
+        Assert.Equal(800D, CDec(Programma.Valore(Db, "SELECT eurodepositi FROM partitadoppia WHERE numerotransazione = " & n & " AND IdGruppo = 11001")))
+        Assert.Equal(800D, CDec(Programma.Valore(Db, "SELECT europrelievi FROM partitadoppia WHERE numerotransazione = " & n & " AND IdContatto = 9001")))
+        Schermo.Completa(Sub() f.Close())
+    End Sub
+
+    <Fact>
+    Public Sub TheAssetsRegisterIsExportedToExcel()
+        Dim menu As Avvio_1 = Azienda.Apri(Ditta)
+        PianoCespiti()
+        Cespite(100092, "Scrivania Prova", 0)
+        Schermo.Completa(Sub() menu.Button1.PerformClick())
+        Dim av As Avvio_Cespiti = Schermo.Aperta(Of Avvio_Cespiti)()
+        Dim file As String = Salva(Sub() av.Stampa5.PerformClick(), "RegistroCespitiProva")
+        Dim ws = New Microsoft.Office.Interop.Excel.Application().Workbooks.Open(file).Worksheets("Cespiti")
+        Assert.Contains(Enumerable.Range(5, 100), Function(r) CStr(ws.Cells(r, 2).Value) = "Scrivania Prova" AndAlso CDec(ws.Cells(r, 18).Value) = 400D)
+        Schermo.Completa(Sub() av.Close())
+    End Sub
+
+    <Fact>
+    Public Sub ARangeOfJournalEntriesIsDeletedAfterItsCountIsShown()
+        Dim menu As Avvio_1 = Azienda.Apri(Ditta)
+        ' Negative numbers: the journal's counter (the highest number in use) stays as it is.
+        Programma.Valore(Db, "DELETE FROM partitadoppia WHERE NumeroTransazione BETWEEN -9009 AND -9001 " &
+            "INSERT INTO partitadoppia (IDTransazione, NumeroTransazione, IdSede, IdProgetto, IdConto, IdGruppo, IdValuta, DataTransazione, DataReport, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, Description) VALUES " &
+            "(-9003, -9003, 1, 101, 0, 11001, 1001, '" & Today.ToString("yyyyMMdd") & "', '" & Today.ToString("yyyyMMdd") & "', 5, 0, 5, 0, N'Da cancellare'), " &
+            "(-9002, -9002, 1, 101, 0, 12001, 1001, '" & Today.ToString("yyyyMMdd") & "', '" & Today.ToString("yyyyMMdd") & "', 0, 5, 0, 5, N'Da cancellare'), " &
+            "(-9001, -9001, 1, 101, 0, 11001, 1001, '" & Today.ToString("yyyyMMdd") & "', '" & Today.ToString("yyyyMMdd") & "', 7, 0, 7, 0, N'Da tenere')")
+        Schermo.Completa(Sub() menu.Command4.PerformClick())
+        Dim c As Avvio_contabilita = Schermo.Aperta(Of Avvio_contabilita)()
+        Schermo.Completa(Sub()
+                             c.SSTab1.SelectedTab = c._SSTab1_TabPage0
+                             c.Command7.PerformClick()
+                         End Sub)
+        Dim f As Cancella_sede = Schermo.Aperta(Of Cancella_sede)()
+        Dim m As List(Of String) = Schermo.Completa(Sub()
+                                                        f.Inizio.Text = "-9003"
+                                                        f.Fine.Text = "-9002"
+                                                        f.Command1.PerformClick()
+                                                    End Sub, DialogResult.Yes)
+        Assert.Equal({TeldaRio.S_InfoRighe() & "2", TeldaRio.S_SicuroCancella()}, m)
+        Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM partitadoppia WHERE Description = N'Da cancellare'")))
+        Assert.Equal(1, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM partitadoppia WHERE Description = N'Da tenere'")))
+        Schermo.Completa(Sub() f.Command4.PerformClick())
     End Sub
 
 End Class
