@@ -133,30 +133,38 @@ Public Module Schermo
     End Function
 
     ''' <summary>
-    ''' Runs the action, which saves a workbook through the Save As dialog (SalvaXls): types the
-    ''' output folder's path for the proposed name and clicks Save, as the user does. Returns the path.
+    ''' Runs the action, which asks for a file in the Save As or Open dialog: types the file's path
+    ''' and clicks Save or Open, as the user does; answers the message boxes shown on the way with
+    ''' the answer given and returns their texts.
     ''' </summary>
-    Public Function Salva(ByVal azione As Action, ByVal nome As String) As String
-        Dim file As String = IO.Path.Combine(Programma.Radice, "work", "output", nome & ".xlsx")
-        If IO.File.Exists(file) Then IO.File.Delete(file)
+    Public Function Dialogo(ByVal azione As Action, ByVal file As String, Optional ByVal risposta As DialogResult = DialogResult.OK) As List(Of String)
+        Dim messaggi As New List(Of String)
         Dim fatto As Boolean = False
         Avvia(Sub()
-                          azione()
-                          fatto = True
-                      End Sub)
+                  azione()
+                  fatto = True
+              End Sub)
         For k = 1 To 600
             If fatto Then Exit For
             Esegui(Sub()
-                               Dim d As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Visible AndAlso x.GetType().Name = "DialogForm")
-                               If d Is Nothing Then Return
-                               Controlli(d).OfType(Of ComboBox)().First(Function(x) x.Text.EndsWith(".xlsx")).Text = file
-                               Controlli(d).OfType(Of Button)().First(Function(x) x.Text.Replace("&", "") = "Save" OrElse x.Text.Replace("&", "") = "Salva").PerformClick()
-                           End Sub)
-            ChiudiMessaggio(DialogResult.OK)
-            Threading.Thread.Sleep(200)
+                       Dim d As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Visible AndAlso x.GetType().Name = "DialogForm")
+                       If d Is Nothing Then Return
+                       Controlli(d).OfType(Of ComboBox)().First(Function(x) x.DropDownStyle = ComboBoxStyle.DropDown).Text = file
+                       Controlli(d).OfType(Of Button)().First(Function(x) {"Save", "Salva", "Open", "Apri"}.Contains(x.Text.Replace("&", ""))).PerformClick()
+                   End Sub)
+            Dim testo As String = ChiudiMessaggio(risposta)
+            If testo IsNot Nothing Then messaggi.Add(testo)
+            Thread.Sleep(200)
         Next
-        Return file
+        Return messaggi
     End Function
 
+    ''' <summary>A workbook saved through the Save As dialog (SalvaXls) in the output folder under the proposed name; its path.</summary>
+    Public Function Salva(ByVal azione As Action, ByVal nome As String) As String
+        Dim file As String = IO.Path.Combine(Programma.Radice, "work", "output", nome & ".xlsx")
+        If IO.File.Exists(file) Then IO.File.Delete(file)
+        Dialogo(azione, file)
+        Return file
+    End Function
 
 End Module

@@ -291,22 +291,7 @@ Public Class BilanciTests
                                       Optional ByVal risposta As DialogResult = DialogResult.OK, Optional ByVal messaggi As List(Of String) = Nothing) As String
         Dim file As String = Path.Combine(Programma.Radice, "work", "output", nome & estensione)
         If IO.File.Exists(file) Then IO.File.Delete(file)
-        Dim fatto As Boolean = False
-        Dim visti As New List(Of String)
-        Schermo.Avvia(Sub()
-                          azione()
-                          fatto = True
-                      End Sub)
-        For k = 1 To 600
-            If fatto Then Exit For
-            Schermo.Esegui(Sub()
-                               Dim d As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Visible AndAlso x.GetType().Name = "DialogForm")
-                               If d Is Nothing Then Return
-                               Schermo.Controlli(d).OfType(Of ComboBox)().First(Function(x) x.Text.EndsWith(estensione)).Text = file
-                               Schermo.Controlli(d).OfType(Of Button)().First(Function(x) x.Text.Replace("&", "") = "Save" OrElse x.Text.Replace("&", "") = "Salva").PerformClick()
-                           End Sub)
-            visti.Add(Schermo.Messaggio(risposta, 1))
-        Next
+        Dim visti As List(Of String) = Schermo.Dialogo(azione, file, risposta)
         If messaggi Is Nothing Then Assert.Equal("", String.Join(" | ", visti.Where(Function(m) m IsNot Nothing))) Else messaggi.AddRange(visti.Where(Function(m) m IsNot Nothing))
         Return file
     End Function

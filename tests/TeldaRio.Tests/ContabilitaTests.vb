@@ -263,25 +263,7 @@ Public Class ContabilitaTests
     ''' clicks Open, as the user does; answers Yes to the messages shown; returns their texts.
     ''' </summary>
     Private Shared Function ApriFile(ByVal azione As Action, ByVal file As String) As List(Of String)
-        Dim messaggi As New List(Of String)
-        Dim fatto As Boolean = False
-        Schermo.Avvia(Sub()
-                          azione()
-                          fatto = True
-                      End Sub)
-        For k = 1 To 600
-            If fatto Then Exit For
-            Schermo.Avvia(Sub()
-                              Dim d As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Visible AndAlso x.GetType().Name = "DialogForm")
-                              If d Is Nothing Then Return
-                              Schermo.Controlli(d).OfType(Of ComboBox)().First(Function(x) x.DropDownStyle = ComboBoxStyle.DropDown).Text = file
-                              Schermo.Controlli(d).OfType(Of Button)().First(Function(x) x.Text.Replace("&", "") = "Open" OrElse x.Text.Replace("&", "") = "Apri").PerformClick()
-                          End Sub)
-            Dim t As String = Schermo.Messaggio(DialogResult.Yes, 1)
-            If t IsNot Nothing Then messaggi.Add(t)
-            Threading.Thread.Sleep(200)
-        Next
-        Return messaggi
+        Return Schermo.Dialogo(azione, file, DialogResult.Yes)
     End Function
 
     <Fact>
