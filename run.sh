@@ -13,7 +13,7 @@ bash "$root/stubs/services.sh"
 source "$root/stubs/env.sh"
 cd "$root/work"
 mkdir -p C:/coge/FilesETS C:/coge/Sedi C:/coge/Backup C:/coge/cogedati C:/Temp output
-cp -n "$root"/001_TeldaRio/src/FilesETS/* C:/coge/FilesETS/   # the report templates
+cp -u "$root"/001_TeldaRio/src/FilesETS/* C:/coge/FilesETS/   # the report templates
 [ -s C:/coge/FilesETS/NomeServer.txt ] || echo localhost > C:/coge/FilesETS/NomeServer.txt
 if [ -z "${DISPLAY:-}" ]; then
   export DISPLAY=:99
