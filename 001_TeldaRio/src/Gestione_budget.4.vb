@@ -173,7 +173,7 @@ Partial Friend Class Gestione_budget
     Private Sub DcBitem1_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles DcBitem1.SelectionChangeCommitted
         If DcBitem1.SelectedValue Is Nothing Then Exit Sub
         C_IdGruppo = DcBitem1.SelectedValue
-        DcBitem1.Text = DcBitem1.SelectedItem.ToString
+        DcBitem1.Text = DcBitem1.GetItemText(DcBitem1.SelectedItem)
         Command3.Focus()
     End Sub
 

@@ -23,7 +23,7 @@ Friend Class Login
 		' Apri_Cs opens cs first, so the command is created on an open connection; cs is closed
 		' again once the table is loaded.
 		Command01 = cs.CreateCommand
-		Command01.CommandText = "SELECT T.ID, T.Description, C.NomeConto, P.Type, P.Number,T.idconto,T.idconto1,gruppicoge.idgruppo, gruppicoge.dettagli " & " FROM (( TabellaContiUtili AS T left JOIN progetti as P ON T.IdProgetto = P.ID) left JOIN gruppicoge ON T.IDConto1 = gruppicoge.IDGruppo) left JOIN conti AS C  ON T.IDConto = C.IdConto order by T.Id"
+		Command01.CommandText = "SELECT IdNum, NomeUtente, PaswUtente, Administrator, A_Inserisci, A_Cancella, A_Iva, A_Bilancio, A_Personale, A_ArchivioStoria, A_PFinanza, A_Synchro, A_EmettiPagamenti, A_Progetta, Disabilita FROM AbilitazioneAccessi ORDER BY Administrator, NomeUtente"
 		
 		StringaExportDataGrid1 = Command01.CommandText
 		elenco.Clear()

@@ -750,4 +750,45 @@ Public Class AnagraficaTests
         Schermo.Completa(Sub() f.Close())
     End Sub
 
+    <Fact>
+    Public Sub AUsersRightsAreChangedAndTheUserDeleted()
+        Dim menu As Avvio_Anagrafica = MenuAnagrafica()
+        Programma.Valore(Db, "DELETE FROM AbilitazioneAccessi INSERT INTO AbilitazioneAccessi (NomeUtente, Administrator, A_Inserisci, A_Cancella, A_Iva, A_Bilancio, A_Personale, A_PFinanza, A_Synchro, A_EmettiPagamenti, A_Progetta, Disabilita) " &
+                         "VALUES (N'capoprova', 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 0), (N'utenteprova', 0, 1, 0, 0, 0, 0, 0, 0, 0, 0, 0)")
+        Dim id As Object = Programma.Valore(Db, "SELECT IdNum FROM AbilitazioneAccessi WHERE NomeUtente = N'utenteprova'")
+        ' (the users are removed whatever happens, so the company keeps its open login)
+        Try
+            Schermo.Completa(Sub() Clicca(menu.Button2))
+            Dim f As Login = Schermo.Aperta(Of Login)()
+            Schermo.Completa(Sub()
+                                 Riga(f.DataGrid1, "IdNum", id)
+                                 Evento(f.DataGrid1, "OnClick")
+                                 Schermo.Tasto(f.txtNomeUtente, ChrW(13))
+                                 f.txtA_Iva.CheckState = CheckState.Checked
+                                 f.cmdUpdate.PerformClick()
+                             End Sub)
+            Assert.Equal(2, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM AbilitazioneAccessi")))
+            Assert.Equal(1, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM AbilitazioneAccessi WHERE A_Inserisci = 1 AND A_Iva = 1 AND IdNum = " & id.ToString())))
+            Dim messaggi As List(Of String) = Schermo.Completa(Sub()
+                                                                   Riga(f.DataGrid1, "IdNum", id)
+                                                                   Evento(f.DataGrid1, "OnClick")
+                                                                   GetType(Control).GetMethod("OnKeyUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.DataGrid1, New Object() {New KeyEventArgs(Keys.Control Or Keys.D)})
+                                                               End Sub, DialogResult.Yes)
+            Assert.Equal({"Vuoi cancellare utenteprova?"}, messaggi)
+            Assert.Equal("capoprova", Programma.Valore(Db, "SELECT GROUP_CONCAT(NomeUtente) FROM AbilitazioneAccessi"))
+            Schermo.Completa(Sub() f.Close())
+        Finally
+            Programma.Valore(Db, "DELETE FROM AbilitazioneAccessi")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheManagementReportsClassificationIsShown()
+        Dim menu As Avvio_Anagrafica = MenuAnagrafica()
+        Schermo.Completa(Sub() Clicca(menu.Button25))
+        Dim f As VisualizzaClRendGestional = Schermo.Aperta(Of VisualizzaClRendGestional)()
+        Assert.Contains("A.2 Servizi", Schermo.Leggi(Function() f.DataGrid1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) r.Cells("A").Value & " " & r.Cells("Attività di interesse generale").Value).ToList()))
+        Schermo.Completa(Sub() f.Command4.PerformClick())
+    End Sub
+
 End Class

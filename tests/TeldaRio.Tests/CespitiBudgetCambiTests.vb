@@ -307,4 +307,49 @@ Public Class CespitiBudgetCambiTests
         Schermo.Completa(Sub() f.Command4.PerformClick())
     End Sub
 
+    <Fact>
+    Public Sub TheRatesSiteScreenShowsItsAddressAndLeadsToTheRateEntry()
+        Dim menu As Avvio_1 = Azienda.Apri(Ditta)
+        Schermo.Completa(Sub() menu.Command1.PerformClick())
+        Dim an As Avvio_Anagrafica = Schermo.Aperta(Of Avvio_Anagrafica)()
+        Schermo.Completa(Sub()
+                             an.SSTab1.SelectedTab = an.TabPage2
+                             an.Command18.PerformClick()
+                         End Sub)
+        Dim b As FrmBrowserUic = Schermo.Aperta(Of FrmBrowserUic)()
+        Assert.Equal("https://tassidicambio.bancaditalia.it", Schermo.Leggi(Function() b.Indirizzo.Text))
+        Schermo.Completa(Sub() b.Command2.PerformClick())
+        Dim c As CambiUic = Schermo.Aperta(Of CambiUic)()
+        Schermo.Completa(Sub() c.Command35.PerformClick())
+        Schermo.Completa(Sub() Schermo.Aperta(Of FrmBrowserUic)().Command4.PerformClick())
+        Assert.NotNull(Schermo.Aperta(Of Avvio_Anagrafica)())
+    End Sub
+
+    <Fact>
+    Public Sub AnAssetIsGivenTheConditionChosenAndListedUnderIt()
+        Dim menu As Avvio_1 = Azienda.Apri(Ditta)
+        Programma.Valore(Db, "DELETE FROM CespitiConservazione WHERE ID = 9002 INSERT INTO CespitiConservazione (ID, Descrizione) VALUES (9002, N'Da riparare')")
+        Cespite(100093, "Sedia Prova", 0)
+        Schermo.Completa(Sub() menu.Button1.PerformClick())
+        Dim av As Avvio_Cespiti = Schermo.Aperta(Of Avvio_Cespiti)()
+        Schermo.Completa(Sub() av.Command10.PerformClick())
+        Dim ric As Ric_Cespiti = Schermo.Aperta(Of Ric_Cespiti)()
+        Schermo.Completa(Sub() ric.Command6.PerformClick())
+        Dim f As CespitiStatoConservazione = Schermo.Aperta(Of CespitiStatoConservazione)()
+        Dim m As List(Of String) = Schermo.Completa(
+            Sub()
+                f.DcConservazione.SelectedIndex = -1
+                Scegli(f.DcConservazione, "Da riparare")
+                f.DataGrid1.CurrentCell = f.DataGrid1.Rows.Cast(Of DataGridViewRow)().First(Function(x) CStr(x.Cells("Titolo").Value) = "Sedia Prova").Cells("Titolo")
+                f.Command1.PerformClick()
+                ' Solo questo stato: the list keeps the assets in the condition chosen.
+                GetType(CheckBox).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.Check1, New Object() {EventArgs.Empty})
+            End Sub)
+        Assert.Empty(m)
+        Assert.Equal(9002, CInt(Programma.Valore(Db, "SELECT IDCondizioni FROM cespiti WHERE IdCespite = 100093")))
+        Assert.Equal({"Sedia Prova Da riparare"}, Schermo.Leggi(Function() f.DataGrid1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) r.Cells("Titolo").Value & " " & r.Cells("Conservazione").Value).ToArray()))
+        Schermo.Completa(Sub() f.Command4.PerformClick())
+        Schermo.Completa(Sub() Schermo.Aperta(Of Ric_Cespiti)().Command4.PerformClick())
+    End Sub
+
 End Class

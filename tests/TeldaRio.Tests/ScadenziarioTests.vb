@@ -417,6 +417,28 @@ Public Class ScadenziarioTests
     End Sub
 
     <Fact>
+    Public Sub ASuppliersPaymentIsFreedFromItsInstalmentAndAssignedAgain()
+        Dim s As Avvio_Scadenziario = Menu()
+        Dati()
+        ' A payment of 100.00 of the invoice in the ledger, matched to its instalment by the rebuild.
+        Programma.Valore(Db, "INSERT INTO partitadoppia (IDTransazione, NumeroTransazione, DataTransazione, DataFattura, IDGruppo, IDConto, IDContatto, Description, IdValuta, EuroDepositi, EuroPrelievi, ImportoDepositi, ImportoPrelievi, Spunta, Correzione, Definito, NumeroFatturaAcquisto, IdProgetto, IdPagamento, Loco, ReportLocked, Seleziona, IDSede, IdSedeCompetenza) " &
+            "VALUES (900004, 9004, '20261201', '20261201', 103001, 0, 900001, N'Pagamento fattura 77', 1001, 100, 0, 100, 0, 0, 0, 0, N'', 1, 1, 0, 0, 0, 1, 1)")
+        Dim g As FrmFornitoriDebiti_C = Debiti(s)
+        ' Pagamenti: the payment freed, then assigned to the instalment again.
+        Schermo.Completa(Sub() g.Command3.PerformClick())
+        Dim r As FrmFornitoriDebitiRate = Schermo.Aperta(Of FrmFornitoriDebitiRate)()
+        Assert.Equal("22,00", Schermo.Leggi(Function() r.Residuo.Text))
+        Schermo.Completa(Sub() r.Command2.PerformClick())
+        Assert.Equal("122,00", Schermo.Leggi(Function() r.Residuo.Text))
+        Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT IdRata FROM fornitoriratepagamenti WHERE IdFornitore = 900001")))
+        Schermo.Completa(Sub() r.Command1.PerformClick())
+        Assert.Equal("22,00", Schermo.Leggi(Function() r.Residuo.Text))
+        Assert.Equal(CInt(Programma.Valore(Db, "SELECT ID FROM fornitoripagamenti WHERE IdFornitore = 900001")), CInt(Programma.Valore(Db, "SELECT IdRata FROM fornitoriratepagamenti WHERE IdFornitore = 900001")))
+        Schermo.Completa(Sub() r.Command4.PerformClick())
+        Schermo.Completa(Sub() Schermo.Aperta(Of FrmFornitoriDebiti_C)().Command4.PerformClick())
+    End Sub
+
+    <Fact>
     Public Sub ASuppliersInstalmentIsCorrectedAndItsDebtDeleted()
         Dim s As Avvio_Scadenziario = Menu()
         Dati()
