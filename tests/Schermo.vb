@@ -68,6 +68,45 @@ Public Module Schermo
         GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(controllo, New Object() {New KeyPressEventArgs(carattere)})
     End Sub
 
+    ''' <summary>An event of the control as the user raises it (its On... method: a field entered or left, a key released, a click).</summary>
+    Public Sub Evento(ByVal c As Control, ByVal nome As String, Optional ByVal e As EventArgs = Nothing)
+        e = If(e, EventArgs.Empty)
+        c.GetType().GetMethod(nome, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance, Nothing, New Type() {e.GetType()}, Nothing).Invoke(c, New Object() {e})
+    End Sub
+
+    ''' <summary>Text typed into a field, then Enter.</summary>
+    Public Sub Scrivi(ByVal c As Control, ByVal testo As String)
+        c.Focus()
+        c.Text = testo
+        Tasto(c, ChrW(13))
+    End Sub
+
+    ''' <summary>The user picks the item of that value in the combo (its SelectionChangeCommitted handlers run).</summary>
+    Public Sub Scegli(ByVal combo As ComboBox, ByVal valore As Object)
+        combo.Focus()
+        combo.SelectedValue = valore
+        Evento(combo, "OnSelectionChangeCommitted")
+    End Sub
+
+    ''' <summary>The user picks the item whose text holds the words (its SelectionChangeCommitted handlers run).</summary>
+    Public Sub ScegliVoce(ByVal combo As ComboBox, ByVal testo As String)
+        combo.Focus()
+        For i As Integer = 0 To combo.Items.Count - 1
+            If combo.GetItemText(combo.Items(i)).Contains(testo) Then combo.SelectedIndex = i : Exit For
+        Next
+        Evento(combo, "OnSelectionChangeCommitted")
+    End Sub
+
+    ''' <summary>The user opens the menu's tab that holds the button and clicks it.</summary>
+    Public Sub Clicca(ByVal b As Button)
+        Dim c As Control = b
+        Do Until c Is Nothing
+            If TypeOf c Is TabPage Then CType(c.Parent, TabControl).SelectedTab = CType(c, TabPage)
+            c = c.Parent
+        Loop
+        b.PerformClick()
+    End Sub
+
     ''' <summary>
     ''' Waits for a message box, closes it with the answer given and returns its text. This runs on
     ''' the test's thread: a modal box's loop doesn't take the actions posted by Esegui.

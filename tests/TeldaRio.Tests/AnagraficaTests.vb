@@ -24,20 +24,6 @@ Public Class AnagraficaTests
         Evento(combo, "OnLeave")
     End Sub
 
-    ''' <summary>The user opens the menu's tab that holds the button and clicks it.</summary>
-    Private Shared Sub Clicca(ByVal b As Button)
-        Dim c As Control = b
-        Do Until c Is Nothing
-            If TypeOf c Is TabPage Then CType(c.Parent, TabControl).SelectedTab = CType(c, TabPage)
-            c = c.Parent
-        Loop
-        b.PerformClick()
-    End Sub
-
-    Private Shared Sub Evento(ByVal c As Control, ByVal nome As String)
-        c.GetType().GetMethod(nome, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {EventArgs.Empty})
-    End Sub
-
     <Fact>
     Public Sub ASupplierIsCreatedEditedAndDeletedThroughTheRegistryForm()
         Dim menu As Avvio_Anagrafica = MenuAnagrafica()

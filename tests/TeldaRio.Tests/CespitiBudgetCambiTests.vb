@@ -8,21 +8,6 @@ Public Class CespitiBudgetCambiTests
     Private Const Ditta As String = "ProvaCespiti"
     Private Const Db As String = "CogeETSProvaCespiti"
 
-    ' A combo's pick as the user makes it: the item whose text holds the words, then SelectionChangeCommitted.
-    Private Shared Sub Scegli(ByVal cb As ComboBox, ByVal testo As String)
-        cb.Focus()
-        For i As Integer = 0 To cb.Items.Count - 1
-            If cb.GetItemText(cb.Items(i)).Contains(testo) Then cb.SelectedIndex = i : Exit For
-        Next
-        GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(cb, New Object() {EventArgs.Empty})
-    End Sub
-
-    Private Shared Sub Scrivi(ByVal c As Control, ByVal testo As String)
-        c.Focus()
-        c.Text = testo
-        Schermo.Tasto(c, ChrW(13))
-    End Sub
-
     ' The part of the chart the asset jobs need, as Classificazione_coge and the project budget make it:
     ' an asset account and its fund (balance sheet B.II), the depreciation charge (macro 5) in project 101's accounts, and a supplier.
     Private Shared Sub PianoCespiti()
@@ -54,20 +39,20 @@ Public Class CespitiBudgetCambiTests
                 Scrivi(f.Titolo, "Computer portatile")
                 Scrivi(f.Marca, "Acme")
                 Scrivi(f.Descrizione, "Portatile per l'ufficio")
-                Scegli(f.DCStato, "Italia")
-                Scegli(f.DCContatti, "Fornitore Cespiti")
+                ScegliVoce(f.DCStato, "Italia")
+                ScegliVoce(f.DCContatti, "Fornitore Cespiti")
                 Scrivi(f.NumeroFattura, "F-12")
                 Scrivi(f.DataInstallazione, oggi)
                 Scrivi(f.DataTransazione, oggi)
-                Scegli(f.DcProgettoL, "Struttura")
+                ScegliVoce(f.DcProgettoL, "Struttura")
                 f.Prezzo.Focus()
-                Scegli(f.DCValute, "Euro")
+                ScegliVoce(f.DCValute, "Euro")
                 Scrivi(f.Prezzo, "1200")
                 Scrivi(f.Quantita, "1")
                 Scrivi(f.QuotaAmm, "20")
-                Scegli(f.DCBItem, "Macchine ufficio")
-                Scegli(f.DcBItemFondo, "Fondo amm. macchine")
-                Scegli(f.DcBItemQuota, "Ammortamenti")
+                ScegliVoce(f.DCBItem, "Macchine ufficio")
+                ScegliVoce(f.DcBItemFondo, "Fondo amm. macchine")
+                ScegliVoce(f.DcBItemQuota, "Ammortamenti")
                 f.Command2.PerformClick()
             End Sub, DialogResult.Yes)
         Assert.Equal({TeldaRio.S_SalvoPn()}, m)
@@ -104,7 +89,7 @@ Public Class CespitiBudgetCambiTests
                          End Sub)
         Dim c As CambiUic = Schermo.Aperta(Of CambiUic)()
         Schermo.Completa(Sub()
-                             Scegli(c.DCValute, "USD")
+                             ScegliVoce(c.DCValute, "USD")
                              Scrivi(c.Inizio, inizio)
                              Scrivi(c.Fine, fine)
                              Scrivi(c.Tasso, "1,1")
@@ -118,7 +103,7 @@ Public Class CespitiBudgetCambiTests
                          End Sub)
         Dim q As CambiUICInterroga = Schermo.Aperta(Of CambiUICInterroga)()
         Schermo.Completa(Sub()
-                             Scegli(q.DCValute, "USD")
+                             ScegliVoce(q.DCValute, "USD")
                              Scrivi(q.Inizio, inizio)
                              Scrivi(q.Importo, "110")
                          End Sub)
@@ -140,7 +125,7 @@ Public Class CespitiBudgetCambiTests
                            an.SSTab1.SelectedTab = an.Progetti
                        End Sub)
         Schermo.Completa(Sub()
-                             Scegli(an.DcProg1, "Struttura")
+                             ScegliVoce(an.DcProg1, "Struttura")
                              an.AnnoC.Text = CStr(anno)
                              an.Command7.PerformClick()
                          End Sub)
@@ -184,8 +169,8 @@ Public Class CespitiBudgetCambiTests
         Schermo.Completa(Sub() av.Command36.PerformClick())
         Dim f As CespitiTender = Schermo.Aperta(Of CespitiTender)()
         Schermo.Completa(Sub()
-                             Scegli(f.DCFinanziatore, "Supporto generale")
-                             Scegli(f.DCTipoAcq, "Beni materiali")
+                             ScegliVoce(f.DCFinanziatore, "Supporto generale")
+                             ScegliVoce(f.DCTipoAcq, "Beni materiali")
                              Scrivi(f.tipo, "Affidamento diretto")
                              Scrivi(f.Minimo, "0")
                              Scrivi(f.Massimo, "5000")
@@ -211,7 +196,7 @@ Public Class CespitiBudgetCambiTests
         Schermo.Completa(Sub() an.Command14.PerformClick())
         Dim f As Cambi_ApplicaUic = Schermo.Aperta(Of Cambi_ApplicaUic)()
         Schermo.Completa(Sub()
-                             Scegli(f.DcProgettoL1, "accessorie")
+                             ScegliVoce(f.DcProgettoL1, "accessorie")
                              f.Command1.PerformClick()
                          End Sub)
         Assert.Equal(100D, CDec(Programma.Valore(Db, "SELECT EuroDepositi FROM partitadoppia WHERE Description = N'Dollari Prova'")))
@@ -339,7 +324,7 @@ Public Class CespitiBudgetCambiTests
         Dim m As List(Of String) = Schermo.Completa(
             Sub()
                 f.DcConservazione.SelectedIndex = -1
-                Scegli(f.DcConservazione, "Da riparare")
+                ScegliVoce(f.DcConservazione, "Da riparare")
                 f.DataGrid1.CurrentCell = f.DataGrid1.Rows.Cast(Of DataGridViewRow)().First(Function(x) CStr(x.Cells("Titolo").Value) = "Sedia Prova").Cells("Titolo")
                 f.Command1.PerformClick()
                 ' Solo questo stato: the list keeps the assets in the condition chosen.

@@ -6,13 +6,6 @@ Public Class ContabilitaTests
 
     Private Const Db As String = "CogeETSProvaContabilita"
 
-    ''' <summary>The user picks the item of that value in the combo (its SelectionChangeCommitted handlers run).</summary>
-    Private Shared Sub Scegli(ByVal combo As ComboBox, ByVal valore As Object)
-        combo.Focus()
-        combo.SelectedValue = valore
-        GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(combo, New Object() {EventArgs.Empty})
-    End Sub
-
     ''' <summary>One line typed in the entry form: group, description, currency, amounts and Enter.</summary>
     Private Shared Sub Riga(ByVal f As I_partita_doppia_ConValuta, ByVal gruppo As Integer, ByVal testo As String, ByVal dare As String, ByVal avere As String, Optional ByVal valuta As Integer = 1001, Optional ByVal importo As String = "")
         f.RadioButton1.Checked = True

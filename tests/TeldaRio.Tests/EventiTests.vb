@@ -8,38 +8,8 @@ Public Class EventiTests
     Private Const Ditta As String = "ProvaEventi"
     Private Const Db As String = "CogeETSProvaEventi"
 
-    Private Shared Sub Evento(ByVal c As Control, ByVal nome As String, Optional ByVal e As EventArgs = Nothing)
-        GetType(Control).GetMethod(nome, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {If(e, EventArgs.Empty)})
-    End Sub
-
-    ''' <summary>The user picks the item whose text holds the words (its SelectionChangeCommitted handlers run).</summary>
-    Private Shared Sub Scegli(ByVal cb As ComboBox, ByVal testo As String)
-        cb.Focus()
-        cb.SelectedIndex = -1
-        For i As Integer = 0 To cb.Items.Count - 1
-            If cb.GetItemText(cb.Items(i)).Contains(testo) Then cb.SelectedIndex = i : Exit For
-        Next
-        GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(cb, New Object() {EventArgs.Empty})
-    End Sub
-
-    Private Shared Sub Scrivi(ByVal c As Control, ByVal testo As String)
-        c.Focus()
-        c.Text = testo
-        Schermo.Tasto(c, ChrW(13))
-    End Sub
-
     Private Shared Sub Tasto(ByVal c As Control, ByVal k As Keys)
         Evento(c, "OnKeyUp", New KeyEventArgs(k))
-    End Sub
-
-    ''' <summary>The user opens the menu's tab that holds the button and clicks it.</summary>
-    Private Shared Sub Clicca(ByVal b As Button)
-        Dim c As Control = b
-        Do Until c Is Nothing
-            If TypeOf c Is TabPage Then CType(c.Parent, TabControl).SelectedTab = CType(c, TabPage)
-            c = c.Parent
-        Loop
-        b.PerformClick()
     End Sub
 
 
@@ -59,8 +29,8 @@ Public Class EventiTests
         Dim m As List(Of String) = Schermo.Completa(
             Sub()
                 f.Nomesocietà.Text = "Eventi Prova Srl"
-                Scegli(f.DataCombo1, "Roma")
-                Scegli(f.DataTipoAnagr, "Fornitori")
+                ScegliVoce(f.DataCombo1, "Roma")
+                ScegliVoce(f.DataTipoAnagr, "Fornitori")
                 ' Entering a field selects its text; Enter moves on; ABI must be numeric.
                 For Each c As TextBox In {f.Abi, f.Cab, f.Cin, f.C_Corrente, f.Banca, f.BIC, f.Cap, f.Codice_fiscale, f.Cognome,
                                           f.C_telefono_ufficio, f.C_numero_fax, f.C_telefono_cellulare, f.C_indirizzopostaelettronica}
@@ -84,19 +54,19 @@ Public Class EventiTests
                 Next
                 f.Cab.Text = "05034" : f.Cin.Text = "X" : f.C_Corrente.Text = "000123" : f.Banca.Text = "Banca Prova" : f.BIC.Text = "BPPRITRR" : f.Cap.Text = "00100"
                 ' The payment terms and the account: picked, cleared with Delete, picked again, Enter moves on.
-                Scegli(f.DataPagamto, "Bonifico 30 gg")
+                ScegliVoce(f.DataPagamto, "Bonifico 30 gg")
                 Tasto(f.DataPagamto, Keys.Delete)
                 Assert.Equal("", f.DataPagamto.Text)
-                Scegli(f.DataPagamto, "Bonifico 60 gg")
+                ScegliVoce(f.DataPagamto, "Bonifico 60 gg")
                 Assert.Equal("Bonifico 60 gg data fattura", f.DataPagamto.Text)
                 Evento(f.DataPagamto, "OnEnter")
                 Assert.Equal(f.DataPagamto.Text.Length, f.DataPagamto.SelectionLength)
                 Schermo.Tasto(f.DataPagamto, ChrW(13))
                 Assert.Equal("Codice_fiscale", f.ActiveControl.Name)
-                Scegli(f.DataConti, "Clienti")
+                ScegliVoce(f.DataConti, "Clienti")
                 Tasto(f.DataConti, Keys.Delete)
                 Assert.Equal("", f.DataConti.Text)
-                Scegli(f.DataConti, "Clienti")
+                ScegliVoce(f.DataConti, "Clienti")
                 Evento(f.DataConti, "OnEnter")
                 Schermo.Tasto(f.DataConti, ChrW(13))
                 Assert.Equal("Abi", f.ActiveControl.Name)
@@ -172,7 +142,7 @@ Public Class EventiTests
         Schermo.Completa(Sub()
                              an.GetType().GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(an, New Object() {EventArgs.Empty})
                              an.SSTab1.SelectedTab = an.Progetti
-                             Scegli(an.DcProg1, "Struttura")
+                             ScegliVoce(an.DcProg1, "Struttura")
                              an.AnnoC.Text = CStr(anno)
                              an.Command7.PerformClick()
                          End Sub)
@@ -188,7 +158,7 @@ Public Class EventiTests
                              b.DcBitem1.SelectedIndex = 0
                              gruppo = b.DcBitem1.SelectedValue
                              Dim voce As String = b.DcBitem1.GetItemText(b.DcBitem1.SelectedItem)
-                             Scegli(b.DcBitem1, voce)
+                             ScegliVoce(b.DcBitem1, voce)
                              Assert.Equal(voce, b.DcBitem1.Text)
                              b.Command3.PerformClick()
                          End Sub)
@@ -219,7 +189,7 @@ Public Class EventiTests
                              Assert.Same(f.DcProgetto, f.ActiveControl)
                              f.RadioButton3.PerformClick()
                              Assert.Same(f.DcProgetto, f.ActiveControl)
-                             Scegli(f.DcProgetto, "Struttura")
+                             ScegliVoce(f.DcProgetto, "Struttura")
                              f.DcProgetto.Text = ""
                              Evento(f.DcProgetto, "OnEnter")
                              Assert.Equal("ETS - Struttura", f.DcProgetto.Text)
@@ -227,7 +197,7 @@ Public Class EventiTests
                              Evento(f.DcProgetto, "OnEnter")
                              Assert.Same(f.DCBItem, f.ActiveControl)
                              ' A contact left brings its type's group (Clienti).
-                             Scegli(f.DataCombo2, "Cliente Eventi")
+                             ScegliVoce(f.DataCombo2, "Cliente Eventi")
                              Evento(f.DataCombo2, "OnLeave")
                              Assert.Equal("2.2 Clienti", f.DCBItem.Text)
                              f.Descrizione.Focus() : f.Descrizione.Text = "Incasso Eventi" : Schermo.Tasto(f.Descrizione, ChrW(13))
@@ -287,7 +257,7 @@ Public Class EventiTests
                                                         f.Inizio.Text = Today.ToString("dd/MM/yyyy")
                                                         f.Fine.Text = "31/12/" & Year(Today)
                                                         Scrivi(f.DataAmm, "3112" & Year(Today))
-                                                        Scegli(f.DcBItemQuota1, "Ammortamenti")
+                                                        ScegliVoce(f.DcBItemQuota1, "Ammortamenti")
                                                         f.ImportoAmm.Text = "80"
                                                         f.EuroAmm.Text = "80"
                                                         f.Command3.PerformClick()
@@ -328,8 +298,8 @@ Public Class EventiTests
                              i.Combo4.Focus() : i.Combo4.SelectedIndex = 0 : Schermo.Tasto(i.Combo4, ChrW(13))
                              Schermo.Tasto(i.DCSezionale, ChrW(13))
                              Scrivi(i.Data, "15/01/" & anno)
-                             Scegli(i.C_intesta, "Fornitore Eventi")
-                             Scegli(i.ComboBox1, "Rimessa diretta")
+                             ScegliVoce(i.C_intesta, "Fornitore Eventi")
+                             ScegliVoce(i.ComboBox1, "Rimessa diretta")
                              Scrivi(i.DataFattura, i.Data.Text)
                              Scrivi(i.NumeroFattura, numero)
                              i.DataCombo3.SelectedValue = 1001
@@ -338,7 +308,7 @@ Public Class EventiTests
                              i.DCIvaTrattamento.SelectedValue = 2
                              GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(i.DCIvaTrattamento, New Object() {EventArgs.Empty})
                              i.RadioButton1.PerformClick()
-                             Scegli(i.DCBItem, "Consulenze")
+                             ScegliVoce(i.DCBItem, "Consulenze")
                              Scrivi(i.Descrizione, "Consulenza eventi")
                              Schermo.Tasto(i.Ref_Nr, ChrW(13))
                              Scrivi(i.Eurodepositi, "1000")
@@ -370,7 +340,7 @@ Public Class EventiTests
                 c.C_intesta.Text = "Secondo"
                 Tasto(c.C_intesta, Keys.F8)
                 Assert.Equal(1, c.C_intesta.Items.Count)
-                Scegli(c.C_intesta, "Secondo Fornitore Eventi")
+                ScegliVoce(c.C_intesta, "Secondo Fornitore Eventi")
                 Assert.Equal("Bonifico 60 gg data fattura", c.ComboBox1.Text)
                 c.ComboBox1.Text = ""
                 Schermo.Tasto(c.C_intesta, ChrW(13))

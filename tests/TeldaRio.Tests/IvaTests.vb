@@ -20,19 +20,6 @@ Public Class IvaTests
         Return Schermo.Aperta(Of Avvio_Iva)()
     End Function
 
-    ''' <summary>A choice from a list, as the user commits it (its SelectionChangeCommitted handlers run).</summary>
-    Private Sub Scegli(ByVal lista As ComboBox, ByVal valore As Object)
-        lista.Focus()
-        lista.SelectedValue = valore
-        GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(lista, New Object() {EventArgs.Empty})
-    End Sub
-
-    Private Sub Scrivi(ByVal campo As TextBox, ByVal testo As String)
-        campo.Focus()
-        campo.Text = testo
-        Schermo.Tasto(campo, ChrW(13))
-    End Sub
-
     ''' <summary>Posts, through I_Iva, a purchase invoice of 1,000 + 22% VAT dated 15/01/2026; returns its number and the messages shown.</summary>
     Private Function Fattura(ByVal iva As Avvio_Iva, ByRef messaggi As List(Of String), Optional ByVal data As String = "15/01/2026") As String
         Schermo.Completa(Sub()

@@ -15,11 +15,6 @@ Public Class ScadenziarioTests
         Return Schermo.Aperta(Of Avvio_Scadenziario)()
     End Function
 
-    ''' <summary>A user's event on a control (a combo's choice, a key released, a cell clicked).</summary>
-    Private Shared Sub Evento(ByVal c As Control, ByVal nome As String, ByVal e As EventArgs)
-        c.GetType().GetMethod(nome, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public, Nothing, New Type() {e.GetType()}, Nothing).Invoke(c, New Object() {e})
-    End Sub
-
     ''' <summary>
     ''' Base data the set-up doesn't make: supplier 900001 (direct remittance, bank details), bank
     ''' account 51002 (also a contact, as the batch list joins it) and the supplier's invoice 77 of 122.00 in the ledger (journal number 9001); the schedules emptied.
