@@ -65,7 +65,7 @@ Public Module Schermo
 
     ''' <summary>A key typed into the control, as the user types it (its KeyPress handlers run).</summary>
     Public Sub Tasto(ByVal controllo As Control, ByVal carattere As Char)
-        GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(controllo, New Object() {New KeyPressEventArgs(carattere)})
+        Evento(controllo, "OnKeyPress", New KeyPressEventArgs(carattere))
     End Sub
 
     ''' <summary>An event of the control as the user raises it (its On... method: a field entered or left, a key released, a click).</summary>
@@ -95,6 +95,24 @@ Public Module Schermo
             If combo.GetItemText(combo.Items(i)).Contains(testo) Then combo.SelectedIndex = i : Exit For
         Next
         Evento(combo, "OnSelectionChangeCommitted")
+    End Sub
+
+    ''' <summary>The grid's row whose cell in the column holds the value (compared as numbers where both are) made current, at its first visible cell.</summary>
+    Public Sub Riga(ByVal grid As DataGridView, ByVal colonna As String, ByVal valore As Object)
+        For Each r As DataGridViewRow In grid.Rows
+            Dim v As Object = r.Cells(colonna).Value
+            If If(IsNumeric(v) AndAlso IsNumeric(valore), CDec(v) = CDec(valore), Object.Equals(CStr(v), CStr(valore))) Then
+                grid.CurrentCell = r.Cells.Cast(Of DataGridViewCell)().First(Function(c) c.Visible)
+                Return
+            End If
+        Next
+        Throw New InvalidOperationException("No row with " & colonna & " = " & CStr(valore))
+    End Sub
+
+    ''' <summary>That row double-clicked, as the user opens it.</summary>
+    Public Sub DoppioClic(ByVal grid As DataGridView, ByVal colonna As String, ByVal valore As Object)
+        Riga(grid, colonna, valore)
+        Evento(grid, "OnDoubleClick")
     End Sub
 
     ''' <summary>The user opens the menu's tab that holds the button and clicks it.</summary>

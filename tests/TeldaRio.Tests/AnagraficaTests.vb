@@ -1,5 +1,4 @@
 Imports Xunit
-Imports System.Reflection
 Imports System.Windows.Forms
 
 ''' <summary>The jobs of the menu Anagrafiche di base (Avvio_Anagrafica) and of the Utilities menu.</summary>
@@ -50,14 +49,6 @@ Public Class AnagraficaTests
         Assert.NotNull(Schermo.Aperta(Of Avvio_Anagrafica)())
     End Sub
 
-    ''' <summary>The user clicks the grid row whose column has this value (the grid's current row).</summary>
-    Private Shared Sub Riga(ByVal grid As DataGridView, ByVal colonna As String, ByVal valore As Object)
-        For Each r As DataGridViewRow In grid.Rows
-            If Object.Equals(CStr(r.Cells(colonna).Value), CStr(valore)) Then grid.CurrentCell = r.Cells.Cast(Of DataGridViewCell)().First(Function(c) c.Visible) : Return
-        Next
-        Throw New Xunit.Sdk.XunitException("no row " & colonna & "=" & CStr(valore))
-    End Sub
-
     <Fact>
     Public Sub AnAccountIsDuplicatedSavedAndDeletedInTheChartOfAccounts()
         Dim menu As Avvio_Anagrafica = MenuAnagrafica()
@@ -91,8 +82,7 @@ Public Class AnagraficaTests
         Schermo.Completa(Sub() Clicca(menu.Button3))
         Dim f As BaseTabellaContiUtili = Schermo.Aperta(Of BaseTabellaContiUtili)()
         Schermo.Completa(Sub()
-                             Riga(f.DataGrid2, "Id", 26)
-                             Evento(f.DataGrid2, "OnDoubleClick")
+                             DoppioClic(f.DataGrid2, "Id", 26)
                              Scegli(f.DataCombo3, "Clienti")
                          End Sub)
         Assert.Equal(36001, CInt(Programma.Valore(Db, "SELECT IdGruppo FROM TabellaContiUtili WHERE ID = 26")))
@@ -157,7 +147,7 @@ Public Class AnagraficaTests
     Private Shared Sub ClickCella(ByVal grid As DataGridView, ByVal colonna As String)
         Dim c As Integer = grid.Columns(colonna).Index
         grid.CurrentCell = grid.CurrentRow.Cells(c)
-        grid.GetType().GetMethod("OnCellMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, New Object() {New DataGridViewCellMouseEventArgs(c, grid.CurrentRow.Index, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))})
+        Evento(grid, "OnCellMouseClick", New DataGridViewCellMouseEventArgs(c, grid.CurrentRow.Index, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
     End Sub
 
     <Fact>
@@ -243,8 +233,7 @@ Public Class AnagraficaTests
         Schermo.Completa(Sub() Clicca(menu.Command1))
         Dim f As Stati = Schermo.Aperta(Of Stati)()
         Schermo.Completa(Sub()
-                             Riga(f.DataGrid1, "IdStato", 2)
-                             Evento(f.DataGrid1, "OnDoubleClick")
+                             DoppioClic(f.DataGrid1, "IdStato", 2)
                              f.IsoValuta.Text = "XAL"
                              Schermo.Tasto(f.IsoValuta, ChrW(13))
                          End Sub)
@@ -269,8 +258,7 @@ Public Class AnagraficaTests
                          End Sub)
         Assert.Equal("PV|27010|1", Programma.Valore(Db, "SELECT CONCAT(DES_PROVIN, '|', COD_CAP, '|', IdStato) FROM comuni WHERE DES_COMUNE = N'Borgo Prova'"))
         Dim messaggi As List(Of String) = Schermo.Completa(Sub()
-                                                               Riga(f.DataGrid1, "DES_COMUNE", "Borgo Prova")
-                                                               Evento(f.DataGrid1, "OnDoubleClick")
+                                                               DoppioClic(f.DataGrid1, "DES_COMUNE", "Borgo Prova")
                                                                f.DES_COMUNE.Text = "Milano"
                                                                f.CmdSave.PerformClick()
                                                            End Sub)
@@ -310,7 +298,7 @@ Public Class AnagraficaTests
                              Schermo.Tasto(f.Descrizione, ChrW(13))
                          End Sub)
         Assert.Equal("Bonifico a 35-65 Fine mese|2|2|3", Programma.Valore(Db, "SELECT CONCAT(Descrizione, '|', NRrate, '|', IDDecorrenza, '|', IdTipoRimessa) FROM CondizioniPagamento WHERE Scadenza1 = 35 AND Scadenza2 = 65"))
-        Schermo.Completa(Sub() f.IDDecorrenza.GetType().GetMethod("OnKeyUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.IDDecorrenza, New Object() {New KeyEventArgs(Keys.F3)}))
+        Schermo.Completa(Sub() Evento(f.IDDecorrenza, "OnKeyUp", New KeyEventArgs(Keys.F3)))
         Dim d As CondizioniPagamentoDecorrenza = Schermo.Aperta(Of CondizioniPagamentoDecorrenza)()
         Schermo.Completa(Sub()
                              d.GiornoScadenza.Text = "10"
@@ -346,8 +334,7 @@ Public Class AnagraficaTests
         Schermo.Completa(Sub() Clicca(menu.Command30))
         Dim f As BaseContatti = Schermo.Aperta(Of BaseContatti)()
         Schermo.Completa(Sub()
-                             Riga(f.DataGrid2, "IdTipoAnagrafica", 10)
-                             Evento(f.DataGrid2, "OnDoubleClick")
+                             DoppioClic(f.DataGrid2, "IdTipoAnagrafica", 10)
                              Scegli(f.DataCombo3, "Clienti")
                          End Sub)
         Assert.Equal(36001, CInt(Programma.Valore(Db, "SELECT IdGruppo FROM tipoanagrafica WHERE IdTipoAnagrafica = 10")))
@@ -448,8 +435,7 @@ Public Class AnagraficaTests
         Schermo.Completa(Sub() Clicca(menu.Button10))
         Dim iva As BaseTabellaContiUtiliIva = Schermo.Aperta(Of BaseTabellaContiUtiliIva)()
         Schermo.Completa(Sub()
-                             Riga(iva.DataGrid2, "Id", 2)
-                             Evento(iva.DataGrid2, "OnDoubleClick")
+                             DoppioClic(iva.DataGrid2, "Id", 2)
                              Scegli(iva.DataCombo3, "Iva acquisti")
                          End Sub)
         Assert.Equal(38001, CInt(Programma.Valore(Db, "SELECT IdGruppo FROM IvaTabellaContiUtili WHERE ID = 2")))
@@ -458,8 +444,7 @@ Public Class AnagraficaTests
         Schermo.Completa(Sub() Clicca(Schermo.Aperta(Of Avvio_Anagrafica)().Button11))
         Dim fatture As BaseTabellaContiUtiliFatture = Schermo.Aperta(Of BaseTabellaContiUtiliFatture)()
         Schermo.Completa(Sub()
-                             Riga(fatture.DataGrid2, "Id", 7)
-                             Evento(fatture.DataGrid2, "OnDoubleClick")
+                             DoppioClic(fatture.DataGrid2, "Id", 7)
                              Scegli(fatture.DataCombo3, "Dipendenti e collaboratori")
                          End Sub)
         Assert.Equal(90001, CInt(Programma.Valore(Db, "SELECT IdGruppo FROM TabellaContiUtiliFatture WHERE ID = 7")))
@@ -503,8 +488,7 @@ Public Class AnagraficaTests
                          End Sub)
         Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT Chiuso FROM progetti WHERE id = 99902")))
         Schermo.Completa(Sub()
-                             Riga(menu.DataGrid1, "ID", 99902)
-                             Evento(menu.DataGrid1, "OnDoubleClick")
+                             DoppioClic(menu.DataGrid1, "ID", 99902)
                          End Sub)
         Dim f As Project = Schermo.Aperta(Of Project)()
         Assert.Equal("Pozzi Vecchi", Schermo.Leggi(Function() f.titolobreve.Text))
@@ -703,8 +687,7 @@ Public Class AnagraficaTests
         Schermo.Completa(Sub()
                              r.Nome.Text = "Ricerca Prova"
                              Schermo.Tasto(r.Nome, ChrW(13))
-                             Riga(r.DataGrid1, "IdContatto", 900021)
-                             Evento(r.DataGrid1, "OnDoubleClick")
+                             DoppioClic(r.DataGrid1, "IdContatto", 900021)
                          End Sub)
         Dim f As Anagrafica = Schermo.Aperta(Of Anagrafica)()
         Assert.Equal("Via Vecchia 1", Schermo.Leggi(Function() f.Indirizzo.Text))
@@ -758,7 +741,7 @@ Public Class AnagraficaTests
             Dim messaggi As List(Of String) = Schermo.Completa(Sub()
                                                                    Riga(f.DataGrid1, "IdNum", id)
                                                                    Evento(f.DataGrid1, "OnClick")
-                                                                   GetType(Control).GetMethod("OnKeyUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.DataGrid1, New Object() {New KeyEventArgs(Keys.Control Or Keys.D)})
+                                                                   Evento(f.DataGrid1, "OnKeyUp", New KeyEventArgs(Keys.Control Or Keys.D))
                                                                End Sub, DialogResult.Yes)
             Assert.Equal({"Vuoi cancellare utenteprova?"}, messaggi)
             Assert.Equal("capoprova", Programma.Valore(Db, "SELECT GROUP_CONCAT(NomeUtente) FROM AbilitazioneAccessi"))

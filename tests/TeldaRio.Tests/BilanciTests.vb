@@ -312,7 +312,7 @@ Public Class BilanciTests
         ' A double click on a section shows its figures under its text.
         Schermo.Completa(Sub()
                              r.DataGrid2.CurrentCell = r.DataGrid2.Rows(10).Cells(3)
-                             GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(r.DataGrid2, {EventArgs.Empty})
+                             Evento(r.DataGrid2, "OnDoubleClick")
                          End Sub)
         Assert.Equal("11) Componenti del rendiconto gestionale per attività", Schermo.Leggi(Function() r.TextBox1.Text))
         Assert.Equal({-400D, 0D}, Schermo.Leggi(Function() r.DataGrid1.Rows.Cast(Of DataGridViewRow)().Select(Function(x) CDec(x.Cells("Proventi").Value)).ToArray()))

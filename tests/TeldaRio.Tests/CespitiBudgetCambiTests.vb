@@ -1,5 +1,4 @@
 Imports Xunit
-Imports System.Reflection
 Imports System.Windows.Forms
 
 ''' <summary>Fixed assets, budget and exchange rates: their jobs, as the user reaches them from the menu.</summary>
@@ -121,7 +120,7 @@ Public Class CespitiBudgetCambiTests
         Dim an As Avvio_Anagrafica = Schermo.Aperta(Of Avvio_Anagrafica)()
         ' The menu loads its lists when it becomes the active window (no window manager activates it here).
         Schermo.Esegui(Sub()
-                           GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(an, New Object() {EventArgs.Empty})
+                           Evento(an, "OnActivated")
                            an.SSTab1.SelectedTab = an.Progetti
                        End Sub)
         Schermo.Completa(Sub()
@@ -234,7 +233,7 @@ Public Class CespitiBudgetCambiTests
         Schermo.Completa(Sub()
                              Dim r As DataGridViewRow = ric.DataGrid1.Rows.Cast(Of DataGridViewRow)().First(Function(x) CStr(x.Cells("Titolo").Value) = "Stampante Prova")
                              ric.DataGrid1.CurrentCell = r.Cells("Titolo")
-                             GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ric.DataGrid1, New Object() {EventArgs.Empty})
+                             Evento(ric.DataGrid1, "OnClick")
                              ric.Command2.PerformClick()
                          End Sub)
         Dim f As CespitiCorrezione = Schermo.Aperta(Of CespitiCorrezione)()
@@ -328,7 +327,7 @@ Public Class CespitiBudgetCambiTests
                 f.DataGrid1.CurrentCell = f.DataGrid1.Rows.Cast(Of DataGridViewRow)().First(Function(x) CStr(x.Cells("Titolo").Value) = "Sedia Prova").Cells("Titolo")
                 f.Command1.PerformClick()
                 ' Solo questo stato: the list keeps the assets in the condition chosen.
-                GetType(CheckBox).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.Check1, New Object() {EventArgs.Empty})
+                Evento(f.Check1, "OnClick")
             End Sub)
         Assert.Empty(m)
         Assert.Equal(9002, CInt(Programma.Valore(Db, "SELECT IDCondizioni FROM cespiti WHERE IdCespite = 100093")))

@@ -1,5 +1,4 @@
 Imports Xunit
-Imports System.Reflection
 Imports System.Windows.Forms
 
 Public Class ContabilitaTests
@@ -10,16 +9,12 @@ Public Class ContabilitaTests
     Private Shared Sub Riga(ByVal f As I_partita_doppia_ConValuta, ByVal gruppo As Integer, ByVal testo As String, ByVal dare As String, ByVal avere As String, Optional ByVal valuta As Integer = 1001, Optional ByVal importo As String = "")
         f.RadioButton1.Checked = True
         Scegli(f.DCBItem, gruppo)
-        f.Descrizione.Focus() : f.Descrizione.Text = testo : Schermo.Tasto(f.Descrizione, ChrW(13))
+        Scrivi(f.Descrizione, testo)
         Scegli(f.DataCombo3, valuta)
         Dim i As TextBox = If(dare <> "", f.ImportoDepositi, f.ImportoPrelievi)
-        If importo <> "" Then i.Focus() : i.Text = importo : Schermo.Tasto(i, ChrW(13))
+        If importo <> "" Then Scrivi(i, importo)
         Dim e As TextBox = If(dare <> "", f.Eurodepositi, f.Europrelievi)
-        e.Focus() : e.Text = If(dare <> "", dare, avere) : Schermo.Tasto(e, ChrW(13))
-    End Sub
-
-    Private Shared Sub Clic(ByVal c As Control)
-        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {EventArgs.Empty})
+        Scrivi(e, If(dare <> "", dare, avere))
     End Sub
 
     Private Shared Function Contabilita() As Avvio_contabilita
@@ -28,20 +23,13 @@ Public Class ContabilitaTests
         Return Schermo.Aperta(Of Avvio_contabilita)()
     End Function
 
-    ''' <summary>A double-click on the grid row whose column holds the value.</summary>
-    Private Shared Sub DoppioClic(ByVal g As DataGridView, ByVal colonna As String, ByVal valore As Object)
-        Dim r As DataGridViewRow = g.Rows.Cast(Of DataGridViewRow)().First(Function(x) CDbl(x.Cells(colonna).Value) = CDbl(valore))
-        g.CurrentCell = r.Cells(colonna)
-        GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, New Object() {EventArgs.Empty})
-    End Sub
-
     ''' <summary>Posts a cash withdrawal of the amount through the entry form; returns its number.</summary>
     Private Shared Function Registra(ByVal m As Avvio_contabilita, ByVal euro As String, Optional ByVal valuta As Integer = 1001, Optional ByVal importo As String = "") As Integer
         Schermo.Completa(Sub() m.Command5.PerformClick())
         Dim f As I_partita_doppia_ConValuta = Schermo.Aperta(Of I_partita_doppia_ConValuta)()
         Schermo.Completa(Sub()
-                             f.Data.Focus() : f.Data.Text = "15/03/" & Year(Today) : Schermo.Tasto(f.Data, ChrW(13))
-                             f.DataFattura.Focus() : f.DataFattura.Text = f.Data.Text : Schermo.Tasto(f.DataFattura, ChrW(13))
+                             Scrivi(f.Data, "15/03/" & Year(Today))
+                             Scrivi(f.DataFattura, f.Data.Text)
                              Riga(f, 50001, "Prelievo contanti", euro, "", valuta, importo)
                              Riga(f, 51001, "Prelievo contanti", "", euro, valuta, importo)
                          End Sub, DialogResult.Yes)
@@ -120,7 +108,7 @@ Public Class ContabilitaTests
                          "VALUES (" & n & ", '" & Year(Today) & "0316', '" & Year(Today) & "0316', 50001, 1001, 30, 0, 30, 0, 1, N'Sbilanciata')")
         Schermo.Completa(Sub() m.Command9.PerformClick())
         Dim f As Find_error = Schermo.Aperta(Of Find_error)()
-        Schermo.Completa(Sub() Clic(f.Check1))
+        Schermo.Completa(Sub() Evento(f.Check1, "OnClick"))
         Schermo.Completa(Sub()
                              DoppioClic(f.DataGrid1, "NumeroTransazione", n)
                          End Sub)
@@ -130,9 +118,9 @@ Public Class ContabilitaTests
         f = Schermo.Aperta(Of Find_error)()
         Schermo.Completa(Sub()
                                                             f.Check1.Checked = False
-                                                            Clic(f.Check1)
+                                                            Evento(f.Check1, "OnClick")
                                                             f.DataGrid1.CurrentCell = f.DataGrid1.Rows.Cast(Of DataGridViewRow)().First(Function(r) CInt(r.Cells("NumeroTransazione").Value) = n).Cells("NumeroTransazione")
-                                                            GetType(Control).GetMethod("OnKeyUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.DataGrid1, New Object() {New KeyEventArgs(Keys.Control Or Keys.D)})
+                                                            Evento(f.DataGrid1, "OnKeyUp", New KeyEventArgs(Keys.Control Or Keys.D))
                                                         End Sub, DialogResult.Yes)
         Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM partitadoppia WHERE NumeroTransazione = " & n)))
     End Sub
@@ -144,8 +132,8 @@ Public Class ContabilitaTests
         Schermo.Completa(Sub() m.Command5.PerformClick())
         Dim f As I_partita_doppia_ConValuta = Schermo.Aperta(Of I_partita_doppia_ConValuta)()
         Schermo.Completa(Sub()
-                             f.Data.Focus() : f.Data.Text = "15/03/" & Year(Today) : Schermo.Tasto(f.Data, ChrW(13))
-                             f.DataFattura.Focus() : f.DataFattura.Text = f.Data.Text : Schermo.Tasto(f.DataFattura, ChrW(13))
+                             Scrivi(f.Data, "15/03/" & Year(Today))
+                             Scrivi(f.DataFattura, f.Data.Text)
                              Riga(f, 50001, "Versamento", "40", "")
                              Riga(f, 50001, "Riga errata", "5", "")
                              Riga(f, 51001, "Versamento", "", "40")
@@ -179,7 +167,7 @@ Public Class ContabilitaTests
         Schermo.Completa(Sub() m.Command63.PerformClick())
         Dim c As ChiusuraBilancio = Schermo.Aperta(Of ChiusuraBilancio)()
         Schermo.Completa(Sub()
-                             c.DataDefinitiva.Focus() : c.DataDefinitiva.Text = "31/12/2021" : Schermo.Tasto(c.DataDefinitiva, ChrW(13))
+                             Scrivi(c.DataDefinitiva, "31/12/2021")
                          End Sub)
         Return c
     End Function
@@ -239,7 +227,7 @@ Public Class ContabilitaTests
             Tuple.Create(f.Check5, f.DataGrid5, 7003), Tuple.Create(f.Check6, f.DataGrid6, 7004), Tuple.Create(f.Check7, f.DataGrid7, 7005),
             Tuple.Create(f.Check9, f.DataGrid9, 7002), Tuple.Create(f.Check10, f.DataGrid10, 7002)}
         For Each t In attese
-            Schermo.Completa(Sub() Clic(t.Item1))
+            Schermo.Completa(Sub() Evento(t.Item1, "OnClick"))
             Assert.Contains(t.Item3, Numeri(t.Item2))
         Next
         Assert.DoesNotContain(7001, Numeri(f.DataGrid10))
@@ -327,7 +315,7 @@ Public Class ContabilitaTests
     ''' <summary>Ctrl and the key typed on the movements grid, on the row of the group given.</summary>
     Private Shared Sub Ctrl(ByVal f As MovimentiFiltri_Pd, ByVal gruppo As Integer, ByVal tasto As Keys)
         f.DataGrid1.CurrentCell = f.DataGrid1.Rows.Cast(Of DataGridViewRow)().First(Function(r) CInt(r.Cells("IdGruppo").Value) = gruppo).Cells("Description")
-        GetType(Control).GetMethod("OnKeyUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.DataGrid1, New Object() {New KeyEventArgs(Keys.Control Or tasto)})
+        Evento(f.DataGrid1, "OnKeyUp", New KeyEventArgs(Keys.Control Or tasto))
     End Sub
 
     <Fact>
@@ -337,7 +325,7 @@ Public Class ContabilitaTests
         Schermo.Completa(Sub()
                              Dim r As DataGridViewRow = f.DataGrid1.Rows.Cast(Of DataGridViewRow)().First(Function(x) CInt(x.Cells("IdGruppo").Value) = 50001)
                              f.DataGrid1.CurrentCell = r.Cells("Spunta")
-                             GetType(DataGridView).GetMethod("OnCellMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.DataGrid1, New Object() {New DataGridViewCellMouseEventArgs(r.Cells("Spunta").ColumnIndex, r.Index, 1, 1, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))})
+                             Evento(f.DataGrid1, "OnCellMouseClick", New DataGridViewCellMouseEventArgs(r.Cells("Spunta").ColumnIndex, r.Index, 1, 1, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0)))
                          End Sub)
         Assert.Equal(1, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM partitadoppia WHERE Spunta <> 0 AND NumeroTransazione = " & n)))
         Schermo.Completa(Sub()
@@ -373,7 +361,7 @@ Public Class ContabilitaTests
         Assert.Contains("StampaRicevutaTabella", IO.File.ReadAllText(log).Substring(CInt(prima)))
         Schermo.Completa(Sub()
                              f.DataGrid1.CurrentCell = f.DataGrid1.Rows(0).Cells("Description")
-                             GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.DataGrid1, New Object() {EventArgs.Empty})
+                             Evento(f.DataGrid1, "OnDoubleClick")
                          End Sub)
         Dim c As M_Partitadoppia_Errori = Schermo.Aperta(Of M_Partitadoppia_Errori)()
         Assert.Equal(2, Schermo.Leggi(Function() c.DataGrid1.Rows.Count))
@@ -436,12 +424,12 @@ Public Class ContabilitaTests
         Schermo.Completa(Sub() m.Command5.PerformClick())
         Dim f As I_partita_doppia_ConValuta = Schermo.Aperta(Of I_partita_doppia_ConValuta)()
         Dim t As List(Of String) = Schermo.Completa(Sub()
-                                                        f.Data.Focus() : f.Data.Text = "15/03/2019" : Schermo.Tasto(f.Data, ChrW(13))
+                                                        Scrivi(f.Data, "15/03/2019")
                                                     End Sub)
         Assert.Equal({TeldaRio.S_WrongDate()}, t)
         t = Schermo.Completa(Sub()
-                                 f.Data.Focus() : f.Data.Text = "15/03/" & Year(Today) : Schermo.Tasto(f.Data, ChrW(13))
-                                 f.DataFattura.Focus() : f.DataFattura.Text = f.Data.Text : Schermo.Tasto(f.DataFattura, ChrW(13))
+                                 Scrivi(f.Data, "15/03/" & Year(Today))
+                                 Scrivi(f.DataFattura, f.Data.Text)
                                  Riga(f, 50001, "", "10", "")
                              End Sub)
         Assert.Equal({TeldaRio.S_NonCompleto()}, t)

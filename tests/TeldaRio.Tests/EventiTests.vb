@@ -1,5 +1,4 @@
 Imports Xunit
-Imports System.Reflection
 Imports System.Windows.Forms
 
 ''' <summary>The events the forms join (fields entered, keys typed, picks, clicks), each seen doing its job through the form.</summary>
@@ -140,7 +139,7 @@ Public Class EventiTests
         Schermo.Completa(Sub() menu.Command1.PerformClick())
         Dim an As Avvio_Anagrafica = Schermo.Aperta(Of Avvio_Anagrafica)()
         Schermo.Completa(Sub()
-                             an.GetType().GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(an, New Object() {EventArgs.Empty})
+                             Evento(an, "OnActivated")
                              an.SSTab1.SelectedTab = an.Progetti
                              ScegliVoce(an.DcProg1, "Struttura")
                              an.AnnoC.Text = CStr(anno)
@@ -200,9 +199,9 @@ Public Class EventiTests
                              ScegliVoce(f.DataCombo2, "Cliente Eventi")
                              Evento(f.DataCombo2, "OnLeave")
                              Assert.Equal("2.2 Clienti", f.DCBItem.Text)
-                             f.Descrizione.Focus() : f.Descrizione.Text = "Incasso Eventi" : Schermo.Tasto(f.Descrizione, ChrW(13))
+                             Scrivi(f.Descrizione, "Incasso Eventi")
                              f.DataCombo3.SelectedValue = 1001
-                             GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.DataCombo3, New Object() {EventArgs.Empty})
+                             Evento(f.DataCombo3, "OnSelectionChangeCommitted")
                              Scrivi(f.Eurodepositi, "10")
                              Dim r As DataGridViewRow = f.DataGrid1.Rows.Cast(Of DataGridViewRow)().Single(Function(x) CStr(x.Cells("Description").Value) = "Incasso Eventi")
                              Assert.Equal(36001, CInt(r.Cells("idGruppo").Value))
@@ -271,13 +270,6 @@ Public Class EventiTests
         Schermo.Completa(Sub() f.Close())
     End Sub
 
-    ''' <summary>Double-clicks the grid's row whose column holds the value, as the user does.</summary>
-    Private Shared Sub Riga(ByVal g As DataGridView, ByVal colonna As String, ByVal valore As Decimal)
-        Dim r As DataGridViewRow = g.Rows.Cast(Of DataGridViewRow)().First(Function(x) IsNumeric(x.Cells(colonna).Value) AndAlso CDec(x.Cells(colonna).Value) = valore)
-        g.CurrentCell = r.Cells.Cast(Of DataGridViewCell)().First(Function(c) c.Visible)
-        Evento(g, "OnDoubleClick")
-    End Sub
-
     <Fact>
     Public Sub AnInvoiceOpenedForCorrectionTakesItsSupplierDateAndLineChanges()
         Dim menu As Avvio_1 = Azienda.Apri(Ditta)
@@ -303,10 +295,10 @@ Public Class EventiTests
                              Scrivi(i.DataFattura, i.Data.Text)
                              Scrivi(i.NumeroFattura, numero)
                              i.DataCombo3.SelectedValue = 1001
-                             GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(i.DataCombo3, New Object() {EventArgs.Empty})
+                             Evento(i.DataCombo3, "OnSelectionChangeCommitted")
                              Scrivi(i.TotFEuro, "1220")
                              i.DCIvaTrattamento.SelectedValue = 2
-                             GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(i.DCIvaTrattamento, New Object() {EventArgs.Empty})
+                             Evento(i.DCIvaTrattamento, "OnSelectionChangeCommitted")
                              i.RadioButton1.PerformClick()
                              ScegliVoce(i.DCBItem, "Consulenze")
                              Scrivi(i.Descrizione, "Consulenza eventi")
@@ -321,16 +313,16 @@ Public Class EventiTests
         Schermo.Completa(Sub()
                              r.Combo4.Focus() : r.Combo4.SelectedIndex = 0 : Schermo.Tasto(r.Combo4, ChrW(13))
                              r.DCSezionale.SelectedValue = 1D
-                             GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(r.DCSezionale, New Object() {EventArgs.Empty})
+                             Evento(r.DCSezionale, "OnSelectionChangeCommitted")
                              Schermo.Tasto(r.Numero_Ricerca, ChrW(13))
-                             Riga(r.DataGrid1, "NumeroTransazione", transazione)
+                             DoppioClic(r.DataGrid1, "NumeroTransazione", transazione)
                              r.Command2.PerformClick()
                          End Sub)
         Dim c As M_Iva = Schermo.Aperta(Of M_Iva)()
         Dim m As List(Of String) = Schermo.Completa(
             Sub()
                 ' The header line double-clicked shows its invoice; entering the supplier shows it with its terms.
-                Riga(c.DataGrid1, "euroPrelievi", 1220D)
+                DoppioClic(c.DataGrid1, "euroPrelievi", 1220D)
                 Assert.Equal(numero, c.NumeroFattura.Text)
                 c.C_intesta.Text = ""
                 Evento(c.C_intesta, "OnEnter")
@@ -355,7 +347,7 @@ Public Class EventiTests
                                  Assert.Equal("14/01/" & anno, c.DataFattura.Text)
                                  Assert.Same(c.NumeroFattura, c.ActiveControl)
                                  righe = c.DataGrid1.Rows.Count
-                                 Riga(c.DataGrid1, "euroDepositi", 1000D)
+                                 DoppioClic(c.DataGrid1, "euroDepositi", 1000D)
                                  c.Command3.PerformClick()
                              End Sub, DialogResult.Yes)
         Assert.Single(m)

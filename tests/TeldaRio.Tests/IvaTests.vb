@@ -1,5 +1,4 @@
 Imports Xunit
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports System.Data
 
@@ -52,20 +51,6 @@ Public Class IvaTests
         Return numero
     End Function
 
-    ''' <summary>Double-clicks the grid's first row whose column holds the value, as the user does.</summary>
-    Private Sub Riga(ByVal griglia As DataGridView, ByVal colonna As String, ByVal valore As Decimal)
-        For Each r As DataGridViewRow In griglia.Rows
-            If IsNumeric(r.Cells(colonna).Value) AndAlso CDec(r.Cells(colonna).Value) = valore Then
-                For Each cella As DataGridViewCell In r.Cells
-                    If cella.Visible Then griglia.CurrentCell = cella : Exit For
-                Next
-                GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(griglia, New Object() {EventArgs.Empty})
-                Return
-            End If
-        Next
-        Throw New InvalidOperationException("No row with " & colonna & " = " & valore)
-    End Sub
-
     <Fact>
     Public Sub APurchaseInvoiceIsPostedWithItsVat()
         Dim iva As Avvio_Iva = MenuIva()
@@ -91,14 +76,14 @@ Public Class IvaTests
                              m.Combo4.Focus() : m.Combo4.SelectedIndex = 0 : Schermo.Tasto(m.Combo4, ChrW(13))
                              Scegli(m.DCSezionale, 1D)
                              Schermo.Tasto(m.Numero_Ricerca, ChrW(13))
-                             Riga(m.DataGrid1, "NumeroTransazione", transazione)
+                             DoppioClic(m.DataGrid1, "NumeroTransazione", transazione)
                              m.Command2.PerformClick()
                          End Sub)
         Dim c As M_Iva = Schermo.Aperta(Of M_Iva)()
         Dim corretto As String = numero & "/C"
         Dim messaggi As List(Of String) = Schermo.Completa(Sub()
                                                                ' The header line (the supplier's 1,220): its invoice number is corrected.
-                                                               Riga(c.DataGrid1, "euroPrelievi", 1220D)
+                                                               DoppioClic(c.DataGrid1, "euroPrelievi", 1220D)
                                                                Scrivi(c.NumeroFattura, corretto)
                                                                Scrivi(c.TotFEuro, "1220")
                                                                c.Command1.PerformClick()
@@ -287,7 +272,7 @@ Public Class IvaTests
             Threading.Thread.Sleep(100)
             Schermo.Attendi()
         Next
-        Schermo.Completa(Sub() Riga(f.DataGrid1, "NumeroTransazione", transazione))
+        Schermo.Completa(Sub() DoppioClic(f.DataGrid1, "NumeroTransazione", transazione))
         Dim c As I_IvaCorrispettiviCor = Schermo.Aperta(Of I_IvaCorrispettiviCor)()
         Assert.Empty(Schermo.Completa(Sub() c.Command2.PerformClick()))
         Assert.Equal(0D, CDec(Programma.Valore(Db, "SELECT SUM(EuroDepositi - EuroPrelievi)" & righe)))
@@ -389,7 +374,7 @@ Public Class IvaTests
                              r.Combo4.Focus() : r.Combo4.SelectedIndex = 0 : Schermo.Tasto(r.Combo4, ChrW(13))
                              Scegli(r.DCSezionale, 1D)
                              r.Check1.Focus()
-                             GetType(CheckBox).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(r.Check1, New Object() {EventArgs.Empty})
+                             Evento(r.Check1, "OnClick")
                          End Sub)
         Assert.Equal(CStr(mese.Month), Schermo.Leggi(Function() r.Mese.Text))
         Assert.Empty(Schermo.Completa(Sub() r.Command6.PerformClick()))

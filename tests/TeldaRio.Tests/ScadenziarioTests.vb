@@ -1,5 +1,4 @@
 Imports Xunit
-Imports System.Reflection
 Imports System.Windows.Forms
 
 Public Class ScadenziarioTests

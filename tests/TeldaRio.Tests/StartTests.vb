@@ -120,7 +120,7 @@ Public Class StartTests
             ' test raises its Activated event.
             Schermo.Completa(Sub()
                                  VariabiliComuni.UserName = "Formazione"
-                                 GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(menu, {EventArgs.Empty})
+                                 Evento(menu, "OnActivated")
                              End Sub)
             Dim scelta As Avvio_Azienda = Schermo.Aperta(Of Avvio_Azienda)()
             Assert.NotNull(scelta)
