@@ -22,6 +22,7 @@ namespace ADODB
         List<DataRow> view;
         string[] names;
         int visible, hidden;   // the columns the program sees; the table's key columns read beside them
+        List<string> primaryKey;   // read at Open for those, and kept for the first write
         Dictionary<string, int> ordinals;
         int pos, prevPos;
         bool deleted;          // the current row was deleted and nothing has moved since
@@ -72,7 +73,7 @@ namespace ADODB
             if (conn is null) throw Ado.Err(3709, "The connection cannot be used to perform this operation. It is either closed or invalid in this context.");
             if (conn == own && own.State == 0) own.Open();   // reopened from the same string after Close
             text = text.Trim();
-            baseTable = null; hidden = 0;
+            baseTable = null; hidden = 0; primaryKey = null;
             if (Options == (int)CommandTypeEnum.adCmdStoredProc) text = "EXEC " + text;
             else if (Options == (int)CommandTypeEnum.adCmdTable || Options == (int)CommandTypeEnum.adCmdTableDirect
                      || Regex.IsMatch(text, @"^(\[[^\]]+\]|[\w#]+)(\.(\[[^\]]+\]|[\w#]+))*$"))
@@ -88,10 +89,12 @@ namespace ADODB
                     && !Regex.IsMatch(text.Substring(m.Index + m.Length), @"^\s*(as\s+)?\w*\s*,")
                     && !Regex.IsMatch(text, @"\b(join|distinct|union|group\s+by)\b|^\s*select\s+(top\s+\S+\s+)?\*", RegexOptions.IgnoreCase))
                 {
-                    var pk = PrimaryKey(conn, baseTable);
-                    if (pk.Count == 0 && Identity(conn, baseTable) is string id) pk.Add(id);
-                    hidden = pk.Count;
-                    if (hidden > 0) text = text.Insert(f, ", " + string.Join(", ", pk.Select(Quote)) + " ");
+                    primaryKey = PrimaryKey(conn, baseTable);
+                    var key = primaryKey.ToList();
+                    if (key.Count == 0)
+                        try { if (Columns(conn, baseTable).ident is string id) key.Add(id); } catch (SqlException) { }
+                    hidden = key.Count;
+                    if (hidden > 0) text = text.Insert(f, ", " + string.Join(", ", key.Select(Quote)) + " ");
                 }
             }
             sql = text;
@@ -322,23 +325,13 @@ namespace ADODB
         {
             if (baseColumns != null) return;
             if (baseTable is null) throw new COMException("Insufficient base table information for updating or refreshing.", Ado.E_FAIL);
-            var cols = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
-            string ident = null;
-            var pk = new List<string>();
+            HashSet<string> cols;
+            string ident;
+            List<string> pk;
             try
             {
-                using (var cmd = conn.Command("SELECT * FROM " + baseTable + " WHERE 1 = 0"))
-                using (var r = cmd.ExecuteReader())
-                {
-                    var schema = r.GetSchemaTable();
-                    foreach (DataRow c in schema.Rows)
-                    {
-                        var n = (string)c["ColumnName"];
-                        cols.Add(n);
-                        if (ident is null && (Flag(c, "IsIdentity") || Flag(c, "IsAutoIncrement"))) ident = n;
-                    }
-                }
-                pk = PrimaryKey(conn, baseTable);
+                (cols, ident) = Columns(conn, baseTable);
+                pk = primaryKey ?? PrimaryKey(conn, baseTable);
             }
             catch (Exception e) { throw Ado.Wrap(e); }
             baseColumns = cols;
@@ -363,17 +356,20 @@ namespace ADODB
             return pk;
         }
 
-        // The table's identity column, which finds a row of a table without a key.
-        static string Identity(Connection c, string table)
+        // The table's columns and its identity column.
+        static (HashSet<string> cols, string ident) Columns(Connection c, string table)
         {
-            try
-            {
-                using (var cmd = c.Command("SELECT * FROM " + table + " WHERE 1 = 0"))
-                using (var r = cmd.ExecuteReader())
-                    return r.GetSchemaTable().Rows.Cast<DataRow>().Where(x => Flag(x, "IsIdentity") || Flag(x, "IsAutoIncrement"))
-                        .Select(x => (string)x["ColumnName"]).FirstOrDefault();
-            }
-            catch (SqlException) { return null; }
+            var cols = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
+            string ident = null;
+            using (var cmd = c.Command("SELECT * FROM " + table + " WHERE 1 = 0"))
+            using (var r = cmd.ExecuteReader())
+                foreach (DataRow x in r.GetSchemaTable().Rows)
+                {
+                    var n = (string)x["ColumnName"];
+                    cols.Add(n);
+                    if (ident is null && (Flag(x, "IsIdentity") || Flag(x, "IsAutoIncrement"))) ident = n;
+                }
+            return (cols, ident);
         }
 
         static bool Flag(DataRow c, string column) => c.Table.Columns.Contains(column) && c[column] is bool b && b;
