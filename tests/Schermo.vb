@@ -185,6 +185,19 @@ Public Module Schermo
         Return Nothing
     End Function
 
+    ''' <summary>
+    ''' The form once the window manager has made it the active one and its Activated handlers have run (the start
+    ''' menu's one resets the forms' history; the registry form's loads its lists): what a user sees before typing or clicking.
+    ''' </summary>
+    Public Function Attiva(Of T As Form)(ByVal f As T) As T
+        For n As Integer = 1 To 50
+            If Leggi(Function() Form.ActiveForm Is f) Then Exit For
+            Thread.Sleep(100)
+        Next
+        Attendi()
+        Return f
+    End Function
+
     Public Function Controlli(ByVal c As Control) As IEnumerable(Of Control)
         Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(Controlli(x)))
     End Function

@@ -689,9 +689,12 @@ Public Class AnagraficaTests
                              Schermo.Tasto(r.Nome, ChrW(13))
                              DoppioClic(r.DataGrid1, "IdContatto", 900021)
                          End Sub)
-        Dim f As Anagrafica = Schermo.Aperta(Of Anagrafica)()
+        Dim f As Anagrafica = Schermo.Attiva(Schermo.Aperta(Of Anagrafica)())
         Assert.Equal("Via Vecchia 1", Schermo.Leggi(Function() f.Indirizzo.Text))
+        ' Under Mono the window manager may activate the form after it has shown the record: its Activated handler then
+        ' empties the town (it reloads it from C_Id, which the record doesn't set), and the user picks it again.
         Schermo.Completa(Sub()
+                             ScegliVoce(f.DataCombo1, "Roma")
                              f.Indirizzo.Text = "Via Nuova 2"
                              f.Command9.PerformClick()
                          End Sub)

@@ -63,19 +63,6 @@ Public Class BilanciTests
         Return If(File.Exists(f), File.ReadAllText(f), "")
     End Function
 
-    ''' <summary>
-    ''' The form once the window manager has made it the active one and its Activated handlers have run (the start
-    ''' menu's one resets the forms' history): what a user sees before clicking.
-    ''' </summary>
-    Private Shared Function Attiva(Of T As Form)(ByVal f As T) As T
-        For n As Integer = 1 To 50
-            If Schermo.Leggi(Function() Form.ActiveForm Is f) Then Exit For
-            Threading.Thread.Sleep(100)
-        Next
-        Schermo.Attendi()
-        Return f
-    End Function
-
     Private Shared Function ApriBilanci() As Avvia_Bilanci
         Dim menu As Avvio_1 = Apri()
         Schermo.Completa(Sub() menu.Command10.PerformClick())

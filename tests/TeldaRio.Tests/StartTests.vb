@@ -42,7 +42,7 @@ Public Class StartTests
                              Next
                              TeldaRio.My.MyProject.Forms.AvvioN.Show()
                          End Sub)
-        Return Schermo.Aperta(Of About)()
+        Return Schermo.Attiva(Schermo.Aperta(Of About)())
     End Function
 
     ''' <summary>Text typed into a box and Enter; the messages it shows.</summary>
