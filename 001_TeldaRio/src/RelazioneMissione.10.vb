@@ -189,7 +189,24 @@ Errore:
 
         On Error GoTo Errore
 
-
+        ' The rows of WDDatiTipo12's tables: areas 1 and 3, income groups other than A.11.
+        sql = "SELECT     "
+        sql = sql & vbCrLf & "IdAreaBil"
+        sql = sql & vbCrLf & ", Capitolo"
+        sql = sql & vbCrLf & ", DescrArea"
+        sql = sql & vbCrLf & ", MAX(MastroD) AS MastroD"
+        sql = sql & vbCrLf & ", SUM(Proventi) AS Proventi"
+        sql = sql & vbCrLf & ", IdGruppiRD"
+        sql = sql & vbCrLf & " FROM        RiepilogoBilancoContra"
+        sql = sql & vbCrLf & " GROUP BY "
+        sql = sql & vbCrLf & "IdAreaBil"
+        sql = sql & vbCrLf & ", Capitolo"
+        sql = sql & vbCrLf & ", DescrArea"
+        sql = sql & vbCrLf & ", IdGruppiRD"
+        sql = sql & vbCrLf & "HAVING (IdAreaBil = 1 OR IdAreaBil = 3)"
+        sql = sql & vbCrLf & " AND (SUM(Proventi) <> 0) AND (NOT (IdGruppiRD = N'A.11'))"
+        sql = sql & vbCrLf & "ORDER BY IdAreaBil, Capitolo, IdGruppiRD"
+        Call RidimensionaTab(sql)
         Exit Sub
 Errore:
         MsgBox(Err.Description)

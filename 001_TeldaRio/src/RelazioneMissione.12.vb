@@ -43,11 +43,11 @@ Partial Public Class RelazioneMissione
         sql &= vbCrLf & "                   )))  "
         sql &= vbCrLf & ")  as Apertura"
 
-        ' Incrementi and Decrementi take rows outside the given year whose transaction has no row
-        ' in the opening group.
+        ' Incrementi and Decrementi take the given year's rows whose transaction has no row in the
+        ' opening group.
         sql &= vbCrLf & " , (Select sum (EuroDepositi) as Saldo from partitadoppia P"
         sql &= vbCrLf & "      Where idgruppo=partitadoppia.idgruppo "
-        sql &= vbCrLf & "      and NOT (year(P.datatransazione) =" & AnnoPerSql() & ")"
+        sql &= vbCrLf & "      and (year(P.datatransazione) =" & AnnoPerSql() & ")"
         sql &= vbCrLf & "              and NOT ( EXISTS"
         sql &= vbCrLf & "                  (SELECT  numerotransazione FROM partitadoppia AS B "
         sql &= vbCrLf & "                   WHERE"
@@ -60,7 +60,7 @@ Partial Public Class RelazioneMissione
 
         sql &= vbCrLf & " , (Select sum (EuroPrelievi) as Saldo from partitadoppia P"
         sql &= vbCrLf & "      Where idgruppo=partitadoppia.idgruppo "
-        sql &= vbCrLf & "      and NOT (year(P.datatransazione) =" & AnnoPerSql() & ")"
+        sql &= vbCrLf & "      and (year(P.datatransazione) =" & AnnoPerSql() & ")"
         sql &= vbCrLf & "              and NOT ( EXISTS"
         sql &= vbCrLf & "                  (SELECT  numerotransazione FROM partitadoppia AS B "
         sql &= vbCrLf & "                   WHERE"

@@ -220,6 +220,8 @@ Partial Public Class RelazioneMissione
 
         End With
         ' Only IdTipo values 1 to 24 load extra data. Any other value just shows the stored text.
+        ' A section whose loader reads no table leaves the grid empty.
+        DataGrid1.DataSource = Nothing
         If C_Tipo = 1 Then CaricaDatiTipo1()
         If C_Tipo = 2 Then CaricaDatiTipo2()
         If C_Tipo = 3 Then CaricaDatiTipo3()

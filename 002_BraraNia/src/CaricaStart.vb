@@ -77,7 +77,8 @@ Partial Module InserisciValoriDiBase
 
         ' Lines of the ETS statements; Gruppicoge.IDBilETS points to Id. Fixed assets keep their sub-level
         ' (B.II.3), which the mission report's section 4 filters (B.I%.%). The Conn copy is the one the
-        ' views and TeldaRio's balance jobs read.
+        ' views and TeldaRio's balance jobs read. A cost or income line serves every area (its code
+        ' comes from the project's area), so its heading names no area.
         For Each Tabella In New String() {"BilancioRiclETS", "BilancioRiclETSConn"}
             CaricaRighe(Tabella, "Id, IdModello, IdQuadro, IdArea, Par1, Par2, IdGruppi, Mastro, Conto, NomeConto", _
                 "1, 1, 1, 0, 'B', 'II', 'B.II.3', 'B) Immobilizzazioni', 'II - Immobilizzazioni materiali', '3) Attrezzature'", _
@@ -86,10 +87,10 @@ Partial Module InserisciValoriDiBase
                 "4, 1, 2, 0, 'A', 'IV', 'A.IV', 'A) Patrimonio netto', 'IV - Avanzo/disavanzo d''esercizio', 'Avanzo/disavanzo d''esercizio'", _
                 "5, 1, 2, 0, 'B', '', 'B.', 'B) Fondi per rischi e oneri', 'Fondi per rischi e oneri', 'Fondi per rischi e oneri'", _
                 "6, 1, 2, 0, 'D', '', 'D.', 'D) Debiti', 'Debiti', 'Debiti'", _
-                "7, 2, 5, 1, 'A', '2', 'A.2', 'A) Costi e oneri da attività di interesse generale', '2) Servizi', 'Servizi'", _
-                "8, 2, 5, 1, 'A', '4', 'A.4', 'A) Costi e oneri da attività di interesse generale', '4) Personale', 'Personale'", _
+                "7, 2, 5, 1, 'A', '2', 'A.2', 'Costi e oneri', '2) Servizi', 'Servizi'", _
+                "8, 2, 5, 1, 'A', '4', 'A.4', 'Costi e oneri', '4) Personale', 'Personale'", _
                 "9, 2, 6, 0, 'D', '1', 'D.1', 'D) Costi e oneri da attività finanziarie e patrimoniali', '1) Su rapporti bancari', 'Oneri finanziari'", _
-                "10, 2, 3, 2, 'B', '2', 'B.2', 'B) Ricavi, rendite e proventi da attività diverse', '2) Ricavi per prestazioni e cessioni', 'Ricavi per prestazioni e cessioni'", _
+                "10, 2, 3, 2, 'B', '2', 'B.2', 'Ricavi, rendite e proventi', '2) Ricavi per prestazioni e cessioni', 'Ricavi per prestazioni e cessioni'", _
                 "11, 2, 4, 0, 'E', '', 'E.', 'Avanzo/disavanzo d''esercizio', 'Avanzo/disavanzo d''esercizio', 'Avanzo/disavanzo d''esercizio'")
         Next
         ' The code of each cost and revenue line (quadri 3 and 5) in each of the five areas: the views

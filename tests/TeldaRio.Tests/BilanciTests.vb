@@ -309,10 +309,17 @@ Public Class BilanciTests
     <Fact>
     Public Sub TheMissionReportWritesTheYearsSectionsAndFiguresToWord()
         Dim f As Avvia_Bilanci = ApriBilanci()
+        ' A sale of area A (project 102) beside the consulting of the same area, kept only while the report's data are prepared.
+        Const Vendita As String = "DELETE FROM conti WHERE IdConto = 6 DELETE FROM partitadoppia WHERE Description = N'Vendita A'"
+        Esegui(Vendita)
+        Esegui("INSERT INTO conti (IdConto, IdGruppo, IDMacro, IdGruppi, IdProgetto, ANNO, NomeConto) SELECT 6, IDGruppo, 3, IdGruppi, 102, 2026, Dettagli FROM gruppicoge WHERE IDGruppo = 129001 " &
+               "INSERT INTO partitadoppia (NumeroTransazione, IDTransazione, DataTransazione, IDConto, IDGruppo, IDMacro, IdProgetto, Description, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, IDSede, IDGruppi, IDQuadro, IDAreaBil) " &
+               "VALUES (91, 91, @p0, 6, 129001, 3, 102, N'Vendita A', 1001, 0, 450, 0, 450, 1, N'A.1', 3, 1)", New Date(2026, 5, 12))
         Schermo.Completa(Sub()
                              f.SSTab2.SelectedTab = f.TabPage2
                              f.Button18.PerformClick()
                          End Sub)
+        Esegui(Vendita)
         Dim r As RelazioneMissione = Schermo.Aperta(Of RelazioneMissione)()
         Schermo.Completa(Sub()
                              r.AnnoB.Text = "2026"
@@ -325,8 +332,16 @@ Public Class BilanciTests
                              Evento(r.DataGrid2, "OnDoubleClick")
                          End Sub)
         Assert.Equal("11) Componenti del rendiconto gestionale per attività", Schermo.Leggi(Function() r.TextBox1.Text))
-        Assert.Equal({0D, 1000D}, Schermo.Leggi(Function() r.DataGrid1.Rows.Cast(Of DataGridViewRow)().Select(Function(x) CDec(x.Cells("Proventi").Value)).ToArray()))
+        Assert.Equal({450D, 1000D}, Schermo.Leggi(Function() r.DataGrid1.Rows.Cast(Of DataGridViewRow)().Select(Function(x) CDec(x.Cells("Proventi").Value)).ToArray()))
         Assert.Equal({400D, 0D}, Schermo.Leggi(Function() r.DataGrid1.Rows.Cast(Of DataGridViewRow)().Select(Function(x) CDec(x.Cells("Oneri").Value)).ToArray()))
+        ' Section 12 shows the income its Word tables list (area A's), section 13 an empty grid.
+        For Each k As Integer In {11, 12}
+            Schermo.Completa(Sub()
+                                 r.DataGrid2.CurrentCell = r.DataGrid2.Rows(k).Cells(3)
+                                 Evento(r.DataGrid2, "OnDoubleClick")
+                             End Sub)
+            Assert.Equal(If(k = 11, {450D}, New Decimal() {}), Schermo.Leggi(Function() r.DataGrid1.Rows.Cast(Of DataGridViewRow)().Select(Function(x) CDec(x.Cells("Proventi").Value)).ToArray()))
+        Next
         ' The salaries section of a year with no salaried contact: its text, and no error.
         Assert.Empty(Schermo.Completa(Sub()
                                           r.DataGrid2.CurrentCell = r.DataGrid2.Rows(22).Cells(3)
@@ -344,7 +359,12 @@ Public Class BilanciTests
         Dim acquisti As Integer = Schermo.Leggi(Function() r.DataGrid1.Rows.Cast(Of DataGridViewRow)().Count(Function(x) Not x.IsNewRow AndAlso CStr(x.Cells("IDGruppo").Value) = "10001"))
         Programma.Valore(Db, "DELETE FROM partitadoppia WHERE Description = N'Proiettore'")
         Assert.Equal(1, acquisti)
+        ' A payment of 150 to the creditor while the document is written.
+        Esegui("DELETE FROM partitadoppia WHERE Description = N'Pagamento' " &
+               "INSERT INTO partitadoppia (NumeroTransazione, IDTransazione, DataTransazione, IDConto, IDGruppo, IDMacro, IdProgetto, IDContatto, Description, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, IDSede, IDGruppi, IDQuadro, IDAreaBil) " &
+               "VALUES (92, 92, '2026-05-20', 5, 103001, 2, 101, 7, N'Pagamento', 1001, 150, 0, 150, 0, 1, N'D.', 2, 0)")
         Dim file As String = SalvaCome(Sub() r.Button3.PerformClick(), "RelazioneMissione_2026", ".Docx")
+        Esegui("DELETE FROM partitadoppia WHERE Description = N'Pagamento'")
         Dim testo As String
         Using d = DocumentFormat.OpenXml.Packaging.WordprocessingDocument.Open(file, False)
             testo = String.Join("|", d.MainDocumentPart.Document.Body.Descendants(Of DocumentFormat.OpenXml.Wordprocessing.Paragraph)().Select(Function(p) p.InnerText))
@@ -352,10 +372,11 @@ Public Class BilanciTests
         ' The year's sections from the defaults, the ETS areas' figures and the year-end creditor.
         Assert.Equal(24, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM BilancioRelazioneDiMissioneAnni WHERE Anno = 2026")))
         Assert.Contains("|11) Componenti del rendiconto gestionale per attività|", testo)
-        ' Income under Proventi, charges under Oneri.
-        Assert.Contains("|B) Ricavi, rendite e proventi da attività diverse|" & FormatNumber(1000, 2) & "|", testo)
-        Assert.Contains("|A) Costi e oneri da attività di interesse generale|" & FormatNumber(400, 2) & "|", testo)
-        Assert.Contains("|Studio Rossi|Roma|Italy|" & FormatNumber(0, 2) & "|" & FormatNumber(0, 2) & "|" & FormatNumber(0, 2) & "|" & FormatNumber(-400, 2) & "|", testo)
+        ' Income under Proventi, charges under Oneri, with headings that name no other area.
+        Assert.Contains("|A - Attività di interesse generale|  |Proventi| |Oneri|Ricavi, rendite e proventi|" & FormatNumber(450, 2) & "|Costi e oneri|" & FormatNumber(400, 2) & "|", testo)
+        Assert.Contains("|Ricavi, rendite e proventi|" & FormatNumber(1000, 2) & "|", testo)
+        ' The creditor's year: no opening, the payment as an increase, the bill as a decrease.
+        Assert.Contains("|Studio Rossi|Roma|Italy|" & FormatNumber(0, 2) & "|" & FormatNumber(150, 2) & "|" & FormatNumber(400, 2) & "|" & FormatNumber(-250, 2) & "|", testo)
         Schermo.Esegui(Sub() r.Close())
     End Sub
 
