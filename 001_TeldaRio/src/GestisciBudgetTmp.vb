@@ -298,7 +298,7 @@ MyERR:
         sql = sql & vbCrLf & " Sum(EuroDepositi-EuroPrelievi) AS Saldo"
         sql = sql & vbCrLf & " From partitadoppia P "
         sql = sql & vbCrLf & " WHERE (P.idconto=" & C_id_conto & ")"
-        sql = sql & vbCrLf & " AND (P.datatransazione>" & F_DataBilancio() & ")"
+        sql = sql & vbCrLf & " AND (P.datatransazione>" & StringaData(F_DataBilancio()) & ")"
         ' Drops every line of any transaction that has a line in either closing group, so closing
         ' entries do not count toward the balance.
         sql = sql & vbCrLf & " and not exists (select numerotransazione from partitadoppia b"
@@ -341,7 +341,7 @@ MyERR:
         If Not IsNt(C_Contatto) Then
             sql = sql & vbCrLf & " and (P.idcontatto=" & C_Contatto & ")"
         End If
-        sql = sql & vbCrLf & " AND (P.datatransazione>" & F_DataBilancio() & ")"
+        sql = sql & vbCrLf & " AND (P.datatransazione>" & StringaData(F_DataBilancio()) & ")"
         sql = sql & vbCrLf & " and not exists (select numerotransazione from partitadoppia b"
         sql = sql & vbCrLf & " where b.numerotransazione = P.numerotransazione "
         sql = sql & vbCrLf & " and ("

@@ -465,6 +465,33 @@ Public Class ContabilitaTests
         Schermo.Completa(Sub() f.Command4.PerformClick())
     End Sub
 
+    ''' <summary>T-B01g: the entry form's "Saldo Conto" of a picked group leaves out the lines of the closed year (to contatorepd's IdDate).</summary>
+    <Fact>
+    Public Sub TheEntryFormsBalanceOfAGroupLeavesOutTheClosedYear()
+        Dim m As Avvio_contabilita = Contabilita()
+        Schermo.Completa(Sub() m.Command5.PerformClick())
+        Dim f As I_partita_doppia_ConValuta = Schermo.Aperta(Of I_partita_doppia_ConValuta)()
+        Dim saldo As Func(Of Decimal) = Function()
+                                            Schermo.Completa(Sub()
+                                                                 Scrivi(f.Data, "15/03/" & Year(Today))
+                                                                 f.RadioButton1.Checked = True
+                                                                 Scegli(f.DCBItem, 50001)
+                                                                 Evento(f.DCBItem, "OnLeave")
+                                                             End Sub)
+                                            Return Schermo.Leggi(Function() CDec(f.Saldo1.Text))
+                                        End Function
+        Dim prima As Decimal = saldo()
+        Programma.Valore(Db, "DELETE FROM partitadoppia WHERE NumeroTransazione = 7401 " &
+                         "INSERT INTO partitadoppia (IDTransazione, NumeroTransazione, DataTransazione, IDGruppo, IdConto, IdProgetto, IdContatto, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, IDSede, Description) " &
+                         "SELECT 7401001, 7401, IdDate, 50001, 0, 0, 0, 1001, 1000, 0, 1000, 0, 1, N'Cassa chiusa' FROM contatorepd")
+        Try
+            Assert.Equal(prima, saldo())
+        Finally
+            Programma.Valore(Db, "DELETE FROM partitadoppia WHERE NumeroTransazione = 7401")
+            Schermo.Completa(Sub() f.Command4.PerformClick(), DialogResult.Yes)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub AVatEntryIsOpenedFromTheMovementsView()
         Dim a As String = Year(Today) & "0316"
