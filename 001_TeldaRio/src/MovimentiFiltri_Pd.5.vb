@@ -251,8 +251,8 @@ Partial Friend Class MovimentiFiltri_Pd
         If eventArgs.KeyCode = 76 Then 'L
 
             Dim idTransazione As Double
-            Dim sImp As Double
-            Dim sEur As Double
+            Dim sImp As Decimal
+            Dim sEur As Decimal
             idTransazione = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idTransazione").Value
             sImp = SaldoV.Text
             sEur = SaldoE.Text
@@ -286,21 +286,21 @@ Partial Friend Class MovimentiFiltri_Pd
             ' The sign picks the side: a negative balance is written as a deposit and a zero or
             ' positive one as a withdrawal, so the new entry offsets the balance. The sign is
             ' flipped before Int, so the amount is cut toward zero: 12.349 or -12.349 both become
-            ' 1234, sent as 1234/100.
+            ' 1234, sent as 1234/100.0.
             If sImp < 0 Then
                 sImp = sImp * -1
-                sql = "UPDATE Templgg" & NomePc & " Set ImportoDepositi =" & Int(sImp * 100) & "/100"
+                sql = "UPDATE Templgg" & NomePc & " Set ImportoDepositi =" & Int(sImp * 100) & "/100.0"
                 cn.Execute(sql)
             Else
-                sql = "UPDATE Templgg" & NomePc & " Set ImportoPrelievi =" & Int(sImp * 100) & "/100"
+                sql = "UPDATE Templgg" & NomePc & " Set ImportoPrelievi =" & Int(sImp * 100) & "/100.0"
                 cn.Execute(sql)
             End If
             If sEur < 0 Then
                 sEur = sEur * -1
-                sql = "UPDATE Templgg" & NomePc & " Set EuroDepositi =" & Int(sEur * 100) & "/100"
+                sql = "UPDATE Templgg" & NomePc & " Set EuroDepositi =" & Int(sEur * 100) & "/100.0"
                 cn.Execute(sql)
             Else
-                sql = "UPDATE Templgg" & NomePc & " Set EuroPrelievi =" & Int(sEur * 100) & "/100"
+                sql = "UPDATE Templgg" & NomePc & " Set EuroPrelievi =" & Int(sEur * 100) & "/100.0"
                 cn.Execute(sql)
             End If
 

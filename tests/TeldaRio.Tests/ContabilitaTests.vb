@@ -522,7 +522,7 @@ Public Class ContabilitaTests
     <Fact>
     Public Sub TheMovementsViewCopiesALineAndBalancesATickedOneIntoANewEntry()
         Dim n As Integer
-        Dim f As MovimentiFiltri_Pd = Movimenti("70", n)
+        Dim f As MovimentiFiltri_Pd = Movimenti("572,30", n)
         Dim t As String = "templgg" & Schermo.Leggi(Function() TeldaRio.ApriSql.NomePc)
         ' Ctrl+J: the cash line goes to the entry form with its amounts emptied, its reference naming the entry it came from.
         Assert.Empty(Schermo.Completa(Sub() Ctrl(f, 50001, Keys.J)))
@@ -530,7 +530,7 @@ Public Class ContabilitaTests
         Assert.Equal("G/C " & n, CStr(Programma.Valore(Db, "SELECT Ref_Nr FROM " & t & " WHERE IDGruppo = 50001")))
         Assert.Equal(0D, CDec(Programma.Valore(Db, "SELECT EuroDepositi + EuroPrelievi FROM " & t & " WHERE IDGruppo = 50001")))
         Schermo.Completa(Sub() p.Command4.PerformClick())
-        ' Ctrl+L on the ticked cash line alone: a withdrawal of its balance, 70, balances it.
+        ' Ctrl+L on the ticked cash line alone: a withdrawal of its balance, 572,30, balances it.
         f = Schermo.Aperta(Of MovimentiFiltri_Pd)()
         Schermo.Completa(Sub()
                              Dim r As DataGridViewRow = f.DataGrid1.Rows.Cast(Of DataGridViewRow)().First(Function(x) CInt(x.Cells("IdGruppo").Value) = 50001)
@@ -542,7 +542,7 @@ Public Class ContabilitaTests
         Assert.Empty(Schermo.Completa(Sub() Ctrl(f, 50001, Keys.L)))
         p = Schermo.Aperta(Of I_partita_doppia_ConValuta)()
         Assert.Equal("G/C " & n, CStr(Programma.Valore(Db, "SELECT Ref_Nr FROM " & t & " WHERE IDGruppo = 50001")))
-        Assert.Equal(70D, CDec(Programma.Valore(Db, "SELECT EuroPrelievi FROM " & t & " WHERE IDGruppo = 50001")))
+        Assert.Equal(572.3D, CDec(Programma.Valore(Db, "SELECT EuroPrelievi FROM " & t & " WHERE IDGruppo = 50001")))
         Schermo.Completa(Sub() p.Command4.PerformClick())
         f = Schermo.Aperta(Of MovimentiFiltri_Pd)()
         Schermo.Completa(Sub() Ctrl(f, 50001, Keys.X), DialogResult.Yes)
