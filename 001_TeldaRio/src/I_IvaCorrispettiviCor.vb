@@ -476,8 +476,6 @@ uscita:
 
         ' The section is shown as the first two characters of its id, followed by its description.
         DCSezionale.Text = CaricaValore("ivasezionale", "LEFT(CAST(id AS NVARChar(18)), 2) + ' ' + descrizione  as descrizione", "id", C_Sezionale_Iva)
-        ' This overwrites the date loaded above with the section's last stored sales date.
-        Call CaricaDataReg()
     End Sub
     ''' <summary>
     ''' Only currency 1001 is offered, and it is also the default.

@@ -260,7 +260,7 @@ Public Class IvaTests
         Assert.Equal(22D, CDec(Programma.Valore(Db, "SELECT EuroPrelievi" & righe & " AND TraIva = 99 AND IdGruppo = 118001")))
     End Sub
 
-    ''' <summary>T-B44 and T-B46: takings whose VAT line was damaged are listed by the error search; a double-click opens them in I_IvaCorrispettiviCor, whose save rewrites them balanced.</summary>
+    ''' <summary>T-B44 and T-B46: takings whose VAT line was damaged are listed by the error search; a double-click opens them in I_IvaCorrispettiviCor, whose save rewrites them balanced, on their own date.</summary>
     <Fact>
     Public Sub UnbalancedTakingsAreFoundAndRewritten()
         ContiDel2026()
@@ -269,7 +269,8 @@ Public Class IvaTests
         Corrispettivo(iva, descrizione)
         Dim righe As String = " FROM partitadoppia WHERE TipoIva = 'C' AND Description = N'" & descrizione & "'"
         Dim transazione As Integer = CInt(Programma.Valore(Db, "SELECT NumeroTransazione" & righe & " AND TraIva = 1"))
-        Programma.Valore(Db, "UPDATE partitadoppia SET EuroPrelievi = 20 WHERE TipoIva = 'C' AND TraIva = 99 AND NumeroTransazione = " & transazione)
+        ' Later takings (26/03) are the section's last: the rewrite keeps the registration's own date, 20/01.
+        Programma.Valore(Db, "UPDATE partitadoppia SET EuroPrelievi = 20 WHERE TipoIva = 'C' AND TraIva = 99 AND NumeroTransazione = " & transazione & " UPDATE ivasezionale SET UltimaDataCorrispettiviV = '20260326' WHERE id = 1")
         Schermo.Completa(Sub()
                              iva.SSTab1.SelectedIndex = 0
                              iva.Command10.PerformClick()
@@ -294,6 +295,7 @@ Public Class IvaTests
         Assert.Equal(0D, CDec(Programma.Valore(Db, "SELECT SUM(EuroDepositi - EuroPrelievi)" & righe)))
         Assert.Equal(22D, CDec(Programma.Valore(Db, "SELECT EuroPrelievi" & righe & " AND TraIva = 99")))
         Assert.Equal(100D, CDec(Programma.Valore(Db, "SELECT EuroPrelievi" & righe & " AND TraIva = 2 AND Aliquota = 22")))
+        Assert.Equal(New Date(2026, 1, 20), CDate(Programma.Valore(Db, "SELECT MAX(DataTransazione)" & righe)))
     End Sub
 
     ''' <summary>T-B48: a new treatment code (type Imponibile, 5%) is saved when its description is left; a sigla that doesn't start with its type's prefix is refused with the code's message and rebuilt.</summary>
