@@ -174,9 +174,10 @@ Partial Module InserisciValoriDiBase
         ' Aliquota), 3 not taxable, 4 exempt, 5 outside the scope (the article's number in Articolo, which
         ' invoice entry shows and stores as the line's Aliquota, "Aliquota o Art. L.633").
         ' DetrazioneIva marks VAT that is not deductible (I_TrattamentoIva's "Iva Non Deducibile"); QuotaDetrazione is the deductible %.
+        ' Type 6's description heads the year register's totals of types 6 and 7, in a column of 18 characters.
         CaricaRighe("IvaTipoTrattamento", "Sigla, Tipo, Descrizione, DetrazioneIva", _
             "'TOT', 1, 'Totale documento', 0", "'I', 2, 'Imponibile', 0", "'NI', 3, 'Non imponibile', 0", _
-            "'ES', 4, 'Esente', 0", "'FC', 5, 'Fuori campo IVA', 0", "'ND', 6, 'Imponibile non detraibile', 1", _
+            "'ES', 4, 'Esente', 0", "'FC', 5, 'Fuori campo IVA', 0", "'ND', 6, 'Imponibile indetr.', 1", _
             "'PD', 7, 'Imponibile parz. detr.', 0")
         CaricaRighe("IvaTrattamento", "Sigla, Tipo, Articolo, Aliquota, Descrizione, DetrazioneIva, QuotaDetrazione, Code", _
             "'TOT', 1, '0', 0, 'Totale documento', 0, 0, ''", "'22', 2, '0', 22, 'Iva 22%', 0, 100, ''", _
