@@ -23,7 +23,7 @@ Partial Class I_Iva
             sql = sql & vbCrLf & " Aliquota, "
             sql = sql & vbCrLf & " QuotaDeduzione, "
             sql = sql & vbCrLf & " Imponibile,"
-            sql = sql & vbCrLf & " IdGruppo,"
+            sql = sql & vbCrLf & " IdGruppo, IdConto,"
             sql = sql & vbCrLf & " TipoIva,"
             sql = sql & vbCrLf & " TraIva)"
 
@@ -34,7 +34,7 @@ Partial Class I_Iva
 
             sql = sql & vbCrLf & " (Sum(EuroDepositi)-Sum(EuroPrelievi)) AS IvaEuro, "
 
-            sql = sql & NomeTemp & " .IdGruppo, "
+            sql = sql & NomeTemp & " .IdGruppo, " & NomeTemp & " .IdConto, "
             sql = sql & NomeTemp & " .TipoIva,"
             sql = sql & NomeTemp & " .TraIva"
             sql = sql & vbCrLf & " FROM (" & NomeTemp & "  INNER JOIN IvaTrattamento ON " & NomeTemp & " .TraIva = IvaTrattamento.IdNum)" &
@@ -43,7 +43,7 @@ Partial Class I_Iva
             sql = sql & vbCrLf & " GROUP BY "
             sql = sql & NomeTemp & " .Aliquota, "
             sql = sql & NomeTemp & " .QuotaDeduzione, "
-            sql = sql & NomeTemp & " .IdGruppo, "
+            sql = sql & NomeTemp & " .IdGruppo, " & NomeTemp & " .IdConto, "
             sql = sql & NomeTemp & " .TipoIva, "
             sql = sql & NomeTemp & " .TraIva, "
             sql = sql & vbCrLf & " IvaTipoTrattamento.Tipo"
@@ -61,7 +61,7 @@ Partial Class I_Iva
             sql = sql & vbCrLf & " Aliquota, "
             sql = sql & vbCrLf & " QuotaDeduzione, "
             sql = sql & vbCrLf & " Imponibile,"
-            sql = sql & vbCrLf & " IdGruppo,"
+            sql = sql & vbCrLf & " IdGruppo, IdConto,"
             sql = sql & vbCrLf & " TipoIva,"
             sql = sql & vbCrLf & " TraIva)"
 
@@ -72,7 +72,7 @@ Partial Class I_Iva
 
             sql = sql & vbCrLf & " (Sum(EuroPrelievi)-Sum(EuroDepositi))  AS IvaEuro, "
 
-            sql = sql & NomeTemp & " .IdGruppo, "
+            sql = sql & NomeTemp & " .IdGruppo, " & NomeTemp & " .IdConto, "
             sql = sql & NomeTemp & " .TipoIva,"
             sql = sql & NomeTemp & " .TraIva"
             sql = sql & vbCrLf & " FROM (" & NomeTemp & "  INNER JOIN IvaTrattamento ON " & NomeTemp & " .TraIva = IvaTrattamento.IdNum)" &
@@ -80,7 +80,7 @@ Partial Class I_Iva
             sql = sql & vbCrLf & " GROUP BY "
             sql = sql & NomeTemp & " .Aliquota, "
             sql = sql & NomeTemp & " .QuotaDeduzione, "
-            sql = sql & NomeTemp & " .IdGruppo, "
+            sql = sql & NomeTemp & " .IdGruppo, " & NomeTemp & " .IdConto, "
             sql = sql & NomeTemp & " .TipoIva, "
             sql = sql & NomeTemp & " .TraIva, "
             sql = sql & vbCrLf & " IvaTipoTrattamento.Tipo"

@@ -19,7 +19,7 @@ Public Class IvaTests
         Return Schermo.Aperta(Of Avvio_Iva)()
     End Function
 
-    ''' <summary>Posts, through I_Iva, a purchase invoice of 1,000 + 22% VAT dated 15/01/2026; returns its number (the prefix given and a serial) and the messages shown.</summary>
+    ''' <summary>Posts, through I_Iva, a purchase invoice of 1,000 + 22% VAT dated 15/01/2026; returns its number (the prefix given and a serial) and the messages shown on entry and save.</summary>
     Private Function Fattura(ByVal iva As Avvio_Iva, ByRef messaggi As List(Of String), Optional ByVal data As String = "15/01/2026", Optional ByVal prefisso As String = "F-", Optional ByVal trattamento As Integer = 2, Optional ByVal totale As String = "1220") As String
         Schermo.Completa(Sub()
                              iva.SSTab1.SelectedIndex = 0
@@ -32,7 +32,7 @@ Public Class IvaTests
         Programma.Valore("CogeETS" & Schermo.Leggi(Function() TeldaRio.ApriSql.Nome_Azienda),
                          "DELETE FROM conti WHERE IdConto = " & (150000000 + anno) & " " &
                          "INSERT INTO conti (IdConto, IdGruppo, IDMacro, IdGruppi, IdProgetto, ANNO, ContoReport, NomeConto, FirstBudget) VALUES (" & (150000000 + anno) & ", 150001, 5, N'B.07', 101, " & anno & ", N'08.01.0001', N'Consulenze', 0)")
-        Schermo.Completa(Sub()
+        messaggi = Schermo.Completa(Sub()
                              f.Combo4.Focus() : f.Combo4.SelectedIndex = 0 : Schermo.Tasto(f.Combo4, ChrW(13))
                              Schermo.Tasto(f.DCSezionale, ChrW(13))
                              Scrivi(f.Data, data)
@@ -53,7 +53,7 @@ Public Class IvaTests
                              Scrivi(f.Eurodepositi, "1000")
                          End Sub)
         Assert.Equal("0,00", Schermo.Leggi(Function() f.SaldoEuro.Text))
-        messaggi = Schermo.Completa(Sub() f.Command1.PerformClick())
+        messaggi.AddRange(Schermo.Completa(Sub() f.Command1.PerformClick()))
         Schermo.Esegui(Sub() f.Close())
         Return numero
     End Function
@@ -68,6 +68,25 @@ Public Class IvaTests
         Assert.Equal(3, CInt(Programma.Valore(Db, "SELECT COUNT(*)" & righe)))
         Assert.Equal(220D, CDec(Programma.Valore(Db, "SELECT EuroDepositi" & righe & " AND TraIva = 99 AND IdGruppo = 38001")))
         Assert.Equal(1220D, CDec(Programma.Valore(Db, "SELECT EuroPrelievi" & righe & " AND TraIva = 1 AND IdContatto = 9001")))
+    End Sub
+
+    ''' <summary>The company's partly deductible code (type 7): 22%, half of its VAT deductible; made if missing. Its IdNum.</summary>
+    Private Function Parziale(ByVal db As String) As Integer
+        If CInt(Programma.Valore(db, "SELECT COUNT(*) FROM IvaTrattamento WHERE Sigla = N'P_22'")) = 0 Then
+            Programma.Valore(db, "INSERT INTO IvaTrattamento (Sigla, Tipo, Articolo, Aliquota, Descrizione, DetrazioneIva, QuotaDetrazione, Code) VALUES (N'P_22', 7, '0', 22, N'Iva 22% detr. 50%', 0, 50, '')")
+        End If
+        Return CInt(Programma.Valore(db, "SELECT IdNum FROM IvaTrattamento WHERE Sigla = N'P_22'"))
+    End Function
+
+    ''' <summary>T-B48's purchase: at a partly deductible code, the deductible half of the VAT goes to the purchase VAT account and the rest to the line's cost account, with no message but the invoice's number.</summary>
+    <Fact>
+    Public Sub APartlyDeductiblePurchasePostsTheRestOfItsVatOnTheCost()
+        Dim messaggi As List(Of String) = Nothing
+        Dim numero As String = Fattura(MenuIva(), messaggi, trattamento:=Parziale(Db))
+        Assert.Single(messaggi, Function(m) m.StartsWith("Fattura Nr. "))
+        Dim righe As String = " FROM partitadoppia WHERE NumeroFatturaAcquisto = N'" & numero & "'"
+        Assert.Equal(110D, CDec(Programma.Valore(Db, "SELECT EuroDepositi" & righe & " AND TraIva = 97 AND IdGruppo = 38001")))
+        Assert.Equal(110D, CDec(Programma.Valore(Db, "SELECT EuroDepositi" & righe & " AND TraIva = 98 AND IdGruppo = 150001 AND IdProgetto = 101")))
     End Sub
 
     ''' <summary>T-B43: the invoice is found in I_iva_Modifica, the supplier's invoice number is changed in M_Iva, and the save writes it back.</summary>
