@@ -156,7 +156,7 @@ salta:
 			' quote in the code.
 			TblInput = TblInput & " where sigla = '" & Replace(Sigla, "'", "''") & "'" & " and SezIva = " & rrcd0.Fields("SezIva").Value
 			If rrcd0.Fields("Tipo").Value = 7 Then
-				TblInput = TblInput & " and QuotaDeduzione = " & rrcd0.Fields("QuotaDeduzione").Value
+				TblInput = TblInput & " and QuotaDeduzione = " & Str(rrcd0.Fields("QuotaDeduzione").Value)
 			End If
 			
 			rrcd1.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)

@@ -120,7 +120,7 @@ Partial Friend Class I_IvaPreparaStampe
             ' Type 7 treatments keep one row per deduction share inside the same sigla and
             ' section.
             If rrcd0.Fields("Tipo").Value = 7 Then
-                TblInput = TblInput & " and QuotaDeduzione = " & rrcd0.Fields("QuotaDeduzione").Value
+                TblInput = TblInput & " and QuotaDeduzione = " & Str(rrcd0.Fields("QuotaDeduzione").Value)
             End If
 
             Dim cmdLiquidazione As New ADODB.Command

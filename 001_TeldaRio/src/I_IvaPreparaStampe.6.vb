@@ -271,7 +271,7 @@ prossimomese:
             ' For treatment type 7, rows are also kept apart by deduction share.
             If rrcd0.Fields("Tipo").Value = 7 Then
                 TblInput = TblInput & " and QuotaDeduzione = " _
-                & rrcd0.Fields("QuotaDeduzione").Value
+                & Str(rrcd0.Fields("QuotaDeduzione").Value)
 
             End If
 

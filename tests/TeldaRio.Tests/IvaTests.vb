@@ -162,10 +162,11 @@ Public Class IvaTests
         Schermo.Esegui(Sub() r.Close())
     End Sub
 
-    ''' <summary>The settlements' form (menu's second tab, "Liquidazione Periodica") for January 2026, after one more invoice.</summary>
+    ''' <summary>The settlements' form (menu's second tab, "Liquidazione Periodica") for January 2026, after two more invoices (one at the partly deductible code).</summary>
     Private Function Liquidazioni(Optional ByVal ditta As String = "ProvaIva") As I_IvaPreparaStampe
         Dim iva As Avvio_Iva = MenuIva(ditta)
         Fattura(iva, Nothing)
+        Fattura(iva, Nothing, trattamento:=Parziale("CogeETS" & ditta))
         Schermo.Completa(Sub()
                              iva.SSTab1.SelectedIndex = 1
                              iva.Command3.PerformClick()
@@ -178,10 +179,12 @@ Public Class IvaTests
         Return p
     End Function
 
-    ''' <summary>The purchase VAT of January (at least this invoice's 220 deductible on 1,000 at 22%); in euro invoices the currency columns hold the euro amounts.</summary>
+    ''' <summary>The purchase VAT of January (at least this invoice's 220 deductible on 1,000 at 22%, and the partly deductible invoice's 1,000); in euro invoices the currency columns hold the euro amounts.</summary>
     Private Sub SettlementHoldsTheVat()
         Assert.True(CDec(Programma.Valore(Db, "SELECT SUM(AIvaDeducibile) FROM liquidazioneiva WHERE Aliquota = 22")) >= 220D)
         Assert.True(CDec(Programma.Valore(Db, "SELECT SUM(AImponibileEuro) FROM liquidazioneiva WHERE Aliquota = 22")) >= 1000D)
+        ' The partly deductible line's taxable is kept apart by its share.
+        Assert.True(CDec(Programma.Valore(Db, "SELECT SUM(AImponibileEuro) FROM liquidazioneiva WHERE QuotaDeduzione = 50 AND TraIva = " & Parziale(Db))) >= 1000D)
         Assert.Equal(0D, CDec(Programma.Valore(Db, "SELECT SUM(ABS(AImponibileValuta - AImponibileEuro) + ABS(VImponibileValuta - VImponibileEuro)) FROM liquidazioneiva")))
     End Sub
 
@@ -190,7 +193,7 @@ Public Class IvaTests
     Public Sub ThePeriodicSettlementHoldsTheInvoiceVat()
         Dim p As I_IvaPreparaStampe = Liquidazioni()
         Dim prima As Long = Segno()
-        Schermo.Completa(Sub() p.Command6.PerformClick())
+        Assert.Equal({"Deduco il credito dell'anno precedente?"}, Schermo.Completa(Sub() p.Command6.PerformClick()))
         Assert.Matches("\tLiquidazioneIvaEuro(ND)?\t", Rapporti(prima))
         SettlementHoldsTheVat()
         Schermo.Esegui(Sub() p.Close())
@@ -201,7 +204,7 @@ Public Class IvaTests
     Public Sub TheAnnualSettlementHoldsTheInvoiceVat()
         Dim p As I_IvaPreparaStampe = Liquidazioni()
         Dim prima As Long = Segno()
-        Schermo.Completa(Sub() p.Command7.PerformClick())
+        Assert.Equal({"Deduco il credito dell'anno precedente?"}, Schermo.Completa(Sub() p.Command7.PerformClick()))
         Assert.Matches("\tLiquidazioneIvaRiepilogoEuro(ND)?\t", Rapporti(prima))
         SettlementHoldsTheVat()
         Schermo.Esegui(Sub() p.Close())
