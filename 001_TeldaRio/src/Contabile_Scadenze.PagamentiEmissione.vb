@@ -137,7 +137,7 @@ Friend Class PagamentiEmissione
         sql = sql & vbCrLf & " NomeConto+ ' ' + contoreport as NomeConto"
         sql = sql & vbCrLf & " from "
         sql = sql & vbCrLf & " conti "
-        sql = sql & vbCrLf & " where IdMacro = 3 and idgruppi like 'C.IV%' and not contoreport like '%.0'"
+        sql = sql & vbCrLf & " where IdMacro = 1 and idgruppi like 'C.IV%' and not contoreport like '%.0'"
         sql = sql & vbCrLf & " order by nomeconto"
         CaricaCB(DataCombo1, sql, "NomeConto", "idConto")
         On Error Resume Next

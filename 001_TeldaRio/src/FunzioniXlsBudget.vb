@@ -291,9 +291,9 @@ errore:
         ' NoHw narrows the idgruppi pattern to codes ending in 2. CaricaSalFinJournal applies the
         ' same choice, and the two must agree because the columns built here are filled there.
         If NoHw = True Then
-            sql += vbCrLf & "  and IdMacro = 3 and idgruppi like 'C.IV.%2'"
+            sql += vbCrLf & "  and IdMacro = 1 and idgruppi like 'C.IV.%2'"
         Else
-            sql += vbCrLf & "  and IdMacro = 3 and idgruppi like 'C.IV.%'"
+            sql += vbCrLf & "  and IdMacro = 1 and idgruppi like 'C.IV.%'"
         End If
         sql += vbCrLf & "  and "
         sql += vbCrLf & " (P.datatransazione  between " & StringaData(DataInizio) & "  and " & StringaData(DataFine) & ")"
@@ -971,9 +971,9 @@ L0:
         sql += vbCrLf & "  (PP.idsedecompetenza=P.idsedecompetenza )  "
 
         If NoHw = True Then
-            sql += vbCrLf & "  and ((C.IdMacro = 3) and (C.idgruppi like 'C.IV.%2'))"
+            sql += vbCrLf & "  and ((C.IdMacro = 1) and (C.idgruppi like 'C.IV.%2'))"
         Else
-            sql += vbCrLf & "  and ((C.IdMacro = 3) and (C.idgruppi like 'C.IV.%'))"
+            sql += vbCrLf & "  and ((C.IdMacro = 1) and (C.idgruppi like 'C.IV.%'))"
         End If
 
         sql += vbCrLf & " )  "

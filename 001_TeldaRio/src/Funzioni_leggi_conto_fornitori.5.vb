@@ -199,7 +199,7 @@ Errore_Funzione_DataMinimaGruppo:
         If rs.EOF = False Then
             If Not IsNt(rs.Fields("IdGruppi").Value) Then
                 'Se conto attivo
-                If rs.Fields("IdMacro").Value = 3 And rs.Fields("IdGruppi").Value Like "C.IV*" Then F_Finanziario = True
+                If rs.Fields("IdMacro").Value = 1 And rs.Fields("IdGruppi").Value Like "C.IV*" Then F_Finanziario = True
 
             End If
         End If
@@ -264,8 +264,6 @@ Errore_Funzione_DataMinimaGruppo:
         rs.Open("select * from conti where IdGruppo = " & CDbl(C_Conto).ToString(Globalization.CultureInfo.InvariantCulture), cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         If rs.EOF = False Then
             If Not IsNt(rs.Fields("IdMacro").Value) Then
-                ' An account F_Finanziario accepts (macro 3, group code "C.IV...") also matches
-                ' "C.*" here, so every cash account also counts as a debt account.
                 If rs.Fields("IdMacro").Value = 3 And rs.Fields("IdGruppi").Value Like "C.*" Then F_DebitoFin = True
                 If rs.Fields("IdMacro").Value = 2 And rs.Fields("IdGruppi").Value Like "D.*" Then F_DebitoFin = True
             End If

@@ -506,7 +506,7 @@ Partial Module Funzioni_leggi_conto_fornitori
 
         ' The result has a top-level OR and no enclosing parentheses. A caller that combines it
         ' with AND must wrap it, or the precedence changes.
-        StringaBancaSede = " ((IdGruppi like N'C.IV.%.1') AND (IDMacro = 3)) OR"
+        StringaBancaSede = " ((IdGruppi like N'C.IV.%.1') AND (IDMacro = 1)) OR"
         StringaBancaSede = StringaBancaSede & " ((IdGruppi = N'D.03.II') AND (IDMacro = 2)) "
     End Function
     Public Function IdGruppoLeggiRecupero() As Integer
