@@ -132,8 +132,8 @@ Partial Friend Class FrmClientiCrediti
         rrcd1.Open(sql, cn, 1, 2)
 
         ' Three outcomes. Add a new invoice. Skip to Chiusura when there is no invoice, number or
-        ' selection. Otherwise edit the first row returned, or skip if the filtered query found
-        ' nothing.
+        ' selection. Otherwise leave the first row returned as it is, or skip if the filtered query
+        ' found nothing.
         If IsNt(Id_Debito) And Not IsNt(FatturaNr.Text) And Not IsNt(C_Riga) Then
             rrcd1.AddNew()
         Else
@@ -143,6 +143,7 @@ Partial Friend Class FrmClientiCrediti
             Else
                 If rrcd1.EOF = False Then
                     rrcd1.MoveFirst()
+                    GoTo Letta
                 Else
                     rrcd1.Close()
                     GoTo Chiusura
@@ -165,6 +166,7 @@ Partial Friend Class FrmClientiCrediti
         rrcd1.Fields("idtransazione").Value = 0
         rrcd1.Fields("DataRegistrazione").Value = DataEmissione.Text
         rrcd1.Update()
+Letta:
         ' Id_Debito is re-read from the saved row so the count below uses the stored key.
         Id_Debito = rrcd1.Fields("idDebito").Value
         rrcd1.Close()

@@ -289,6 +289,8 @@ Public Class ScadenziarioTests
                              f.Command5.PerformClick()
                          End Sub)
         Assert.Equal("200.00 2026-12-31", Programma.Valore(Db, "SELECT CONCAT(CAST(ImportoPagamento AS DECIMAL(18,2)), ' ', CAST(DataPagamento AS DATE)) FROM clientiincassi WHERE IdFornitore = 900002 AND DataPagato IS NULL"))
+        ' The invoice keeps its amount and ledger entry, so the schedule forms' clean-up keeps it.
+        Assert.Equal("244.00 900002", Programma.Valore(Db, "SELECT CONCAT(CAST(ImportoDebito AS DECIMAL(18,2)), ' ', IdTransazione) FROM clienticrediti WHERE IdFornitore = 900002"))
         ' Scadenza: the instalment removed after the confirmation.
         Schermo.Completa(Sub()
                              Rata()
