@@ -380,6 +380,7 @@ DataFalse:
         New BindingSource(SaldiFornitori, Nothing)
 
         DataGrid3.ReadOnly = False
+        DataGrid3.RowTemplate.Height = 19
         DataGrid3.DataSource = bindSource
         If Not DataGrid3.DataSource Is Nothing Then
             For Each column As DataGridViewColumn In Me.DataGrid3.Columns
@@ -389,7 +390,6 @@ DataFalse:
                 column.DefaultCellStyle.Font = New Drawing.Font("Microsoft Sans Serif", 10.2F, System.Drawing.GraphicsUnit.Pixel)
             Next
         End If
-        DataGrid3.RowTemplate.Height = 19
         cs.Close()
         DataGrid3.ReadOnly = True
 

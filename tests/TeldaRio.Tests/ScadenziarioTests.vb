@@ -203,6 +203,8 @@ Public Class ScadenziarioTests
                              s.SSTab1.SelectedIndex = 0
                          End Sub)
         Dim c As FrmClientiCrediti_C = Schermo.Aperta(Of FrmClientiCrediti_C)()
+        ' Its rows are 19 px from the first load: in 16 px Mono paints no wrapped text.
+        Assert.Equal(19, Schermo.Leggi(Function() c.DataGrid3.Rows(0).Height))
         Schermo.Completa(Sub()
                              c.DataCombo2.SelectedValue = 900002
                              Evento(c.DataCombo2, "OnSelectionChangeCommitted", EventArgs.Empty)
