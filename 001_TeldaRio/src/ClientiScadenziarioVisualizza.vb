@@ -57,7 +57,7 @@ Friend Class ClientiScadenziarioVisualizza
 		sql = sql & vbCrLf & " ON contatti.IdContatto = ClientiCrediti.IDFornitore"
 		sql = sql & vbCrLf & " Inner Join  partitadoppia ON"
 		sql = sql & vbCrLf & " ClientiCrediti.idTransazione = partitadoppia.IDTransazione"
-		sql = sql & vbCrLf & " inner join progetti on"
+		sql = sql & vbCrLf & " left join progetti on"
 		sql = sql & vbCrLf & " partitadoppia.IdProgetto = progetti.ID "
 
 		sql = sql & vbCrLf & " Inner Join"
@@ -97,7 +97,7 @@ Friend Class ClientiScadenziarioVisualizza
 
 		sql = sql & vbCrLf & " Inner Join  partitadoppia ON"
 		sql = sql & vbCrLf & " clientirateincassi.idTransazione = partitadoppia.IDTransazione"
-		sql = sql & vbCrLf & " inner join progetti on"
+		sql = sql & vbCrLf & " left join progetti on"
 		sql = sql & vbCrLf & " partitadoppia.IdProgetto = progetti.ID "
 
 		sql = sql & vbCrLf & " Inner Join"

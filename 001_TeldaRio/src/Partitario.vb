@@ -91,9 +91,10 @@ Friend Class Partitario
         sql = sql & vbCrLf & " P.datafattura, p.tipoiva,PP.titolobreve,e.città"
         sql = sql & vbCrLf & " FROM "
         sql = sql & vbCrLf & " PartitaDoppia AS P "
-        ' The inner joins leave out entries with no matching project or office; Calcola_totali
-        ' uses the same joins and date filter so its totals cover the same rows as the grid.
-        sql = sql & vbCrLf & " inner join progetti AS PP on pp.id=p.IdProgetto "
+        ' Entries with no project (the supplier's lines carry project 0) are kept by the left join;
+        ' the inner join leaves out entries with no matching office. Calcola_totali uses the same
+        ' joins and date filter so its totals cover the same rows as the grid.
+        sql = sql & vbCrLf & " left join progetti AS PP on pp.id=p.IdProgetto "
         sql = sql & vbCrLf & " inner join elencosedi AS e on e.idsede=p.idsedecompetenza "
         sql = sql & vbCrLf & " where "
         sql = sql & vbCrLf & " P.idcontatto=" & I_fornitore
@@ -212,7 +213,7 @@ Friend Class Partitario
 		sql = "Select sum(EuroDepositi) as EuroDare, " & " sum(Europrelievi) as EuroAvere"
         sql = sql & vbCrLf & " FROM "
         sql = sql & vbCrLf & " PartitaDoppia AS P "
-        sql = sql & vbCrLf & " inner join progetti AS PP on pp.id=p.IdProgetto "
+        sql = sql & vbCrLf & " left join progetti AS PP on pp.id=p.IdProgetto "
         sql = sql & vbCrLf & " inner join elencosedi AS e on e.idsede=p.idsedecompetenza "
         sql = sql & vbCrLf & " where "
         sql = sql & vbCrLf & " P.idcontatto=" & I_fornitore

@@ -5,11 +5,12 @@ Public Class ContabilitaTests
 
     Private Const Db As String = "CogeETSProvaContabilita"
 
-    ''' <summary>One line typed in the entry form: group, description, currency, amounts and Enter.</summary>
-    Private Shared Sub Riga(ByVal f As I_partita_doppia_ConValuta, ByVal gruppo As Integer, ByVal testo As String, ByVal dare As String, ByVal avere As String, Optional ByVal valuta As Integer = 1001, Optional ByVal importo As String = "")
+    ''' <summary>One line typed in the entry form: group (and its contact, if any), description, currency, amounts and Enter.</summary>
+    Friend Shared Sub Riga(ByVal f As I_partita_doppia_ConValuta, ByVal gruppo As Integer, ByVal testo As String, ByVal dare As String, ByVal avere As String, Optional ByVal valuta As Integer = 1001, Optional ByVal importo As String = "", Optional ByVal contatto As Integer = 0)
         f.RadioButton1.Checked = True
         Scegli(f.DCBItem, gruppo)
         Assert.Equal(f.DCBItem.GetItemText(f.DCBItem.SelectedItem), f.DCBItem.Text)
+        If contatto <> 0 Then Evento(f.DataCombo2, "OnEnter") : Scegli(f.DataCombo2, contatto)
         Scrivi(f.Descrizione, testo)
         Scegli(f.DataCombo3, valuta)
         Assert.Equal(f.DataCombo3.GetItemText(f.DataCombo3.SelectedItem), f.DataCombo3.Text)
@@ -420,13 +421,14 @@ Public Class ContabilitaTests
 
     <Fact>
     Public Sub TheSuppliersLedgerShowsItsEntriesAndBalance()
+        ' The supplier's lines with no project (0), as the entry and VAT forms post them.
         Dim a As String = Year(Today) & "0320"
         Dim c As String = "(IDTransazione, NumeroTransazione, DataTransazione, DataFattura, IDGruppo, IdConto, IdProgetto, IdSedeCompetenza, IdContatto, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, IDSede, Description) VALUES "
         Programma.Valore(Db, "DELETE FROM contatti WHERE IdContatto = 915001 DELETE FROM fornitoridebiti WHERE IDFornitore = 915001 DELETE FROM partitadoppia WHERE IdContatto = 915001 " &
                          "INSERT INTO contatti (IdContatto, NomeSocietà, IdTipoAnagrafica) VALUES (915001, N'Fornitore Partitario', 2) " &
                          "INSERT INTO fornitoridebiti (IDFornitore, idTransazione, DataEmissione, ImportoDebito, numerofattura) VALUES (915001, 7101001, '" & a & "', 100, N'F1') " &
-                         "INSERT INTO partitadoppia " & c & "(7101001, 7101, '" & a & "', '" & a & "', 103001, 0, 101, 1, 915001, 1001, 0, 100, 0, 100, 1, N'Fattura F1'), " &
-                         "(7102001, 7102, '" & a & "', '" & a & "', 103001, 0, 101, 1, 915001, 1001, 40, 0, 40, 0, 1, N'Pagamento F1')")
+                         "INSERT INTO partitadoppia " & c & "(7101001, 7101, '" & a & "', '" & a & "', 103001, 0, 0, 1, 915001, 1001, 0, 100, 0, 100, 1, N'Fattura F1'), " &
+                         "(7102001, 7102, '" & a & "', '" & a & "', 103001, 0, 0, 1, 915001, 1001, 40, 0, 40, 0, 1, N'Pagamento F1')")
         Dim menu As Avvio_1 = Azienda.Apri("ProvaContabilita")
         Schermo.Completa(Sub() menu.Command16.PerformClick())
         Dim s As Avvio_Scadenziario = Schermo.Aperta(Of Avvio_Scadenziario)()

@@ -179,12 +179,13 @@ Public Class ScadenziarioTests
 
     ''' <summary>
     ''' Customer 900002 with its invoice V12 of 244.00 (journal number 9002, 10/11/2026) and a collection of
-    ''' 100.00 (9003, 20/11/2026) in the ledger; the customers' schedules emptied.
+    ''' 100.00 (9003, 20/11/2026) in the ledger; the customers' schedules emptied. With righe False, the customer alone.
     ''' </summary>
-    Private Shared Sub DatiClienti()
-        Programma.Valore(Db, "DELETE FROM partitadoppia WHERE IdContatto = 900002 DELETE FROM contatti WHERE IdContatto = 900002 " &
+    Private Shared Sub DatiClienti(Optional ByVal righe As Boolean = True)
+        Programma.Valore(Db, "DELETE FROM partitadoppia WHERE IdContatto = 900002 OR Description LIKE N'%V12 Cliente Prova' DELETE FROM contatti WHERE IdContatto = 900002 " &
             "DELETE FROM clienticrediti DELETE FROM clientiincassi DELETE FROM clientirateincassi " &
             "INSERT INTO contatti (IdContatto, NomeSocietà, IdTipoAnagrafica, IdSede, IdPagamento, StatoLiquidazione, Sel) VALUES (900002, N'Cliente Prova', 1, 1, 1, N'', 0)")
+        If Not righe Then Return
         Registra(900002, 9002, "20261110", 244, 0, "Fattura V12 Cliente Prova")
         Registra(900003, 9003, "20261120", 0, 100, "Incasso V12 Cliente Prova")
     End Sub
@@ -193,6 +194,25 @@ Public Class ScadenziarioTests
     Private Shared Sub Registra(ByVal id As Integer, ByVal numero As Integer, ByVal data As String, ByVal dare As Decimal, ByVal avere As Decimal, ByVal descrizione As String)
         Programma.Valore(Db, "INSERT INTO partitadoppia (IDTransazione, NumeroTransazione, DataTransazione, DataFattura, IDGruppo, IDConto, IDContatto, Description, IdValuta, EuroDepositi, EuroPrelievi, ImportoDepositi, ImportoPrelievi, Spunta, Correzione, Definito, NumeroFatturaAcquisto, IdProgetto, IdPagamento, Loco, ReportLocked, Seleziona, IDSede, IdSedeCompetenza) " &
             String.Format(Globalization.CultureInfo.InvariantCulture, "VALUES ({0}, {1}, '{2}', '{2}', 36001, 0, 900002, N'{3}', 1001, {4}, {5}, {4}, {5}, 0, 0, 0, N'V12', 101, 1, 0, 0, 0, 1, 1)", id, numero, data, descrizione, dare, avere))
+    End Sub
+
+    ''' <summary>An entry of the customer 900002 posted through the journal form, as a user posts it: its line on 36001, the other on the group given.</summary>
+    Private Shared Sub Posta(ByVal data As String, ByVal gruppo As Integer, ByVal dare As String, ByVal avere As String, ByVal descrizione As String)
+        Dim menu As Avvio_1 = Azienda.Apri("ProvaScadenze")
+        Schermo.Completa(Sub() menu.Command4.PerformClick())
+        Dim m As Avvio_contabilita = Schermo.Aperta(Of Avvio_contabilita)()
+        Schermo.Completa(Sub() m.Command5.PerformClick())
+        Dim f As I_partita_doppia_ConValuta = Schermo.Aperta(Of I_partita_doppia_ConValuta)()
+        Schermo.Completa(Sub()
+                             Scrivi(f.Data, data)
+                             Scrivi(f.DataFattura, data)
+                             ContabilitaTests.Riga(f, 36001, descrizione, dare, avere, contatto:=900002)
+                             ContabilitaTests.Riga(f, gruppo, descrizione, avere, dare)
+                         End Sub, DialogResult.Yes)
+        Schermo.Completa(Sub()
+                             f.Command4.PerformClick()
+                             m.Command33.PerformClick()
+                         End Sub)
     End Sub
 
     ''' <summary>The customer schedules form (Gestione scadenze, customers' tab) on customer 900002.</summary>
@@ -232,7 +252,10 @@ Public Class ScadenziarioTests
     <Fact>
     Public Sub ACustomersScheduleShowsItsCollectionsGoesToExcelAndIsRebuilt()
         Dim s As Avvio_Scadenziario = Menu()
-        DatiClienti()
+        DatiClienti(False)
+        Posta("10/11/2026", 118001, "244", "", "Fattura V12 Cliente Prova")
+        Posta("20/11/2026", 51001, "", "100", "Incasso V12 Cliente Prova")
+        s = Menu()
         Schermo.Completa(Sub() s.Command9.PerformClick(), DialogResult.Yes)
         Dim c As FrmClientiCrediti_C = Crediti(s)
         Assert.Equal(1, Schermo.Leggi(Function() c.DataGrid3.Rows.Count))
@@ -253,12 +276,16 @@ Public Class ScadenziarioTests
         c = Schermo.Aperta(Of FrmClientiCrediti_C)()
         Schermo.Completa(Sub() c.Command2.PerformClick())
         Dim v As ClientiScadenziarioVisualizza = Schermo.Aperta(Of ClientiScadenziarioVisualizza)()
+        ' The collection (first, with no invoice date) and the invoice's instalment with it.
         Assert.Equal(100D, Cella(v.DataGrid1, 0, "Incasso"))
+        Assert.Equal(244D, Cella(v.DataGrid1, 1, "Credito"))
+        Assert.Equal(100D, Cella(v.DataGrid1, 1, "Incasso"))
         Assert.True(IO.File.Exists(Salva(Sub() v.Command8.PerformClick(), "ClientiScadenziarioVisualizza")))
         Schermo.Completa(Sub() v.CmdClose.PerformClick())
-        ' Ricostruisci 1 F.: a second collection in the ledger settles the customer.
-        c = Schermo.Aperta(Of FrmClientiCrediti_C)()
-        Registra(900005, 9005, "20261125", 0, 144, "Saldo V12 Cliente Prova")
+        ' Ricostruisci 1 F.: a second collection posted settles the customer.
+        Schermo.Completa(Sub() Schermo.Aperta(Of FrmClientiCrediti_C)().Command4.PerformClick())
+        Posta("25/11/2026", 51001, "", "144", "Saldo V12 Cliente Prova")
+        c = Crediti(Menu())
         Schermo.Completa(Sub() c.Command9.PerformClick(), DialogResult.Yes)
         ' Settled, it leaves the open schedules the form lists first for the closed ones.
         Assert.Equal(0, Schermo.Leggi(Function() c.DataGrid3.Rows.Count))
