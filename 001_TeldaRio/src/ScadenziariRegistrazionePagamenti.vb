@@ -929,6 +929,7 @@ ErrorHandler:
             rrcd4.Fields("idsedeamm").Value = Id_sedeglobale
             rrcd4.Fields("dataTransazione").Value = Iddata.Text
             rrcd4.Fields("idsede").Value = Id_sedeglobale
+            rrcd4.Fields("idsedecompetenza").Value = Id_sedeglobale
             rrcd4.Fields("numerotransazione").Value = iii
             rrcd4.Fields("Description").Value = "Pagamento " & Strings.Left(rrcd5.Fields("descrizione").Value, 50)
             rrcd4.Fields("Ref_Nr").Value = Ref_Nr.Text
@@ -1040,6 +1041,7 @@ ErrorHandler:
         ApriSql.Stringa = ApriSql.Stringa & CaricaValore("contatti", "NomeSocietà ", "idcontatto", C_Contatto)
         rrcd4.Fields("Description").Value = Strings.Left(ApriSql.Stringa, 60)
         rrcd4.Fields("idsede").Value = Id_sedeglobale
+        rrcd4.Fields("idsedecompetenza").Value = Id_sedeglobale
         rrcd4.Fields("numerotransazione").Value = iii
         ' Same sign swap as for the supplier lines. Example: a total of -200 becomes eurodepositi
         ' 200 and europrelievi 0 on the bank account.

@@ -78,8 +78,8 @@ Public Class ScadenziarioTests
         m = Schermo.Completa(Sub() r.Command1.PerformClick())
         Assert.Contains("Fornitore Prova", String.Join(" | ", m))
         Assert.Equal("122.00", CDec(Programma.Valore(Db, "SELECT SUM(R.ImportoPagato) FROM fornitoriratepagamenti R INNER JOIN fornitoripagamenti F ON F.ID = R.IdRata WHERE F.IdFornitore = 900001")).ToString("0.00", Globalization.CultureInfo.InvariantCulture))
-        ' The supplier's line on its contact type's group (as its invoice), the bank's on the group picked.
-        Assert.Equal(2, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM partitadoppia WHERE NumeroTransazione <> 9001 AND (IdContatto = 900001 AND IdGruppo = 103001 AND EuroDepositi = 122 OR IdGruppo = 51001 AND IdConto = 0 AND EuroPrelievi = 122)")))
+        ' The supplier's line on its contact type's group (as its invoice), the bank's on the group picked; both of the entry's site.
+        Assert.Equal(2, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM partitadoppia WHERE NumeroTransazione <> 9001 AND IdSedeCompetenza = IDSede AND (IdContatto = 900001 AND IdGruppo = 103001 AND EuroDepositi = 122 OR IdGruppo = 51001 AND IdConto = 0 AND EuroPrelievi = 122)")))
         ' Seen as paid: the supplier's schedule (Gestione scadenze) and statement (Partitario).
         Schermo.Completa(Sub() r.Command7.PerformClick())
         s = Schermo.Aperta(Of Avvio_Scadenziario)()
