@@ -207,7 +207,8 @@ Errore:
         Ssql = Ssql & vbCrLf & " ,Iddebito int NULL"
         Ssql = Ssql & vbCrLf & " ,idTransazione int NULL"
         Ssql = Ssql & vbCrLf & " ,IdFornitore int NULL"
-        Ssql = Ssql & vbCrLf & " ,IdProgetto int NULL"
+        ' Text, as issuing a batch writes the ledger line's project read by CaricaValore ("" for 0).
+        Ssql = Ssql & vbCrLf & " ,IdProgetto nvarchar (50)  NULL"
         Ssql = Ssql & vbCrLf & " ,NumeroFattura nvarchar (50)  NULL"
         Ssql = Ssql & vbCrLf & " ,DataFattura smalldatetime NULL"
         Ssql = Ssql & vbCrLf & " ,DataEmissione smalldatetime NULL"

@@ -16,7 +16,8 @@ Public Class ScadenziarioTests
 
     ''' <summary>
     ''' Base data the set-up doesn't make: supplier 900001 (direct remittance, bank details), bank
-    ''' account 51002 with the nature of its group 51001 (also a contact, as the batch list joins it) and the supplier's invoice 77 of 122.00 in the ledger (journal number 9001); the schedules emptied.
+    ''' account 51002 with the nature of its group 51001 (also a contact, as the batch list joins it) and the supplier's invoice 77 of 122.00 in the ledger (journal number 9001,
+    ''' with no project, as the VAT form posts the supplier's line); the schedules emptied.
     ''' </summary>
     Private Shared Sub Dati()
         Programma.Valore(Db, "DELETE FROM partitadoppia WHERE IDTransazione >= 900000 OR IdContatto = 900001 OR IdConto = 51001 OR IdGruppo = 51001 AND IdContatto = 0 " &
@@ -27,7 +28,7 @@ Public Class ScadenziarioTests
             "INSERT INTO contatti (IdContatto, NomeSocietà, IdSede, ABI, CAB, CCORRENTE, Iban, StatoLiquidazione, Sel) VALUES (51002, N'Banca Prova', 1, 5034, 11701, N'000000001234', N'IT02L0503411701000000001234', N'', 0) " &
             "INSERT INTO conti (IdConto, IdGruppo, IDMacro, IdGruppi, IdProgetto, ContoReport, NomeConto, Seleziona) VALUES (51002, 51001, 1, N'C.IV', 1, N'3.2.1', N'Banca Prova', 0) " &
             "INSERT INTO partitadoppia (IDTransazione, NumeroTransazione, DataTransazione, DataFattura, IDGruppo, IDConto, IDContatto, Description, IdValuta, EuroDepositi, EuroPrelievi, ImportoDepositi, ImportoPrelievi, Spunta, Correzione, Definito, NumeroFatturaAcquisto, IdProgetto, IdPagamento, Loco, ReportLocked, Seleziona, IDSede, IdSedeCompetenza) " &
-            "VALUES (900001, 9001, '20261110', '20261110', 103001, 0, 900001, N'Fattura 77 Fornitore Prova', 1001, 0, 122, 0, 122, 0, 0, 0, N'77', 1, 1, 0, 0, 0, 1, 1)")
+            "VALUES (900001, 9001, '20261110', '20261110', 103001, 0, 900001, N'Fattura 77 Fornitore Prova', 1001, 0, 122, 0, 122, 0, 0, 0, N'77', 0, 1, 0, 0, 0, 1, 1)")
     End Sub
 
     ''' <summary>The supplier's schedule rebuilt, then a batch of its instalment issued (Prepara Pagamenti); back on the menu.</summary>
@@ -46,7 +47,7 @@ Public Class ScadenziarioTests
         Assert.Equal("122,00", Schermo.Leggi(Function() p1.TotaleDistinta.Text))
         ' The batch is issued without an error box (the project of each payment has its column).
         Dim avvisi As List(Of String) = Schermo.Completa(Sub() p1.Command2.PerformClick())
-        Assert.DoesNotContain(avvisi, Function(a) a.Contains("cannot be found"))
+        Assert.Empty(avvisi)
         Assert.Equal(1, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM FornitoriEmettiPagamenti WHERE IdFornitore = 900001 AND NumeroDistinta > 0 AND emetti = 1")))
         Assert.Equal(1, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM fornitoripagamenti WHERE IdFornitore = 900001 AND Bloccata = 1")))
         Assert.Same(pe, Schermo.Aperta(Of PagamentiEmissione)())
