@@ -57,7 +57,7 @@ namespace Microsoft.Office.Interop.Excel
             {
                 if (s.Length > 1 && s[0] == '=') { if (R1C1.IsMatch(s)) c.FormulaR1C1 = s.Substring(1); else c.Formula = s.Substring(1); return; }
                 if (Num.IsMatch(s) && double.TryParse(s, NumberStyles.Float, CultureInfo.CurrentCulture, out var d)) v = d;
-                else if (Date.IsMatch(s) && DateTime.TryParse(s, CultureInfo.CurrentCulture, DateTimeStyles.None, out var dt)) v = dt;
+                else if (Date.IsMatch(s) && DateTime.TryParse(s, CultureInfo.CurrentCulture, DateTimeStyles.None, out var dt) && dt.Year >= 1900) v = dt; // Excel's dates start in 1900: earlier ones stay text
             }
             if (v is DateTime && c.Style.Numberformat.NumFmtID == 0) c.Style.Numberformat.Format = "mm-dd-yy"; // built-in short date
             if (v != null && (v.GetType().IsPrimitive && !(v is bool) || v is decimal)) v = Convert.ToDouble(v);

@@ -485,7 +485,10 @@ Public Class AnagraficaTests
         Schermo.Completa(Sub() r.Close())
         Schermo.Completa(Sub() Clicca(Schermo.Aperta(Of Avvio_Anagrafica)().Button4))
         Dim c As Classificazione_coge = Schermo.Aperta(Of Classificazione_coge)()
-        Assert.True(IO.File.Exists(Salva(Sub() c.Command8.PerformClick(), "PianoContiProva")))
+        Dim wb = New Microsoft.Office.Interop.Excel.Application().Workbooks.Open(Salva(Sub() c.Command8.PerformClick(), "PianoContiProva"))
+        ' The account codes (column I) are kept as the text they are.
+        Assert.Contains("02.02.0001", Enumerable.Range(1, 40).Select(Function(k) TryCast(wb.Worksheets(1).Cells(k, 9).Value, String)))
+        wb.Close(False)
         Schermo.Completa(Sub() c.Close())
     End Sub
 

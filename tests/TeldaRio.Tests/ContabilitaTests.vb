@@ -275,10 +275,9 @@ Public Class ContabilitaTests
         Dim x As New Microsoft.Office.Interop.Excel.Application()
         Dim w As Object = x.Workbooks.Add()
         Dim s As Object = w.Worksheets(1)
-        ' The account's code is read with LIKE: "03.01%" for 03.01.0001 (the full code would read as a date of year 1 in the Excel stand-in, which Excel keeps as text).
         Dim righe As Object()() = {
-            New Object() {1, "10/04/" & Year(Today), "10/04/" & Year(Today), "", "03.01%", "", "", "Import prova", "R1", "Euro", 25, 25, 25, 25, "", "03.02%", "", ""},
-            New Object() {2, "11/04/" & Year(Today), "11/04/" & Year(Today), "", "03.01%", "", "", "Import errata", "R2", "XYZ", 9, 9, 9, 9, "", "03.02%", "", ""}}
+            New Object() {1, "10/04/" & Year(Today), "10/04/" & Year(Today), "", "03.01.0001", "", "", "Import prova", "R1", "Euro", 25, 25, 25, 25, "", "03.02.0001", "", ""},
+            New Object() {2, "11/04/" & Year(Today), "11/04/" & Year(Today), "", "03.01.0001", "", "", "Import errata", "R2", "XYZ", 9, 9, 9, 9, "", "03.02.0001", "", ""}}
         For r = 0 To 1
             For c = 0 To 17
                 If CStr(righe(r)(c)) <> "" Then s.Cells(r + 2, c + 1).Value = righe(r)(c)
