@@ -126,7 +126,6 @@ Module MastriXLS
             vbCrLf & ",  Sum(P.ImportoPrelievi)" &
             vbCrLf & ",  Sum(P.EuroDepositi)" &
             vbCrLf & ",  Sum(P.EuroPrelievi) " &
-            vbCrLf & ",  Sum(P.EuroDepositi-P.EuroPrelievi) " &
             vbCrLf & ",  SUM(P.EuroDepositi-P.EuroPrelievi) As AmountEuro " &
             vbCrLf & ", 0 as Spunta " &
             vbCrLf & ",  progetti.TitoloBreve" &

@@ -274,21 +274,25 @@ Public Class BilanciTests
     <Fact>
     Public Sub TheLedgerWorkbookHoldsTheYearsMovements()
         Dim f As PreparaMastri_Acces = ApriMastri()
-        Dim valori As List(Of Object) = Celle(Schermo.Salva(Sub()
-                                                                 f.SSTab1.SelectedTab = f._SSTab1_TabPage1
-                                                                 f.Command24.PerformClick()
-                                                             End Sub, "Mastri_31122026"))
-        For Each v As Decimal In {1000D, 150D, 400D}
-            Assert.Contains(valori, Function(x) x IsNot Nothing AndAlso IsNumeric(x) AndAlso CDec(x) = v)
+        ' From 1 January, movements only; from 1 April, the months before as one opening row per account, the same totals.
+        For Each inizio As String In {"01/01/2026", "01/04/2026"}
+            Dim valori As List(Of Object) = Celle(Schermo.Salva(Sub()
+                                                                     f.SSTab1.SelectedTab = f._SSTab1_TabPage1
+                                                                     f.DataInizio1.Text = inizio
+                                                                     f.Command24.PerformClick()
+                                                                 End Sub, "Mastri_31122026"))
+            For Each v As Decimal In {1000D, 150D, 400D}
+                Assert.Contains(valori, Function(x) x IsNot Nothing AndAlso IsNumeric(x) AndAlso CDec(x) = v)
+            Next
+            ' Totals by category, item and account (the list's first row summed too), and one grand total under them all:
+            ' debits 1.550, the bank's balance 850, the two costs 550.
+            Dim g As Integer = valori.IndexOf("Grand Total")
+            Assert.Equal(g, valori.LastIndexOf("Grand Total"))
+            Assert.Equal(1550D, CDec(valori(g + 12)))
+            Assert.Equal(850D, CDec(valori(valori.IndexOf("03 Total") + 16)))
+            Assert.Equal(550D, CDec(valori(valori.IndexOf("08 Total") + 12)))
+            Assert.All(valori.Skip(g - g Mod 20 + 20).Take(800 - (g - g Mod 20 + 20)), Sub(x) Assert.Null(x))
         Next
-        ' Totals by category, item and account (the list's first row summed too), and one grand total under them all:
-        ' debits 1.550, the bank's balance 850, the two costs 550.
-        Dim g As Integer = valori.IndexOf("Grand Total")
-        Assert.Equal(g, valori.LastIndexOf("Grand Total"))
-        Assert.Equal(1550D, CDec(valori(g + 12)))
-        Assert.Equal(850D, CDec(valori(valori.IndexOf("03 Total") + 16)))
-        Assert.Equal(550D, CDec(valori(valori.IndexOf("08 Total") + 12)))
-        Assert.All(valori.Skip(g - g Mod 20 + 20).Take(800 - (g - g Mod 20 + 20)), Sub(x) Assert.Null(x))
         Schermo.Esegui(Sub() f.Command3.PerformClick())
         Schermo.Esegui(Sub() Schermo.Aperta(Of Avvio_stampe)().Command27.PerformClick())
     End Sub
