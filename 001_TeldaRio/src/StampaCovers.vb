@@ -159,7 +159,7 @@ L0:
     ''' </summary>
     Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
         If IsNt(DataGrid1.Rows.Count) Then Exit Sub
-        If IsNt(Text1) And IsNt(DataInCover.Text) Then Exit Sub
+        If IsNt(Text1.Text) And IsNt(DataInCover.Text) Then Exit Sub
         If Not IsNt(DataInCover.Text) And IsNt(DataFinCover.Text) Then Exit Sub
 
         ' Reloads the grid from the current fields so the end number below comes from the rows

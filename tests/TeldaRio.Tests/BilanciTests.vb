@@ -163,6 +163,14 @@ Public Class BilanciTests
         Schermo.Esegui(Sub() f.Check3.Checked = True)
         Schermo.Esegui(Sub() Schermo.Tasto(f.Text2, ChrW(13)))
         Assert.Equal({2}, Schermo.Leggi(Function() f.DataGrid1.Rows.Cast(Of DataGridViewRow)().Where(Function(x) Not x.IsNewRow).Select(Function(x) CInt(x.Cells("NumeroTransazione").Value)).ToArray()))
+        ' With no number and no date nothing is printed.
+        prima = Log().Length
+        Assert.Empty(Schermo.Completa(Sub()
+                                          f.Text1.Text = ""
+                                          f.Text2.Text = ""
+                                          f.Command1.PerformClick()
+                                      End Sub, DialogResult.No))
+        Assert.DoesNotContain("StampaRicevutaTabella", Log().Substring(prima))
         Schermo.Esegui(Sub() f.Command4.PerformClick())
         Schermo.Esegui(Sub() stampe.Command27.PerformClick())
     End Sub
