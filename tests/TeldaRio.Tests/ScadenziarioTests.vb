@@ -224,8 +224,9 @@ Public Class ScadenziarioTests
                              s.SSTab1.SelectedIndex = 0
                          End Sub)
         Dim c As FrmClientiCrediti_C = Schermo.Aperta(Of FrmClientiCrediti_C)()
-        ' Its rows are 19 px from the first load: in 16 px Mono paints no wrapped text.
-        Assert.Equal(19, Schermo.Leggi(Function() c.DataGrid3.Rows(0).Height))
+        ' Its rows are 19 px from the first load (which lists the customers already scheduled): in 16 px Mono
+        ' paints no wrapped text.
+        Assert.True(Schermo.Leggi(Function() c.DataGrid3.Rows.Cast(Of DataGridViewRow)().All(Function(r) r.Height = 19)))
         Schermo.Completa(Sub()
                              c.DataCombo2.SelectedValue = 900002
                              Evento(c.DataCombo2, "OnSelectionChangeCommitted", EventArgs.Empty)
