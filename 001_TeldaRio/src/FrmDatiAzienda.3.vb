@@ -318,7 +318,7 @@ Partial Friend Class FrmDatiAzienda
         rrcd1.Fields("CodiceINPS").Value = CodiceINPS.Text
         rrcd1.Fields("CodiceINAIL").Value = CodiceINAIL.Text
         rrcd1.Fields("StatoLiquidazione").Value = StatoLiquidazione.Text
-        rrcd1.Fields("RegimeFiscale").Value = C_RegimeFiscale
+        rrcd1.Fields("RegimeFiscale").Value = IIf(IsNothing.IsNt(C_RegimeFiscale), "", C_RegimeFiscale)
         rrcd1.Fields("RegimeFisco").Value = DcFisco.Text
         rrcd1.Fields("AttivitaIG").Value = AttivitaIG.Text
         rrcd1.Fields("Attivita").Value = Attivita.Text

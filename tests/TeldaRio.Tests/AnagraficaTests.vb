@@ -355,6 +355,7 @@ Public Class AnagraficaTests
     <Fact>
     Public Sub TheOrganisationDataAreSavedAndAMissingNameRefused()
         Dim menu As Avvio_Anagrafica = MenuAnagrafica()
+        Programma.Valore(Db, "DELETE FROM DatiAzienda")
         Assert.Empty(Schermo.Completa(Sub() Clicca(menu.Button1)))
         Dim f As FrmDatiAzienda = Schermo.Aperta(Of FrmDatiAzienda)()
         Dim termini As String() = Schermo.Leggi(Function() f.DCPagamento1.Items.Cast(Of Object)().Select(Function(x) f.DCPagamento1.GetItemText(x)).ToArray())
@@ -371,11 +372,18 @@ Public Class AnagraficaTests
                              f.Indirizzo.Text = "Via Prova 9"
                              Scegli(f.DataCombo1, "Napoli")
                              f.statooprovincia.Text = "NA"
+                             f.CmdCancel.PerformClick()
+                         End Sub)
+        Assert.Equal("Via Prova 9|Napoli (NA)", Programma.Valore(Db, "SELECT CONCAT(Via, '|', città) FROM DatiAzienda WHERE nome = N'Associazione Prova'"))
+        ' Saved with no tax regime, the data open again and are saved with one.
+        Schermo.Completa(Sub() Clicca(Schermo.Aperta(Of Avvio_Anagrafica)().Button1))
+        f = Schermo.Aperta(Of FrmDatiAzienda)()
+        Schermo.Completa(Sub()
                              Scegli(f.DcFisco, "Ordinario")
                              f.RappresentanteLegale.Text = "Anna Rossi"
                              f.CmdCancel.PerformClick()
                          End Sub)
-        Assert.Equal("Via Prova 9|Napoli (NA)|RF01|Anna Rossi", Programma.Valore(Db, "SELECT CONCAT(Via, '|', città, '|', RegimeFiscale, '|', RappresentanteLegale) FROM DatiAzienda WHERE nome = N'Associazione Prova'"))
+        Assert.Equal("RF01|Anna Rossi", Programma.Valore(Db, "SELECT CONCAT(RegimeFiscale, '|', RappresentanteLegale) FROM DatiAzienda WHERE nome = N'Associazione Prova'"))
         Schermo.Completa(Sub() Clicca(Schermo.Aperta(Of Avvio_Anagrafica)().Button1))
         f = Schermo.Aperta(Of FrmDatiAzienda)()
         Assert.Equal("Anna Rossi", Schermo.Leggi(Function() f.RappresentanteLegale.Text))
