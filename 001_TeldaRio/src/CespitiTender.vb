@@ -230,7 +230,9 @@ Friend Class CespitiTender
             Massimo.Focus()
             Exit Sub
         End If
-        If F_DoubleString("CespitiProceduraAcquisti", "Descrizione", "id", tipo.Text, C_tipo) Then
+        ' A name is refused only within the row's own area and type: DUPLICA SERIE copies the same names into other areas.
+        If TabellaParam("select id from CespitiProceduraAcquisti where Descrizione like @p0 and Finanziatore = @p1 and IdTipo = @p2 and not id = @p3", _
+                        Controlla_Likestringa(CStr(tipo.Text)), DCFinanziatore.Text, C_TipoAcq, C_tipo).Rows.Count > 0 Then
             MsgBox(S_WarnDescription)
             Errore = True
             Exit Sub

@@ -196,7 +196,13 @@ Public Class CespitiBudgetCambiTests
                              ScegliVoce(f.DCTipoAcq, "Beni immateriali")
                              f.Command2.PerformClick()
                          End Sub)
-        Assert.Equal(5000D, CDec(Programma.Valore(Db, "SELECT Massimo FROM CespitiProceduraAcquisti WHERE Descrizione = N'Affidamento diretto' AND Finanziatore = N'Raccolta fondi' AND IdTipo = 2")))
+        ' The copy keeps the name and can be changed: a name is checked within its own area and type.
+        Dim copia As Object = Programma.Valore(Db, "SELECT id FROM CespitiProceduraAcquisti WHERE Descrizione = N'Affidamento diretto' AND Finanziatore = N'Raccolta fondi' AND IdTipo = 2 AND Massimo = 5000")
+        Assert.Empty(Schermo.Completa(Sub()
+                                          DoppioClic(f.DataGrid1, "id", copia)
+                                          Scrivi(f.Massimo, "20000")
+                                      End Sub))
+        Assert.Equal(20000D, CDec(Programma.Valore(Db, "SELECT Massimo FROM CespitiProceduraAcquisti WHERE id = " & copia.ToString())))
         Schermo.Completa(Sub() f.Close())
     End Sub
 
