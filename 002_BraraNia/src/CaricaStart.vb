@@ -28,7 +28,7 @@ Partial Module InserisciValoriDiBase
             "'Patrimonio Attivo', 1, 1", "'Patrimonio Passivo', 2, 2", "'Proventi', 3, 3", "'Conti d''ordine', 4, 5", _
             "'Oneri', 5, 4", "'Chiusura e apertura', 6, 6")
 
-        ' Civil-code classification; IdNum follows this order (1 to 15) and Gruppicoge.IDBilCee points to it.
+        ' Civil-code classification; IdNum follows this order (1 to 16) and Gruppicoge.IDBilCee points to it.
         CaricaRighe("GruppiCogeRiclCee", "IDMacro, IDMacroContiCoge, IdCodice, IdGroup, IdGruppoC, Ordine, Ledger, Master, Conto", _
             "1, 1, 'B.II', 'B.II', 'B.II', 1, 'Attivo', 'B) Immobilizzazioni', 'II - Immobilizzazioni materiali'", _
             "1, 1, 'C.II', 'C.II', 'C.II', 2, 'Attivo', 'C) Attivo circolante', 'II - Crediti'", _
@@ -44,7 +44,8 @@ Partial Module InserisciValoriDiBase
             "5, 5, 'C.17', 'C.17', 'C.17', 4, 'Conto economico', 'C) Proventi e oneri finanziari', '17) Interessi e altri oneri finanziari'", _
             "4, 4, 'Z.99', 'Z.99', 'Z.99', 3, 'Conti d''ordine', 'Conti d''ordine', 'Conti d''ordine'", _
             "6, 6, 'Z.99', 'Z.99', 'Z.99', 4, 'Chiusura', 'Chiusura e apertura', 'Conti d''ordine - Chiusura e apertura'", _
-            "5, 5, 'C.17.bis', 'C.17.bis', 'C.17.bis', 5, 'Conto economico', 'C) Proventi e oneri finanziari', '17-bis) Utili e perdite su cambi'")
+            "5, 5, 'C.17.bis', 'C.17.bis', 'C.17.bis', 5, 'Conto economico', 'C) Proventi e oneri finanziari', '17-bis) Utili e perdite su cambi'", _
+            "5, 5, 'B.10', 'B.10', 'B.10', 6, 'Conto economico', 'B) Costi della produzione', '10) Ammortamenti e svalutazioni'")
 
         ' The five areas of the ETS management report, in the order of Settori and of projects 101-105.
         CaricaRighe("BilancioAreeAttETS", "IdTipo, IdArea, Capitolo, DescrArea", _
@@ -91,14 +92,17 @@ Partial Module InserisciValoriDiBase
                 "8, 2, 5, 1, 'A', '4', 'A.4', 'Costi e oneri', '4) Personale', 'Personale'", _
                 "9, 2, 6, 0, 'D', '1', 'D.1', 'D) Costi e oneri da attività finanziarie e patrimoniali', '1) Su rapporti bancari', 'Oneri finanziari'", _
                 "10, 2, 3, 2, 'B', '2', 'B.2', 'Ricavi, rendite e proventi', '2) Ricavi per prestazioni e cessioni', 'Ricavi per prestazioni e cessioni'", _
-                "11, 2, 4, 0, 'E', '', 'E.', 'Avanzo/disavanzo d''esercizio', 'Avanzo/disavanzo d''esercizio', 'Avanzo/disavanzo d''esercizio'")
+                "11, 2, 4, 0, 'E', '', 'E.', 'Avanzo/disavanzo d''esercizio', 'Avanzo/disavanzo d''esercizio', 'Avanzo/disavanzo d''esercizio'", _
+                "12, 2, 5, 1, 'A', '5', 'A.5', 'Costi e oneri', '5) Ammortamenti', 'Ammortamenti'")
         Next
         ' The code of each cost and revenue line (quadri 3 and 5) in each of the five areas: the views
-        ' of the ETS statements reach it from BilancioRiclETSConn.IdEcon and the project's area.
+        ' of the ETS statements reach it from BilancioRiclETSConn.IdEcon and the project's area. A project's
+        ' depreciation accounts take the x.5 code ("5) Ammortamenti") that the asset entry's charge list reads.
         cn_Synchro.Execute("UPDATE BilancioRiclETSConn SET IdEcon = Id WHERE IdQuadro IN (3, 5)")
         CaricaRighe("BilRendicontoGestionaleConn", "IdEcon, NomeConto, IdGruppi_1, NomeConto_1, IdGruppi_2, NomeConto_2, IdGruppi_3, NomeConto_3, IdGruppi_4, NomeConto_4, IdGruppi_5, NomeConto_5", _
             "7, 'Servizi', 'A.2', 'Servizi', 'B.2', 'Servizi', 'C.2', 'Servizi', 'D.2', 'Servizi', 'E.2', 'Servizi'", _
             "8, 'Personale', 'A.4', 'Personale', 'B.4', 'Personale', 'C.4', 'Personale', 'D.4', 'Personale', 'E.4', 'Personale'", _
+            "12, 'Ammortamenti', 'A.5', 'Ammortamenti', 'B.5', 'Ammortamenti', 'C.5', 'Ammortamenti', 'D.5', 'Ammortamenti', 'E.5', 'Ammortamenti'", _
             "10, 'Ricavi per prestazioni e cessioni', 'A.2', 'Ricavi per prestazioni e cessioni', 'B.2', 'Ricavi per prestazioni e cessioni', 'C.2', 'Ricavi per prestazioni e cessioni', 'D.2', 'Ricavi per prestazioni e cessioni', 'E.2', 'Ricavi per prestazioni e cessioni'")
 
         ' Groups of the chart of accounts: every IdGruppo that CaricaStartTabelleBase names, plus cash,
@@ -107,6 +111,7 @@ Partial Module InserisciValoriDiBase
         cn_Synchro.Execute("SET IDENTITY_INSERT Gruppicoge ON")
         CaricaRighe("Gruppicoge", "IdNum, IDGruppo, IDMacro, IdGruppi, IDBilCee, IDBilETS, IDAreaBil, Category, Number, Number1, BudgetItem, Gruppi, Sottogruppi, Dettagli", _
             "10, 10001, 1, 'B.II.3', 1, 1, 0, '01', 1, 1, '01.01.0001', 'Immobilizzazioni', 'Immobilizzazioni materiali', 'Attrezzature'", _
+            "20, 20001, 1, 'B.II.3', 1, 1, 0, '01', 2, 1, '01.02.0001', 'Immobilizzazioni', 'Fondi ammortamento', 'Fondo amm. attrezzature'", _
             "15, 15001, 1, 'C.II', 2, 2, 0, '02', 1, 1, '02.01.0001', 'Crediti', 'Crediti verso fornitori', 'Anticipi a fornitori esteri'", _
             "36, 36001, 1, 'C.II', 2, 2, 0, '02', 2, 1, '02.02.0001', 'Crediti', 'Crediti verso clienti', 'Clienti'", _
             "37, 37001, 1, 'C.II', 2, 2, 0, '02', 3, 1, '02.03.0001', 'Crediti', 'Crediti verso utenti', 'Utenti'", _
@@ -137,6 +142,7 @@ Partial Module InserisciValoriDiBase
             "150, 150001, 5, 'B.07', 9, 7, 1, '08', 1, 1, '08.01.0001', 'Oneri', 'Servizi', 'Consulenze'", _
             "160, 160001, 5, 'B.09.a', 10, 8, 1, '08', 2, 1, '08.02.0001', 'Oneri', 'Personale', 'Salari e stipendi'", _
             "182, 182001, 5, 'C.17.bis', 15, 9, 4, '08', 3, 1, '08.03.0001', 'Oneri', 'Oneri finanziari', 'Differenze di cambio'", _
+            "168, 168001, 5, 'B.10', 16, 12, 1, '08', 4, 1, '08.04.0001', 'Oneri', 'Ammortamenti', 'Ammortamenti'", _
             "184, 184001, 6, 'Z.99', 14, 11, 0, '09', 1, 1, '09.01.0001', 'Chiusura', 'Risultato d''esercizio', 'Utile esercizio (conto economico)'", _
             "193, 193001, 6, 'Z.99', 14, 11, 0, '09', 2, 1, '09.02.0001', 'Chiusura', 'Chiusura e apertura', 'Chiusura conti economici'", _
             "194, 194001, 6, 'Z.99', 14, 11, 0, '09', 3, 1, '09.03.0001', 'Chiusura', 'Chiusura e apertura', 'Chiusura conti patrimoniali'", _

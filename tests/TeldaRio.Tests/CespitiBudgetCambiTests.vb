@@ -16,16 +16,29 @@ Public Class CespitiBudgetCambiTests
             "(12001, 1, 'B.II.9', 1, '1.3', 'Immobilizzazioni', 'Immobilizzazioni materiali', 'Fondo amm. macchine', 1, 3), " &
             "(170001, 5, 'B.10', 7, '8.5', 'Oneri', 'Ammortamenti', 'Ammortamenti', 8, 5) " &
             "DELETE FROM conti WHERE IdGruppo = 170001 " &
-            "INSERT INTO conti (IdConto, IdGruppo, IDMacro, IdGruppi, IdProgetto, ANNO, ContoReport, NomeConto) VALUES (17000101, 170001, 5, '8.5', 101, " & Year(Today) & ", '8.5', 'Ammortamenti') " &
-            "DELETE FROM contatti WHERE IdContatto = 9001 " &
+            "INSERT INTO conti (IdConto, IdGruppo, IDMacro, IdGruppi, IdProgetto, ANNO, ContoReport, NomeConto) VALUES (17000101, 170001, 5, '8.5', 101, " & Year(Today) & ", '8.5', 'Ammortamenti')")
+        Fornitore()
+    End Sub
+
+    Private Shared Sub Fornitore()
+        Programma.Valore(Db, "DELETE FROM contatti WHERE IdContatto = 9001 " &
             "INSERT INTO contatti (IdContatto, NomeSocietà, IdTipoAnagrafica, IdSede) VALUES (9001, N'Fornitore Cespiti', 2, 1)")
     End Sub
 
     <Fact>
     Public Sub AnAssetEnteredIsPostedInTheJournalAndDepreciated()
         Dim menu As Avvio_1 = Azienda.Apri(Ditta)
-        PianoCespiti()
-        Programma.Valore(Db, "DELETE FROM cespiti DELETE FROM cespitiammortamenti")
+        Fornitore()
+        ' The company's own chart: project 101's accounts of the year made from the base values' groups, as the registry menu makes them.
+        Programma.Valore(Db, "DELETE FROM cespiti DELETE FROM cespitiammortamenti DELETE FROM conti WHERE IdProgetto = 101 AND Anno = " & Year(Today))
+        Schermo.Completa(Sub() menu.Command1.PerformClick())
+        Dim an As Avvio_Anagrafica = Schermo.Aperta(Of Avvio_Anagrafica)()
+        Schermo.Completa(Sub()
+                             CType(an.TabPage4.Parent, TabControl).SelectedTab = an.TabPage4
+                             an.AnnoB.Text = CStr(Year(Today))
+                             an.Button8.PerformClick()
+                             an.Close()
+                         End Sub)
         Schermo.Completa(Sub() menu.Button1.PerformClick())
         Dim av As Avvio_Cespiti = Schermo.Aperta(Of Avvio_Cespiti)()
         Schermo.Completa(Sub() av.Command10.PerformClick())
@@ -49,16 +62,16 @@ Public Class CespitiBudgetCambiTests
                 Scrivi(f.Prezzo, "1200")
                 Scrivi(f.Quantita, "1")
                 Scrivi(f.QuotaAmm, "20")
-                ScegliVoce(f.DCBItem, "Macchine ufficio")
-                ScegliVoce(f.DcBItemFondo, "Fondo amm. macchine")
-                ScegliVoce(f.DcBItemQuota, "Ammortamenti")
+                ScegliVoce(f.DCBItem, "Attrezzature")
+                ScegliVoce(f.DcBItemFondo, "Fondo amm. attrezzature")
+                ScegliVoce(f.DcBItemQuota, "08.04.0001")
                 f.Command2.PerformClick()
             End Sub, DialogResult.Yes)
         Assert.Equal({TeldaRio.S_SalvoPn()}, m)
         Assert.Equal(1200D, CDec(Programma.Valore(Db, "SELECT Euro FROM cespiti WHERE Titolo = N'Computer portatile'")))
         Dim n As Integer = CInt(Programma.Valore(Db, "SELECT NumeroTransazione FROM cespiti WHERE Titolo = N'Computer portatile'"))
         Assert.Equal(2, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM partitadoppia WHERE numerotransazione = " & n)))
-        Assert.Equal(1200D, CDec(Programma.Valore(Db, "SELECT eurodepositi FROM partitadoppia WHERE numerotransazione = " & n & " AND IdGruppo = 11001")))
+        Assert.Equal(1200D, CDec(Programma.Valore(Db, "SELECT eurodepositi FROM partitadoppia WHERE numerotransazione = " & n & " AND IdGruppo = 10001")))
         ' The year's depreciation: 20% of the asset, from the fund to the charge of the project.
         Schermo.Completa(Sub() f.Command4.PerformClick())
         Schermo.Completa(Sub() ric.Command3.PerformClick())
@@ -70,8 +83,8 @@ Public Class CespitiBudgetCambiTests
                              End Sub, DialogResult.Yes)
         Assert.Equal(240D, CDec(Programma.Valore(Db, "SELECT Euro FROM cespitiammortamenti")))
         n = CInt(Programma.Valore(Db, "SELECT NumeroTransazione FROM cespitiammortamenti"))
-        Assert.Equal(240D, CDec(Programma.Valore(Db, "SELECT europrelievi FROM partitadoppia WHERE numerotransazione = " & n & " AND IdGruppo = 12001")))
-        Assert.Equal(240D, CDec(Programma.Valore(Db, "SELECT eurodepositi FROM partitadoppia WHERE numerotransazione = " & n & " AND IdConto = 17000101 AND IdGruppo = 170001")))
+        Assert.Equal(240D, CDec(Programma.Valore(Db, "SELECT europrelievi FROM partitadoppia WHERE numerotransazione = " & n & " AND IdGruppo = 20001")))
+        Assert.Equal(240D, CDec(Programma.Valore(Db, "SELECT p.eurodepositi FROM partitadoppia p JOIN conti c ON c.IdConto = p.IdConto AND c.IdProgetto = 101 AND c.IdGruppi = 'E.5' WHERE p.numerotransazione = " & n & " AND p.IdGruppo = 168001")))
     End Sub
 
     <Fact>
