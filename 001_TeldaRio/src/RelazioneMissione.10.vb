@@ -184,13 +184,12 @@ Errore:
         Resume Next
     End Sub
 
-    Private Sub CaricaDatiTipo12()
-        If C_Tipo <> 12 Then Exit Sub
-
-        On Error GoTo Errore
-
-        ' The rows of WDDatiTipo12's tables: areas 1 and 3, income groups other than A.11.
-        sql = "SELECT     "
+    ''' <summary>
+    ''' The donation groups of the areas in Aree, with their income: the preview and the Word tables
+    ''' of section 12 read the same rows.
+    ''' </summary>
+    Private Function SqlErogazioni(ByVal Aree As String) As String
+        Dim sql As String = "SELECT     "
         sql = sql & vbCrLf & "IdAreaBil"
         sql = sql & vbCrLf & ", Capitolo"
         sql = sql & vbCrLf & ", DescrArea"
@@ -203,10 +202,20 @@ Errore:
         sql = sql & vbCrLf & ", Capitolo"
         sql = sql & vbCrLf & ", DescrArea"
         sql = sql & vbCrLf & ", IdGruppiRD"
-        sql = sql & vbCrLf & "HAVING (IdAreaBil = 1 OR IdAreaBil = 3)"
+        ' The area filter sits in HAVING, after grouping. Groups whose income sums to zero are
+        ' dropped, and so is group A.11, so the rows are only nonzero donation groups.
+        sql = sql & vbCrLf & "HAVING " & Aree
         sql = sql & vbCrLf & " AND (SUM(Proventi) <> 0) AND (NOT (IdGruppiRD = N'A.11'))"
         sql = sql & vbCrLf & "ORDER BY IdAreaBil, Capitolo, IdGruppiRD"
-        Call RidimensionaTab(sql)
+        Return sql
+    End Function
+    Private Sub CaricaDatiTipo12()
+        If C_Tipo <> 12 Then Exit Sub
+
+        On Error GoTo Errore
+
+        ' The rows of WDDatiTipo12's tables: areas 1 and 3.
+        Call RidimensionaTab(SqlErogazioni("(IdAreaBil = 1 OR IdAreaBil = 3)"))
         Exit Sub
 Errore:
         MsgBox(Err.Description)
@@ -245,24 +254,7 @@ Errore:
 
         Do While rrcd3.EOF = False
 
-            sql = "SELECT     "
-            sql = sql & vbCrLf & "IdAreaBil"
-            sql = sql & vbCrLf & ", Capitolo"
-            sql = sql & vbCrLf & ", DescrArea"
-            sql = sql & vbCrLf & ", MAX(MastroD) AS MastroD"
-            sql = sql & vbCrLf & ", SUM(Proventi) AS Proventi"
-            sql = sql & vbCrLf & ", IdGruppiRD"
-            sql = sql & vbCrLf & " FROM        RiepilogoBilancoContra"
-            sql = sql & vbCrLf & " GROUP BY "
-            sql = sql & vbCrLf & "IdAreaBil"
-            sql = sql & vbCrLf & ", Capitolo"
-            sql = sql & vbCrLf & ", DescrArea"
-            sql = sql & vbCrLf & ", IdGruppiRD"
-            ' The area filter sits in HAVING, after grouping. Groups whose income sums to zero are
-            ' dropped, and so is group A.11, so this table lists only nonzero donation groups.
-            sql = sql & vbCrLf & "HAVING IdAreaBil =" & CLng(rrcd3.Fields("IdAreaBil").Value)
-            sql = sql & vbCrLf & " AND (SUM(Proventi) <> 0) AND (NOT (IdGruppiRD = N'A.11'))"
-            sql = sql & vbCrLf & "ORDER BY IdAreaBil, Capitolo, IdGruppiRD"
+            sql = SqlErogazioni("IdAreaBil =" & CLng(rrcd3.Fields("IdAreaBil").Value))
 
             rrcd2.Open(sql, cn, 1, 2)
 
