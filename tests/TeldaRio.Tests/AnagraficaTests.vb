@@ -695,6 +695,14 @@ Public Class AnagraficaTests
         Assert.Equal("GBP 0.8568|USD 1.0823", Programma.Valore(Db, "SELECT CONCAT(MIN(CONCAT(IsoValuta, ' ', Tasso)), '|', MAX(CONCAT(IsoValuta, ' ', Tasso))) FROM CambiUic WHERE Inizio = '20310301' AND Fine = '20310331' HAVING COUNT(*) = 2"))
     End Sub
 
+    ''' <summary>The supplier error search's debts and instalments of the supplier named, as "debts|instalments".</summary>
+    Friend Shared Function DebitiScadenze(ByVal f As FrmCercaErroriFornitori, ByVal nome As String) As String
+        Return Schermo.Leggi(Function()
+                                 Dim r As DataGridViewRow = f.DataGrid3.Rows.Cast(Of DataGridViewRow)().Single(Function(x) CStr(x.Cells("NomeSocietà").Value) = nome)
+                                 Return CInt(r.Cells("Debiti").Value) & "|" & CInt(r.Cells("Scadenze").Value)
+                             End Function)
+    End Function
+
     <Fact>
     Public Sub TheErrorSearchesSetEachContactsInvoicesAgainstItsSchedule()
         Programma.Valore(Db, "DELETE FROM contatti WHERE IdContatto IN (900011, 900012) " &
@@ -714,10 +722,7 @@ Public Class AnagraficaTests
         u = Schermo.Aperta(Of Avvio_utilities)()
         Schermo.Completa(Sub() u.Command6.PerformClick())
         Dim f As FrmCercaErroriFornitori = Schermo.Aperta(Of FrmCercaErroriFornitori)()
-        Assert.Equal("200|150", Schermo.Leggi(Function()
-                                                  Dim r As DataGridViewRow = f.DataGrid3.Rows.Cast(Of DataGridViewRow)().Single(Function(x) CStr(x.Cells("NomeSocietà").Value) = "Fornitore Scadenze Prova")
-                                                  Return CInt(r.Cells("Debiti").Value) & "|" & CInt(r.Cells("Scadenze").Value)
-                                              End Function))
+        Assert.Equal("200|150", DebitiScadenze(f, "Fornitore Scadenze Prova"))
         Schermo.Completa(Sub() f.Command4.PerformClick())
     End Sub
 

@@ -39,10 +39,7 @@ Public Class CespitiBudgetCambiTests
                              an.Button8.PerformClick()
                              an.Close()
                          End Sub)
-        Schermo.Completa(Sub() menu.Button1.PerformClick())
-        Dim av As Avvio_Cespiti = Schermo.Aperta(Of Avvio_Cespiti)()
-        Schermo.Completa(Sub() av.Command10.PerformClick())
-        Dim ric As Ric_Cespiti = Schermo.Aperta(Of Ric_Cespiti)()
+        Dim ric As Ric_Cespiti = Ricerca(menu)
         Schermo.Completa(Sub() ric.Command1.PerformClick())
         Dim f As CespitiInserimento = Schermo.Aperta(Of CespitiInserimento)()
         Dim oggi As String = Today.ToString("dd/MM/yyyy")
@@ -256,6 +253,14 @@ Public Class CespitiBudgetCambiTests
         Schermo.Completa(Sub() av.Close())
     End Sub
 
+    ''' <summary>The asset search (Cespiti › Ricerca), opened from the company menu.</summary>
+    Private Shared Function Ricerca(ByVal menu As Avvio_1) As Ric_Cespiti
+        Schermo.Completa(Sub() menu.Button1.PerformClick())
+        Dim av As Avvio_Cespiti = Schermo.Aperta(Of Avvio_Cespiti)()
+        Schermo.Completa(Sub() av.Command10.PerformClick())
+        Return Schermo.Aperta(Of Ric_Cespiti)()
+    End Function
+
     ' An asset as the entry form saves it (see the test above), not yet posted when NumeroTransazione is -1.
     Private Shared Sub Cespite(ByVal id As Integer, ByVal titolo As String, ByVal numero As Integer)
         Programma.Valore(Db, "DELETE FROM cespiti WHERE IdCespite = " & id & " DELETE FROM cespitiammortamenti WHERE IdCespite = " & id & " " &
@@ -268,10 +273,7 @@ Public Class CespitiBudgetCambiTests
         Dim menu As Avvio_1 = Azienda.Apri(Ditta)
         PianoCespiti()
         Cespite(100091, "Stampante Prova", -1)
-        Schermo.Completa(Sub() menu.Button1.PerformClick())
-        Dim av As Avvio_Cespiti = Schermo.Aperta(Of Avvio_Cespiti)()
-        Schermo.Completa(Sub() av.Command10.PerformClick())
-        Dim ric As Ric_Cespiti = Schermo.Aperta(Of Ric_Cespiti)()
+        Dim ric As Ric_Cespiti = Ricerca(menu)
         Schermo.Completa(Sub()
                              Dim r As DataGridViewRow = ric.DataGrid1.Rows.Cast(Of DataGridViewRow)().First(Function(x) CStr(x.Cells("Titolo").Value) = "Stampante Prova")
                              ric.DataGrid1.CurrentCell = r.Cells("Titolo")
@@ -356,10 +358,7 @@ Public Class CespitiBudgetCambiTests
         Dim menu As Avvio_1 = Azienda.Apri(Ditta)
         Programma.Valore(Db, "DELETE FROM CespitiConservazione WHERE ID = 9002 INSERT INTO CespitiConservazione (ID, Descrizione) VALUES (9002, N'Da riparare')")
         Cespite(100093, "Sedia Prova", 0)
-        Schermo.Completa(Sub() menu.Button1.PerformClick())
-        Dim av As Avvio_Cespiti = Schermo.Aperta(Of Avvio_Cespiti)()
-        Schermo.Completa(Sub() av.Command10.PerformClick())
-        Dim ric As Ric_Cespiti = Schermo.Aperta(Of Ric_Cespiti)()
+        Dim ric As Ric_Cespiti = Ricerca(menu)
         Schermo.Completa(Sub() ric.Command6.PerformClick())
         Dim f As CespitiStatoConservazione = Schermo.Aperta(Of CespitiStatoConservazione)()
         Dim m As List(Of String) = Schermo.Completa(
@@ -387,10 +386,7 @@ Public Class CespitiBudgetCambiTests
         Programma.Valore(Db, "DELETE FROM CambiUic WHERE IsoValuta = 'USD' " &
             "INSERT INTO CambiUic (IsoValuta, Inizio, Fine, Tasso) VALUES ('USD', '" & inizio & "', '" & fine & "', 1.25) " &
             "DELETE FROM ControlloProceduraAcquisti")
-        Schermo.Completa(Sub() menu.Button1.PerformClick())
-        Dim av As Avvio_Cespiti = Schermo.Aperta(Of Avvio_Cespiti)()
-        Schermo.Completa(Sub() av.Command10.PerformClick())
-        Dim ric As Ric_Cespiti = Schermo.Aperta(Of Ric_Cespiti)()
+        Dim ric As Ric_Cespiti = Ricerca(menu)
         Schermo.Completa(Sub() ric.Command5.PerformClick())
         Dim f As ControlloProceduraAcquisto = Schermo.Aperta(Of ControlloProceduraAcquisto)()
         ' An empty list exports nothing; the purchase types are offered.

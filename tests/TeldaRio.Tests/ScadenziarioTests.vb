@@ -575,10 +575,7 @@ Public Class ScadenziarioTests
         Dim u As Avvio_utilities = Schermo.Aperta(Of Avvio_utilities)()
         Schermo.Completa(Sub() u.Command6.PerformClick())
         Dim f As FrmCercaErroriFornitori = Schermo.Aperta(Of FrmCercaErroriFornitori)()
-        Assert.Equal("122|122", Schermo.Leggi(Function()
-                                                  Dim r As DataGridViewRow = f.DataGrid3.Rows.Cast(Of DataGridViewRow)().Single(Function(x) CStr(x.Cells("NomeSocietà").Value) = "Fornitore Prova")
-                                                  Return CInt(r.Cells("Debiti").Value) & "|" & CInt(r.Cells("Scadenze").Value)
-                                              End Function))
+        Assert.Equal("122|122", AnagraficaTests.DebitiScadenze(f, "Fornitore Prova"))
         Schermo.Completa(Sub() f.Command4.PerformClick())
     End Sub
 
