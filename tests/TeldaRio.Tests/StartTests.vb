@@ -31,6 +31,9 @@ Public Class StartTests
                              diritti.Command1.PerformClick()
                              diritti.cmdUpdate.PerformClick()
                              diritti.Close()
+                             ' The registry menu closed too: activated again after the next About's load (which
+                             ' disables every right until the login), it would refuse the user with a message.
+                             anagrafica.Close()
                          End Sub)
     End Sub
 
