@@ -56,7 +56,9 @@ namespace Microsoft.Office.Interop.Excel
             if (v is string s && typed)
             {
                 if (s.Length > 1 && s[0] == '=') { if (R1C1.IsMatch(s)) c.FormulaR1C1 = s.Substring(1); else c.Formula = s.Substring(1); return; }
-                if (Num.IsMatch(s) && double.TryParse(s, NumberStyles.Float, CultureInfo.CurrentCulture, out var d)) v = d;
+                var nf = CultureInfo.CurrentCulture.NumberFormat; // "2.180,45" too: groups of three after the first digits, as the culture writes them
+                var grouped = Regex.IsMatch(s, @"^\s*[-+]?\d{1,3}(" + Regex.Escape(nf.NumberGroupSeparator) + @"\d{3})+(" + Regex.Escape(nf.NumberDecimalSeparator) + @"\d*)?\s*$");
+                if ((grouped || Num.IsMatch(s)) && double.TryParse(s, grouped ? NumberStyles.Number : NumberStyles.Float, CultureInfo.CurrentCulture, out var d)) v = d;
                 else if (Date.IsMatch(s) && DateTime.TryParse(s, CultureInfo.CurrentCulture, DateTimeStyles.None, out var dt) && dt.Year >= 1900) v = dt; // Excel's dates start in 1900: earlier ones stay text
             }
             if (v is DateTime && c.Style.Numberformat.NumFmtID == 0) c.Style.Numberformat.Format = "mm-dd-yy"; // built-in short date

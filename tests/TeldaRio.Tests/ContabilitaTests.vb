@@ -84,7 +84,7 @@ Public Class ContabilitaTests
         Dim menu As Avvio_1 = Azienda.Apri("ProvaContabilita")
         Schermo.Completa(Sub() menu.Command4.PerformClick())
         Dim m As Avvio_contabilita = Schermo.Aperta(Of Avvio_contabilita)()
-        Dim n As Integer = Registra(m, "70")
+        Dim n As Integer = Registra(m, "1200")
         Schermo.Completa(Sub() m.Command33.PerformClick())
         Schermo.Completa(Sub() menu.Command7.PerformClick())
         Dim v As Avvio_contabilita_Visualizzazioni = Schermo.Aperta(Of Avvio_contabilita_Visualizzazioni)()
@@ -103,7 +103,7 @@ Public Class ContabilitaTests
                              f.Command2.PerformClick()
                          End Sub)
         Dim cassa As DataGridViewRow = Schermo.Leggi(Function() f.DataGrid2.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells("BudgetItem").Value) = "03.01.0001"))
-        Assert.Equal(70D, CDec(cassa.Cells("Euro").Value))
+        Assert.Equal(1200D, CDec(cassa.Cells("Euro").Value))
         ' The income row is shown once, not once for each of the five balance areas.
         Dim vendite As List(Of Decimal) = Schermo.Leggi(Function() f.DataGrid2.Rows.Cast(Of DataGridViewRow)().Where(Function(r) CStr(r.Cells("BudgetItem").Value) = "07.01.0001").Select(Function(r) CDec(r.Cells("Euro").Value)).ToList())
         ' From a start date after the year's first day, still by project (Check10, ticked by default).
@@ -113,12 +113,16 @@ Public Class ContabilitaTests
                                           f.Command2.PerformClick()
                                       End Sub))
         cassa = Schermo.Leggi(Function() f.DataGrid2.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells("BudgetItem").Value) = "03.01.0001"))
-        Assert.Equal(70D, CDec(cassa.Cells("Euro").Value))
+        Assert.Equal(1200D, CDec(cassa.Cells("Euro").Value))
         Programma.Valore(Db, "DELETE FROM partitadoppia WHERE Description = N'Vendita saldi'")
         Assert.Single(vendite)
         Assert.Equal(-70D, vendite(0))
         Dim file As String = Salva(Sub() f.Command8.PerformClick(), "MovimentiFiltri_Pd")
-        Assert.True(IO.File.Exists(file))
+        ' The pasted "1.200,00" is a number in the workbook, beside the code "03.01.0001" kept as text.
+        Dim wb = New Microsoft.Office.Interop.Excel.Application().Workbooks.Open(file)
+        Assert.Equal(Of Object)("03.01.0001", wb.Worksheets(1).Cells(1, 8).Value)
+        Assert.Equal(Of Object)(1200.0, wb.Worksheets(1).Cells(1, 14).Value)
+        wb.Close(False)
         Schermo.Completa(Sub() f.Command18.PerformClick())
     End Sub
 
