@@ -58,6 +58,9 @@ Public Class IvaTests
         Return numero
     End Function
 
+    ''' <summary>The lines without a code the balances view joins or totals on (T-B22): such a line drops out of its balances and totals.</summary>
+    Private Const SenzaCodici As String = " AND (IdModulo IS NULL OR IdQuadro IS NULL OR IdMacro IS NULL OR IdAreaBil IS NULL OR IdGruppi IS NULL)"
+
     <Fact>
     Public Sub APurchaseInvoiceIsPostedWithItsVat()
         Dim iva As Avvio_Iva = MenuIva()
@@ -68,6 +71,7 @@ Public Class IvaTests
         Assert.Equal(3, CInt(Programma.Valore(Db, "SELECT COUNT(*)" & righe)))
         Assert.Equal(220D, CDec(Programma.Valore(Db, "SELECT EuroDepositi" & righe & " AND TraIva = 99 AND IdGruppo = 38001")))
         Assert.Equal(1220D, CDec(Programma.Valore(Db, "SELECT EuroPrelievi" & righe & " AND TraIva = 1 AND IdContatto = 9001")))
+        Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*)" & righe & SenzaCodici)))
     End Sub
 
     ''' <summary>The company's partly deductible code (type 7): 22%, half of its VAT deductible; made if missing. Its IdNum.</summary>
@@ -86,7 +90,8 @@ Public Class IvaTests
         Assert.Single(messaggi, Function(m) m.StartsWith("Fattura Nr. "))
         Dim righe As String = " FROM partitadoppia WHERE NumeroFatturaAcquisto = N'" & numero & "'"
         Assert.Equal(110D, CDec(Programma.Valore(Db, "SELECT EuroDepositi" & righe & " AND TraIva = 97 AND IdGruppo = 38001")))
-        Assert.Equal(110D, CDec(Programma.Valore(Db, "SELECT EuroDepositi" & righe & " AND TraIva = 98 AND IdGruppo = 150001 AND IdProgetto = 101")))
+        Assert.Equal(110D, CDec(Programma.Valore(Db, "SELECT EuroDepositi" & righe & " AND TraIva = 98 AND IdGruppo = 150001 AND IdProgetto = 101 AND IdAreaBil = 5")))
+        Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*)" & righe & SenzaCodici)))
     End Sub
 
     ''' <summary>T-B43: the invoice is found in I_iva_Modifica, the supplier's invoice number is changed in M_Iva, and the save writes it back.</summary>
