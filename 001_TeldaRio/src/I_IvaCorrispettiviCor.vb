@@ -185,7 +185,6 @@ Friend Class I_IvaCorrispettiviCor
         ' because it touches every row where the column is null.
         sql = "UPDATE partitadoppia set IdTransazione = IdNum *1000 + " & Id_sedeglobale & " where idtransazione is null"
         cn.Execute(sql)
-        MemorizzaData()
 
         Cursor = Cursors.Default
         If Errore Then Exit Sub
@@ -737,7 +736,8 @@ uscita:
     End Sub
     ''' <summary>
     ''' This stores the entry date as the section's last sales date, which CaricaDataReg reads back
-    ''' when the form next opens. An empty date skips the write.
+    ''' when the form next opens. An empty date skips the write. A correction's save doesn't call it:
+    ''' the section's last takings date stays as it was.
     ''' </summary>
     Private Sub MemorizzaData()
         If IsNt(DataCorrispettivo.Text) Then GoTo uscita
@@ -998,7 +998,6 @@ uscita:
         rrcd1.Update()
         Call Close_rrcd()
 
-        Call MemorizzaData()
 
 
     End Sub

@@ -323,6 +323,8 @@ Public Class IvaTests
         Assert.Equal(22D, CDec(Programma.Valore(Db, "SELECT EuroPrelievi" & righe & " AND TraIva = 99")))
         Assert.Equal(100D, CDec(Programma.Valore(Db, "SELECT EuroPrelievi" & righe & " AND TraIva = 2 AND Aliquota = 22")))
         Assert.Equal(New Date(2026, 1, 20), CDate(Programma.Valore(Db, "SELECT MAX(DataTransazione)" & righe)))
+        ' The section's last takings date stays the later one.
+        Assert.Equal(New Date(2026, 3, 26), CDate(Programma.Valore(Db, "SELECT UltimaDataCorrispettiviV FROM ivasezionale WHERE id = 1")))
     End Sub
 
     ''' <summary>T-B48: a new treatment code (type Imponibile, 5%) is saved when its description is left; a sigla that doesn't start with its type's prefix is refused with the code's message and rebuilt.</summary>
