@@ -474,6 +474,8 @@ errori:
         ' The national code holds at most 4 characters and IsoValuta at most 5.
         Ssql = Ssql & vbCrLf & " ,IdNazionaleStato nvarchar (4)  NULL"
         Ssql = Ssql & vbCrLf & " ,IsoValuta nvarchar (5)  NULL"
+        ' Code is the two-letter ISO code that TeldaRio's company data show beside the country (IdPaese).
+        Ssql = Ssql & vbCrLf & " ,Code nvarchar (2)  NULL"
         Ssql = Ssql & vbCrLf & " ,Area nvarchar (50)  NULL"
         Ssql = Ssql & vbCrLf & " ,DataIstituzioneStato smalldatetime NULL"
         Ssql = Ssql & vbCrLf & " ,DataSoppressioneStato smalldatetime NULL"

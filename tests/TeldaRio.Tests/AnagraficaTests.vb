@@ -367,14 +367,14 @@ Public Class AnagraficaTests
                                                            End Sub)
         Assert.Equal({TeldaRio.S_WrongData()}, messaggi)
         Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM DatiAzienda WHERE nome IS NULL OR nome = N''")))
-        Schermo.Completa(Sub()
-                             f.Nomesocietà.Text = "Associazione Prova"
-                             f.Indirizzo.Text = "Via Prova 9"
-                             Scegli(f.DataCombo1, "Napoli")
-                             f.statooprovincia.Text = "NA"
-                             f.CmdCancel.PerformClick()
-                         End Sub)
-        Assert.Equal("Via Prova 9|Napoli (NA)", Programma.Valore(Db, "SELECT CONCAT(Via, '|', città) FROM DatiAzienda WHERE nome = N'Associazione Prova'"))
+        Assert.Empty(Schermo.Completa(Sub()
+                                          f.Nomesocietà.Text = "Associazione Prova"
+                                          f.Indirizzo.Text = "Via Prova 9"
+                                          Scegli(f.DataCombo1, "Napoli")
+                                          f.statooprovincia.Text = "NA"
+                                          f.CmdCancel.PerformClick()
+                                      End Sub))
+        Assert.Equal("Via Prova 9|Napoli (NA)|IT", Programma.Valore(Db, "SELECT CONCAT(Via, '|', città, '|', IdPaese) FROM DatiAzienda WHERE nome = N'Associazione Prova'"))
         ' Saved with no tax regime, the data open again and are saved with one.
         Schermo.Completa(Sub() Clicca(Schermo.Aperta(Of Avvio_Anagrafica)().Button1))
         f = Schermo.Aperta(Of FrmDatiAzienda)()
@@ -386,7 +386,7 @@ Public Class AnagraficaTests
         Assert.Equal("RF01|Anna Rossi", Programma.Valore(Db, "SELECT CONCAT(RegimeFiscale, '|', RappresentanteLegale) FROM DatiAzienda WHERE nome = N'Associazione Prova'"))
         Schermo.Completa(Sub() Clicca(Schermo.Aperta(Of Avvio_Anagrafica)().Button1))
         f = Schermo.Aperta(Of FrmDatiAzienda)()
-        Assert.Equal("Anna Rossi", Schermo.Leggi(Function() f.RappresentanteLegale.Text))
+        Assert.Equal("Anna Rossi|IT", Schermo.Leggi(Function() f.RappresentanteLegale.Text & "|" & f.IdPaese.Text))
         Schermo.Completa(Sub() f.Command4.PerformClick())
     End Sub
 
