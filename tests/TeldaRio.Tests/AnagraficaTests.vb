@@ -753,15 +753,23 @@ Public Class AnagraficaTests
     End Sub
 
     <Fact>
-    Public Sub TheFirstUserMustBeAnAdministrator()
+    Public Sub AUserWithNoNameOrTheFirstWithoutAdministratorIsNotSaved()
         ' (a user with every right is made through this screen by StartTests; none is left here, so the company keeps its open login)
         Programma.Valore(Db, "DELETE FROM AbilitazioneAccessi")
         Dim menu As Avvio_Anagrafica = MenuAnagrafica()
         Schermo.Completa(Sub() Clicca(menu.Button2))
         Dim f As Login = Schermo.Aperta(Of Login)()
+        Assert.Empty(Schermo.Completa(Sub()
+                                          f.txtNomeUtente.Text = ""
+                                          Schermo.Tasto(f.txtNomeUtente, ChrW(13))
+                                          f.Command1.PerformClick()
+                                          f.cmdUpdate.PerformClick()
+                                      End Sub))
+        Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM AbilitazioneAccessi")))
         Dim messaggi As List(Of String) = Schermo.Completa(Sub()
                                                                f.txtNomeUtente.Text = "Utente Prova"
                                                                Schermo.Tasto(f.txtNomeUtente, ChrW(13))
+                                                               f.txtAdministrator.CheckState = CheckState.Unchecked
                                                                f.txtA_Inserisci.CheckState = CheckState.Checked
                                                                f.cmdUpdate.PerformClick()
                                                            End Sub)
