@@ -15,7 +15,6 @@ Partial Class Avvio_Anagrafica
         Dim rs1 As ADODB.Recordset
         Dim rs2 As ADODB.Recordset
         Dim IdProgetto As Double
-        Dim number As String
         Dim NumRiga As Integer
         Dim Nome As String
         Dim NomeMastro As String
@@ -92,43 +91,7 @@ Partial Class Avvio_Anagrafica
 
                 Nome = ""
 
-                ' The title key is category, a dot, then number as formatted by FormatIntZero with
-                ' Conto_lungo(). It must be built the same way here and for field t2.
-                ApriSql.Stringa = rs1!category & "."
-                number = rs1!Number
-
-                ApriSql.Stringa = ApriSql.Stringa _
-                    & FormatIntZero(CLng(number), Conto_lungo(), "0")
-
-                sql = "Select * from contititoli"
-                sql = sql & vbCrLf & " where BudgetItem = '" & ApriSql.Stringa & "' and idprogetto = " & IdProgetto
-
-                rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
-
-                ' An existing title with the same BudgetItem and project is overwritten in place.
-                ' Only a missing one is added, so a rerun does not duplicate titles.
-                If rrcd1.EOF Then
-                    rrcd1.AddNew()
-                End If
-
-                rrcd1.Fields("t1").Value = rs1!category
-                rrcd1.Fields("Dt1").Value = rs1!gruppi
-                rrcd1.Fields("t2").Value = FormatIntZero(CLng(number), Conto_lungo(), "0")
-                rrcd1.Fields("Dt2").Value = rs1!sottogruppi
-
-                rrcd1.Fields("budgetitem").Value = ApriSql.Stringa
-                rrcd1!Titolo = rrcd1!dt2
-                rrcd1.Fields("IdProgetto").Value = IdProgetto
-                ' The first Update saves the row before its id is read. Then idtitolo = id * 1000
-                ' + Id_sedeglobale, e.g. id 42 with Id_sedeglobale 3 gives 42003.
-                rrcd1.Update()
-
-
-                rrcd1.Fields("idtitolo").Value = rrcd1.Fields("id").Value * 1000 + Id_sedeglobale
-
-                rrcd1.Update()
-
-                rrcd1.Close()
+                ScriviTitolo(IdProgetto, rs1)
 
                 ' The bar wraps to 0 instead of passing Maximum, because ProgressBar.Value above
                 ' Maximum raises an exception.

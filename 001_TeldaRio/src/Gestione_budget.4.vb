@@ -177,13 +177,13 @@ Partial Friend Class Gestione_budget
         Command3.Focus()
     End Sub
 
-    ' Adds the group chosen in DcBitem1 to the budget of this project and year: a row of conti
-    ' filled as Avvio_Anagrafica's CaricaBudgets fills the rows it creates, amounts at zero.
+    ' Adds the group chosen in DcBitem1 to the budget of this project and year: its category's title
+    ' and a row of conti, as Avvio_Anagrafica's CaricaBudgets writes them, amounts at zero.
     Private Sub Command3_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Command3.Click
         If IsNt(C_IdGruppo) Or IsNt(Id_Progetto) Or IsNt(Id_Anno) Then DcBitem1.Focus() : Exit Sub
         Dim Cmd As New ADODB.Command
         Cmd.ActiveConnection = cn
-        Cmd.CommandText = "SELECT G.IdGruppo, G.IdMacro, G.number1, G.BudgetItem, G.Dettagli, B.IdGruppi_1 FROM Gruppicoge G" &
+        Cmd.CommandText = "SELECT G.IdGruppo, G.IdMacro, G.number1, G.BudgetItem, G.Dettagli, G.Category, G.Gruppi, G.Number, G.Sottogruppi, B.IdGruppi_1 FROM Gruppicoge G" &
             " INNER JOIN BilancioRiclETSConn E ON E.Id = G.IDBilETS INNER JOIN BilRendConti B ON B.IdEcon = E.IdEcon" &
             " INNER JOIN Progetti P ON P.IdAreaBil = B.IdAreaBil WHERE G.IdGruppo = ? AND P.Id = ?"
         Cmd.Parameters.Append(Cmd.CreateParameter("IdGruppo", DataTypeEnum.adDouble, ParameterDirectionEnum.adParamInput, 8, C_IdGruppo))
@@ -192,6 +192,7 @@ Partial Friend Class Gestione_budget
         G.Open(Cmd, , CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)
         If G.EOF Then G.Close() : Exit Sub
         Dim NomeMastro As String = Strings.Left(G.Fields("BudgetItem").Value, Mastro_lungo() + Conto_lungo() + 1)
+        ScriviTitolo(Id_Progetto, G)
         Dim R As New ADODB.Recordset
         R.Open("select * from conti where idnum = 0", cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         R.AddNew()

@@ -135,7 +135,7 @@ Public Class EventiTests
         Dim menu As Avvio_1 = Azienda.Apri(Ditta)
         Dim anno As Integer = Year(Today)
         ' A budget account takes its number from the group's, given when the chart is classified.
-        Programma.Valore(Db, "UPDATE gruppicoge SET number1 = 1 WHERE IdMacro = 3 AND number1 IS NULL")
+        Programma.Valore(Db, "UPDATE gruppicoge SET number1 = 1 WHERE IdMacro = 3 AND number1 IS NULL DELETE FROM contititoli WHERE IdProgetto = 101")
         Schermo.Completa(Sub() menu.Command1.PerformClick())
         Dim an As Avvio_Anagrafica = Schermo.Aperta(Of Avvio_Anagrafica)()
         Schermo.Completa(Sub()
@@ -167,8 +167,11 @@ Public Class EventiTests
         Assert.False(Schermo.Leggi(Function() b.DcBitem1.Items.Cast(Of Object)().Any(Function(x) CStr(CType(x, Data.DataRowView)("IdGruppo")) = CStr(gruppo))))
         Dim file As String = Schermo.Salva(Sub() b.Command8.PerformClick(), "Gestione_budget")
         Assert.True(IO.File.Exists(file))
-        Programma.Valore(Db, "DELETE" & riga)
         Schermo.Completa(Sub() b.Command4.PerformClick())
+        ' The printed budget lists it: its category's title is written with it, as the year's budgets write theirs.
+        Schermo.Completa(Sub() Clicca(an.ComBudget22))
+        Assert.Equal(1, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM EstraiBudget WHERE ContoReport = (SELECT BudgetItem FROM gruppicoge WHERE IdGruppo = " & CStr(gruppo) & ")")))
+        Programma.Valore(Db, "DELETE" & riga)
     End Sub
 
     <Fact>
