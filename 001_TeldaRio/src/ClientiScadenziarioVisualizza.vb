@@ -106,6 +106,7 @@ Friend Class ClientiScadenziarioVisualizza
 
 		sql = sql & vbCrLf & " where "
 		sql = sql & vbCrLf & " clientirateincassi.IDFornitore = @IdCliente"
+		sql = sql & vbCrLf & " and not(clientirateincassi.IDdebito > 0)"
 		' This ORDER BY sorts the whole union and can only use the first SELECT's column names.
 		sql = sql & vbCrLf & " ORDER BY "
 		sql = sql & vbCrLf & " [Data Em.],"

@@ -278,10 +278,10 @@ Public Class ScadenziarioTests
         c = Schermo.Aperta(Of FrmClientiCrediti_C)()
         Schermo.Completa(Sub() c.Command2.PerformClick())
         Dim v As ClientiScadenziarioVisualizza = Schermo.Aperta(Of ClientiScadenziarioVisualizza)()
-        ' The collection (first, with no invoice date) and the invoice's instalment with it.
+        ' The invoice's instalment with its collection, listed once.
+        Assert.Equal(1, Schermo.Leggi(Function() v.DataGrid1.Rows.Count))
+        Assert.Equal(244D, Cella(v.DataGrid1, 0, "Credito"))
         Assert.Equal(100D, Cella(v.DataGrid1, 0, "Incasso"))
-        Assert.Equal(244D, Cella(v.DataGrid1, 1, "Credito"))
-        Assert.Equal(100D, Cella(v.DataGrid1, 1, "Incasso"))
         Assert.True(IO.File.Exists(Salva(Sub() v.Command8.PerformClick(), "ClientiScadenziarioVisualizza")))
         Schermo.Completa(Sub() v.CmdClose.PerformClick())
         ' Ricostruisci 1 F.: a second collection posted settles the customer.
