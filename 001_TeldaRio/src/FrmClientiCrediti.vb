@@ -899,10 +899,12 @@ errori:
 
         If Not IsNt(DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("idDebito").Value) Then
 
-            C_Riga = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idDebito").Value
+            C_Riga = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("idDebito").Value
             ' Same reload as in the double-click handler. DataGrid1 is refiltered to this invoice
             ' before its number, payment terms and total are read back.
             Ridimensiona()
+            ' The reload leaves its first row current: the clicked instalment, read below, is made current again.
+            DataGrid2.CurrentCell = DataGrid2.Rows(DataGrid2.DataSource.Find("ID", Id_Pagamento)).Cells(3)
 
             FatturaNr.Text = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("NumeroFattura").Value
 

@@ -300,41 +300,44 @@ Public Class ScadenziarioTests
     Public Sub ACustomersInstalmentIsCorrectedAndDeletedAndThenItsInvoice()
         Dim s As Avvio_Scadenziario = Menu()
         DatiClienti()
-        ' The invoice not yet collected.
-        Programma.Valore(Db, "DELETE FROM partitadoppia WHERE IDTransazione = 900003")
+        ' The invoice not yet collected, and a second one, V13 of 50.00, on two instalments.
+        Registra(900009, 9009, "20261115", 50, 0, "Fattura V13 Cliente Prova")
+        Programma.Valore(Db, "DELETE FROM partitadoppia WHERE IDTransazione = 900003 UPDATE partitadoppia SET NumeroFatturaAcquisto = N'V13', IdPagamento = " & DueRate() & " WHERE IDTransazione = 900009")
         Schermo.Completa(Sub() s.Command9.PerformClick(), DialogResult.Yes)
         Dim c As FrmClientiCrediti_C = Crediti(s)
         ' Listed among the open schedules with its whole balance.
         Assert.Equal(1, Schermo.Leggi(Function() c.DataGrid3.Rows.Count))
-        Assert.Equal(244D, Cella(c.DataGrid3, 0, "Saldo"))
+        Assert.Equal(294D, Cella(c.DataGrid3, 0, "Saldo"))
         Schermo.Completa(Sub() c.Command1.PerformClick())
         Dim f As FrmClientiCrediti = Schermo.Aperta(Of FrmClientiCrediti)()
-        Dim Rata As Action = Sub()
-                                 f.DataGrid2.CurrentCell = f.DataGrid2.Rows(0).Cells(f.DataGrid2.Columns.Cast(Of DataGridViewColumn).First(Function(x) x.Visible).Index)
-                                 Evento(f.DataGrid2, "OnDoubleClick", EventArgs.Empty)
-                             End Sub
+        Dim Rata As Action(Of Integer) = Sub(riga)
+                                             f.DataGrid2.CurrentCell = f.DataGrid2.Rows(riga).Cells(f.DataGrid2.Columns.Cast(Of DataGridViewColumn).First(Function(x) x.Visible).Index)
+                                             Evento(f.DataGrid2, "OnDoubleClick", EventArgs.Empty)
+                                         End Sub
+        ' V13's second instalment, on the grid's last row and clicked with V12 first in the invoices' grid, is shown and corrected.
+        Schermo.Completa(Sub() Rata(2))
+        Assert.Equal("V13 2 25,00", Schermo.Leggi(Function() f.FatturaNr.Text & " " & f.RataNr.Text & " " & f.ImportoRata.Text))
         Schermo.Completa(Sub()
-                             Rata()
-                             f.DataScadenza.Text = "31/12/2026"
-                             f.ImportoRata.Text = "200"
+                             f.DataScadenza.Text = "31/01/2027"
+                             f.ImportoRata.Text = "30"
                              f.Command5.PerformClick()
                          End Sub)
-        Assert.Equal("200.00 2026-12-31", Programma.Valore(Db, "SELECT CONCAT(CAST(ImportoPagamento AS DECIMAL(18,2)), ' ', CAST(DataPagamento AS DATE)) FROM clientiincassi WHERE IdFornitore = 900002 AND DataPagato IS NULL"))
+        Assert.Equal("V12 1 244.00 2026-11-10,V13 1 25.00 2026-12-15,V13 2 30.00 2027-01-31", Programma.Valore(Db, "SELECT GROUP_CONCAT(CONCAT(C.NumeroFattura, ' ', I.RataNr, ' ', CAST(I.ImportoPagamento AS DECIMAL(18,2)), ' ', CAST(I.DataPagamento AS DATE)) ORDER BY I.ID) FROM clientiincassi I INNER JOIN clienticrediti C ON C.IdDebito = I.IdDebito WHERE I.IdFornitore = 900002"))
         ' The invoice keeps its amount and ledger entry, so the schedule forms' clean-up keeps it.
-        Assert.Equal("244.00 900002", Programma.Valore(Db, "SELECT CONCAT(CAST(ImportoDebito AS DECIMAL(18,2)), ' ', IdTransazione) FROM clienticrediti WHERE IdFornitore = 900002"))
+        Assert.Equal("50.00 900009", Programma.Valore(Db, "SELECT CONCAT(CAST(ImportoDebito AS DECIMAL(18,2)), ' ', IdTransazione) FROM clienticrediti WHERE NumeroFattura = N'V13'"))
         ' Scadenza: the instalment removed after the confirmation.
         Schermo.Completa(Sub()
-                             Rata()
+                             Rata(0)
                              f.Command1.PerformClick()
                          End Sub, DialogResult.Yes)
-        Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM clientiincassi WHERE IdFornitore = 900002")))
+        Assert.Equal(2, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM clientiincassi WHERE IdFornitore = 900002")))
         ' Fattura: the invoice picked in its grid removed after the confirmation.
         Schermo.Completa(Sub()
                              f.DataGrid1.CurrentCell = f.DataGrid1.Rows(0).Cells(f.DataGrid1.Columns.Cast(Of DataGridViewColumn).First(Function(x) x.Visible).Index)
                              Evento(f.DataGrid1, "OnDoubleClick", EventArgs.Empty)
                              f.Command3.PerformClick()
                          End Sub, DialogResult.Yes)
-        Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM clienticrediti WHERE IdFornitore = 900002")))
+        Assert.Equal("V13", Programma.Valore(Db, "SELECT GROUP_CONCAT(NumeroFattura) FROM clienticrediti WHERE IdFornitore = 900002"))
         Schermo.Completa(Sub() f.Command4.PerformClick())
         Schermo.Completa(Sub() Schermo.Aperta(Of FrmClientiCrediti_C)().Command4.PerformClick())
     End Sub
