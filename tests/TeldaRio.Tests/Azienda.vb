@@ -44,7 +44,8 @@ Friend Module Azienda
                                  TeldaRio.My.MyProject.Forms.AvvioN.Show()
                              End Sub)
         End If
-        Dim menu As Avvio_1 = Schermo.Aperta(Of Avvio_1)()
+        ' Once active: its Activated handler resets the forms' history before the test opens a menu from it.
+        Dim menu As Avvio_1 = Schermo.Attiva(Schermo.Aperta(Of Avvio_1)())
         Assert.Equal(nome, Schermo.Leggi(Function() TeldaRio.ApriSql.Nome_Azienda))
         Return menu
     End Function
