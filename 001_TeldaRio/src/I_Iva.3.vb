@@ -234,7 +234,7 @@ Partial Class I_Iva
                 rrcd1.Fields("Aliquota").Value = rrcd0.Fields("Aliquota").Value
                 rrcd1.Fields("QuotaDeduzione").Value = xiva
                 rrcd1.Fields("TassoCambio").Value = TassoCambio.Text
-                CodiciRiga()
+                CodiciRiga(rrcd1.Fields("idprogetto").Value)
                 rrcd1.Update()
 
             End If
@@ -294,7 +294,7 @@ Partial Class I_Iva
 
                 rrcd1.Fields("TassoCambio").Value = TassoCambio.Text
 
-                CodiciRiga()
+                CodiciRiga(rrcd1.Fields("idprogetto").Value)
                 rrcd1.Update()
             End If
 
@@ -344,25 +344,6 @@ errore:
         MsgBox(Err.Description)
         Resume Next
 
-    End Sub
-
-    ''' <summary>
-    ''' This gives a VAT row the codes that the balances join and total on, as Salvataggio gives the
-    ''' entry's other lines: from the row's group, or for quadro 3 and 5 from its account and
-    ''' project. IdGruppo, IdConto and idprogetto are set before.
-    ''' </summary>
-    Private Sub CodiciRiga()
-        rrcd1.Fields("idModulo").Value = F_IdModulo(rrcd1.Fields("IdGruppo").Value)
-        rrcd1.Fields("idQuadro").Value = F_IdQuadro(rrcd1.Fields("IdGruppo").Value)
-        If Not (rrcd1.Fields("idQuadro").Value = 3 Or rrcd1.Fields("idQuadro").Value = 5) Then
-            rrcd1.Fields("idMacro").Value = F_IdMacroP(rrcd1.Fields("IdGruppo").Value)
-            rrcd1.Fields("idAreaBil").Value = 0
-            rrcd1.Fields("idGruppi").Value = F_IdGruppiP(rrcd1.Fields("IdGruppo").Value)
-        Else
-            rrcd1.Fields("idMacro").Value = F_IdMacroC(rrcd1.Fields("IdConto").Value)
-            rrcd1.Fields("idAreaBil").Value = F_IdAreaBil(CDbl(rrcd1.Fields("idprogetto").Value))
-            rrcd1.Fields("idGruppi").Value = F_IdGruppiC(rrcd1.Fields("IdConto").Value)
-        End If
     End Sub
 
 End Class

@@ -286,30 +286,7 @@ Partial Class I_Iva
 
 
         End If
-        ' idModulo and idQuadro are looked up from IdGruppo, so IdGruppo must be assigned before
-        ' these lines in both branches above.
-        rrcd1.Fields("idModulo").Value = F_IdModulo(rrcd1.Fields("IdGruppo").Value)
-
-        rrcd1.Fields("idQuadro").Value = F_IdQuadro(rrcd1.Fields("IdGruppo").Value)
-
-        ' For quadro 3 or 5 the macro and group codes come from IdConto and the balance area from
-        ' the project. Every other quadro uses IdGruppo with balance area 0.
-        If Not (rrcd1.Fields("idQuadro").Value = 3 Or rrcd1.Fields("idQuadro").Value = 5) Then
-            rrcd1.Fields("idMacro").Value = F_IdMacroP(rrcd1.Fields("IdGruppo").Value)
-
-            rrcd1.Fields("idAreaBil").Value = 0
-
-            rrcd1.Fields("idGruppi").Value = F_IdGruppiP(rrcd1.Fields("IdGruppo").Value)
-
-        Else
-
-            rrcd1.Fields("idMacro").Value = F_IdMacroC(rrcd1.Fields("IdConto").Value)
-
-            rrcd1.Fields("idAreaBil").Value = F_IdAreaBil(C_Progetto)
-
-            rrcd1.Fields("idGruppi").Value = F_IdGruppiC(rrcd1.Fields("IdConto").Value)
-
-        End If
+        CodiciRiga(C_Progetto)
 
         rrcd1.Fields("idContatto").Value = C_Contatto
         rrcd1.Fields("importodepositi").Value = FormatNumber(ImportoDepositi.Text, 2)
@@ -385,6 +362,37 @@ Partial Class I_Iva
 Errore_e:
         MsgBox(Err.Description)
         Resume Next
+    End Sub
+
+    ''' <summary>
+    ''' This gives the row in rrcd1 the codes that the balances join and total on: the entry's lines
+    ''' (Salvataggio) and its VAT rows (I_Iva.3). Progetto gives the balance area for quadro 3 and 5.
+    ''' </summary>
+    Private Sub CodiciRiga(ByVal Progetto As Double)
+        ' idModulo and idQuadro are looked up from IdGruppo, so IdGruppo must be assigned before
+        ' this is called.
+        rrcd1.Fields("idModulo").Value = F_IdModulo(rrcd1.Fields("IdGruppo").Value)
+
+        rrcd1.Fields("idQuadro").Value = F_IdQuadro(rrcd1.Fields("IdGruppo").Value)
+
+        ' For quadro 3 or 5 the macro and group codes come from IdConto and the balance area from
+        ' the project. Every other quadro uses IdGruppo with balance area 0.
+        If Not (rrcd1.Fields("idQuadro").Value = 3 Or rrcd1.Fields("idQuadro").Value = 5) Then
+            rrcd1.Fields("idMacro").Value = F_IdMacroP(rrcd1.Fields("IdGruppo").Value)
+
+            rrcd1.Fields("idAreaBil").Value = 0
+
+            rrcd1.Fields("idGruppi").Value = F_IdGruppiP(rrcd1.Fields("IdGruppo").Value)
+
+        Else
+
+            rrcd1.Fields("idMacro").Value = F_IdMacroC(rrcd1.Fields("IdConto").Value)
+
+            rrcd1.Fields("idAreaBil").Value = F_IdAreaBil(Progetto)
+
+            rrcd1.Fields("idGruppi").Value = F_IdGruppiC(rrcd1.Fields("IdConto").Value)
+
+        End If
     End Sub
 
 End Class
