@@ -8,7 +8,6 @@ Friend Class I_IvaCorrispettiviCor
     Dim C_IdGruppoC As Double
     Dim C_Valuta As Double
     Dim C_Progetto As Double
-    Dim C_DataDef As Date
     Dim ImportoConVirgola As String
     Dim C_traiva As Double
     Dim Errore_Dati As Boolean
@@ -734,26 +733,6 @@ uscita:
 
         End If
     End Sub
-    ''' <summary>
-    ''' This stores the entry date as the section's last sales date, which CaricaDataReg reads back
-    ''' when the form next opens. An empty date skips the write. A correction's save doesn't call it:
-    ''' the section's last takings date stays as it was.
-    ''' </summary>
-    Private Sub MemorizzaData()
-        If IsNt(DataCorrispettivo.Text) Then GoTo uscita
-
-        sql = " select * from ivasezionale where id = " & C_Sezionale_Iva
-        rrcd0.Open(sql, cn, 1, 2)
-        If Not rrcd0.EOF Then
-            rrcd0.Fields("UltimaDataCorrispettiviV").Value = DataCorrispettivo.Text
-        End If
-        rrcd0.Update()
-        rrcd0.Close()
-
-        Exit Sub
-uscita:
-    End Sub
-
     Private Sub DataCorrispettivo_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DataCorrispettivo.TextChanged
 
     End Sub
@@ -998,24 +977,5 @@ uscita:
         rrcd1.Update()
         Call Close_rrcd()
 
-
-
-    End Sub
-    ''' <summary>
-    ''' This prefills the date with the last date saved by MemorizzaData for this VAT section and
-    ''' keeps it in C_DataDef.
-    ''' </summary>
-    Private Sub CaricaDataReg()
-
-        TblInput = " select UltimaDataCorrispettiviV,UltimaDataCorrispettiviR from ivasezionale where id = " & C_Sezionale_Iva
-        rrcd0.Open(TblInput, cn, 1, 2)
-        If Not rrcd0.EOF Then
-
-            DataCorrispettivo.Text = rrcd0.Fields("UltimaDataCorrispettiviV").Value
-
-            C_DataDef = DataCorrispettivo.Text
-
-        End If
-        rrcd0.Close()
     End Sub
 End Class
