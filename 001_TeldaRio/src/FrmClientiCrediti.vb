@@ -722,6 +722,7 @@ errori:
         DataGrid2.InitializeLifetimeService()
         Dim bs2 As New BindingSource(Scadenze, Nothing)
         DataGrid2.ReadOnly = False
+        DataGrid2.RowTemplate.Height = 19
         DataGrid2.DataSource = bs2
 
         If Not DataGrid2.DataSource Is Nothing Then
@@ -732,7 +733,6 @@ errori:
             Next
         End If
 
-        DataGrid2.RowTemplate.Height = 19
         cs.Close()
 
 

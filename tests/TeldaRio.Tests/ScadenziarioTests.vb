@@ -310,6 +310,8 @@ Public Class ScadenziarioTests
         Assert.Equal(294D, Cella(c.DataGrid3, 0, "Saldo"))
         Schermo.Completa(Sub() c.Command1.PerformClick())
         Dim f As FrmClientiCrediti = Schermo.Aperta(Of FrmClientiCrediti)()
+        ' Its instalments' rows are 19 px from the first load: in 16 px Mono paints no wrapped text.
+        Assert.Equal(19, Schermo.Leggi(Function() f.DataGrid2.Rows(0).Height))
         Dim Rata As Action(Of Integer) = Sub(riga)
                                              f.DataGrid2.CurrentCell = f.DataGrid2.Rows(riga).Cells(f.DataGrid2.Columns.Cast(Of DataGridViewColumn).First(Function(x) x.Visible).Index)
                                              Evento(f.DataGrid2, "OnDoubleClick", EventArgs.Empty)
