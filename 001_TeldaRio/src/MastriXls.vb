@@ -978,8 +978,8 @@ L0:
                 ContoFine = Stringa
             End If
             aSql1 = aSql1 + vbCrLf & " AND " &
-            vbCrLf & " (gruppicoge.BudgetItem BETWEEN N'" & vbCrLf & Replace(ContoInizio, "'", "''") & "'" &
-            vbCrLf & " AND N'" & vbCrLf & Replace(ContoFine, "'", "''") & "'" &
+            vbCrLf & " (gruppicoge.BudgetItem BETWEEN " & vbCrLf & "N'" & Replace(ContoInizio, "'", "''") & "'" &
+            vbCrLf & " AND " & vbCrLf & "N'" & Replace(ContoFine, "'", "''") & "'" &
             vbCrLf & " ) "
         End If
 
@@ -1090,8 +1090,8 @@ L0:
                 ContoFine = Stringa
             End If
             aSql1 = aSql1 + vbCrLf & " AND " &
-            vbCrLf & " (gruppicoge.BudgetItem BETWEEN N'" & vbCrLf & Replace(ContoInizio, "'", "''") & "'" &
-            vbCrLf & " AND N'" & vbCrLf & Replace(ContoFine, "'", "''") & "'" &
+            vbCrLf & " (gruppicoge.BudgetItem BETWEEN " & vbCrLf & "N'" & Replace(ContoInizio, "'", "''") & "'" &
+            vbCrLf & " AND " & vbCrLf & "N'" & Replace(ContoFine, "'", "''") & "'" &
             vbCrLf & " ) "
         End If
 
@@ -1205,8 +1205,8 @@ L0:
                 ContoFine = Stringa
             End If
             aSql1 = aSql1 + vbCrLf & " AND " &
-            vbCrLf & " (gruppicoge.BudgetItem BETWEEN N'" & vbCrLf & Replace(ContoInizio, "'", "''") & "'" &
-            vbCrLf & " AND N'" & vbCrLf & Replace(ContoFine, "'", "''") & "'" &
+            vbCrLf & " (gruppicoge.BudgetItem BETWEEN " & vbCrLf & "N'" & Replace(ContoInizio, "'", "''") & "'" &
+            vbCrLf & " AND " & vbCrLf & "N'" & Replace(ContoFine, "'", "''") & "'" &
             vbCrLf & " ) "
         End If
 
@@ -1320,8 +1320,8 @@ L0:
                 ContoFine = Stringa
             End If
             aSql1 = aSql1 + vbCrLf & " AND " &
-            vbCrLf & " (gruppicoge.BudgetItem BETWEEN N'" & vbCrLf & Replace(ContoInizio, "'", "''") & "'" &
-            vbCrLf & " AND N'" & vbCrLf & Replace(ContoFine, "'", "''") & "'" &
+            vbCrLf & " (gruppicoge.BudgetItem BETWEEN " & vbCrLf & "N'" & Replace(ContoInizio, "'", "''") & "'" &
+            vbCrLf & " AND " & vbCrLf & "N'" & Replace(ContoFine, "'", "''") & "'" &
             vbCrLf & " ) "
         End If
 
@@ -1722,7 +1722,7 @@ L0:
 
         If Not IsNt(MastroInizio) And Not IsNt(MastroFine) Then
             sql = sql + vbCrLf & " And "
-            sql = sql + vbCrLf & " contatti.NomeSocietà between '" & vbCrLf & Replace(MastroInizio, "'", "''") & "' And '" & vbCrLf & Replace(MastroFine, "'", "''") & "' "
+            sql = sql + vbCrLf & " contatti.NomeSocietà between " & vbCrLf & "'" & Replace(MastroInizio, "'", "''") & "' And " & vbCrLf & "'" & Replace(MastroFine, "'", "''") & "' "
         End If
 
 
@@ -1767,7 +1767,7 @@ L0:
 
             If Not IsNt(MastroInizio) And Not IsNt(MastroFine) Then
                 sql = sql + vbCrLf & " And "
-                sql = sql + vbCrLf & " contatti.NomeSocietà between '" & vbCrLf & Replace(MastroInizio, "'", "''") & "' And '" & vbCrLf & Replace(MastroFine, "'", "''") & "' "
+                sql = sql + vbCrLf & " contatti.NomeSocietà between " & vbCrLf & "'" & Replace(MastroInizio, "'", "''") & "' And " & vbCrLf & "'" & Replace(MastroFine, "'", "''") & "' "
             End If
 
             sql = sql + vbCrLf & " GROUP BY "

@@ -129,6 +129,14 @@ Public Class BilanciTests
         Schermo.Completa(Sub() f.Command27.PerformClick())
         Assert.Contains("Conti2018DebCredFull" & vbTab, Log().Substring(prima))
         Assert.Equal(-400D, CDec(Programma.Valore(Db, "SELECT SUM(EuroDepositi - EuroPrelievi) FROM MastriFornitoriAcces WHERE IDContatto = 7")))
+        ' A contact range (Contatto da/a Studio Rossi) keeps the rows of the contacts in it; Annulla filtri clears it.
+        Schermo.Completa(Sub()
+                             Evento(f.DataCombo5, "OnEnter")
+                             Scegli(f.DataCombo5, "Studio Rossi")
+                             f.Command27.PerformClick()
+                         End Sub)
+        Assert.Equal(-400D, CDec(Programma.Valore(Db, "SELECT COALESCE(SUM(EuroDepositi - EuroPrelievi), 0) FROM MastriFornitoriAcces")))
+        Schermo.Esegui(Sub() f.Command4.PerformClick())
         Schermo.Esegui(Sub() f.Command3.PerformClick())
         Schermo.Esegui(Sub() Schermo.Aperta(Of Avvio_stampe)().Command27.PerformClick())
     End Sub
