@@ -392,8 +392,8 @@ Errore:
         Ssql = Ssql & vbCrLf & " ,UltimaPaginaLgg int NULL"
         Ssql = Ssql & vbCrLf & " ,UltimaDataLgg datetime NULL"
         Ssql = Ssql & vbCrLf & " ,UltimoProgrLgg int NULL"
-        Ssql = Ssql & vbCrLf & " ,TotaleDare int NULL"
-        Ssql = Ssql & vbCrLf & " ,TotaleAvere int NULL"
+        Ssql = Ssql & vbCrLf & " ,TotaleDare Decimal(18,2) NULL"
+        Ssql = Ssql & vbCrLf & " ,TotaleAvere Decimal(18,2) NULL"
         Ssql = Ssql & vbCrLf & " ,IdDataInvio datetime NULL"
         Ssql = Ssql & vbCrLf & " )"
         cn_Synchro.Execute(Ssql)

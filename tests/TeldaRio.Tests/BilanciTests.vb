@@ -202,7 +202,8 @@ Public Class BilanciTests
 
     <Fact>
     Public Sub TheJournalIsNumberedPrintedToExcelAndItsDefinitivePrintKept()
-        Programma.Valore(Db, "UPDATE contatorepd SET UltimoProgrLgg = 0, TotaleDare = 0, TotaleAvere = 0, ultimadatalgg = NULL")
+        ' The totals carried from earlier prints have cents.
+        Programma.Valore(Db, "UPDATE contatorepd SET UltimoProgrLgg = 0, TotaleDare = 10152.05, TotaleAvere = 10152.05, ultimadatalgg = NULL")
         Dim stampe As Avvio_stampe = ApriStampe()
         Schermo.Completa(Sub()
                              stampe.SSTab1.SelectedTab = stampe._SSTab1_TabPage1
@@ -238,7 +239,14 @@ Public Class BilanciTests
         Assert.Contains("Studio Rossi", valori)
         Assert.Contains(valori, Function(x) x IsNot Nothing AndAlso IsNumeric(x) AndAlso CDec(x) = 400D)
         Assert.Equal(6, CInt(Programma.Valore(Db, "SELECT UltimoProgrLgg FROM contatorepd")))
-        Assert.Equal(1550D, CDec(Programma.Valore(Db, "SELECT TotaleDare FROM contatorepd")))
+        Assert.Equal(11702.05D, CDec(Programma.Valore(Db, "SELECT TotaleDare FROM contatorepd")))
+        ' The next period carries them on, cents and all.
+        Schermo.Esegui(Sub()
+                           f.DataInizio.Text = "01/01/2027"
+                           f.DataFine.Text = "31/12/2027"
+                           f.Command2.PerformClick()
+                       End Sub)
+        Assert.Equal(FormatNumber(11702.05, 2), Schermo.Leggi(Function() f.ProgAvere.Text))
         ' A period already printed, or one that ends before it starts, is refused.
         For Each inizio As String In {"01/01/2026", "01/01/2028"}
             Dim d As String = inizio
