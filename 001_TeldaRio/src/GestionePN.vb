@@ -503,9 +503,8 @@ L0:
         sql = sql & vbCrLf & ", IdQuadro"
         sql = sql & vbCrLf & ", IdModulo"
         sql = sql & vbCrLf & " FROM        TempLgg" & NomePc
-        ' Rows with a NULL idOrigine match neither this filter nor the one above, because NOT
-        ' applied to NULL > 0 is still unknown. They are not written back.
-        sql = sql & vbCrLf & " where NOT idorigine > 0"
+        ' Rows added while editing have a NULL idOrigine, which NOT ... > 0 alone would skip.
+        sql = sql & vbCrLf & " where NOT idorigine > 0 or idorigine is null"
         cn.Execute(sql)
 
         ' Numbers the new rows from their IdNum and the site id. For example, IdNum 4521 at site 7

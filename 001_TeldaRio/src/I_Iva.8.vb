@@ -366,9 +366,9 @@ Errore_e:
 
     ''' <summary>
     ''' This gives the row in rrcd1 the codes that the balances join and total on: the entry's lines
-    ''' (Salvataggio) and its VAT rows (I_Iva.3). Progetto gives the balance area for quadro 3 and 5.
+    ''' (Salvataggio) and its VAT rows (I_Iva.3, M_Iva.3). Progetto gives the balance area for quadro 3 and 5.
     ''' </summary>
-    Private Sub CodiciRiga(ByVal Progetto As Double)
+    Friend Shared Sub CodiciRiga(ByVal Progetto As Double)
         ' idModulo and idQuadro are looked up from IdGruppo, so IdGruppo must be assigned before
         ' this is called.
         rrcd1.Fields("idModulo").Value = F_IdModulo(rrcd1.Fields("IdGruppo").Value)

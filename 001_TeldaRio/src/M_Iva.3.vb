@@ -210,6 +210,7 @@ Partial Friend Class M_Iva
             rrcd1.Fields("Aliquota").Value = rrcd0.Fields("Aliquota").Value
             rrcd1.Fields("QuotaDeduzione").Value = CondizioneD
             rrcd1.Fields("TassoCambio").Value = TassoCambio.Text
+            I_Iva.CodiciRiga(rrcd1.Fields("idprogetto").Value)
 
             rrcd1.Update()
 SCAP0:
@@ -261,6 +262,7 @@ SCAP0:
             rrcd1.Fields("Aliquota").Value = rrcd0.Fields("Aliquota").Value
             rrcd1.Fields("QuotaDeduzione").Value = CondizioneD
             rrcd1.Fields("TassoCambio").Value = TassoCambio.Text
+            I_Iva.CodiciRiga(rrcd1.Fields("idprogetto").Value)
 
             rrcd1.Update()
 SCAP2:

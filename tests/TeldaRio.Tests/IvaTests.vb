@@ -94,7 +94,7 @@ Public Class IvaTests
         Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*)" & righe & SenzaCodici)))
     End Sub
 
-    ''' <summary>T-B43: the invoice is found in I_iva_Modifica, the supplier's invoice number is changed in M_Iva, and the save writes it back.</summary>
+    ''' <summary>T-B43: the invoice is found in I_iva_Modifica; in M_Iva its cost line's amount (T-B43l) and the supplier's invoice number are changed, and the save writes the entry back with its new VAT line.</summary>
     <Fact>
     Public Sub AnInvoiceIsCorrectedAndItsLinesWrittenBack()
         Dim iva As Avvio_Iva = MenuIva()
@@ -113,17 +113,22 @@ Public Class IvaTests
         Dim c As M_Iva = Schermo.Aperta(Of M_Iva)()
         Dim corretto As String = numero & "/C"
         Dim messaggi As List(Of String) = Schermo.Completa(Sub()
-                                                               ' The header line (the supplier's 1,220): its invoice number is corrected.
+                                                               ' The cost line 1,000 becomes 1,200: the form recomputes its VAT line.
+                                                               DoppioClic(c.DataGrid1, "euroDepositi", 1000D)
+                                                               Scrivi(c.Eurodepositi, "1200")
+                                                               ' The header line (the supplier's 1,220): its invoice number and total are corrected.
                                                                DoppioClic(c.DataGrid1, "euroPrelievi", 1220D)
                                                                Scrivi(c.NumeroFattura, corretto)
-                                                               Scrivi(c.TotFEuro, "1220")
+                                                               Scrivi(c.TotFEuro, "1464")
                                                                c.Command1.PerformClick()
                                                            End Sub)
         Assert.Empty(messaggi)
         Dim nuove As String = " FROM partitadoppia WHERE NumeroFatturaAcquisto = N'" & corretto & "'"
         Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*)" & righe)))
         Assert.Equal(3, CInt(Programma.Valore(Db, "SELECT COUNT(*)" & nuove & " AND NumeroTransazione = " & transazione)))
-        Assert.Equal(1220D, CDec(Programma.Valore(Db, "SELECT EuroPrelievi" & nuove & " AND TraIva = 1 AND IdContatto = 9001")))
+        Assert.Equal(1464D, CDec(Programma.Valore(Db, "SELECT EuroPrelievi" & nuove & " AND TraIva = 1 AND IdContatto = 9001")))
+        Assert.Equal(264D, CDec(Programma.Valore(Db, "SELECT EuroDepositi" & nuove & " AND TraIva = 99 AND IdGruppo = 38001")))
+        Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*)" & nuove & SenzaCodici)))
         ' All three lines keep the invoice's register number.
         Assert.Equal(1, CInt(Programma.Valore(Db, "SELECT COUNT(DISTINCT NumeroFattura)" & nuove & " AND NumeroFattura > 0")))
         Assert.False(Schermo.Leggi(Function() c.Visible))
