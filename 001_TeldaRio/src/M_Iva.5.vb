@@ -115,7 +115,8 @@ Partial Friend Class M_Iva
 		' The form closes only after the payment schedules have been updated.
 		' Lines saved here were given NumeroFattura 0, and lines added here no entry number: they take
 		' back the invoice's register number and the entry's number.
-		EseguiSqlComm("Update " & NomeTemp & " set NumeroFattura = " & CDbl(C_fattura) & ", NumeroTransazione = " & N_transizione)
+		EseguiSqlComm("Update " & NomeTemp & " set NumeroFattura = " & CDbl(C_fattura))
+		EseguiSqlParam("Update " & NomeTemp & " set NumeroTransazione = @p0", N_transizione)
 		AggiornaPn()
 		AggiornaScadenziari(N_transizione, Sede_Passaggio, False)
 		Me.Close()
