@@ -96,7 +96,7 @@ Module IsNothing
     End Function
 
     ''' <summary>
-    ''' True when the ToString text of the argument is empty, zero or a zero date; a valid date or a
+    ''' True when the text of the box is empty, zero or a zero date; a valid date or a
     ''' non-zero number gives False. Any error jumps to Fine and leaves True, as with a Nothing
     ''' argument.
     ''' </summary>
@@ -105,7 +105,7 @@ Module IsNothing
         Dim sBuffer As String
         On Error GoTo Fine
 
-        sBuffer = VarToTest.ToString
+        sBuffer = VarToTest.Text
         If IsDate(sBuffer) Then
             Dim dBuffer As Date = sBuffer
             Return False

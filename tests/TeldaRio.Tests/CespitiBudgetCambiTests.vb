@@ -82,6 +82,14 @@ Public Class CespitiBudgetCambiTests
         n = CInt(Programma.Valore(Db, "SELECT NumeroTransazione FROM cespitiammortamenti"))
         Assert.Equal(240D, CDec(Programma.Valore(Db, "SELECT europrelievi FROM partitadoppia WHERE numerotransazione = " & n & " AND IdGruppo = 20001")))
         Assert.Equal(240D, CDec(Programma.Valore(Db, "SELECT p.eurodepositi FROM partitadoppia p JOIN conti c ON c.IdConto = p.IdConto AND c.IdProgetto = 101 AND c.IdGruppi = 'E.5' WHERE p.numerotransazione = " & n & " AND p.IdGruppo = 168001")))
+        ' The grid's export with the date box emptied is refused, and no workbook is written.
+        Dim file As String = IO.Path.Combine(Programma.Radice, "work", "output", "AmmortamentiSenzaData.xlsx")
+        If IO.File.Exists(file) Then IO.File.Delete(file)
+        Assert.Equal({TeldaRio.S_NonCompleto()}, Schermo.Dialogo(Sub()
+                                                                     a.DataTransazione.Text = ""
+                                                                     a.Command39.PerformClick()
+                                                                 End Sub, file))
+        Assert.False(IO.File.Exists(file))
     End Sub
 
     <Fact>
