@@ -110,7 +110,7 @@ Friend Class Login
 	Private Sub cmdUpdate_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdUpdate.Click
         ' Inserisce o modifica nuovo utente
          
-        If Not IsNt(txtNomeUtente.Text) Then
+        If Not IsNt(txtNomeUtente) Then
 
             TblInput = "select Administrator from "
             TblInput = TblInput & " AbilitazioneAccessi"
