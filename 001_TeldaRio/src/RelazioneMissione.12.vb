@@ -29,9 +29,9 @@ Partial Public Class RelazioneMissione
         ' Apertura is the net (deposits minus withdrawals) of the year's rows whose transaction,
         ' matched by NumeroTransazione and idsede, also has a row in the opening group.
         sql &= vbCrLf & " , (Select sum (EuroDepositi-EuroPrelievi) as Saldo from partitadoppia P"
-        ' The subqueries filter only on idgruppo, not on the contact, so every contact in the same
-        ' group shows the same four amounts.
-        sql &= vbCrLf & "      Where idgruppo=partitadoppia.idgruppo "
+        ' The subqueries match the outer row's group and contact, so each contact shows its own
+        ' four amounts.
+        sql &= vbCrLf & "      Where idgruppo=partitadoppia.idgruppo and P.idcontatto=Contatti.idcontatto "
         sql &= vbCrLf & "      and (year(P.datatransazione) =" & AnnoPerSql() & ")"
         sql &= vbCrLf & "              and ( EXISTS"
         sql &= vbCrLf & "                  (SELECT  numerotransazione FROM partitadoppia AS B "
@@ -46,7 +46,7 @@ Partial Public Class RelazioneMissione
         ' Incrementi and Decrementi take the given year's rows whose transaction has no row in the
         ' opening group.
         sql &= vbCrLf & " , (Select sum (EuroDepositi) as Saldo from partitadoppia P"
-        sql &= vbCrLf & "      Where idgruppo=partitadoppia.idgruppo "
+        sql &= vbCrLf & "      Where idgruppo=partitadoppia.idgruppo and P.idcontatto=Contatti.idcontatto "
         sql &= vbCrLf & "      and (year(P.datatransazione) =" & AnnoPerSql() & ")"
         sql &= vbCrLf & "              and NOT ( EXISTS"
         sql &= vbCrLf & "                  (SELECT  numerotransazione FROM partitadoppia AS B "
@@ -59,7 +59,7 @@ Partial Public Class RelazioneMissione
         sql &= vbCrLf & ")  as Incrementi"
 
         sql &= vbCrLf & " , (Select sum (EuroPrelievi) as Saldo from partitadoppia P"
-        sql &= vbCrLf & "      Where idgruppo=partitadoppia.idgruppo "
+        sql &= vbCrLf & "      Where idgruppo=partitadoppia.idgruppo and P.idcontatto=Contatti.idcontatto "
         sql &= vbCrLf & "      and (year(P.datatransazione) =" & AnnoPerSql() & ")"
         sql &= vbCrLf & "              and NOT ( EXISTS"
         sql &= vbCrLf & "                  (SELECT  numerotransazione FROM partitadoppia AS B "
@@ -74,7 +74,7 @@ Partial Public Class RelazioneMissione
         ' Saldo is the year's net without transactions that touch the closing group. For example,
         ' deposits of 500 and withdrawals of 200 with no closing rows give 300,00.
         sql &= vbCrLf & " , (Select sum (Eurodepositi-EuroPrelievi) as Saldo from partitadoppia P"
-        sql &= vbCrLf & "      Where idgruppo=partitadoppia.idgruppo "
+        sql &= vbCrLf & "      Where idgruppo=partitadoppia.idgruppo and P.idcontatto=Contatti.idcontatto "
         sql &= vbCrLf & "      and (year(P.datatransazione) =" & AnnoPerSql() & ")"
         sql &= vbCrLf & "              and NOT ( EXISTS"
         sql &= vbCrLf & "                  (SELECT  numerotransazione FROM partitadoppia AS B "
@@ -94,7 +94,7 @@ Partial Public Class RelazioneMissione
         sql &= vbCrLf & "WHERE     (Tipoanagrafica.IdGruppo > 0)"
         ' Grouping by IDGruppo as well yields one row per contact and group, so a contact booked
         ' under two groups appears twice.
-        sql &= vbCrLf & "GROUP BY Tipoanagrafica.TipoAnagrafe, Contatti.NomeSocietà, Contatti.Città, Stati.DescStato"
+        sql &= vbCrLf & "GROUP BY Tipoanagrafica.TipoAnagrafe, Contatti.NomeSocietà, Contatti.Città, Stati.DescStato, Contatti.idcontatto"
         sql &= vbCrLf & " , partitadoppia.IDGruppi"
         sql &= vbCrLf & " , partitadoppia.IDGruppo"
         sql &= vbCrLf & "ORDER BY partitadoppia.IDGruppi,Tipoanagrafica.TipoAnagrafe, Contatti.NomeSocietà, Contatti.Città, Stati.DescStato"
