@@ -289,7 +289,7 @@ Partial Friend Class PagamentiEmissione2
 
                 ' The running total for the trailer is built from the same rounded amounts written
                 ' in each record 10.
-                TotaleDistinta.Text = CDbl(TotaleDistinta.Text) + Math.Round(rrcd1.Fields("ImportoPagamento").Value, 2)
+                TotaleDistinta.Text = CDec(TotaleDistinta.Text) + Math.Round(rrcd1.Fields("ImportoPagamento").Value, 2)
             End If
             rrcd1.MoveNext()
         Loop
@@ -539,7 +539,7 @@ Partial Friend Class PagamentiEmissione2
         ' The total is in cents, truncated by Int: 1234.56 becomes 123456, written as
         ' "000000000123456". TotaleDistinta must still hold the sum built in Emissione, so
         ' CalcolaTotale must not run before this record is written.
-        Dim totale As Double = Int(CDbl(TotaleDistinta.Text) * 100)
+        Dim totale As Double = Int(CDec(TotaleDistinta.Text) * 100)
         Dim testoTotale As String = totale
         TPGEF.REFG = "000000000000000"
         TPGEF.REFH = Format(Val(testoTotale), "000000000000000")

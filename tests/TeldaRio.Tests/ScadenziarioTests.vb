@@ -403,6 +403,8 @@ Public Class ScadenziarioTests
         Dim s As Avvio_Scadenziario = Menu()
         Dati()
         Distinta(s)
+        ' A batch of 2.349,47: in Double 2349.47 * 100 is 234946.99..., one cent short once cut to cents.
+        Programma.Valore(Db, "UPDATE FornitoriEmettiPagamenti SET ImportoPagamento = 2349.47 WHERE IdFornitore = 900001")
         ' The company's data the file heads with (its SIA code), as the company's form keeps them.
         Programma.Valore(Db, "DELETE FROM datiazienda INSERT INTO datiazienda (Nome, Città, CodiceSia, ABI, CAB, CCORRENTE, ModuloFattura, SocioUnico, StatoLiquidazione, OrganoGoverno) VALUES (N'Ente Prova', N'Roma', N'A1B2C', 3069, 1600, N'000099999999', 0, 0, N'LN', N'LN')")
         ' As after a new start: no bank chosen in this session.
@@ -428,11 +430,13 @@ Public Class ScadenziarioTests
         Assert.Contains("Nome Distinta:", String.Join(" | ", m))
         ' Its payment record (10): due date, amount in cents, the bank's and the supplier's ABI/CAB; the supplier's IBAN (17).
         Dim testo As String = IO.File.ReadAllText(file)
-        Assert.Contains("101126480000000000012200-050341170100000000123403069016", testo)
+        Assert.Contains("101126480000000000234947-050341170100000000123403069016", testo)
+        ' The closing record (EF): one payment, the same total in cents.
+        Assert.Contains("0000001000000000000000000000000234947", testo)
         Assert.Contains("17IT60X0306901600000012345678", testo)
         Assert.Equal(1, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM FornitoriEmettiPagamenti WHERE IdFornitore = 900001 AND DataValuta = '20261216'")))
         ' The batch printed: the report's view holds it.
-        Assert.Equal(122D, CDec(Programma.Valore(Db, "SELECT SUM(ImportoPagamento) FROM Estrazionepagamentidistinta WHERE IdFornitore = 900001")))
+        Assert.Equal(2349.47D, CDec(Programma.Valore(Db, "SELECT SUM(ImportoPagamento) FROM Estrazionepagamentidistinta WHERE IdFornitore = 900001")))
         Schermo.Completa(Sub() Schermo.Aperta(Of PagamentiDistintaModifica)().Command4.PerformClick())
     End Sub
 
