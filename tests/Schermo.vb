@@ -74,8 +74,9 @@ Public Module Schermo
         c.GetType().GetMethod(nome, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance, Nothing, New Type() {e.GetType()}, Nothing).Invoke(c, New Object() {e})
     End Sub
 
-    ''' <summary>Text typed into a field, then Enter.</summary>
+    ''' <summary>Text typed into a field, then Enter; a read-only box takes no typing, so the test fails there.</summary>
     Public Sub Scrivi(ByVal c As Control, ByVal testo As String)
+        If TypeOf c Is TextBoxBase AndAlso CType(c, TextBoxBase).ReadOnly Then Throw New InvalidOperationException(c.Name & " is read-only: a user can't type into it")
         c.Focus()
         c.Text = testo
         Tasto(c, ChrW(13))

@@ -85,7 +85,6 @@
         Me.DataValuta.Location = New System.Drawing.Point(626, 614)
         Me.DataValuta.MaxLength = 0
         Me.DataValuta.Name = "DataValuta"
-        Me.DataValuta.ReadOnly = True
         Me.DataValuta.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.DataValuta.Size = New System.Drawing.Size(77, 20)
         Me.DataValuta.TabIndex = 12
@@ -144,7 +143,6 @@
         Me.Data.Location = New System.Drawing.Point(454, 614)
         Me.Data.MaxLength = 0
         Me.Data.Name = "Data"
-        Me.Data.ReadOnly = True
         Me.Data.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.Data.Size = New System.Drawing.Size(77, 20)
         Me.Data.TabIndex = 6

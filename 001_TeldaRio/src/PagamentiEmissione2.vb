@@ -344,7 +344,7 @@ Partial Friend Class PagamentiEmissione2
     Private Sub CaricaTi16()
         TPG16.R16A = ""
         TPG16.R16B = "16"
-        TPG16.R16C = RSet(TPG10.R10B, Len(TPG16.R16C))
+        TPG16.R16C = RSet(TPG10.R10B, 7)
         ' This is the IBAN of the own bank, the contact Id_banca.
         sql = "select * from contatti where idcontatto = " & Id_banca
         rcd.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
@@ -357,7 +357,7 @@ Partial Friend Class PagamentiEmissione2
     Private Sub CaricaTi17()
         TPG17.R17A = ""
         TPG17.R17B = "17"
-        TPG17.R17C = RSet(TPG10.R10B, Len(TPG17.R17C))
+        TPG17.R17C = RSet(TPG10.R10B, 7)
         ' rrcd0 is still the supplier contact opened in Emissione. It is closed only after the
         ' PagamentoDistintaDefinitiva row is saved.
         TPG17.R17E = rrcd0.Fields("IBAN").Value
@@ -369,7 +369,7 @@ Partial Friend Class PagamentiEmissione2
         On Error Resume Next
         TPG20.R20A = ""
         TPG20.R20B = "20"
-        TPG20.R20C = RSet(TPG10.R10B, Len(TPG20.R20C))
+        TPG20.R20C = RSet(TPG10.R10B, 7)
         TPG20.R20D = Space(30)
         TPG20.R20E = Space(30)
         TPG20.R20F = Space(30)
@@ -390,7 +390,7 @@ Partial Friend Class PagamentiEmissione2
     Private Sub CaricaTI30()
         TPG30.R30A = " "
         TPG30.R30B = "30"
-        TPG30.R30C = RSet(TPG10.R10B, Len(TPG30.R30C))
+        TPG30.R30C = RSet(TPG10.R10B, 7)
         TPG30.R30D = Space(30)
         TPG30.R30E = Space(30)
         TPG30.R30F = Space(30)
@@ -411,7 +411,7 @@ Partial Friend Class PagamentiEmissione2
         On Error Resume Next
         TPG40.Filler8 = " "
         TPG40.R40A = "40"
-        TPG40.R40B = RSet(TPG10.R10B, Len(TPG40.R40B))
+        TPG40.R40B = RSet(TPG10.R10B, 7)
         TPG40.R40C = Space(30)
         TPG40.R40D = Space(5)
         TPG40.R40E = Space(25)
@@ -427,7 +427,7 @@ Partial Friend Class PagamentiEmissione2
         On Error Resume Next
         TPG50.filler10 = " "
         TPG50.R50A = "50"
-        TPG50.R50B = RSet(TPG10.R10B, Len(TPG50.R50B))
+        TPG50.R50B = RSet(TPG10.R10B, 7)
         ' NumeroFattura ends in " - ". Trim drops the last space, and cutting two from the
         ' untrimmed length drops the dash, so "A1 del D - " becomes "A1 del D ".
         Stringa = Strings.Left(Trim(NumeroFattura), Len(NumeroFattura) - 2)
@@ -472,7 +472,7 @@ Partial Friend Class PagamentiEmissione2
     Private Sub CaricaTI70()
         TPG70.filler14 = " "
         TPG70.R70A = "70"
-        TPG70.R70B = RSet(TPG10.R10B, Len(TPG70.R70B))
+        TPG70.R70B = RSet(TPG10.R10B, 7)
         TPG70.filler15 = Space(110)
         AggiungiPagamento("TPG70R")
     End Sub
@@ -508,7 +508,7 @@ Partial Friend Class PagamentiEmissione2
         TPGPG.filler1 = " "
         TPGPG.RRBA = "PC"
         TPGPG.RRBB = CodiceSia
-        TPGPG.RRBC = CStr(F_MioAbi())
+        TPGPG.RRBC = Format(F_MioAbi(), "00000")
         ' Today is written as DDMMYY: Format gives four year digits and Right keeps the last two.
         ' Each record 10 and the trailer reuse this date.
         TPGPG.RRBD = Format(DateAndTime.Day(Today), "00") & Format(Month(Today), "00") & Strings.Right(Format(Year(Today), "00"), 2)
@@ -548,9 +548,9 @@ Partial Friend Class PagamentiEmissione2
         ' dropping a CaricaTI call in the Emissione loop must change the 8.
         testoTotale = 2 + QuantePagamento * 8
         TPGEF.REFI = Format(Val(testoTotale), "0000000")
-        TPGEF.filler18 = Space(14)
+        TPGEF.filler18 = Space(24)
         TPGEF.REFJ = "E"
-        TPGEF.filler19 = Space(16)
+        TPGEF.filler19 = Space(6)
         AggiungiPagamento("TPGEFR")
     End Sub
 	

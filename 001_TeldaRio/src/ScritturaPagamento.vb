@@ -66,9 +66,9 @@ Module ScritturaPagamento
 
         Select Case Quale
             Case "TPGPGR"
-                ' New String on an array that was never assigned returns an empty string instead
-                ' of failing. A missing field therefore shortens the line and shifts every later
-                ' position to the left.
+                ' Riempi pads every field to its declared width first, so a field left unassigned
+                ' or assigned short writes spaces and no later position shifts.
+                Riempi(TPGPG)
                 Riga = New String(TPGPG.filler1)
                 Riga += New String(TPGPG.RRBA)
                 Riga += New String(TPGPG.RRBB)
@@ -84,6 +84,7 @@ Module ScritturaPagamento
                 objStreamWriter.WriteLine(Riga)
 
             Case "TPG10R"
+                Riempi(TPG10)
                 Riga = ""
                 Riga = New String(TPG10.Filler3)
                 Riga += New String(TPG10.R10A)
@@ -108,6 +109,7 @@ Module ScritturaPagamento
                 objStreamWriter.WriteLine(Riga)
 
             Case "TPG16R"
+                Riempi(TPG16)
                 Riga = ""
                 Riga = New String(TPG16.R16A)
                 Riga += New String(TPG16.R16B)
@@ -116,6 +118,7 @@ Module ScritturaPagamento
                 Riga += New String(TPG16.R16L)
                 objStreamWriter.WriteLine(Riga)
             Case "TPG17R"
+                Riempi(TPG17)
                 Riga = ""
                 Riga = New String(TPG17.R17A)
                 Riga += New String(TPG17.R17B)
@@ -124,6 +127,7 @@ Module ScritturaPagamento
                 Riga += New String(TPG17.R17K)
                 objStreamWriter.WriteLine(Riga)
             Case "TPG20R"
+                Riempi(TPG20)
                 Riga = New String(TPG20.R20A)
                 Riga += New String(TPG20.R20B)
                 Riga += New String(TPG20.R20C)
@@ -134,6 +138,7 @@ Module ScritturaPagamento
                 Riga += New String(TPG20.R20H)
                 objStreamWriter.WriteLine(Riga)
             Case "TPG30R"
+                Riempi(TPG30)
                 Riga = New String(TPG30.R30A)
                 Riga += New String(TPG30.R30B)
                 Riga += New String(TPG30.R30C)
@@ -144,6 +149,7 @@ Module ScritturaPagamento
                 Riga += New String(TPG30.R30H)
                 objStreamWriter.WriteLine(Riga)
             Case "TPG40R"
+                Riempi(TPG40)
                 Riga = New String(TPG40.Filler8)
                 Riga += New String(TPG40.R40A)
                 Riga += New String(TPG40.R40B)
@@ -154,6 +160,7 @@ Module ScritturaPagamento
                 Riga += New String(TPG40.filler9)
                 objStreamWriter.WriteLine(Riga)
             Case "TPG50R"
+                Riempi(TPG50)
                 Riga = New String(TPG50.filler10)
                 Riga += New String(TPG50.R50A)
                 Riga += New String(TPG50.R50B)
@@ -163,6 +170,7 @@ Module ScritturaPagamento
                 Riga += New String(TPG50.R50F)
                 objStreamWriter.WriteLine(Riga)
             Case "TPG60R"
+                Riempi(TPG60)
                 Riga = New String(TPG60.Filler12)
                 Riga += New String(TPG60.R60A)
                 Riga += New String(TPG60.R60B)
@@ -176,12 +184,14 @@ Module ScritturaPagamento
                 Riga += New String(TPG60.filler13)
                 objStreamWriter.WriteLine(Riga)
             Case "TPG70R"
+                Riempi(TPG70)
                 Riga = New String(TPG70.filler14)
                 Riga += New String(TPG70.R70A)
                 Riga += New String(TPG70.R70B)
                 Riga += New String(TPG70.filler15)
                 objStreamWriter.WriteLine(Riga)
             Case "TPGEFR"
+                Riempi(TPGEF)
                 Riga = New String(TPGEF.filler16)
                 Riga += New String(TPGEF.REFA)
                 Riga += New String(TPGEF.REFB)
@@ -204,6 +214,19 @@ Module ScritturaPagamento
         d = Len(Riga)
 
 
+    End Sub
+
+    ''' <summary>
+    ''' Pads each field of a record on the right with spaces to the width its VBFixedString gives,
+    ''' as a fixed-length string does. A longer value is kept whole.
+    ''' </summary>
+    Private Sub Riempi(Of T As Structure)(ByRef Record As T)
+        Dim Scatola As ValueType = Record
+        For Each Campo As Reflection.FieldInfo In GetType(T).GetFields()
+            Dim Larghezza As Integer = CType(Attribute.GetCustomAttribute(Campo, GetType(VBFixedStringAttribute)), VBFixedStringAttribute).Length
+            Campo.SetValue(Scatola, New String(CType(Campo.GetValue(Scatola), Char())).PadRight(Larghezza).ToCharArray())
+        Next
+        Record = CType(Scatola, T)
     End Sub
 
     ''' <summary>
@@ -465,8 +488,8 @@ Module ScritturaPagamento
 
     ''' <summary>
     ''' The MarshalAs and VBFixedString attributes neither allocate nor pad these arrays. Every
-    ''' field is Nothing until the caller assigns it, and the width written is the length the caller
-    ''' assigned. Keeping each field at exactly its SizeConst is the caller's job.
+    ''' field is Nothing until the caller assigns it; AggiungiPagamento pads each one to its
+    ''' VBFixedString width (Riempi) before the line is written.
     ''' </summary>
     Public Structure TPG10R
         <MarshalAs(UnmanagedType.ByValArray, SizeConst:=1), VBFixedString(1)> Public Filler3() As Char
@@ -616,8 +639,8 @@ Module ScritturaPagamento
     End Structure
 
     ''' <summary>
-    ''' The widths add up to 1+2+5+5+6+20+6+68+1+6 = 120 characters. If a SizeConst changes, the
-    ''' value the caller assigns must change with it, because nothing here pads or trims.
+    ''' The widths add up to 1+2+5+5+6+20+6+68+1+6 = 120 characters. AggiungiPagamento pads a
+    ''' shorter value to its width but trims nothing.
     ''' </summary>
     Public Structure TPGPGR
         <MarshalAs(UnmanagedType.ByValArray, SizeConst:=1), VBFixedString(1)> Public filler1() As Char

@@ -406,6 +406,7 @@ Public Class ScadenziarioTests
         ' A batch of 2.349,47: in Double 2349.47 * 100 is 234946.99..., one cent short once cut to cents.
         Programma.Valore(Db, "UPDATE FornitoriEmettiPagamenti SET ImportoPagamento = 2349.47 WHERE IdFornitore = 900001")
         ' The company's data the file heads with (its SIA code), as the company's form keeps them.
+        Programma.Valore(Db, "UPDATE contatti SET CodiceFiscale = N'FRNPRV80A01H501U' WHERE IdContatto = 900001")
         Programma.Valore(Db, "DELETE FROM datiazienda INSERT INTO datiazienda (Nome, Città, CodiceSia, ABI, CAB, CCORRENTE, ModuloFattura, SocioUnico, StatoLiquidazione, OrganoGoverno) VALUES (N'Ente Prova', N'Roma', N'A1B2C', 3069, 1600, N'000099999999', 0, 0, N'LN', N'LN')")
         ' As after a new start: no bank chosen in this session.
         Schermo.Esegui(Sub() Id_banca = 0)
@@ -423,8 +424,8 @@ Public Class ScadenziarioTests
                          End Sub)
         Dim e As PagamentiEmissione2 = Schermo.Aperta(Of PagamentiEmissione2)()
         Dim m As List(Of String) = Schermo.Completa(Sub()
-                                                        e.Data.Text = "15/12/2026"
-                                                        e.DataValuta.Text = "16/12/2026"
+                                                        Schermo.Scrivi(e.Data, "15/12/2026")
+                                                        Schermo.Scrivi(e.DataValuta, "16/12/2026")
                                                         e.Command2.PerformClick()
                                                     End Sub)
         Assert.Contains("Nome Distinta:", String.Join(" | ", m))
@@ -433,7 +434,12 @@ Public Class ScadenziarioTests
         Assert.Contains("101126480000000000234947-050341170100000000123403069016", testo)
         ' The closing record (EF): one payment, the same total in cents.
         Assert.Contains("0000001000000000000000000000000234947", testo)
-        Assert.Contains("17IT60X0306901600000012345678", testo)
+        Assert.Contains("170000001IT60X0306901600000012345678", testo)
+        ' Every record is 120 characters; the header carries the bank's ABI in 5 digits, record 30 the payment's number and the supplier's name at their places.
+        Dim righe As String() = IO.File.ReadAllLines(file)
+        Assert.All(righe, Sub(r) Assert.Equal(120, r.Length))
+        Assert.StartsWith(" PCA1B2C05034", righe(0))
+        Assert.Contains(righe, Function(r) r.StartsWith(" 300000001" & "Fornitore Prova".PadRight(30)))
         Assert.Equal(1, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM FornitoriEmettiPagamenti WHERE IdFornitore = 900001 AND DataValuta = '20261216'")))
         ' The batch printed: the report's view holds it.
         Assert.Equal(2349.47D, CDec(Programma.Valore(Db, "SELECT SUM(ImportoPagamento) FROM Estrazionepagamentidistinta WHERE IdFornitore = 900001")))
