@@ -46,7 +46,7 @@ namespace ADODB
         {
             if (Sql is null) throw Ado.Closed();
             Sql.Dispose();
-            Sql = null;
+            Sql = null; tran = null;
         }
 
         public Recordset Execute(string CommandText, [Optional] ref object RecordsAffected, int Options = -1)
@@ -64,10 +64,17 @@ namespace ADODB
             return rs;
         }
 
+        // A transaction on the connection: every command run on it until the commit or rollback takes part.
+        SqlTransaction tran;
+        public int BeginTrans() { if (Sql is null) throw Ado.Closed(); tran = Sql.BeginTransaction(); return 1; }
+        public void CommitTrans() { tran?.Commit(); tran = null; }
+        public void RollbackTrans() { tran?.Rollback(); tran = null; }
+
         internal SqlCommand Command(string sql)
         {
             if (Sql is null) throw Ado.Err(3709, "The connection cannot be used to perform this operation. It is either closed or invalid in this context.");
             var c = Sql.CreateCommand();
+            c.Transaction = tran;
             c.CommandText = sql;
             c.CommandTimeout = 0;
             return c;

@@ -10,6 +10,7 @@ namespace ADODB
     public enum ParameterDirectionEnum { adParamInput = 1 }
     public enum AffectEnum { adAffectCurrent = 1 }
     public enum SchemaEnum { adSchemaTables = 20 }
+    public enum EditModeEnum { adEditNone = 0, adEditInProgress = 1, adEditAdd = 2 }
     public enum EventReasonEnum
     {
         adRsnAddNew = 1, adRsnDelete = 2, adRsnUpdate = 3, adRsnUndoUpdate = 4, adRsnUndoAddNew = 5, adRsnUndoDelete = 6,

@@ -276,6 +276,17 @@ namespace ADODB
             row.AcceptChanges();
         }
 
+        public EditModeEnum EditMode { get { Live(); return (EditModeEnum)edit; } }
+
+        // The pending AddNew or edit is thrown away: the new row goes, the edited row takes back its values.
+        public void CancelUpdate()
+        {
+            Live();
+            if (edit == 2) { table.Rows.Remove(view[pos]); view.RemoveAt(pos); pos = prevPos; }
+            else if (edit == 1) view[pos].ItemArray = original;
+            edit = 0; changed.Clear(); original = null;
+        }
+
         // After an INSERT: the new IDENTITY value, and the defaults the server filled in, go into the row.
         void Refresh(DataRow row, object id)
         {
