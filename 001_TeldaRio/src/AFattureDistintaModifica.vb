@@ -163,6 +163,7 @@ Friend Class AFattureDistintaModifica
         With rrcd0
 
             .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+            If Err.Number <> 0 Then Exit Sub
 
             Do While Not .EOF
 
@@ -184,6 +185,7 @@ Friend Class AFattureDistintaModifica
             .Close()
 
         End With
+        If Err.Number <> 0 Then Exit Sub
 
         sql = "delete "
 
