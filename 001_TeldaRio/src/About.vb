@@ -65,7 +65,7 @@ Friend Class About
 
         CreaTempLgg()
         rrcd1.Open("AbilitazioneAccessi", cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-        On Error Resume Next
+        On Error GoTo 0
         If rrcd1.EOF Then
             Amministratore = True
             AB_Inserisci = True
@@ -282,7 +282,7 @@ Friend Class About
 			Exit Function
 		End If
         With rrcd
-            sql = "select * from abilitazioneaccessi where nomeutente like '" & Replace(UserName, "'", "''") & "'"
+            sql = "select * from abilitazioneaccessi where nomeutente = '" & Replace(UserName, "'", "''") & "'"
             .Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 If Not IsDBNull(.Fields("paswutente").Value) Then
