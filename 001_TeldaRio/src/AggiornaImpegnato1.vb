@@ -1051,7 +1051,7 @@ Module AggiornaImpegnato1
         sql = "update ClientiImpegniProgettiTesta set"
         sql = sql & vbCrLf & " Idpagamento=1 where Idpagamento is null "
         EseguiSqlComm(sql)
-        sql = "alter TABLE FornitoriImpegniProgettiTesta add"
+        sql = "alter TABLE ClientiImpegniProgettiTesta add"
         sql = sql & vbCrLf & " [NumeroContratto] nvarchar (30) NULL"
         EseguiSqlComm(sql)
 
