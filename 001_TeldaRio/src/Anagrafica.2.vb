@@ -187,7 +187,14 @@ Partial Friend Class Anagrafica
                     Else
                         rrcd1.Fields("ccorrente").Value = ""
                     End If
+                    Err.Clear()
                     rrcd1.Update()
+                    If Err.Number <> 0 Then
+                        MsgBox(Err.Description, MsgBoxStyle.Critical)
+                        rrcd1.CancelUpdate()
+                        Close_rrcd()
+                        Exit Sub
+                    End If
                     Close_rrcd()
                 End If
             End If
