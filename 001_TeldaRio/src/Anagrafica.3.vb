@@ -121,7 +121,7 @@ Partial Friend Class Anagrafica
         If IsNt(C_Stato) Then
 
             Risposta = MsgBox(S_NonCompleto, MsgBoxStyle.Critical)
-            DataCombo1.Focus()
+            DataCombo2.Focus()
 
             Errore = True
             Exit Sub
@@ -228,7 +228,15 @@ Partial Friend Class Anagrafica
             Else
                 rrcd1.Fields("Mnemo").Value = rrcd1.Fields("nomesocietà").Value
             End If
+            Err.Clear()
             rrcd1.Update()
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                rrcd1.CancelUpdate()
+                rrcd1.Close()
+                Errore = True
+                Exit Sub
+            End If
             ' The key is read back from the row just saved. Id_ConInfo follows it so later steps
             ' use the same company.
             Id_Fornitore = rrcd1.Fields("Idcontatto").Value
@@ -345,6 +353,7 @@ ErrRecord:
             rrcd1.Open(TblInput, cn, 1, 2)
             rrcd1.MoveFirst()
         End If
+        On Error GoTo ErrContatto
         ' The contact person is linked to the company through Id_Fornitore, so the company must
         ' already have a key.
         rrcd1.Fields("idContatto").Value = Id_Fornitore
@@ -356,14 +365,20 @@ ErrRecord:
         rrcd1.Fields("Note").Value = C_note_contatto.Text
         rrcd1.Fields("cognome").Value = Cognome.Text
         ' Only the function and note writes from here on are error-tolerant. Failures in the
-        ' fields above are raised.
+        ' fields above are reported.
         On Error Resume Next
         rrcd1.Fields("Funzione").Value = DataCombo5.Text
         rrcd1.Fields("Note").Value = C_note_contatto.Text
+        On Error GoTo ErrContatto
         rrcd1.Update()
         Close_rrcd()
         ' The form is resized again after saving so it reflects the saved contact.
         Ridimensiona()
+        Exit Sub
+ErrContatto:
+        MsgBox(Err.Description)
+        If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+        rrcd1.Close()
     End Sub
 
 End Class
