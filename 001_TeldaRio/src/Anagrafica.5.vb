@@ -89,13 +89,17 @@ Partial Friend Class Anagrafica
 		
 		If IsNt(DataGrid1.Rows.Count) Then Exit Sub
 		
-		On Error Resume Next
+		If DataGrid1.CurrentRow Is Nothing Then Exit Sub
+		On Error GoTo ErrDoppioClick
 		' passo alla Sub visualizza_contatto()
 		'qui prendo la posizione di partenza il primo record che vedo e la riga in cui mi posiziono
 		PosStart1 = DataGrid1.FirstDisplayedScrollingRowIndex
 		PosDgv1 = DataGrid1.CurrentRow.Index
 		Visualizza_contatto()
 		Cognome.Focus()
+		Exit Sub
+ErrDoppioClick:
+		MsgBox(Err.Description)
 	End Sub
 	
 	Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
