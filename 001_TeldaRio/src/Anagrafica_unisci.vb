@@ -593,6 +593,7 @@ Err_Renamed:
         Select Case Elemento_Griglia
 
             Case "Sel"
+                If e.RowIndex < 0 Then Exit Sub
                 Valore_da_Aggiornare = ControllaCheckCell(DataGrid1, e.ColumnIndex)
 
 
