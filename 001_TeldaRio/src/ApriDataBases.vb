@@ -6,8 +6,8 @@ Module ApriDataBases
     Public Function F_Versione() As String
         StringaVersione = My.Application.Info.ProductName
         StringaVersione = StringaVersione & " - Ver.Nr. " & My.Application.Info.Version.Major
-        StringaVersione = StringaVersione & "." & My.Application.Info.Version.Build
         StringaVersione = StringaVersione & "." & My.Application.Info.Version.Minor
+        StringaVersione = StringaVersione & "." & My.Application.Info.Version.Build
         StringaVersione = StringaVersione & ":" & My.Application.Info.Version.Revision
         F_Versione = StringaVersione
     End Function
@@ -80,6 +80,7 @@ Module ApriDataBases
         Exit Function
 L0:
         MsgBox("Server" & vbCrLf & vbCrLf & vbCrLf & Err.Description)
+        F_ControllaSql = False
 
     End Function
 
@@ -197,8 +198,8 @@ L0:
             If Not rs.EOF Then
                 C_sede_Sql = rs.Fields("id").Value
             Else
+                rs.Close()
                 sql = "Select * from link_programma "
-                sql = sql & " where  "
                 sql = sql & " ORDER By Id"
                 rs.Open(sql, cn_Aziende, 1, 2)
                 If Not rs.EOF Then
@@ -216,8 +217,8 @@ L0:
             If Not rs.EOF Then
                 C_sede_Sql = rs.Fields("id").Value
             Else
+                rs.Close()
                 sql = "Select * from link_programma "
-                sql = sql & " where  "
                 sql = sql & " ORDER By Id"
                 rs.Open(sql, cn_Aziende, 1, 2)
                 If Not rs.EOF Then
@@ -411,10 +412,10 @@ L0:
                 Leggi_UID = ""
             Else
                 us = InStr(Sr + 1, Stringa, ";")
-                ' The result starts one character after the semicolon, so it keeps the key: for
-                ' "Driver=X;Server=S;UID=sa;PWD=p;" Sr is 18, us is 25, and Mid(…, 19, 6) returns
-                ' "UID=sa", not "sa".
-                Leggi_UID = Mid(Stringa, Sr + 1, us - Sr - 1)
+                ' The result starts right after "UID=", so it holds only the value: for
+                ' "Driver=X;Server=S;UID=sa;PWD=p;" Sr is 18, us is 25, and Mid(…, 23, 2) returns
+                ' "sa".
+                Leggi_UID = Mid(Stringa, Sr + 5, us - Sr - 5)
             End If
             Ch = Mid(Stringa, Sr + 5, 1)
         Else
@@ -423,11 +424,11 @@ L0:
             ' Fallback for connection strings that use the key ";ID utente=", which is 11
             ' characters long, so the character after "=" is at Sr + 11.
             Sr = InStr(1, ConnServer, ";ID utente=")
-            If Mid(Stringa, Sr + 11, 1) = ";" Then
+            If Sr = 0 OrElse Mid(Stringa, Sr + 11, 1) = ";" Then
                 Leggi_UID = ""
             Else
                 us = InStr(Sr + 1, Stringa, ";")
-                Leggi_UID = Mid(Stringa, Sr + 1, us - Sr - 1)
+                Leggi_UID = Mid(Stringa, Sr + 11, us - Sr - 11)
             End If
             Ch = Mid(Stringa, Sr + 11, 1)
         End If
@@ -439,16 +440,18 @@ L0:
         Leggi_PWD = ""
         Sr = 0 : us = 0
 
+        Dim Lk As Integer = 5
         Sr = InStr(1, ConnServer, ";PWD=")
         If IsNothing.IsNt(Sr) Then
             Sr = InStr(1, ConnServer, ";Password=")
+            Lk = 10
         End If
         sql = Mid(ConnServer, Sr + (Len(ConnServer) - Sr), 1)
-        If Mid(ConnServer, Sr + (Len(ConnServer) - Sr), 1) = ";" Then
+        If Sr = 0 OrElse Mid(ConnServer, Sr + Lk, 1) = ";" Then
             Leggi_PWD = ""
         Else
             us = InStr(Sr + 1, ConnServer, ";")
-            Leggi_PWD = Mid(ConnServer, Sr + 1, us - Sr - 1)
+            Leggi_PWD = Mid(ConnServer, Sr + Lk, us - Sr - Lk)
         End If
     End Function
 
@@ -467,7 +470,7 @@ L0:
         Rcs = New ADODB.Recordset
         sql = "Select * from link_programmaTerminale"
         sql = sql & vbCrLf & " where  "
-        sql = sql & vbCrLf & " Nometerminale like '" & Replace(NomePc, "'", "''") & "'"
+        sql = sql & vbCrLf & " Nometerminale = '" & Replace(NomePc, "'", "''") & "'"
 
         With Rcs
 
@@ -520,7 +523,7 @@ L0:
     Public Function Leggi_IndirizzoMdf() As Boolean
         Nome_IndirizzoMdf = F_NomeIndirizzoMdf()
         ' Always returns True; the fixed folder is used when no Mdf folder was found.
-        If Not IsNothing.IsNt(CreaDataBaseTemp.NomeIndirizzoMdf) Then
+        If Not IsNothing.IsNt(Nome_IndirizzoMdf) Then
             Return True
         Else
             Nome_IndirizzoMdf = "C:\Coge\Sedi\"
