@@ -13,6 +13,7 @@ Module ApriOutlook
         Dim Temporaneo As Integer
         Dim mailstring As String
         Dim lTemp As Boolean
+        Dim sCorpo As String = sBody
         lTemp = False
         On Error GoTo ControlloErrori
         mailstring = "mailto:" & sTo
@@ -23,18 +24,20 @@ Module ApriOutlook
             mailstring = mailstring & "&bcc=" & sCcn
         End If
         If Not IsNothing.IsNt(sSubject) Then
-            mailstring = mailstring & "&subject=" & sSubject
+            mailstring = mailstring & "&subject=" & Uri.EscapeDataString(sSubject)
         End If
         If Not IsNothing.IsNt(NomeAttach) Then
-            sBody = sBody & vbNewLine & NomeAttach
+            sCorpo = sCorpo & vbNewLine & NomeAttach
         End If
-        If Not IsNothing.IsNt(sBody) Then
-            mailstring = mailstring & "&body=" & sBody
+        If Not IsNothing.IsNt(sCorpo) Then
+            mailstring = mailstring & "&body=" & Uri.EscapeDataString(sCorpo)
         End If
         If Not IsNothing.IsNt(NomeAttach) Then
             mailstring = mailstring & "&Attachement=" & NomeAttach
         End If
+        If Len(mailstring) > Len("mailto:" & sTo) Then Mid(mailstring, Len("mailto:" & sTo) + 1, 1) = "?"
         Temporaneo = ShellExecute(hWnd, "open", mailstring, vbNullString, vbNullString, 2)
+        lTemp = Temporaneo > 32
         Return lTemp
 ControlloErrori:
         MsgBox(Err.Description)
