@@ -132,7 +132,7 @@ Partial Friend Class Avvia_Bilanci
             rrcd1 = New ADODB.Recordset
             ' Ties go to the credit side: with 4 on each side CaricaAvereBilLocale runs. Area 0 is
             ' always loaded as quadro 4 (debit) or 6 (credit). Other areas use 3 on the debit side
-            ' and, on the credit side, the last idquadro read.
+            ' and 5 on the credit side.
             If ImportoDare > ImportoAvere Then
                 VarIdQuadro = 3
                 If VarMemIdquadro = 0 Then
@@ -141,6 +141,7 @@ Partial Friend Class Avvia_Bilanci
                 CaricaDareBilLocale(VarMemIdquadro, VarIdQuadro)
 
             Else
+                VarIdQuadro = 5
                 If VarMemIdquadro = 0 Then
                     VarIdQuadro = 6
                 End If
@@ -203,7 +204,7 @@ Partial Friend Class Avvia_Bilanci
         cn.Execute(sql)
         sql = " UPDATE BilancioSezioniContra set SaldoCurrPrA = 0 where  SaldoCurrPrA  IS NULL "
         cn.Execute(sql)
-        sql = " UPDATE BilancioSezioniContra set IdGruppiRA = IdGruppiA  where not IdGruppiA IS NULL and IdGruppiRD IS NULL"
+        sql = " UPDATE BilancioSezioniContra set IdGruppiRA = IdGruppiA  where not IdGruppiA IS NULL and IdGruppiRA IS NULL"
         cn.Execute(sql)
         ' These four run in this order and each fills only NULLs. D and A first borrow from each
         ' other, then RD is taken from A and RA from RD, so values already set are kept.
@@ -284,9 +285,10 @@ Partial Friend Class Avvia_Bilanci
         Close_rrcd()
         Exit Sub
 gesterr:
-        ' Any runtime error resumes at the statement after the one that failed. Later steps and
-        ' the report still run.
-        Resume Next
+        ' Any runtime error is shown to the user and the build stops. Later steps and the report
+        ' do not run.
+        MsgBox(Err.Description)
+        Exit Sub
 
     End Sub
 
@@ -465,7 +467,7 @@ gesterr:
 
     Private Sub DataProgetto_KeyUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles DataProgetto.KeyUp
         Dim KeyCode As Short = eventArgs.KeyCode
-        Dim Shift As Short = eventArgs.Shift
+        Dim Shift As Integer = eventArgs.Modifiers
         If (KeyCode = System.Windows.Forms.Keys.F8 And (Shift And System.Windows.Forms.Keys.Control) = 0) Then
             sql = "Select id,titolobreve from progetti"
 
