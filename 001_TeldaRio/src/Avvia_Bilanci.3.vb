@@ -92,7 +92,7 @@ Partial Friend Class Avvia_Bilanci
         sql = sql & vbCrLf & " SUM(P.EuroDepositi - P.EuroPrelievi) AS Euro, "
         sql = sql & vbCrLf & " P.IdSedeCompetenza, OrdineBilancio.Ordine, "
         sql = sql & vbCrLf & " elencosedi.Città"
-        sql = sql & vbCrLf & " FROM         " & NomeContabilità & " INNER JOIN"
+        sql = sql & vbCrLf & " FROM         " & NomeContabilità & " AS P INNER JOIN"
         sql = sql & vbCrLf & "                       conti ON P.IDConto = conti.IdConto INNER JOIN"
         sql = sql & vbCrLf & "                       OrdineBilancio ON conti.IdMacro = OrdineBilancio.IDMacroContiCoge INNER JOIN"
         sql = sql & vbCrLf & "                       elencosedi ON P.IdSedeCompetenza = elencosedi.IdSede"
@@ -275,11 +275,11 @@ ExitFunction:
         ContaRigheExp = Cont
         Exit Function
 
-' The error message is shown and execution resumes at the next statement, so the function still
-' returns whatever Cont holds.
+' The error message is shown and the function exits, returning whatever Cont holds.
 Errori:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd3.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd3.Close()
+        Resume ExitFunction
     End Function
     ' Maggiori Entrate  
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
