@@ -145,8 +145,8 @@ Partial Friend Class Avvia_Bilanci
 			Else
 				
 				
-				' For areas other than 0, idQuadro stays as set by the last row read, so it must
-				' stay declared outside the loop.
+				' Credit side uses quadro 5, or 6 for area 0.
+				idQuadro = 5
 				If idareabil = 0 Then idQuadro = 6
 				CaricaAvereBilLocale(idareabil, idQuadro)
 			End If
@@ -200,7 +200,7 @@ Partial Friend Class Avvia_Bilanci
 		cn.Execute(sql)
 		sql = " UPDATE BilancioSezioniContra set SaldoCurrPrA = 0 where  SaldoCurrPrA  IS NULL "
 		cn.Execute(sql)
-		sql = " UPDATE BilancioSezioniContra set IdGruppiRA = IdGruppiA  where not IdGruppiA IS NULL and IdGruppiRD IS NULL"
+		sql = " UPDATE BilancioSezioniContra set IdGruppiRA = IdGruppiA  where not IdGruppiA IS NULL and IdGruppiRA IS NULL"
 		cn.Execute(sql)
 		' Order matters: D is filled from A, then A from D, so any row with one side coded gets
 		' both. Only after that are RD and RA filled from the now complete codes.
