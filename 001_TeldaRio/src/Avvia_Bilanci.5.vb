@@ -259,13 +259,13 @@ Ricomincio:
         End With
 
         ' The side with the larger amount is loaded. A tie goes to Avere. Area 0 is sent as quadro
-        ' 4 or 6, other areas as 3 on the Dare side, or on the Avere side as the quadro of the
-        ' last row read.
+        ' 4 or 6, other areas as 3 on the Dare side or 5 on the Avere side.
         If ImportoSottoconto > ImportoConto Then
             IdQuadroSCC = 3
             If MemId = 0 Then IdQuadroSCC = 4
             Call CaricaDareBilLocale(MemId, IdQuadroSCC)
         Else
+            IdQuadroSCC = 5
             If MemId = 0 Then IdQuadroSCC = 6
             Call CaricaAvereBilLocale(MemId, IdQuadroSCC)
         End If
