@@ -135,6 +135,7 @@ Partial Class Avvia_Bilanci
                 CaricaDareBilLocale(memIdArea, memIdQuadro)
 
             Else
+                memIdQuadro = 5
                 If memIdArea = 0 Then
                     memIdQuadro = 6
                 End If
@@ -204,7 +205,7 @@ Partial Class Avvia_Bilanci
         cn.Execute(sql)
 
 
-        sql = " UPDATE BilancioSezioniContra set IdGruppiRA = IdGruppiA  where not IdGruppiA IS NULL and IdGruppiRD IS NULL"
+        sql = " UPDATE BilancioSezioniContra set IdGruppiRA = IdGruppiA  where not IdGruppiA IS NULL and IdGruppiRA IS NULL"
         cn.Execute(sql)
 
         ' Each side's group fills from the other when empty. After this line IdGruppiD is null
