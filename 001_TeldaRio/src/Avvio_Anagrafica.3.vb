@@ -390,6 +390,10 @@ Partial Friend Class Avvio_Anagrafica
 	Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button8.Click
 		' The year is required before budgets are loaded.
 		If IsNt(AnnoB.Text) Then Exit Sub
+		If IsNumeric(AnnoB.Text) = False Then
+			AnnoB.Focus()
+			Exit Sub
+		End If
 		CaricaBudgets(CInt(AnnoB.Text))
 	End Sub
 End Class
