@@ -50,6 +50,7 @@ Partial Friend Class Avvio_Azienda
         ' requires.
         If SQLConfigDataSourceW(IntPtr.Zero, RequestFlags.ODBC_ADD_DSN,
                                 "SQL Server", AddString) Then
+            CreateDSN = True
         Else
         End If
 
@@ -72,6 +73,7 @@ Partial Friend Class Avvio_Azienda
 
         If SQLConfigDataSourceW(IntPtr.Zero, RequestFlags.ODBC_CONFIG_DSN,
                               "SQL Server", AddString) Then
+            UpdateDSN = True
         Else
             MessageBox.Show("Failed to update ODBC data source!!")
         End If
@@ -111,11 +113,17 @@ Partial Friend Class Avvio_Azienda
             ' reports failure.
             Dim R_S1 As Boolean = CreateDSN(NomeDsn, Nome_Server, Nome_Db)
             Dim R_S2 As Boolean = UpdateDSN(NomeDsn, Nome_Server, Nome_Db)
+            If Not R_S2 Then Exit Sub
         End If
 
         Me.Cursor = System.Windows.Forms.Cursors.Default
         ' This runs after the DSN update so the linked tables pick up the newly chosen database.
+        Err.Clear()
         Call RefreshLinks()
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
         Me.Close()
     End Sub
 
@@ -164,9 +172,9 @@ Partial Friend Class Avvio_Azienda
         rs = New ADODB.Recordset
         sql = "Select * from link_programmaTerminale"
         sql = sql & vbCrLf & " where  "
-        ' Doubled quotes keep the name inside the literal, but % or _ in NomePc still act as LIKE
-        ' wildcards.
-        sql = sql & vbCrLf & " Nometerminale like '" & Replace(NomePc, "'", "''") & "'"
+        ' Doubled quotes keep the name inside the literal, and the exact comparison matches only
+        ' this workstation's row.
+        sql = sql & vbCrLf & " Nometerminale = '" & Replace(NomePc, "'", "''") & "'"
         rs.Open(sql, cn_Aziende, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         ' There is one row per workstation; a new row starts at 0 and is overwritten just below.
         If rs.EOF Then
