@@ -41,9 +41,8 @@ Friend Class Avvio_Cespiti
 
 
     Private Sub Stampa5_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Stampa5.Click
-        ' With On Error Resume Next, a failing step does not stop the export. Later steps,
-        ' including the save, still run.
-        On Error Resume Next
+        ' A failing step stops the export and the error is shown. The save does not run.
+        On Error GoTo ErroreEsportazione
         GetExcel(NomeFolderTemp & "\Cespiti.xlsx")
         MyXl.Application.Visible = True : FocusSheet("Cespiti")
         MyXl.Application.Cells.Select()
@@ -71,8 +70,12 @@ Friend Class Avvio_Cespiti
         sql = sql & vbCrLf & "                      LEFT JOIN CespitiTipoBene ON Cespiti.IdTipo = CespitiTipoBene.ID"
         sql = sql & vbCrLf & "ORDER BY Cespiti.Titolo"
         ExportRsetInXls("A5", sql)
-        On Error Resume Next : SalvaXls("Registro_Cespiti")
+        SalvaXls("Registro_Cespiti")
         Cursor = Cursors.Default
+        Exit Sub
+ErroreEsportazione:
+        Cursor = Cursors.Default
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
     End Sub
 
     Private Sub Command35_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command35.Click
