@@ -160,6 +160,14 @@ ContiMancanti:
     End Sub
 
     Private Sub Command8_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command8.Click
+        If Not AbilitazioneUtente.AB_Iva Then
+            MsgBox("Utente non abilitato!" & vbCrLf & "Contattare l'amministratore di sistema")
+            Exit Sub
+        End If
+        If Not AbilitazioneUtente.AB_Inserisci Then
+            MsgBox("Utente non abilitato!" & vbCrLf & "Contattare l'amministratore di sistema")
+            Exit Sub
+        End If
         'OK
         If IsNt(F_TraivaCorr()) Then
             LoadForm("TraivaCorrispettivi", True)
