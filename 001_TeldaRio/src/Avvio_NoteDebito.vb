@@ -122,7 +122,7 @@ Friend Class Avvio_NoteDebito
     End Sub
 
     Private Sub Ridimensiona()
-        On Error Resume Next
+        On Error GoTo ErroreCaricamento
 
         TblInput = "Select "
         TblInput = TblInput & " conti.IdProgetto, progetti.TitoloBreve"
@@ -181,7 +181,10 @@ Friend Class Avvio_NoteDebito
         For VariabiliComuni.i = 0 To DataGrid1.Columns.Count - 1
             DataGrid1.Columns(1).ReadOnly = True
         Next
+        Exit Sub
 
+ErroreCaricamento:
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
     End Sub
 
     Private Sub DataGrid1_KeyUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles DataGrid1.KeyUp
