@@ -261,7 +261,7 @@ ErrGestione:
             If (Not IsNt(.Fields("IDPagamento").Value)) Then
                 PagamentoPrevi = .Fields("IDPagamento").Value
             Else
-                PrevidenzaSociale = 1
+                PagamentoPrevi = 1
             End If
             'IRPEF
             .MoveNext()
@@ -271,7 +271,7 @@ ErrGestione:
             If (Not IsNt(.Fields("IDPagamento").Value)) Then
                 PagamentoErario = .Fields("IDPagamento").Value
             Else
-                PrevidenzaSociale = 1
+                PagamentoErario = 1
             End If
             'INAIL
             rrcd0.MoveNext()
@@ -279,8 +279,8 @@ ErrGestione:
             ContoINAIL = .Fields("idconto").Value
             TassoINAIL = .Fields("Tasso").Value
             If (Not IsNt(.Fields("IDPagamento").Value)) Then
-                ' PrevidenzaSociale ends up as the INAIL row's IDPagamento, or 1 if any of the
-                ' three rows has none, and it is written as the INAIL payment below.
+                ' PrevidenzaSociale ends up as the INAIL row's IDPagamento, or 1 if that row
+                ' has none, and it is written as the INAIL payment below.
                 PrevidenzaSociale = .Fields("IDPagamento").Value
             Else
                 PrevidenzaSociale = 1
@@ -442,8 +442,8 @@ ErrGestione:
         End While
         Call ModuliUniversali.Close_rrcd()
         ' This removes supplier debts of contacts with idtipoanagrafica above 2 that are not staff
-        ' for AnnoStipendi.
-        sql = "select fornitoridebiti.*,contatti.idtipoanagrafica from fornitoridebiti  inner join contatti on fornitoridebiti.idfornitore = contatti.idcontatto  where not exists " & " (select * from personale where  personale.anno = " & AnnoStipendi & " and fornitoridebiti.idFornitore = personale.idcontatto  ) and  contatti.idtipoanagrafica > 2"
+        ' for AnnoStipendi or a later year.
+        sql = "select fornitoridebiti.*,contatti.idtipoanagrafica from fornitoridebiti  inner join contatti on fornitoridebiti.idfornitore = contatti.idcontatto  where not exists " & " (select * from personale where  personale.anno >= " & AnnoStipendi & " and fornitoridebiti.idFornitore = personale.idcontatto  ) and  contatti.idtipoanagrafica > 2"
         rrcd0.Open(sql, cn, 1, 2)
         While Not rrcd0.EOF
             ' Payments are deleted before their debt because they are found through iddebito.
