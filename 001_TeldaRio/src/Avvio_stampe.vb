@@ -64,6 +64,7 @@ EseguiSqlComm(" update bustetesta set OneriOng4 = 0 where OneriOng4 is null")
 EseguiSqlComm(" update bustetesta set IrpefNetta= 0 where IrpefNetta is null")
 EseguiSqlComm(" update bustetesta set AddRegionale = 0 where AddRegionale is null")
 EseguiSqlComm(" update bustetesta set AddComunale = 0 where AddComunale is null")
+EseguiSqlComm(" update bustetesta set AltreTrattenute = 0 where AltreTrattenute is null")
 EseguiSqlComm(" update BustePagaIrpef set ImportoDare= 0 where ImportoDare is null")
 EseguiSqlComm(" update BustePagaIrpef set ImportoAvere= 0 where ImportoAvere is null")
 EseguiSqlComm(" update BusteTestaPagamento set ImportoPrelievi = 0 where ImportoPrelievi is null")
@@ -157,7 +158,7 @@ sql += vbCrLf & " BusteTesta.IdBusta "
 
 EseguiSqlComm(sql)
 ProgressBar1.Visible = True
-' Credit rows get a negative CostoProgetto so they subtract in the report. The table is emptied
+' Credit rows get negative CostoValProgetto and CostoEuroProgetto so they subtract in the report. The table is emptied
 ' and refilled on every run, so each row is flipped only once per load.
 sql = "select * from tmpStampaBusteProgetti where tmpStampaBusteProgetti.Debito_Credito = 'Credito'"
 rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
@@ -167,7 +168,8 @@ If rrcd1.EOF Then
 Else
 rrcd1.MoveFirst()
 Do While Not rrcd1.EOF
-    rrcd1!CostoProgetto = rrcd1!CostoProgetto * (-1)
+    rrcd1!CostoValProgetto = rrcd1!CostoValProgetto * (-1)
+    rrcd1!CostoEuroProgetto = rrcd1!CostoEuroProgetto * (-1)
     Cn_rrcd1Update(rrcd1)
     rrcd1.MoveNext()
 Loop
@@ -775,6 +777,7 @@ End Sub
                     rrcd4.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                     If rrcd4.EOF Then
                         rrcd4.AddNew()
+                        rrcd4!C3 = 0
                         rrcd4!idContatto = !idContatto
                         rrcd4!flag = True
                     End If
