@@ -6,11 +6,15 @@ Friend Class backup_dati
             MsgBox(S_NonAutorizzato)
             Exit Sub
         End If
-        If BackupDatabase.BackupDb() Then
-            MsgBox("Done!!")
-        Else
-            MsgBox("Error Backup!!!")
-        End If
+        Try
+            If BackupDatabase.BackupDb() Then
+                MsgBox("Done!!")
+            Else
+                MsgBox("Error Backup!!!")
+            End If
+        Catch ex As Exception
+            MsgBox("Error Backup!!!" & vbCrLf & ex.Message)
+        End Try
 
     End Sub
 
