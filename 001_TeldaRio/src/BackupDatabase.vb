@@ -5,7 +5,7 @@ Module BackupDatabase
     ''' any backup set already in that file.
     ''' </summary>
     Public Sub BackupDBLoco(ByRef Nome_DBOr As String, ByRef NomeDbDest As String)
-        On Error Resume Next
+        On Error GoTo Errore
 
 
         Dim FolderDest, Cartelladate, NomeDbDestinazione, Nome_cartella As String
