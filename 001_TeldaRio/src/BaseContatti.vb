@@ -35,6 +35,7 @@ Friend Class BaseContatti
 			Exit Sub
 		End If
 		
+		On Error GoTo ErrGest
 		Id_Tipo = 0
 		If Not IsNt(C_Autonumber) Then
 			' A keyset cursor with pessimistic locking lets Update write the changed row back in
@@ -70,12 +71,18 @@ Friend Class BaseContatti
 		Exit Sub
 ErrGest: 
 		ApriSql.Errore = True
+		MsgBox(Err.Description)
+		If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+			If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+			rrcd1.Close()
+		End If
 	End Sub
 	Private Sub Command2_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command2.Click
 		' Clears the flag before saving so a failure from an earlier save is not carried over.
 		ApriSql.Errore = False
 		If IsNt(Descrizione.Text) Then Exit Sub
 		Salvataggio()
+		If ApriSql.Errore Then Exit Sub
 		Azzera()
 		
 	End Sub
@@ -117,7 +124,9 @@ ErrGest:
 		DataCombo3.Text = DataCombo3.GetItemText(DataCombo3.SelectedItem)
 		
 		If IsNt(Descrizione.Text) Then Exit Sub
+		ApriSql.Errore = False
 		Salvataggio()
+		If ApriSql.Errore Then Exit Sub
 		Azzera()
 		
 	End Sub
@@ -252,7 +261,7 @@ ErrGest:
 		
 		C_Autonumber = Row.Cells("idtipoanagrafica").Value
 		Descrizione.Text = Row.Cells("tipoanagrafe").Value
-		C_Conto = Row.Cells("idGruppo").Value
+		C_Conto = If(IsDBNull(Row.Cells("idGruppo").Value), 0, Row.Cells("idGruppo").Value)
 		
 		Row = Nothing
 		
