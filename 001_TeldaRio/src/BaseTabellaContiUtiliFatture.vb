@@ -41,6 +41,7 @@ Friend Class BaseTabellaContiUtiliFatture
         End If
 
         Id_Tipo = 0
+        On Error GoTo Err_P
         ' Opened keyset and pessimistic so the single row with this Id can be changed in place and
         ' written back by Update.
         rrcd1.Open("Select * from TabellaContiUtiliFatture " &
@@ -63,6 +64,13 @@ Friend Class BaseTabellaContiUtiliFatture
 
 Err_P:
         Errore = True
+        MsgBox(Err.Description)
+        Resume Chiudi
+
+Chiudi:
+        On Error Resume Next
+        rrcd1.CancelUpdate()
+        rrcd1.Close()
 
     End Sub
 
@@ -317,7 +325,7 @@ Err_P:
             If Patr = True Then
                 sql += ControlChars.NewLine & " ((IdMacro between 1 And 2) OR (IdMacro > 6)) And "
             Else
-                sql += ControlChars.NewLine & " (IdMacro between 4 And 6)  And "
+                sql += ControlChars.NewLine & " (IdMacro = 3)  And "
             End If
 
             ' The typed text becomes a substring filter. For example, "cassa" lists every account
