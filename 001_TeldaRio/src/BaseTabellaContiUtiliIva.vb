@@ -41,6 +41,10 @@ Friend Class BaseTabellaContiUtiliIva
 
         ' Cursor type 1 (keyset) and lock type 2 (pessimistic) give an updatable recordset, which
         ' the Fields assignments and Update below need.
+        If rrcd1.State <> 0 Then
+            If rrcd1.EditMode <> 0 Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
         rrcd1.Open("Select * from IvaTabellaContiUtili  where Id = " & C_Autonumber, cn, 1, 2)
 
 
@@ -52,8 +56,10 @@ Friend Class BaseTabellaContiUtiliIva
         rrcd1.Close()
         On Error Resume Next
 
-        ' Reloading the grid makes the saved account show in the Conto column.
+        ' Reloading the grid makes the saved account show in the Conto column. The row is saved,
+        ' so an error skipped while reloading is cleared and not taken for a failed save.
         Ridimensiona()
+        Err.Clear()
 
         Exit Sub
     End Sub
@@ -95,7 +101,12 @@ Friend Class BaseTabellaContiUtiliIva
         ' Descrizione is only filled by Visualizza, so an empty box means no row is loaded and
         ' nothing is saved.
         If IsNt(Descrizione.Text) Then Exit Sub
+        Err.Clear()
         Salvataggio()
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
 
         ' Clearing after the save means the next change needs another double-click on a row.
         Azzera()
