@@ -34,6 +34,7 @@ Partial Friend Class CalcolaDiffCambi
             If rrcd0.EOF Then
                 'Info di Cambio Non presenti
                 If MsgBox(S_InfoRateMissing, vbYesNo) = vbNo Then
+                    rrcd0.Close()
                     Exit Sub
                 End If
             End If
@@ -49,6 +50,7 @@ Partial Friend Class CalcolaDiffCambi
             If rrcd0.EOF Then
                 'Info di Cambio Non presenti
                 If MsgBox(S_InfoRateMissing, vbYesNo) = vbNo Then
+                    rrcd0.Close()
                     Exit Sub
                 End If
             End If
@@ -98,8 +100,7 @@ Simula:
         End If
 Errore0:
 
-        ' If the delete fails, ErrLabel3 clears the error and runs the same statement again
-        ' without showing a message.
+        ' If the delete fails, ErrLabel3 shows the error and stops the run.
         On Error GoTo ErrLabel3
 ErrLabel0:
 
@@ -125,7 +126,6 @@ ErrLabel0:
         sql = sql + "  Spunta,"
         sql = sql + "  Correzione,"
         sql = sql + "  Definito,"
-        sql = sql + "  IdProgetto, "
         sql = sql + "  idgruppo,"
         sql = sql + "  TassoCambio,"
         sql = sql + "  IdSedeCompetenza,"
@@ -151,7 +151,6 @@ ErrLabel0:
         sql = sql + "  0, "
         sql = sql + "  0, "
         sql = sql + "  0, "
-        sql = sql + "  IdProgetto, "
         sql = sql + "  idgruppo,"
         sql = sql + "  1,"
         sql = sql + "  IdSedeCompetenza,"
@@ -178,8 +177,7 @@ ErrLabel0:
         sql = sql + "  idgruppo,"
         sql = sql + "  IdSedeCompetenza,"
         sql = sql + "  IdSedeAmm"
-        ' If the insert fails, the error is shown and execution resumes at ERRORE2, which runs the
-        ' same insert again.
+        ' If the insert fails, the error is shown and the run stops.
         On Error GoTo ErrLabel
 ERRORE2:
         cn.Execute(sql)
@@ -246,11 +244,11 @@ ErrLabel:
         Err.Clear()
 
 
-        Resume ERRORE2
+        Exit Sub
 ErrLabel3:
-
+        MsgBox(Err.Number & " " & Err.Description)
         Err.Clear()
-        Resume ErrLabel0
+        Exit Sub
 ErrLabel4:
         MsgBox(Err.Description)
         Resume Next
@@ -344,26 +342,25 @@ ErrLabel1:
 
         cn.Execute(sql)
         Exit Sub
-' Each handler shows the error and resumes at the label before the failed block, so that block's
-' statement runs again.
+' Each handler shows the error and leaves the routine without running the remaining blocks.
 ErrLabel4:
 
         MsgBox(Err.Number & " " & Err.Description)
         Err.Clear()
-        Resume ErrAgg
+        Exit Sub
 ErrLabel5:
         MsgBox(Err.Number & " " & Err.Description)
         Err.Clear()
-        Resume ErrAgg0
+        Exit Sub
 ErrLabel6:
         MsgBox(Err.Number & " " & Err.Description)
         Err.Clear()
 
-        Resume ErrLabel11
+        Exit Sub
 ErrLabel7:
         MsgBox(Err.Number & " " & Err.Description)
         Err.Clear()
-        Resume ErrLabel1
+        Exit Sub
     End Sub
 
     ''' <summary>
