@@ -29,6 +29,10 @@ Partial Module CalcolaScadenze
             condizione = "select * from CondizioniPagamento where idpagamento = " & IDPagamento
             rrcd7.Open(condizione, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If rrcd7.EOF Then
+                If IDPagamento = 1 Then
+                    Call Close_rrcd()
+                    Exit Sub
+                End If
                 IDPagamento = 1
                 rrcd7.Close()
             Else
@@ -130,6 +134,8 @@ Partial Module CalcolaScadenze
                 ' Y = 45 gives M = 540 \ 360 = 1 and D = 15, and Y = 60 gives M = 2 and D = 0.
                 M = (12 * Y) \ 360
 
+            Else
+                M = 0
             End If
 
             D = Y - (M * 30)
@@ -360,10 +366,16 @@ Partial Module CalcolaScadenze
                 ImportoPagamento(K) = ImportoDebito - ((ImportoDebito \ NrRata) * (NrRata - 1))
             End If
         Next
+        GoTo Uscita
 
 ' Both the error path and normal completion reach Close_rrcd, so the recordsets are closed either
 ' way.
 Errore:
+        Dim NumErr As Integer = Err.Number
+        Dim SrcErr As String = Err.Source
+        Dim DescErr As String = Err.Description
+        Call Close_rrcd()
+        Err.Raise(NumErr, SrcErr, DescErr)
 Uscita:
         Call Close_rrcd()
         Exit Sub
