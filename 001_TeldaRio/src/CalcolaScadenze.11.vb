@@ -33,7 +33,9 @@ Partial Module CalcolaScadenze
         Dim ConnLocal As Connection = New Connection
         Dim sSql As String
         Dim d, d2, d3 As Short
+        Dim errCalcolo As Exception = Nothing
 
+        On Error GoTo Errore
         ConnLocal.Open(ConnServer & "database=" & Nome_Db)
         sSql = "AltriDebiti"
         rrcd0.Open(sSql, ConnLocal, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
@@ -87,8 +89,7 @@ Lb:
                 NumeroRateTotali = 1
             End If
 
-            ' When the terms have no IDDecorrenza, the due days and excluded months are not reset
-            ' and keep the values of the previous debt.
+            ' When the terms have no IDDecorrenza, no due days and no excluded months apply.
             If IsNothing.IsNt(rrcd2.Fields("IDDecorrenza").Value) = False Then
                 rrcd3.Filter = "iddecorrenza = " & rrcd2.Fields("IDDecorrenza").Value
                 rrcd3.MoveFirst()
@@ -115,6 +116,14 @@ Lb:
                     mese3 = 0
                 End If
 
+            Else
+                Giorno = 0
+                G1 = 0
+                g2 = 0
+                g3 = 0
+                mese1 = 0
+                mese2 = 0
+                mese3 = 0
             End If
             ' Rebuilding the date drops any time of day from DataEmissione.
             dataScadenza = DateSerial(Year(rrcd0.Fields("DataEmissione").Value), Month(rrcd0.Fields("DataEmissione").Value), Microsoft.VisualBasic.Day(rrcd0.Fields("DataEmissione").Value))
@@ -163,6 +172,8 @@ Lb:
                     ' it is counted in 30-day months. For example, 45 gives 1 month and 15 days,
                     ' and 90 gives 3 months and 0 days.
                     occorrenze = 12 * aux \ 360
+                Else
+                    occorrenze = 0
                 End If
 
                 numeroElementi = aux - (occorrenze * 30)
@@ -171,11 +182,12 @@ Lb:
                 AnnoN = Microsoft.VisualBasic.Year(dataScadenza)
                 GiornoN = GiornoN + numeroElementi
                 MeseN = MeseN + occorrenze
-                ' Any day past 31 rolls into the next month by subtracting 31, whatever the real
-                ' month length. For example, day 20 plus 15 becomes day 4 of the following month.
+                ' Any day past 31 rolls into the next month by subtracting the length of its month;
+                ' days 29 to 31 are set to the month's end at element. For example, day 20 plus 15
+                ' in February becomes day 7 of March.
                 Select Case GiornoN
                     Case Is > 31
-                        GiornoN = GiornoN - 31
+                        GiornoN = GiornoN - Microsoft.VisualBasic.Day(DateSerial(AnnoN, MeseN + 1, 0))
                         MeseN = MeseN + 1
                 End Select
 
@@ -194,12 +206,12 @@ Lb:
                         MeseN = MeseN + 1
                 End Select
 
-                Select Case MeseN
+                Select Case (MeseN - 1) Mod 12 + 1
                     Case mese2
                         MeseN = MeseN + 1
                 End Select
 
-                Select Case MeseN
+                Select Case (MeseN - 1) Mod 12 + 1
                     Case mese3
                         MeseN = MeseN + 1
                 End Select
@@ -375,14 +387,14 @@ element:
                                 DataNuova = DateSerial(AnnoN, MeseN, GiornoN)
                         End Select
 
-                    Case 31
+                    Case Is >= 31
                         DataNuova = DateSerial(AnnoN, MeseN + 1, 0)
 
                 End Select
 
-                ' From here on, a failing statement is skipped and the loop continues with the
-                ' next one.
-                On Error Resume Next
+                ' From here on, a failing statement ends the run through the cleanup at
+                ' ChiusuraPagamenti.
+                On Error GoTo Errore
 
                 'ripristinatore
 
@@ -431,9 +443,11 @@ element:
 
             Next
 
+            On Error Resume Next
             rrcd2.Requery()
             rrcd3.Requery()
             rrcd4.Requery()
+            On Error GoTo Errore
 
             If importosingolo <> 1 Then
                 contaImporto = contaImporto + importosingolo
@@ -445,6 +459,7 @@ NoAggiungi:
         Loop
 
 ChiusuraPagamenti:
+        On Error Resume Next
         rrcd3.Requery()
         rrcd1.Close()
 
@@ -452,8 +467,11 @@ ChiusuraPagamenti:
 
         ConnLocal.Close()
 
+        On Error GoTo 0
+        If errCalcolo IsNot Nothing Then Throw errCalcolo
         Exit Sub
 Errore:
+        errCalcolo = Err.GetException()
         Resume ChiusuraPagamenti
         Call Close_rrcd()
     End Sub
