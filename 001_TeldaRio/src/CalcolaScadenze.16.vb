@@ -26,8 +26,8 @@ Partial Module CalcolaScadenze
             rrcd7.Open(tblinput1, cn, 1, 1)
         End If
         Dim rrof As New ADODB.Recordset
-        ' The allowed days and excluded months are module-level fields, so without an IDDecorrenza
-        ' they keep the values of the previous call.
+        ' The allowed days and excluded months are module-level fields; without an IDDecorrenza
+        ' they are cleared.
         If Not IsNt(rrcd7.Fields("IDDecorrenza").Value) Then
             TblInput2 = "select * from CondizioniPagamentoDecorrenza where iddecorrenza = " & rrcd7.Fields("IDDecorrenza").Value
             rrof.Open(TblInput2, cn, 1, 1)
@@ -61,6 +61,14 @@ Partial Module CalcolaScadenze
                 Giorno3 = 0
             End If
             rrof.Close()
+        Else
+            mese1 = 0
+            mese2 = 0
+            mese3 = 0
+            Giorno = 0
+            Giorno1 = 0
+            Giorno2 = 0
+            Giorno3 = 0
         End If
         ' Rebuilding the date from year, month and day drops any time part.
         data_calcolata = DateSerial(Year(DataEmissione), Month(DataEmissione), DateAndTime.Day(DataEmissione))
@@ -140,6 +148,11 @@ Partial Module CalcolaScadenze
                     Case Else
                         GG = Giorno
                         MM += 1
+                        Select Case MM
+                            Case Is > 12
+                                MM -= 12
+                                Anno += 1
+                        End Select
                         Select Case MM
                             Case mese1
                                 MM += 1
@@ -243,6 +256,12 @@ Partial Module CalcolaScadenze
         End If
 L0:
 
+        ' A move past the last allowed day can reach month 13, so the year is carried first.
+        Select Case MM
+            Case Is > 12
+                MM -= 12
+                Anno += 1
+        End Select
         ' Excluded months are checked again after the day adjustment. A month stored as NULL reads
         ' as 0 and never matches.
         Select Case MM
@@ -263,8 +282,8 @@ L0:
                 MM -= 12
                 Anno += 1
         End Select
-        ' DateSerial(Anno, MM + 1, 0) is the last day of month MM. Day 29 in February, day 30 in a
-        ' 31-day month and day 31 always become the month's last day, e.g. 30 January becomes 31
+        ' DateSerial(Anno, MM + 1, 0) is the last day of month MM. Day 29 in February, day 30 in
+        ' February or a 31-day month and day 31 always become the month's last day, e.g. 30 January becomes 31
         ' January.
         Select Case GG
             Case Is < 29
@@ -278,7 +297,7 @@ L0:
                 End Select
             Case 30
                 Select Case MM
-                    Case 1
+                    Case 1, 2
                         DataScadenza = DateSerial(Anno, MM + 1, 0)
                     Case 3
                         DataScadenza = DateSerial(Anno, MM + 1, 0)
