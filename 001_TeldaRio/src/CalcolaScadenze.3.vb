@@ -77,7 +77,7 @@ Partial Module CalcolaScadenze
         sql += vbCrLf & " partitadoppia.ImportoPrelievi,"
         sql += vbCrLf & " partitadoppia.EuroDepositi,"
         sql += vbCrLf & " partitadoppia.EuroPrelievi,"
-        sql += vbCrLf & " partitadoppia.numerotransazione "
+        sql += vbCrLf & " partitadoppia.numerotransazione, 0 as saldo "
 
         sql += vbCrLf & " "
         sql += vbCrLf & " From partitadoppia inner join contatti on contatti.idcontatto = partitadoppia.idcontatto"
