@@ -117,6 +117,14 @@ nxt2:
                 Else
                     smese3 = 0
                 End If
+            Else
+                Giorno = 0
+                sG1 = 0
+                sG2 = 0
+                sg3 = 0
+                smese1 = 0
+                smese2 = 0
+                smese3 = 0
             End If
 
 
@@ -347,7 +355,7 @@ nxt2:
                     DataPagamento1 = DateSerial(AnnoSc, MeseSc, GiornoSc)
                 End If
 
-                rrcd1.Filter = "IdDebito =  " & rrcd0.Fields("IdAutonumber").Value
+                rrcd1.Filter = "IdDebito =  " & rrcd0.Fields("IdAutonumber").Value & " AND RataNr = " & RateR
 
                 If rrcd1.EOF Then
                     rrcd1.AddNew()
@@ -376,6 +384,11 @@ nxt2:
 
                 ' The item's debt is budget quantity times budget price, divided by Tasso.
                 ImportoDebito = CDec((rrcd0.Fields("QuantitaBudget").Value * rrcd0.Fields("PrezzoBudget").Value) / rrcd0.Fields("Tasso").Value)
+                If Err.Number <> 0 Then
+                    rrcd1.CancelUpdate()
+                    Err.Clear()
+                    Continue For
+                End If
 
                 ' Each instalment is rounded to cents and the last one takes the remainder, so the
                 ' instalments add up to ImportoDebito: 100 in 3 gives 33.33, 33.33 and 33.34.
