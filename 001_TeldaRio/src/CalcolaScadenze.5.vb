@@ -92,7 +92,7 @@ Partial Module CalcolaScadenze
     Public Function id_TipoInsoluta() As Integer
         id_TipoInsoluta = Nothing
         Dim rs As ADODB.Recordset
-        sqlS = " select idtiporimessa from CondizioniPagamentoTipoIncasso where  Descrizione= 'Insolute'"
+        sqlS = " select idtiporimessa, Descrizione from CondizioniPagamentoTipoIncasso where  Descrizione= 'Insolute'"
         rs = New ADODB.Recordset
         rs.Open(sqlS, cn, 1, 2)
         If rs.EOF Then
