@@ -287,15 +287,13 @@ Module CalcolaScadenze
 
         rrcd1.Open(sqlS, cn, 1, 2)
 
-        ' From here any failing statement is skipped and the loop goes on.
-        On Error Resume Next
+        ' From here a failing statement closes the recordsets and the error goes back to the caller.
+        On Error GoTo ErroreScorpora
         rsappoggio = New ADODB.Recordset
         With rrcd1
             Do While rrcd1.EOF = False
-                ' Must be taken before the next line overwrites ImportoPagamento.
+                ' Must be taken before ImportoPagamento is overwritten below.
                 Ricalcolato = .Fields("ImportoPagamento").Value - .Fields("ImportoPagato").Value
-                .Fields("ImportoPagamento").Value = .Fields("ImportoPagato").Value
-                .Update()
 
                 If Ricalcolato = 0 Then
                 Else
@@ -338,10 +336,25 @@ Module CalcolaScadenze
                     rsappoggio.Update()
                     rsappoggio.Close()
                 End If
+                .Fields("ImportoPagamento").Value = .Fields("ImportoPagato").Value
+                .Update()
                 rrcd1.MoveNext()
             Loop
             rrcd1.Close()
         End With
+        Exit Sub
+ErroreScorpora:
+        Dim NumeroErrore As Integer = Err.Number
+        Dim TestoErrore As String = Err.Description
+        If rsappoggio.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rsappoggio.EditMode <> ADODB.EditModeEnum.adEditNone Then rsappoggio.CancelUpdate()
+            rsappoggio.Close()
+        End If
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        Err.Raise(NumeroErrore, , TestoErrore)
 
 
     End Sub
@@ -357,6 +370,7 @@ Module CalcolaScadenze
         Dim rd1 As New ADODB.Recordset
 
         Dim CurrentScad As Double
+        Dim RigaNonScritta As Boolean
 
         ' Every error shows its message and execution resumes at the next statement.
         On Error GoTo OCCHIO
@@ -372,13 +386,11 @@ Module CalcolaScadenze
         sqlS = sqlS & ", D.idDebito " & vbCrLf
         sqlS = sqlS & ", D.DataPagamento " & vbCrLf
         sqlS = sqlS & ", D.IdData" & vbCrLf
-        ' AND binds before OR, so this sums the payments on this instalment plus every unassigned
-        ' payment (IdRata = 0) of the same contact.
+        ' Sums the payments booked on this instalment.
         sqlS = sqlS & ", (SELECT     SUM(ImportoPagato) AS Expr1"
         sqlS = sqlS & " FROM   " & TabRate & " AS P" & vbCrLf
         sqlS = sqlS & " Where (d.ID = P.IdRata) " & " AND (IdFornitore = D.IdFornitore) " & vbCrLf
 
-        sqlS = sqlS & " or (P.IdRata = 0) " & " AND (IdFornitore = D.IdFornitore)" & vbCrLf
         sqlS = sqlS & " ) as Pagamenti" & vbCrLf
         sqlS = sqlS & " From " & vbCrLf
 
@@ -439,6 +451,7 @@ Module CalcolaScadenze
 
                 ' Opened by table name with keyset cursor (1) and pessimistic lock (2) so AddNew
                 ' can append.
+                RigaNonScritta = False
                 rrcd7.Open(TabRate, cn, 1, 2)
                 rrcd7.AddNew()
                 rrcd7.Fields("DataPagato").Value = rcTemp.Fields("dataTransazione").Value
@@ -448,8 +461,8 @@ Module CalcolaScadenze
                 rrcd7.Fields("idDebito").Value = .Fields("idDebito").Value
                 rrcd7.Fields("idFornitore").Value = rcTemp.Fields("idContatto").Value
                 rrcd7.Fields("ImportoPagato").Value = ImportoRata
-                ProgressivoPagato = ProgressivoPagato + ImportoRata
                 rrcd7.Update()
+                If Not RigaNonScritta Then ProgressivoPagato = ProgressivoPagato + ImportoRata
                 rrcd7.Close()
 vaiPrecord:
                 .MoveNext()
@@ -457,8 +470,7 @@ vaiPrecord:
 
         End With
 
-        ' The leftover goes in with IdRata and idDebito 0, marking it unassigned; such rows then
-        ' count in Pagamenti above for every instalment of the contact.
+        ' The leftover goes in with IdRata and idDebito 0, marking it unassigned.
         If ProgressivoPagato < ImportoDebito Then
             With rd1
                 .Open(TabRate, cn, 1, 2)
@@ -481,6 +493,7 @@ vaiPrecord:
         rd.Close()
         Exit Sub
 OCCHIO:
+        RigaNonScritta = True
         MsgBox(Err.Description)
         Resume Next
 
