@@ -99,6 +99,9 @@ Partial Module CalcolaScadenze
             If IsNt(rrcd3.Fields("mese1").Value) = False Then mese1 = rrcd3.Fields("mese1").Value Else mese1 = 0
             If IsNt(rrcd3.Fields("mese2").Value) = False Then mese2 = rrcd3.Fields("mese2").Value Else mese2 = 0
             If IsNt(rrcd3.Fields("mese3").Value) = False Then mese3 = rrcd3.Fields("mese3").Value Else mese3 = 0
+        Else
+            Giorno = 0 : Giorno1 = 0 : Giorno2 = 0 : Giorno3 = 0
+            mese1 = 0 : mese2 = 0 : mese3 = 0
         End If
         ' Rebuilding the date drops any time part of the issue date.
         Giorno0 = DateSerial(Year(DataEmissione), Month(DataEmissione), Microsoft.VisualBasic.DateAndTime.Day(DataEmissione))
@@ -313,7 +316,7 @@ esci:
                     aaa = aaa + 1
             End Select
             On Error Resume Next
-            ' These are end-of-month rules. Day 29 in February becomes the last day of February.
+            ' These are end-of-month rules. Day 29 or 30 in February becomes the last day of February.
             ' Day 30 in a 31-day month becomes the 31st. Day 31 always becomes the last day of the
             ' month, so February 31 gives February 28 or 29.
             Select Case mm
@@ -328,7 +331,7 @@ esci:
                     End Select
                 Case Is = 30
                     Select Case mese
-                        Case Is = 1, 3, 5, 7, 8, 10, 12
+                        Case Is = 1, 2, 3, 5, 7, 8, 10, 12
                             DataScadenza = DateSerial(aaa, mese + 1, 0)
                         Case Else
                             DataScadenza = DateSerial(aaa, mese, mm)
@@ -375,7 +378,7 @@ esci:
                 rrcd1.Fields("Riba").Value = 1
             End If
 
-            If TipoRegIva = "V" Or TipoRegIva = "VR " Or TipoRegIva = "RV" Then
+            If TipoRegIva = "V" Or TipoRegIva = "VR" Or TipoRegIva = "RV" Then
                 ' Caso ditta fatturazione
                 rrcd1.Fields("ImportoPagamento").Value = ImportoDebito \ N_Rate
                 If ddd = NrRate Then
@@ -403,11 +406,11 @@ esci:
             Else
 
                 ' caso studio professionale
-                rrcd1.Fields("ImportoPagamento").Value = ImportoDebito \ NrRate
+                rrcd1.Fields("ImportoPagamento").Value = ImportoDebito \ N_Rate
                 If ddd = NrRate Then
                     ' With no instalments already covered, this gives the same remainder split,
                     ' for example 333, 333, 334.
-                    rrcd1.Fields("ImportoPagamento").Value = ImportoDebito - (ImportoDebito \ NrRate - UltimaPagata) * (NrRate - UltimaPagata - 1)
+                    rrcd1.Fields("ImportoPagamento").Value = ImportoDebito - (ImportoDebito \ (NrRate - UltimaPagata)) * (NrRate - UltimaPagata - 1)
                 End If
             End If
             ' The new row's id is read before Update.
