@@ -96,6 +96,9 @@ Partial Module CalcolaScadenze
                 Giorno3 = 0
             End If
             rcArrotondamenti.Close()
+        Else
+            mese1 = 0 : mese2 = 0 : mese3 = 0
+            Giorno = 0 : Giorno1 = 0 : Giorno2 = 0 : Giorno3 = 0
         End If
         ' Drops any time part of the issue date.
         dt = DateSerial(Year(DataEmissione), Month(DataEmissione), DateAndTime.Day(DataEmissione))
@@ -111,7 +114,7 @@ Partial Module CalcolaScadenze
             On Error GoTo errore1
 
             '================CALCOLO DATA SCADENZA
-            MeseScadenzaNew = y + RateFatturaPagate
+            MeseScadenzaNew = y
             ' When y is above 13, the previous instalment's days are kept.
             Select Case y
                 Case 1
@@ -329,7 +332,7 @@ Partial Module CalcolaScadenze
                 Case 30
                     '========CONTROLLO ESPRESSIONI MESE CON 30gg
                     Select Case MMScadenza
-                        Case 1, 3, 5, 7, 8, 10, 12
+                        Case 1, 2, 3, 5, 7, 8, 10, 12
                             MyDueDate = DateSerial(AAScadenza, MMScadenza + 1, 0)
                         Case Else
                             MyDueDate = DateSerial(AAScadenza, MMScadenza, GGScadenza)
