@@ -81,7 +81,7 @@ Module CalcolaScadenze
                     rsC.Fields("IDPagamento").Value = Rcdz.Fields("IDPagamento").Value
                     rsC.Fields("ImportoPagato").Value = .Fields("ImportoPagamento").Value
                     rsC.Fields("ImportoPagamento").Value = .Fields("ImportoPagamento").Value
-                    rsC.Fields("DataPagato").Value = Rrcdz.Fields("DataPagamento").Value
+                    rsC.Fields("DataPagato").Value = Rcdz.Fields("DataPagamento").Value
                     rsC.Update()
                     rsC.Close()
 
@@ -93,6 +93,7 @@ Module CalcolaScadenze
 
                     If .Fields("ImportoPagamento").Value > Differenza Then
                         .Fields("ImportoPagamento").Value = .Fields("ImportoPagamento").Value - Differenza
+                        Differenza = 0
                     Else
                         Differenza -= .Fields("ImportoPagamento").Value
                         .Fields("ImportoPagamento").Value = 0
@@ -141,7 +142,7 @@ vbErrHandler:
     Public Sub Aggiorna_Portafoglio(ByRef rrcdz As ADODB.Recordset, Optional ByRef NumeroFattura As String = "")
 
         ' Null or negative instalment amounts never produce or change a receipt.
-        If IsNt(rrcdz.Fields("ImportoPagamento").Value) Or rrcdz.Fields("ImportoPagamento").Value < 0 Then Exit Sub
+        If IsNt(rrcdz.Fields("ImportoPagamento").Value) OrElse rrcdz.Fields("ImportoPagamento").Value < 0 Then Exit Sub
 
         Dim Id As Integer
 
