@@ -185,6 +185,8 @@ Partial Module CalcolaScadenze
         sql = sql & vbCrLf & "        or  contatti.idtipoanagrafica= 18"
         sql = sql & vbCrLf & "        or  contatti.idtipoanagrafica= 20"
         sql = sql & vbCrLf & "        )) "
+        sql = sql & vbCrLf & " and not exists (select numerotransazione from ScadenziarioChiuso"
+        sql = sql & vbCrLf & " where numerotransazione = Partitadoppia.numerotransazione and idsede = partitadoppia.idsede and idcontatto= partitadoppia.idcontatto)"
 
         rcTemp.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)
     End Sub
@@ -367,7 +369,7 @@ Trappola:
                 ' Existing instalment rows for the transaction are removed first so that the
                 ' rebuild does not duplicate them.
                 cn.Execute("delete from  ClientiRateIncassi  where idTransazione = " & .Fields("idtransazione").Value)
-                ImportoDebito = .Fields("europrelievi").Value - .Fields("eurodepositi").Value
+                ImportoDebito = .Fields("eurodepositi").Value - .Fields("europrelievi").Value
                 NomeTabella = "clienticrediti"
                 NomeTabellaPagamento = "ClientiIncassi"
                 TabRate = "ClientiRateIncassi"
