@@ -352,8 +352,7 @@ datigenerali:
         ' the row read just before it, so any other order carries balances into the wrong months.
         ' Months with no movements have no row and are simply passed over.
         rrcd1.Open(sql, cn, 1, 2)
-        ' The first remaining month opens at zero.
-        tot = 0
+        ' The first remaining month opens with the bank total.
         Dim parziale As Decimal ' Double
         parziale = tot
         rrcd1.MoveFirst()
@@ -476,7 +475,7 @@ NextFile:
             'caso basto !!***************************************************************************
             'ci siamo rrcd0 = ScadenzeIncassi con il suo iddata e rrcd2 = condizioni pagoamento
             'case scadenze incassi con data  prima della data esercizio
-            If rrcd0.Fields("iddata").Value <= F_DataEsercizio() Then GoTo nessuna
+            If rrcd0.Fields("iddata").Value < F_DataEsercizio() Then GoTo nessuna
 
             'caso Basso*******************************************************************************
             rrcd3.MoveFirst()
@@ -620,7 +619,8 @@ NoCambia:
             ' processing continues.
             If rrcd2.EOF = True Then
                 MsgBox(S_QInserisciModPag())
-                rrcd2.Fields("IDPagamento").Value = 4 'IN CONTANTI
+                rrcd2.Filter = "idpagamento = 4" 'IN CONTANTI
+                rrcd2.MoveFirst()
             End If
             If rrcd2.Fields("IdTipoRimessa").Value = 2 Then GoTo prox1
             'caso basto***************************************************************************
@@ -631,7 +631,7 @@ NoCambia:
 
             rrcd3.MoveFirst()
             While rrcd3.EOF = False
-                If rrcd3.Fields("iddata").Value = rrcd0.Fields("iddata").Value Then
+                If rrcd3.Fields("iddata").Value = rrcd0.Fields("DataPagamento").Value Then
                     If rrcd3.Fields("IdTipo").Value = idpagamento Then
                         GoTo incrementa
                     End If
@@ -665,7 +665,7 @@ prox1:
             rrcd1.MoveFirst()
             While rrcd1.EOF = False
                 If rrcd1.Fields("iddata").Value = rrcd0.Fields("iddata").Value Then
-                    If rrcd1.Fields("iddata").Value = F_DataEsercizio() Then GoTo incrementa2
+                    If rrcd1.Fields("IdTipo").Value = idpagamento Then GoTo incrementa2
                 End If
                 rrcd1.MoveNext()
             End While
