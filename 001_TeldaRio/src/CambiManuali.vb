@@ -2,7 +2,7 @@ Imports ADODB
 
 Module CambiManuali
     Public Sub AggiornaDataFattura()
-        On Error Resume Next
+        On Error GoTo 0
         If IsNt(Id_Progetto) = False Then
             ' A later booking of the project is marked final when any booking with the same
             ' transaction number and site is already final.
@@ -19,7 +19,7 @@ Module CambiManuali
         Dim rcd As Recordset
         ' Returns 1 when no booking matches or its rate is null.
         F_Tasso = 1
-        If (IsNt(N_transizione) = True) And (IsNt(Sede_Passaggio) = True) Then Exit Function
+        If (IsNt(N_transizione) = True) Or (IsNt(Sede_Passaggio) = True) Then Exit Function
 
         rcd = New Recordset
         With rcd
