@@ -73,7 +73,7 @@ Friend Class CambiUICInterroga
 
     End Sub
     Private Sub Ridimensiona()
-        On Error Resume Next
+        On Error GoTo ErroreQuery
         ' With no currency chosen the query is not run, and the grid keeps its previous rows.
         If IsNothing.IsNt(IsoValuta) Then Exit Sub
 
@@ -111,6 +111,7 @@ Friend Class CambiUICInterroga
         StringaExportDataGrid1 = Command.CommandText
         tabella.Clear()
         tabella.Load(Command.ExecuteReader)
+        On Error Resume Next
         Command.Dispose()
         DataGrid1.InitializeLifetimeService()
 
@@ -163,13 +164,20 @@ Friend Class CambiUICInterroga
         ' Errors from an index outside the current rows are ignored.
         If Not IsNothing.IsNt(Absolute_Position) Then
 
-            DataGrid1.FirstDisplayedScrollingRowIndex = Absolute_Position - 1
+            DataGrid1.FirstDisplayedScrollingRowIndex = Absolute_Position
 
             DataGrid1.Rows(DataGrid1.FirstDisplayedScrollingRowIndex).Selected = False
             DataGrid1.Rows(0).Selected = False
-            DataGrid1.Rows(Absolute_Position - 1).Selected = True
+            DataGrid1.Rows(Absolute_Position).Selected = True
         End If
 
+        Exit Sub
+ErroreQuery:
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
+        Resume FineQuery
+FineQuery:
+        On Error Resume Next
+        cs.Close()
     End Sub
     Private Sub Azzera()
 
@@ -201,6 +209,7 @@ Friend Class CambiUICInterroga
 
         ' Reads the current row by column name, so it needs a current row. An empty cell leaves
         ' that text box as it was, except the currency, which is cleared.
+        If DataGrid1.CurrentRow Is Nothing Then Exit Sub
         If Not IsNothing.IsNt(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("IdNum").Value) Then C_cambio = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("IdNum").Value
         If Not IsNothing.IsNt(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("IsoValuta").Value) Then
             IsoValuta = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("IsoValuta").Value
