@@ -196,7 +196,7 @@ Friend Class CambiUic
 
     Private Sub Azzera()
         C_cambio = 0
-        IsoValuta = ""
+        IsoValuta = Trim(DCValute.Text)
         Inizio.Text = ""
         Fine.Text = ""
         Tasso.Text = ""
@@ -244,6 +244,13 @@ Friend Class CambiUic
 
 
         rrcd1.Update()
+        If Err.Number <> 0 Then
+            Risposta = MsgBox(Err.Description, MsgBoxStyle.Critical)
+            Errore = True
+            rrcd1.CancelUpdate()
+            Call Close_rrcd()
+            Exit Sub
+        End If
         Call Close_rrcd()
         On Error Resume Next
         ' Clearing the id stops the next entry from overwriting the row just saved.
@@ -292,7 +299,7 @@ Friend Class CambiUic
         End If
         ' Looks for an entry with the same currency and start date; if one exists it is loaded,
         ' and the next save updates that row instead of adding a second one.
-        If Not IsNt(DCValute.Text) And Not IsNt(Inizio.Text) Then
+        If Not IsNt(DCValute.Text) And IsDate(Inizio.Text) Then
             TblInput = "Select "
             TblInput = TblInput & " * from CambiUic"
             TblInput = TblInput & " where "
