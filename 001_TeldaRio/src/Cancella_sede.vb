@@ -78,11 +78,13 @@ Friend Class Cancella_sede
 		sql = sql & Int(CDbl(Fine.Text))
 		sql = sql & vbCrLf & " and idsede = " & C_Sede
         sql = sql & vbCrLf & " and tipoiva is null"
+        sql = sql & vbCrLf & " and (spunta = 0 or spunta is null)"
+        sql = sql & vbCrLf & " and (definito = 0 or definito is null)"
         sql = sql & vbCrLf & " and datatransazione > " & StringaData(LaDataDef())
         Dim rs As New ADODB.Recordset
         With rs
             .Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-            If Not .EOF And Not IsNothing.IsNt(.Fields("Contatore").Value) Then
+            If Not .EOF Then
                 MsgBox(S_InfoRighe() & .Fields("Contatore").Value)
                 If IsNothing.IsNt(.Fields("Contatore").Value) Then
                     .Close()
@@ -100,6 +102,8 @@ Friend Class Cancella_sede
 		sql = sql & Int(CDbl(Fine.Text))
 		sql = sql & vbCrLf & ") and idsede = " & C_Sede
         sql = sql & vbCrLf & " and tipoiva is null"
+        sql = sql & vbCrLf & " and (spunta = 0 or spunta is null)"
+        sql = sql & vbCrLf & " and (definito = 0 or definito is null)"
         sql = sql & vbCrLf & " and datatransazione > " & StringaData(LaDataDef())
 		
 		' DefaultButton2 makes No the default, so pressing Enter does not delete.
