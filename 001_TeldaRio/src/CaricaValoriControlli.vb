@@ -20,7 +20,7 @@ Module CaricaValoriControlli
         If IsNt(Grid.Rows.Count) = True Then Exit Function
 
         For I = 0 To Grid.ColumnCount - 1
-            If Grid.Columns(I).ToString = "spunta" Then Exit For
+            If Grid.Columns(I).Name = Chiave Then Exit For
         Next I
 
         TrovaColonnaNome = I
@@ -53,11 +53,15 @@ Module CaricaValoriControlli
 
         Apri_Cs()
 
-        Comm = cs.CreateCommand
-        Comm.CommandText = S
-        rs.Clear()
-        rs.Load(Comm.ExecuteReader())
-        Comm.Dispose()
+        Try
+            Comm = cs.CreateCommand
+            Comm.CommandText = S
+            rs.Clear()
+            rs.Load(Comm.ExecuteReader())
+            Comm.Dispose()
+        Finally
+            cs.Close()
+        End Try
 
         Grid.InitializeLifetimeService()
         bs = New BindingSource(rs, Nothing)
@@ -685,13 +689,13 @@ errore:
 
         CaricaValoreDBTemp = ""
 
-        CnDbT.Open(ConnServer & "DATABase=" & NomeDbT)
-
         Err.Clear()
         If IsNt(Campo) = True Then Exit Function
         If IsNt(Sorgente) = True Then Exit Function
         If IsNt(NomeCampo) = True Then Exit Function
         If IsNt(Codice) = True Then Exit Function
+
+        CnDbT.Open(ConnServer & "DATABase=" & NomeDbT)
 
         Strs = New ADODB.Recordset
 
@@ -751,6 +755,7 @@ errore:
         Exit Function
 
 errore:
+        MsgBox(Err.Description)
         Resume Next
 
     End Function
@@ -824,6 +829,7 @@ errore:
         Exit Function
 
 errore:
+        Err.Raise(Err.Number, Err.Source, Err.Description)
         Resume Next
 
     End Function
