@@ -25,10 +25,12 @@ Friend Class CespitiConservazione
         If MsgBox(S_SicuroCancella, MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             'controlla se è utilizzato da cespiti
             On Error Resume Next
-            ' Removes every row whose description does not sort after '0', whatever row is
-            ' selected. A NULL description gives an unknown comparison, so such rows are kept.
+            ' Removes the selected row if its description does not sort after '0' and nothing
+            ' points to it. A NULL description gives an unknown comparison, so such rows are kept.
             sql = "delete from CespitiConservazione " & _
-                     " where not Descrizione > '0'"
+                     " where ID=" & C_tipo & " and not Descrizione > '0'" & _
+                     " and not exists (select ID from Cespiti where CespitiConservazione.ID= Cespiti.idconservazione )" & _
+                     " and not exists (select ID from CespitiAmmortamenti where CespitiConservazione.ID= CespitiAmmortamenti.idconservazione )"
             EseguiSqlComm(sql)
             ' Deletes the selected state only if no asset and no depreciation row points to it. A
             ' state still in use is left alone with no message, because zero rows are affected.
@@ -41,6 +43,7 @@ Friend Class CespitiConservazione
             sql += vbCrLf & " CespitiAmmortamenti  "
             sql += vbCrLf & " where CespitiConservazione.ID= CespitiAmmortamenti.idconservazione )"
             EseguiSqlComm(sql)
+            Azzera()
             Ridimensiona()
 
             On Error Resume Next
