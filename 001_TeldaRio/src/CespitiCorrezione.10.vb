@@ -67,7 +67,7 @@ Partial Class CespitiCorrezione
         Else
             DCBItem.Text = CaricaValore("GruppiCoge", "Dettagli + ' ' + BudgetItem", "idGruppo", C_Conto)
             DcBItemFondo.Text = CaricaValore("GruppiCoge", "Dettagli + ' ' + BudgetItem", "idGruppo", C_ContoFondo)
-            DcBItemQuota.Text = CaricaValore("GruppiCoge", "Dettagli + ' ' + BudgetItem", "idGruppo", C_ContoQuota)
+            DcBItemQuota.Text = CaricaValore("GruppiCoge", "BudgetItem + ' ' + Dettagli", "idGruppo", C_ContoQuota)
         End If
 
 
@@ -177,7 +177,7 @@ Partial Class CespitiCorrezione
         Else
             DCBItem.Text = CaricaValore("GruppiCoge", "Dettagli + ' ' + BudgetItem", "idGruppo", C_Conto)
             DcBItemFondo.Text = CaricaValore("GruppiCoge", "Dettagli + ' ' + BudgetItem", "idGruppo", C_ContoFondo)
-            DcBItemQuota.Text = CaricaValore("GruppiCoge", "Dettagli + ' ' + BudgetItem", "idGruppo", C_ContoQuota)
+            DcBItemQuota.Text = CaricaValore("GruppiCoge", "BudgetItem + ' ' + Dettagli", "idGruppo", C_ContoQuota)
         End If
 
     End Sub
@@ -385,9 +385,9 @@ Partial Class CespitiCorrezione
         Dim Importo1 As Double = CDbl(Importo.Text)
         Dim Euro1 As Double = CDbl(Euro.Text)
         Dim Quota1 As Double = CDbl(QuotaAmm.Text)
-        ' QuotaAmmAcc is not checked for empty text, so once the first three boxes are filled, all
-        ' four must hold text that CDbl can convert, or CDbl throws.
-        Dim Quota2 As Double = CDbl(QuotaAmmAcc.Text)
+        ' An empty QuotaAmmAcc counts as zero; once the first three boxes are filled, every
+        ' filled box must hold text that CDbl can convert, or CDbl throws.
+        Dim Quota2 As Double = If(IsNothing.IsNt(QuotaAmmAcc.Text), 0, CDbl(QuotaAmmAcc.Text))
         Dim Conversion As Double
         Conversion = (Importo1 * Quota1) / 100
         If Not IsNothing.IsNt(Quota2) Then
@@ -402,8 +402,8 @@ Partial Class CespitiCorrezione
 
     End Function
     ''' <summary>
-    ''' Same formula as F_CalcolaAmm, and also based on Importo, so EuroAmm and ImportoAmm get the
-    ''' same figure.
+    ''' Same formula as F_CalcolaAmm, but based on the Euro amount, so EuroAmm gets the euro
+    ''' figure.
     ''' </summary>
     Private Function F_CalcolaAmmE() As Double
         If IsNothing.IsNt(Importo.Text) Then
@@ -419,11 +419,11 @@ Partial Class CespitiCorrezione
         Dim Importo1 As Double = CDbl(Importo.Text)
         Dim Euro1 As Double = CDbl(Euro.Text)
         Dim Quota1 As Double = CDbl(QuotaAmm.Text)
-        Dim Quota2 As Double = CDbl(QuotaAmmAcc.Text)
+        Dim Quota2 As Double = If(IsNothing.IsNt(QuotaAmmAcc.Text), 0, CDbl(QuotaAmmAcc.Text))
         Dim Conversion As Double
-        Conversion = (Importo1 * Quota1) / 100
+        Conversion = (Euro1 * Quota1) / 100
         If Not IsNothing.IsNt(Quota2) Then
-            Conversion = Conversion + ((Importo1 * Quota2) / 100)
+            Conversion = Conversion + ((Euro1 * Quota2) / 100)
         End If
         F_CalcolaAmmE = Math.Round(Conversion, 2)
     End Function
