@@ -19,10 +19,8 @@ Partial Friend Class CespitiCorrezione
 		
 		DCBItem.Text = DCBItem.GetItemText(DCBItem.SelectedItem)
 		
-		' The text is rebuilt from conti as nomeconto + contoreport for the chosen idconto. Focus
-		' then moves on along the chain asset account, fund, quota, currency.
+		' Focus then moves on along the chain asset account, fund, quota, currency.
 		If Not IsNt(C_Conto) Then
-			DCBItem.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_Conto)
 			DcBItemFondo.Focus()
 		End If
 	End Sub
@@ -65,13 +63,13 @@ Partial Friend Class CespitiCorrezione
 	End Sub
 	''' <summary>
 	''' Unlike the asset account combo, this list is not reloaded on entry. Only the text is reset
-	''' from conti for the current C_ContoQuota.
+	''' from GruppiCoge for the current C_ContoQuota.
 	''' </summary>
 	Private Sub DcBItemQuota_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DcBItemQuota.Enter
 		If IsNt(C_ContoQuota) Then
 			C_ContoQuota = 0
 		End If
-		DcBItemQuota.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoQuota)
+		DcBItemQuota.Text = CaricaValore("GruppiCoge", "BudgetItem + ' ' + Dettagli", "idGruppo", C_ContoQuota)
 		
 		With DcBItemQuota
 			.Select(0, Len(DcBItemQuota.Text))
@@ -100,8 +98,8 @@ Partial Friend Class CespitiCorrezione
 		End If
 	End Sub
 	Private Sub DcBItemFondo_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DcBItemFondo.Enter
-		If IsNt(C_Conto) Then
-			C_Conto = 0
+		If IsNt(C_ContoFondo) Then
+			C_ContoFondo = 0
 		End If
 		With DcBItemFondo
 			.Select(0, Len(DcBItemFondo.Text))
@@ -117,11 +115,11 @@ Partial Friend Class CespitiCorrezione
 	End Sub
 	''' <summary>
 	''' Loads the asset's depreciation rows into a read-only grid, then restores the saved scroll
-	''' and selection. Under On Error Resume Next a failing step is skipped and the following ones
-	''' still run.
+	''' and selection. A failure while loading the rows is reported and ends the load. Later, under
+	''' On Error Resume Next, a failing step is skipped and the following ones still run.
 	''' </summary>
 	Private Sub Ridimensiona()
-		On Error Resume Next
+		On Error GoTo ErrCarica
 		sql = " Select     "
 		sql = sql + vbCrLf + " A.IdNum"
 		sql = sql + vbCrLf + " , A.DataTransazione "
@@ -238,6 +236,10 @@ Partial Friend Class CespitiCorrezione
 			DataGrid1.Rows(0).Selected = False
 			DataGrid1.Rows(CInt(PosDgv1)).Selected = True
 		End If
+		Exit Sub
+ErrCarica:
+		MsgBox(Err.Description, MsgBoxStyle.Exclamation)
+		If cs IsNot Nothing Then cs.Close()
 	End Sub
 	
 	''' <summary>
