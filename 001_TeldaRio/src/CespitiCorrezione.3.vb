@@ -6,6 +6,7 @@ Partial Friend Class CespitiCorrezione
     ''' and date: the fund row on IdGruppo and the charge row on IdConto.
     ''' </summary>
     Private Sub Registra_PnAmm()
+        On Error GoTo ErrRegistra
         ' A negative or null transaction number gets a fresh one from the series, under the global
         ' site. An existing number is reused and its old rows are deleted first, so saving again
         ' replaces the pair instead of adding a second one.
@@ -164,8 +165,12 @@ Partial Friend Class CespitiCorrezione
         sql = "UPDATE partitadoppia Set IdTransazione = IdNum *1000 + " & Id_sedeglobale & " where idtransazione Is null"
         cn.Execute(sql)
         Exit Sub
+ErrRegistra:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd4.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+        End If
 
     End Sub
 
