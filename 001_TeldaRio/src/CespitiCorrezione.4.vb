@@ -10,6 +10,8 @@ Partial Friend Class CespitiCorrezione
     ''' example, Euro 1200 gives supplier europrelievi 1200 and asset eurodepositi 1200.
     ''' </summary>
     Private Sub Registra_PN()
+        Dim InTransazione As Boolean
+        On Error GoTo ErrRegistra
         ' A blank or negative N_pn draws a new number. Otherwise the existing number is reused, so
         ' a correction overwrites the rows already posted.
         If IsNothing.IsNt(N_pn.Text) = True Then
@@ -33,9 +35,15 @@ Partial Friend Class CespitiCorrezione
         Nom_cont_aggir = CaricaValore("contatti", "nomesocietà", "idcontatto", C_Contatto) & " Cespite"
         ' Rows are read with idcontatto descending. When C_Contatto is positive, the supplier row
         ' comes before the asset row, whose idContatto is 0.
-        sql = "Select * from PartitaDoppia where numerotransazione =" & iii & "order by idcontatto desc"
+        sql = "Select * from PartitaDoppia where numerotransazione =" & iii & " and idsede = ? order by idcontatto desc"
+        Dim CmdPn As New ADODB.Command
+        CmdPn.ActiveConnection = cn
+        CmdPn.CommandText = sql
+        CmdPn.Parameters.Append(CmdPn.CreateParameter("idsede", ADODB.DataTypeEnum.adDouble, ADODB.ParameterDirectionEnum.adParamInput, 8, Id_sedeglobale))
 
-        rrcd4.Open(sql, cn, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
+        cn.BeginTrans()
+        InTransazione = True
+        rrcd4.Open(CmdPn, , ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
         ' An existing row is edited in place. A new row is added only when none exists for this
         ' number.
         If rrcd4.EOF = True Then rrcd4.AddNew()
@@ -116,9 +124,9 @@ Partial Friend Class CespitiCorrezione
 
         rrcd4.Update()
 
-        ' From here on, any error is skipped and execution goes on with the next statement,
+        ' From here on, any error goes to the handler at the end,
         ' including the UPDATE and the schedule refresh.
-        On Error Resume Next
+        On Error GoTo ErrRegistra
         ' If only one row existed, MoveNext reaches EOF and the asset row is added as new.
         rrcd4.MoveNext()
         If rrcd4.EOF = True Then rrcd4.AddNew()
@@ -193,6 +201,8 @@ Partial Friend Class CespitiCorrezione
         rrcd4.Update()
 
         rrcd4.Close()
+        cn.CommitTrans()
+        InTransazione = False
 
         ' This touches every row in the table that still lacks IdTransazione, not only these two.
         ' For example, IdNum 57 at site 3 gives 57003. The last three digits hold the site id only
@@ -203,8 +213,15 @@ Partial Friend Class CespitiCorrezione
         ' This runs after the recordset is closed, so the schedules see both rows already saved.
         AggiornaScadenziari(iii, Sede_Passaggio, False)
         Exit Sub
-        MsgBox(Err.Description)
-        Resume Next
+ErrRegistra:
+        Dim ErrCorrente As Exception = Err.GetException()
+        If rrcd4.State = ADODB.ObjectStateEnum.adStateOpen Then
+            If rrcd4.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
+            rrcd4.Close()
+        End If
+        If InTransazione Then cn.RollbackTrans()
+        MsgBox(ErrCorrente.Message)
+        Throw ErrCorrente
     End Sub
     ''' <summary>
     ''' Saves the form into the cespiti row keyed by Id_Cespite, adding the row when absent. A field
@@ -263,9 +280,16 @@ Partial Friend Class CespitiCorrezione
             .Fields("AreaAttivita").Value = C_Area
 
 
+            ' A failed update stops the save and its message is shown.
+            On Error GoTo ErrSalvataggio
             .Update()
             .Close()
         End With
+        Exit Sub
+ErrSalvataggio:
+        MsgBox(Err.Description)
+        If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+        rrcd1.Close()
     End Sub
 
     ''' <summary>
