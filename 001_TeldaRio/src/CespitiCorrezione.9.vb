@@ -223,16 +223,18 @@ Partial Class CespitiCorrezione
         Dim data As DateTime
 
 
-        ' Importo must hold a number and DataInProcedura a date when the euro box gets focus.
-        ' There is no error trap here, so a failed conversion raises.
+        ' Importo must hold a number when the euro box gets focus; the rate lookup runs only when
+        ' DataInProcedura holds a date. There is no error trap here, so a failed conversion raises.
         Prx = CDbl(Importo.Text)
         Valuta = DCValute.Text
-        data = DataInProcedura.Text
-        Prx = F_CambioProcedura(Prx, Valuta, data)
+        If IsDate(DataInProcedura.Text) Then
+            data = DataInProcedura.Text
+            Prx = F_CambioProcedura(Prx, Valuta, data)
 
-        ' The date goes back in the default string form of the DateTime for the current culture,
-        ' which can differ from what was typed.
-        DataInProcedura.Text = data
+            ' The date goes back in the default string form of the DateTime for the current culture,
+            ' which can differ from what was typed.
+            DataInProcedura.Text = data
+        End If
         DCValute.Text = Valuta
 
 
@@ -566,7 +568,7 @@ Partial Class CespitiCorrezione
     ''' the area pass the IsNt check. Inside this method the parameters hide the form fields with
     ''' the same names.
     ''' </summary>
-    Private Sub VeriricaProcedura(C_ProceduraO As Double, C_TipoAcq As Double, C_Area As String, Euro As Double)
+    Private Sub VeriricaProcedura(ByRef C_ProceduraO As Double, C_TipoAcq As Double, C_Area As String, Euro As Double)
 
         C_ProceduraO = 0
 
