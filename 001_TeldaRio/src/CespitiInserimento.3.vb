@@ -64,9 +64,18 @@ Partial Friend Class CespitiInserimento
 			.Fields("IdProcedura").Value = C_Procedura
 			.Fields("IdProceduraO").Value = C_ProceduraO
 			.Fields("AreaAttivita").Value = C_Area
+			' A failed update stops the save and its message is shown.
+			On Error GoTo L0
 			.Update()
 			.Close()
 		End With
+		Exit Sub
+		
+L0: MsgBox(Err.Description)
+		If rrcd1.State <> 0 Then
+			If rrcd1.EditMode <> 0 Then rrcd1.CancelUpdate()
+			rrcd1.Close()
+		End If
 	End Sub
 	Private Sub Azzera()
 		N_pn.Text = ""
