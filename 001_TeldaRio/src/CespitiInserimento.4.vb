@@ -31,10 +31,9 @@ Partial Friend Class CespitiInserimento
             .Shadow = False
             .Underline = Excel.XlUnderlineStyle.xlUnderlineStyleNone
         End With
-        ' From here on, a failing statement is skipped and the next one runs, so a missing field
-        ' or failed lookup leaves that cell as it was in the template and the export still goes on
-        ' to save.
-        On Error Resume Next
+        ' From here on, a failing statement stops the export: the error is shown to the user,
+        ' the record set is closed if still open, and the workbook is not saved.
+        On Error GoTo ErroreEsporta
         With rrcd1
             ' ADODB cursor type 1 is keyset and lock type 2 is pessimistic. With no matching row,
             ' EOF is true and every header cell keeps its template value.
@@ -127,5 +126,9 @@ Partial Friend Class CespitiInserimento
 		' The workbook is saved as "Cespite_" plus the title after it passes through
 		' Controlla_stringa.
 		GestisciExcel.SalvaXls("Cespite_" & Controlla_stringa(Titolo.Text))
+		Exit Sub
+ErroreEsporta:
+		MsgBox("Esportazione in Excel non riuscita: " & Err.Description, MsgBoxStyle.Exclamation)
+		If rrcd1.State <> 0 Then rrcd1.Close()
 	End Sub
 End Class
