@@ -177,7 +177,7 @@ Partial Friend Class CespitiInserimento
                 DCBItem.Text = CaricaValore("GruppiCoge", "Dettagli + ' ' + BudgetItem", "idGruppo", C_Conto)
                 DcBItemFondo.Text = CaricaValore("GruppiCoge", "Dettagli + ' ' + BudgetItem", "idGruppo", C_ContoFondo)
                 ' Aggiungo conto di quota
-                DcBItemQuota.Text = CaricaValore("GruppiCoge", "Dettagli + ' ' + BudgetItem", "idGruppo", C_ContoQuota)
+                DcBItemQuota.Text = CaricaValore("GruppiCoge", "BudgetItem + ' ' + Dettagli", "idGruppo", C_ContoQuota)
             End If
         End If
     End Sub
@@ -277,7 +277,7 @@ Partial Friend Class CespitiInserimento
                 DCBItem.Text = CaricaValore("GruppiCoge", "Dettagli + ' ' + BudgetItem", "idGruppo", C_Conto)
                 DcBItemFondo.Text = CaricaValore("GruppiCoge", "Dettagli + ' ' + BudgetItem", "idGruppo", C_ContoFondo)
                 ' Aggiungo conto di quota
-                DcBItemQuota.Text = CaricaValore("GruppiCoge", "Dettagli + ' ' + BudgetItem", "idGruppo", C_ContoQuota)
+                DcBItemQuota.Text = CaricaValore("GruppiCoge", "BudgetItem + ' ' + Dettagli", "idGruppo", C_ContoQuota)
             End If
         End If
     End Sub
