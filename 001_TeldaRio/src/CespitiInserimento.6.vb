@@ -123,7 +123,7 @@ Partial Friend Class CespitiInserimento
     Private Sub DCBitem_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DCBItem.Enter
         If IsNt(C_Conto) Then C_Conto = 0
         Call CaricaDcBitem()
-        DCBItem.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_Conto)
+        DCBItem.Text = CaricaValore("GruppiCoge", "BudgetItem + ' ' + Dettagli", "idGruppo", C_Conto)
         With DCBItem
             DCBItem.Select(0, Len(DCBItem.Text))
         End With
@@ -151,7 +151,7 @@ Partial Friend Class CespitiInserimento
     ''' </summary>
     Private Sub DcBItemQuota_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DcBItemQuota.Enter
         If IsNt(C_ContoQuota) Then C_ContoQuota = 0
-        DcBItemQuota.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_ContoQuota)
+        DcBItemQuota.Text = CaricaValore("GruppiCoge", "BudgetItem + ' ' + Dettagli", "idGruppo", C_ContoQuota)
 
         With DcBItemQuota
             DcBItemQuota.Select(0, Len(DcBItemQuota.Text))
@@ -174,7 +174,7 @@ Partial Friend Class CespitiInserimento
     End Sub
 
     Private Sub DcBItemFondo_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DcBItemFondo.Enter
-        If IsNt(C_Conto) Then C_Conto = 0
+        If IsNt(C_ContoFondo) Then C_ContoFondo = 0
         With DcBItemFondo
             DcBItemFondo.Select(0, Len(DcBItemFondo.Text))
         End With
