@@ -172,7 +172,7 @@ Partial Friend Class CespitiInserimento
     Private Sub Euro_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Euro.Enter
         Dim ImportoValuta As Double
         ImportoValuta = CDbl(Importo.Text)
-        ImportoValuta = F_CambioProcedura(ImportoValuta, DCValute.Text, DataInProcedura.Text)
+        If IsDate(DataInProcedura.Text) Then ImportoValuta = F_CambioProcedura(ImportoValuta, DCValute.Text, DataInProcedura.Text)
         With Euro
             .Select(0, Len(.Text))
         End With
@@ -525,7 +525,7 @@ Partial Friend Class CespitiInserimento
     ''' that it sets the first argument to 0 and stops when DataInProcedura is empty or not a date,
     ''' or when the type or area is empty.
     ''' </summary>
-    Private Sub VeriricaProcedura(ByVal C_ProceduraO As Double, ByVal C_TipoAcq As Double, ByVal C_Area As String, ByVal Euro As Double)
+    Private Sub VeriricaProcedura(ByRef C_ProceduraO As Double, ByVal C_TipoAcq As Double, ByVal C_Area As String, ByVal Euro As Double)
         C_ProceduraO = 0
         If IsNt(DataInProcedura.Text) Then
             Exit Sub
