@@ -302,7 +302,8 @@ L1:
         With rrcd0
             .Open("Utile" & NomePc, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             While Not rrcd0.EOF
-                idareabil = .Fields("Idareabil").Value
+                idareabil = 0
+                If Not IsDBNull(.Fields("Idareabil").Value) Then idareabil = .Fields("Idareabil").Value
                 idprogetto = .Fields("Idprogetto").Value
                 anno = Year(DataDefinitiva.Text)
                 ' Areas 1 to 5 each have their own account lookup for the project and the closing
@@ -801,6 +802,7 @@ L0:
         Close_rrcd()
         Exit Sub
 L0:
+        MsgBox(Err.Description)
         Resume Next
     End Sub
     ''' <summary>
