@@ -224,7 +224,7 @@ Friend Class ChiusuraDiffCambi
 
         rrcd4("idContatto").Value = rrcd0("idContatto").Value
         rrcd4("idconto").Value = rrcd0("idconto").Value
-        rrcd4("IdConto").Value = Conto_Collegato(rrcd4("idGruppo").Value)
+        rrcd4("idGruppo").Value = rrcd0("idGruppo").Value
 
         rrcd4("idprogetto").Value = Progetto_Collegato(rrcd4("idconto").Value)
 
@@ -444,13 +444,14 @@ errore:
 
         sql = "select * from " & NomeTabella & " where not spunta = 0"
         rrcd0.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-        Do While rrcd0.EOF
+        Do While Not rrcd0.EOF
             If rrcd0("Spunta").Value = -1 And Not ControllaDate(CDate(DataReg.Text)) Then
                 MsgBox(S_WrongDate & " " & rrcd0("titolobreve").Value)
                 DataReg.Focus() : Exit Sub
             End If
             rrcd0.MoveNext()
         Loop
+        rrcd0.Close()
 
 
         ' Inizio is reset so the closing message reports only this run.
@@ -1007,7 +1008,7 @@ Errore:
 
             .Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
-            If Not .EOF Then
+            If Not .EOF AndAlso Not IsDBNull(.Fields("saldoeuro").Value) Then
 
                 saldoProgetti.Text = FormatNumber(.Fields("saldoeuro").Value, 2)
             Else
@@ -1111,7 +1112,11 @@ Errore:
         sql = sql & vbCrLf & " order BY "
         sql = sql & vbCrLf & " P.IDgruppo "
         sql = sql & vbCrLf & " ,P.IDConto "
-        sql = sql & vbCrLf & " ,P.IDContatto "
+        If Check3.CheckState <> CheckState.Checked Then
+            sql = sql & vbCrLf & " ,P.Badge "
+        Else
+            sql = sql & vbCrLf & " ,P.IDContatto "
+        End If
 
         Cursor = System.Windows.Forms.Cursors.AppStarting
 
@@ -1349,7 +1354,7 @@ Errore:
             Xs = 2
             For i = 0 To DataGrid1.Columns.Count - 1
                 XC = i + 1
-                xlBook.Cells(Xs, XC).Value = CStr(DataGrid1.Columns(XC).HeaderText)
+                xlBook.Cells(Xs, XC).Value = CStr(DataGrid1.Columns(i).HeaderText)
                 If Not DataGrid1.Columns(i).Visible Then
                     XC = i + 1
                     XR = Lettera(XC) & ":" & Lettera(XC)
