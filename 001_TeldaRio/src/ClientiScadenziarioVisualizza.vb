@@ -34,9 +34,9 @@ Friend Class ClientiScadenziarioVisualizza
 	End Sub
 
 	Private Sub Ridimensiona()
-		' Any error, including a failed query, is skipped silently and can leave the grid empty or
-		' only partly formatted.
-		On Error Resume Next
+		' An error while loading, including a failed query, stops the load and is reported to
+		' the user.
+		On Error GoTo ErrRidimensiona
 
 		sql = "SELECT  "
 		sql = sql & vbCrLf & " ClientiCrediti.DataEmissione as [Data Em.],"
@@ -76,7 +76,7 @@ Friend Class ClientiScadenziarioVisualizza
 		' The second half adds collections recorded directly against the client. It puts blanks
 		' and zeros in the credit and instalment columns. Column names come from the first SELECT,
 		' so the alias Pagato is ignored and these amounts land in the Incasso column.
-		sql = sql & vbCrLf & " UNION SELECT  "
+		sql = sql & vbCrLf & " UNION ALL SELECT  "
 		sql = sql & vbCrLf & " '',"
 		sql = sql & vbCrLf & " '', "
 		sql = sql & vbCrLf & " '', "
@@ -191,6 +191,10 @@ Friend Class ClientiScadenziarioVisualizza
 
 		Close_rrcd()
 		Exit Sub
+ErrRidimensiona:
+		MsgBox("Errore nel caricamento dello scadenziario: " & Err.Description)
+		If cs IsNot Nothing Then cs.Close()
+		Exit Sub
 Resume Next
 	End Sub
 
@@ -226,7 +230,9 @@ L0:
 		
 		Me.DataGrid1.SelectAll()
 		' The grid copy replaces whatever the user had on the clipboard.
-		Clipboard.SetDataObject(Me.DataGrid1.GetClipboardContent())
+		Dim contenuto As DataObject = Me.DataGrid1.GetClipboardContent()
+		If contenuto Is Nothing Then Exit Sub
+		Clipboard.SetDataObject(contenuto)
 
 		xlSheet.Range("A1").Activate()
 		xlSheet.Paste()
@@ -252,8 +258,11 @@ L0:
 		If DataGrid1 Is Nothing Then Exit Sub
 
 		If eventArgs.KeyCode = Windows.Forms.Keys.F12 Then
-			' F12 changes only the template, so only rows created later get this height.
+			' The template covers only rows created later, so the rows already shown are set too.
 			DataGrid1.RowTemplate.Height = 19
+			For Each r As DataGridViewRow In DataGrid1.Rows
+				r.Height = 19
+			Next
 		Else
 
 
