@@ -36,6 +36,7 @@ Partial Friend Class CondizioniPagamento
         ' combo text.
         If IsNt(C_Decorrenza) Or IsNt(Descrizione.Text) Or IsNt(C_tipo) Then Exit Sub
         Close_rrcd()
+        On Error GoTo ErroreSalvataggio
         ' With an id loaded from the grid, only that row is opened for update. Otherwise the whole
         ' table is opened so a new row can be appended.
         If Not IsNt(C_idPagamento) Then
@@ -138,6 +139,16 @@ Partial Friend Class CondizioniPagamento
         ' Reloads the grid so the saved record appears. Ridimensiona also restores the scroll
         ' position from Absolute_Position.
         Call Ridimensiona()
+        Exit Sub
+ErroreSalvataggio:
+        Dim ErroreSalvataggioEx As Exception = Err.GetException()
+        Resume RilascioSalvataggio
+RilascioSalvataggio:
+        On Error Resume Next
+        rrcd1.CancelUpdate()
+        Close_rrcd()
+        On Error GoTo 0
+        Throw ErroreSalvataggioEx
     End Sub
     ''' <summary>
     ''' Clears the form back to an empty new record. The held ids are reset as well as the visible
@@ -168,6 +179,7 @@ Partial Friend Class CondizioniPagamento
     End Sub
     Private Sub Visualizza()
         ' Kept before On Error so Ridimensiona can scroll back to this row after a save.
+        If DataGrid1.CurrentRow Is Nothing Then Exit Sub
         Absolute_Position = DataGrid1.CurrentRow.Index
         On Error Resume Next
         ' Cells(0) and Cells(3) are read by position, so they depend on IDPagamento and
