@@ -30,6 +30,12 @@ Friend Class CondizioniPagamentoDecorrenza
         ArrMese1(11) = "Novembre"
         ArrMese1(12) = "Dicembre"
     End Sub
+    Private Function NomeMese(ByVal Testo As String) As String
+        If Not IsNumeric(Testo) Then Return ""
+        Dim N As Double = CDbl(Testo)
+        If N < 1 Or N > 12 Then Return ""
+        Return ArrMese1(CInt(N))
+    End Function
     private Sub Visualizza()
         On Error Resume Next
         ' If the grid has no current row, each of these lines fails and is skipped under On Error
@@ -141,7 +147,7 @@ Friend Class CondizioniPagamentoDecorrenza
     End Sub
 
     private Sub Descrizione_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Descrizione.Enter
-        If IsNT(Me.Descrizione.Text) = False Then
+        If IsNT(Me.GiornoScadenza.Text) = False Then
 
             ' For example, days 5 and 20 with Mese1 = 8 give "Sc.il 5 - 20 del mese escluso
             ' Agosto".
@@ -150,13 +156,12 @@ Friend Class CondizioniPagamentoDecorrenza
             If IsNT(Me.GiornoScadenza2.Text) = False Then Me.Descrizione.Text = Me.Descrizione.Text +  " - " + Me.GiornoScadenza2.Text  
             If IsNT(Me.GiornoScadenza3.Text) = False Then Me.Descrizione.Text = Me.Descrizione.Text +  " - " + Me.GiornoScadenza3.Text  
             Me.Descrizione.Text = Me.Descrizione.Text + " del mese"
+            ' The month part is built together with the day part, whenever a first day is given.
+            ' A month field must hold 1 to 12. Any other value adds no name.
+            If IsNT(Me.Mese1.Text) = False Then Me.Descrizione.Text = Me.Descrizione.Text + " escluso " + NomeMese(Me.Mese1.Text)
+            If IsNT(Me.Mese2.Text) = False Then Me.Descrizione.Text = Me.Descrizione.Text + "  " + NomeMese(Me.Mese2.Text)
+            If IsNT(Me.Mese3.Text) = False Then Me.Descrizione.Text = Me.Descrizione.Text + "  " + NomeMese(Me.Mese3.Text)
         End If
-        ' The month part is outside the check above, so it is appended every time the field is
-        ' entered. A month field must hold 1 to 12. A 0 or 13 picks an unset array slot and adds
-        ' no name, and a non-numeric text makes CInt throw.
-        If IsNT(Me.Mese1.Text) = False Then Me.Descrizione.Text = Me.Descrizione.Text + " escluso " + ArrMese1(CInt(Me.Mese1.Text))
-        If IsNT(Me.Mese2.Text) = False Then Me.Descrizione.Text = Me.Descrizione.Text + "  " + ArrMese1(CInt(Me.Mese2.Text))
-        If IsNT(Me.Mese3.Text) = False Then Me.Descrizione.Text = Me.Descrizione.Text + "  " + ArrMese1(CInt(Me.Mese3.Text))
 
 
         ' Select the whole text so that typing replaces the generated description instead of
@@ -207,6 +212,7 @@ Friend Class CondizioniPagamentoDecorrenza
             rrcd1.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             rrcd1.AddNew()
         End If
+        On Error GoTo Annulla
         rrcd1.Fields("Descrizione").Value = Descrizione.Text
         ' Empty fields are stored as 0, and Visualizza turns 0 back into an empty field when a row
         ' is loaded.
@@ -247,6 +253,7 @@ Friend Class CondizioniPagamentoDecorrenza
         End If
 
         rrcd1.Update()
+        On Error GoTo 0
         Call Close_rrcd()
         ' Resetting the id makes the next save insert a new row unless a grid row is picked again.
         C_Id = 0
@@ -254,6 +261,12 @@ Friend Class CondizioniPagamentoDecorrenza
         On Error Resume Next
         ' Errors while reloading the grid are not reported to the user.
         Call Ridimensiona()
+        Exit Sub
+Annulla:
+        Dim Errore As Exception = Err.GetException()
+        If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+        Call Close_rrcd()
+        Throw Errore
     End Sub
     private Sub Azzera()
         Descrizione.Text = ""
