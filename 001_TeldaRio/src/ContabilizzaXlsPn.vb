@@ -366,9 +366,10 @@ ChiudiForm:
     End Sub
     Private Sub Spese()
         Dim VeroFalsoPlus As Boolean
+        Dim Registrato As Boolean
 
         Dim k As Integer
-        Dim app As Short
+        Dim app As Long
         Dim sql As String
 
         If MsgBox("Start import?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
@@ -398,6 +399,7 @@ ChiudiForm:
         ' New ledger rows are added through this recordset. Every row added here gets a non-zero
         ' IdTransazione before the loop moves on.
         sql = "Select * from PartitaDoppia where idtransazione =0"
+        If rrcd11.State <> ObjectStateEnum.adStateClosed Then rrcd11.Close()
         rrcd11.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
         Dim rrcd As New RecordsetClass
@@ -419,7 +421,7 @@ ChiudiForm:
 
                 ' A new journal number is drawn into iii only when the row id differs from the
                 ' previous posted row's id, so consecutive rows with the same id share one
-                ' NumeroTransazione. app is a Short, so it holds ids only up to 32767.
+                ' NumeroTransazione. app is a Long, so it holds the full row id.
                 If IsNt(app) Or Not app = DataGrid2.Rows(C_rig).Cells("id").Value Then
                     AggiornaProgressivoPrimaNotaserie(iii)
                     app = DataGrid2.Rows(C_rig).Cells("id").Value
@@ -437,10 +439,11 @@ ChiudiForm:
                 On Error Resume Next
 
                 LastRcdNumber = iii
+                Registrato = True
 
                 ' One staging row yields a debit ledger line when Dare is filled and a credit line
                 ' when Avere is filled. It yields both when both are filled, and neither when both
-                ' are empty. It is deleted from staging in every case.
+                ' are empty. It is deleted from staging unless saving a ledger line fails.
                 If IsNt(DataGrid2.Rows(C_rig).Cells("dare").Value) = False Then
 
                     rrcd11.AddNew()
@@ -539,15 +542,22 @@ ChiudiForm:
                             rrcd11.Fields("importoprelievi").Value = rrcd11.Fields("europrelievi").Value
                         End If
 
+                        Err.Clear()
                         rrcd11.Update()
 
-                        ' idNum is only readable after the Update above, so IdTransazione is built
-                        ' from it and saved with a second Update. It puts idNum in front of the
-                        ' last three digits and Id_sedeglobale in those digits, e.g. idNum 4521
-                        ' with site 7 gives 4521007.
-                        rrcd11.Fields("IdTransazione").Value = (rrcd11.Fields("idNum").Value * 1000) + Id_sedeglobale
+                        If Err.Number = 0 Then
+                            ' idNum is only readable after the Update above, so IdTransazione is built
+                            ' from it and saved with a second Update. It puts idNum in front of the
+                            ' last three digits and Id_sedeglobale in those digits, e.g. idNum 4521
+                            ' with site 7 gives 4521007.
+                            rrcd11.Fields("IdTransazione").Value = (rrcd11.Fields("idNum").Value * 1000) + Id_sedeglobale
 
-                        rrcd11.Update()
+                            rrcd11.Update()
+                        End If
+                        If Err.Number <> 0 Then
+                            Registrato = False
+                            rrcd11.CancelUpdate()
+                        End If
 
                     End If
                 End If
@@ -643,14 +653,21 @@ ChiudiForm:
                             rrcd11.Fields("importoprelievi").Value = rrcd11.Fields("europrelievi").Value
                         End If
 
+                        Err.Clear()
                         rrcd11.Update()
 
-                        ' Same two-step save as the debit line: idNum becomes readable after the
-                        ' first Update, and IdTransazione = idNum * 1000 + Id_sedeglobale is
-                        ' written by the second.
-                        rrcd11.Fields("IdTransazione").Value = (rrcd11.Fields("idNum").Value * 1000) + Id_sedeglobale
+                        If Err.Number = 0 Then
+                            ' Same two-step save as the debit line: idNum becomes readable after the
+                            ' first Update, and IdTransazione = idNum * 1000 + Id_sedeglobale is
+                            ' written by the second.
+                            rrcd11.Fields("IdTransazione").Value = (rrcd11.Fields("idNum").Value * 1000) + Id_sedeglobale
 
-                        rrcd11.Update()
+                            rrcd11.Update()
+                        End If
+                        If Err.Number <> 0 Then
+                            Registrato = False
+                            rrcd11.CancelUpdate()
+                        End If
 
 
                     End If
@@ -658,9 +675,11 @@ ChiudiForm:
 
                 ' Removing the posted row by IDNum keeps a later run from posting it again. Rows
                 ' skipped for date or Errore stay in the table and in the grid.
-                cn.Execute("delete from " _
-                           & "ImportaDaXlsMe" & NomePc & " where IDNum = " _
-                           & CLng(DataGrid2.Rows(C_rig).Cells("IDNum").Value))
+                If Registrato Then
+                    cn.Execute("delete from " _
+                               & "ImportaDaXlsMe" & NomePc & " where IDNum = " _
+                               & CLng(DataGrid2.Rows(C_rig).Cells("IDNum").Value))
+                End If
             End If
 
 
