@@ -198,8 +198,8 @@ Module ControllaCodiciFiscali
         p1 = 0
         Do
             p1 = (p1 + 1)
-            ' Any character from A upward rejects the number at once.
-            If Not (c(p1) < "A") Then
+            ' Any character other than a digit 0-9 rejects the number at once.
+            If Not (c(p1) >= "0" AndAlso c(p1) <= "9") Then
                 FlagPIva = False
             Else
                 If p1 < 11 Then
@@ -437,7 +437,7 @@ Module ControllaCodiciFiscali
         p1 = 0
         Do
             p1 = (p1 + 1)
-            If Not (c(p1) < "A") Then
+            If Not (c(p1) >= "0" AndAlso c(p1) <= "9") Then
                 FlagPIva = False
             Else
                 If p1 < 11 Then
