@@ -41,7 +41,7 @@ Friend Class ControlloProceduraAcquisto
             rs.AddNew()
         End If
         ' With errors ignored, a field that cannot take its value is skipped silently. The
-        ' remaining fields are still written and Update still runs.
+        ' remaining fields are still written; a failed Update is raised to the caller.
         On Error Resume Next
         rs.Fields("DutyDate").Value = DutyDate.Text
         rs.Fields("idprogetto").Value = C_Progetto
@@ -58,6 +58,7 @@ Friend Class ControlloProceduraAcquisto
         rs.Fields("Quantita").Value = Quantita.Text
         rs.Fields("Amount").Value = Importo.Text
         rs.Fields("Amounteuro").Value = Euro.Text
+        On Error GoTo 0
         rs.Update()
         rs.Close()
         rs = Nothing
@@ -92,11 +93,11 @@ Friend Class ControlloProceduraAcquisto
             DCValute.Focus()
             Exit Sub
         End If
-        If IsNt(Prezzo.Text) Then
+        If IsNt(Prezzo.Text) Or Not IsNumeric(Prezzo.Text) Then
             Prezzo.Focus()
             Exit Sub
         End If
-        If IsNt(Quantita.Text) Then
+        If IsNt(Quantita.Text) Or Not IsNumeric(Quantita.Text) Then
             Quantita.Focus()
             Exit Sub
         End If
@@ -120,15 +121,23 @@ Friend Class ControlloProceduraAcquisto
         Else
             Euro.Text = FormatNumber(Cambio(), 2, TriState.False, TriState.UseDefault, TriState.UseDefault)
         End If
-        ' From here on errors are ignored. A failed save still reloads the grid, and no message is
-        ' shown.
-        On Error Resume Next
+        ' A failed save shows its message and stops before the grid is reloaded. After the save,
+        ' errors are ignored.
+        On Error GoTo ErroreSalvataggio
         Salvataggio()
+        On Error Resume Next
         ' The scroll position and current row are taken before Ridimensiona rebuilds the grid, so
         ' the same row can be reselected after the reload.
         PosStart1 = CInt(DataGrid1.FirstDisplayedScrollingRowIndex)
         PosDgv1 = CInt(DataGrid1.CurrentRow.Index)
         Ridimensiona()
+        Exit Sub
+ErroreSalvataggio:
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
     End Sub
 
     Private Sub Command3_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command3.Click
@@ -230,8 +239,8 @@ Friend Class ControlloProceduraAcquisto
         xlSheet.Range("A16:I" & Rig & "").Select()
         xlSheet.Range("G" & Rig & "").Activate()
 
-        MyXl.Application.selectionBorders(Excel.XlBordersIndex.xlDiagonalDown).LineStyle = Excel.Constants.xlNone
-        MyXl.Application.selectionBorders(Excel.XlBordersIndex.xlDiagonalUp).LineStyle = Excel.Constants.xlNone
+        MyXl.Application.Selection.Borders(Excel.XlBordersIndex.xlDiagonalDown).LineStyle = Excel.Constants.xlNone
+        MyXl.Application.Selection.Borders(Excel.XlBordersIndex.xlDiagonalUp).LineStyle = Excel.Constants.xlNone
         With MyXl.Application.Selection.Borders(Excel.XlBordersIndex.xlEdgeLeft)
             .LineStyle = Excel.XlLineStyle.xlContinuous
             .ColorIndex = 0
