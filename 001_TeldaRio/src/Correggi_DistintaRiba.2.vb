@@ -196,7 +196,7 @@ Partial Class Correggi_DistintaRiba
             rrcd0.MoveNext()
         End While
 
-        If IsNt(differenza) = False Then
+        If IsNt(differenza) = False AndAlso Not (rrcd0.BOF AndAlso rrcd0.EOF) Then
             rrcd0.MoveLast()
             rrcd0.Fields("ImportoPagamento").Value = Math.Round(rrcd0.Fields("ImportoPagamento").Value, 2) + differenza
             rrcd0.Update()
@@ -226,7 +226,8 @@ Errore2:
         Exit Sub
 Errore:
         MsgBox(Err.Description)
-        Resume Next
+        Close_rrcd()
+        Exit Sub
 
     End Sub
 
@@ -298,6 +299,8 @@ Errore:
         sql = sql & vbCrLf & " or idContoBancaAf = " & C_contoCp
         sql = sql & vbCrLf & " or idContoBancaAc = " & C_contoCp
         rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        ' A bank code or SIA code that cannot be read is left empty, not kept from the last save.
+        CodAbi = "" : CodCab = "" : MioCCorrente = "" : CodiceSia = ""
         On Error Resume Next
         CodAbi = Format(rrcd0.Fields("Abi").Value, "00000")
         CodCab = Format(rrcd0.Fields("Cab").Value, "00000")
@@ -307,6 +310,7 @@ Errore:
         rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         CodiceSia = rrcd0.Fields("CodiceSia").Value
         rrcd0.Close()
+        On Error GoTo ErroreSalva
 
 
 
@@ -341,6 +345,14 @@ Errore:
         Cn_rcd1Update(rrcd14)
         rrcd14.Close()
         Registra_Scadenziario()
+        Exit Sub
+ErroreSalva:
+        MsgBox(Err.Description)
+        If rrcd14.State = ADODB.ObjectStateEnum.adStateOpen Then
+            If rrcd14.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd14.CancelUpdate()
+            rrcd14.Close()
+        End If
+        Errore = True
 
     End Sub
 End Class
