@@ -42,8 +42,8 @@ Partial Friend Class Correggi_DistintaRiba
             .Fields("Description").Value = DescrizionePagamento.Text
             .Fields("Ref_Nr").Value = ""
             .Fields("idContatto").Value = 0
-            .Fields("idconto").Value = C_contoCp
             .Fields("IdConto").Value = Conto_Collegato(.Fields("idgruppo").Value)
+            .Fields("idconto").Value = C_contoCp
             .Fields("importodepositi").Value = 0
             .Fields("importoprelievi").Value = 0
             .Fields("eurodepositi").Value = 0
