@@ -167,9 +167,9 @@ Salto:
         TIEF.REFF = Format(QuanteRiba, "0000000")
         TIEF.REFG = "0"
         Dim d As Double = ImportoDistinta.Text
-        ' Total in cents, with any fraction of a cent cut off. For example, 1234.56 becomes
+        ' Total in cents, rounded to the nearest cent. For example, 1234.56 becomes
         ' 123456, padded to "000000000123456".
-        Dim ImportoString As String = Int(d * 100)
+        Dim ImportoString As String = Int(Math.Round(d * 100))
         TIEF.REFG = Format(ImportoString, "000000000000000")
         TIEF.REFH = "000000000000000"
         ' Record count for the footer: one header, one footer and seven records per riba. For
@@ -192,8 +192,15 @@ Salto:
         TI14.R14D = Space(6)
         TI14.R14E = Format(DateAndTime.Day(CDate(rrcd1.Fields("DataScadenza").Value)), "00") & Format(Month(CDate(rrcd1.Fields("DataScadenza").Value)), "00") & (Microsoft.VisualBasic.Right(Format(Year(CDate(rrcd1.Fields("DataScadenza").Value)), "0000"), 2))
         TI14.R14F = "30000"
+        TI14.R14G = Space(13)
+        TI14.R14I = Space(5)
+        TI14.R14L = Space(5)
+        TI14.R14M = Space(12)
+        TI14.R14N = Space(5)
+        TI14.R14O = Space(5)
+        TI14.R14T = Space(5)
         ' From here to the end of the sub, any failing statement is skipped. A field that fails to
-        ' convert is then not assigned by this call.
+        ' convert is then left blank by this call.
         On Error Resume Next '27062008
         ' Rounded to two decimals before converting to cents. For example, 150.5 becomes 15050,
         ' written as "0000000015050".
