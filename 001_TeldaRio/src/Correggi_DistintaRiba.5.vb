@@ -14,7 +14,8 @@ Partial Friend Class Correggi_DistintaRiba
 
         ' Drops the last two characters and puts them back without any dash, so a trailing dash is
         ' removed: "12-13-" becomes "12-13".
-        Stringa = Strings.Left(Trim(rrcd1.Fields("NFatture").Value), Len(rrcd1.Fields("NFatture").Value) - 2) & Replace(Strings.Right(rrcd1.Fields("NFatture").Value, 2), "-", "")
+        Stringa = Trim(rrcd1.Fields("NFatture").Value)
+        Stringa = Strings.Left(Stringa, Math.Max(Len(Stringa) - 2, 0)) & Replace(Strings.Right(Stringa, 2), "-", "")
         ' Blanked first so that if an assignment below fails under Resume Next, the fields hold
         ' spaces instead of the previous receipt's text.
         ScritturaRiba.TI50.R50C1 = Space(40).ToCharArray
@@ -138,13 +139,19 @@ Partial Friend Class Correggi_DistintaRiba
                 NumeroRibaDistinta = NumeroRibaDistinta + 1
                 ' The call order sets the order of the records for each receipt. All of them read
                 ' rrcd0 and rrcd1 at the current row.
-                CaricaTI14()
-                CaricaTI20()
-                CaricaTI30()
-                CaricaTI40()
-                CaricaTI50()
-                CaricaTI51()
-                CaricaTI70()
+                Try
+                    CaricaTI14()
+                    CaricaTI20()
+                    CaricaTI30()
+                    CaricaTI40()
+                    CaricaTI50()
+                    CaricaTI51()
+                    CaricaTI70()
+                Catch
+                    rrcd0.Close()
+                    rrcd1.Close()
+                    Throw
+                End Try
                 rrcd0.Close()
             End If
             rrcd1.MoveNext()
@@ -159,8 +166,11 @@ Partial Friend Class Correggi_DistintaRiba
         On Error Resume Next
         If DataGrid2 Is Nothing Then Exit Sub
         If keyCode = System.Windows.Forms.Keys.F12 Then
-            ' RowTemplate affects only rows added later. Existing rows keep their height.
+            ' RowTemplate affects only rows added later. Existing rows are set one by one.
             DataGrid2.RowTemplate.Height = 19
+            For Each r As System.Windows.Forms.DataGridViewRow In DataGrid2.Rows
+                r.Height = 19
+            Next
         End If
     End Sub
 End Class
