@@ -12,6 +12,7 @@ Friend Class Correzione_contabilità
 	Dim Command01 As SqlClient.SqlCommand = New SqlClient.SqlCommand
 	Dim PosDgv1 As Integer
 	Dim PosStart1 As Integer
+	Dim D_Transazione As Object
 
 	Dim StringaExportDataGrid1 As String
 	Dim sql As String
@@ -32,7 +33,8 @@ Friend Class Correzione_contabilità
 		TblInput = "SELECT  "
 		TblInput = TblInput & " NumeroTransazione, "
 		TblInput = TblInput & " DataTransazione, "
-		TblInput = TblInput & " Description"
+		TblInput = TblInput & " Description, "
+		TblInput = TblInput & " IdSede"
 		TblInput = TblInput & " From Partitadoppia"
 		TblInput = TblInput & "  where "
 		' Only registrations dated after the F_DataBilancio date are listed.
@@ -49,7 +51,7 @@ Friend Class Correzione_contabilità
 		' Grouping collapses the lines of one registration into a single grid row.
 		TblInput = TblInput & " GROUP BY NumeroTransazione, "
 		TblInput = TblInput & " DataTransazione, "
-		TblInput = TblInput & " Description"
+		TblInput = TblInput & " Description, IdSede"
 		TblInput = TblInput & " ORDER BY NumeroTransazione, DataTransazione"
 
         Apri_Cs()
@@ -127,7 +129,7 @@ Friend Class Correzione_contabilità
         If IsNt(C_Sede) Or IsNt(N_transizione) Then Exit Sub
 
         ' If the date check fails, N_transizione is cleared, so the user must pick the row again.
-        If ControllaDate(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("dataTransazione").Value) = False Then
+        If ControllaDate(D_Transazione) = False Then
             MsgBox(S_WrongDate)
             N_transizione = Nothing
             Exit Sub
@@ -233,7 +235,7 @@ Friend Class Correzione_contabilità
             MsgBox(S_NonAutorizzato)
             Exit Sub
         End If
-		If ControllaDate(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("dataTransazione").Value) = False Then
+		If ControllaDate(D_Transazione) = False Then
 			MsgBox(S_WrongDate)
 			N_transizione = Nothing
 			Exit Sub
@@ -259,11 +261,12 @@ Friend Class Correzione_contabilità
 		If MsgBox(S_SicuroCancella, MsgBoxStyle.YesNo + MsgBoxStyle.Question) <> MsgBoxResult.Yes Then Exit Sub
 
         On Error GoTo ErrorHandler
-        ' This replaces the handler set just above, so errors in CancellaPn are skipped and the
+        ' This replaces the handler set just above, so an error in CancellaPn is reported below and the
         ' grid is still reloaded.
         On Error Resume Next
 
 		CancellaPn(N_transizione, C_Sede)
+		If Err.Number <> 0 Then MsgBox(Err.Description)
 
 
 		Ridimensiona()
@@ -289,6 +292,7 @@ ErrorHandler:
         PosDgv1 = DataGrid1.CurrentRow.Index
 
         N_transizione = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("numerotransazione").Value
+        D_Transazione = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("dataTransazione").Value
         C_Sede = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idsede").Value
 
         Command2.Focus()
