@@ -253,6 +253,7 @@ Module CreaCoGeAzienda
             sql = sql & vbNewLine & " Nometerminale nvarchar(255) null,"
             sql = sql & vbNewLine & " ultimo int not null default 0)"
             Cn_Db.Execute(sql)
+            Cn_Db.Close()
 
         Else
             RcdSql.Close()
@@ -274,7 +275,7 @@ Module CreaCoGeAzienda
             ' Errors are ignored, so a value that cannot be assigned leaves that field unchanged
             ' and the loop goes on.
             On Error Resume Next
-            If LCase(rrcd1.Fields(i).Name) = "id" Then GoTo PROSS
+            If LCase(rrcd0.Fields(i).Name) = "id" Then GoTo PROSS
             ' Matching is by name ignoring case, so the two field orders may differ. A name with
             ' no match in rrcd1 is skipped.
             For iii = 0 To rrcd1.Fields.Count - 1
