@@ -67,6 +67,7 @@ Module CreaDataBaseTemp
 
             MsgBox("Errore sql", vbOKOnly)
             IndirizzoDbSqlLocale = ""
+            cn.Close()
             Exit Function
         End If
 
@@ -119,6 +120,7 @@ Errore:
         If Len(Stringa) < 1 Then
 
             MsgBox("Errore sql", vbOKOnly)
+            cn.Close()
             Exit Function
         End If
 
