@@ -414,6 +414,8 @@ L0:
         sql += vbCrLf & ")"
         cn.Execute(sql)
 
+        sql = "DROP View EstraiBudget "
+        cn.Execute(sql)
         sql = "CREATE VIEW EstraiBudget AS (Select"
         sql += vbCrLf & "  Progetti.TitoloBreve"
         sql += vbCrLf & ",  Conti.ANNO"
