@@ -11,6 +11,7 @@ Module Crea_sp
 
         sql = "DROP TABLE ElencoTabelle "
         cn.Execute(sql)
+        On Error GoTo 0
 
         sql = "CREATE TABLE ElencoTabelle ("
         sql = sql & vbCrLf & " IdNum int NOT NULL  IDENTITY(1,1) "
