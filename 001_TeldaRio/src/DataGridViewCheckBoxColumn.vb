@@ -3,7 +3,7 @@
 ''' </summary>
 <System.Drawing.ToolboxBitmap(GetType(DataGridViewCheckBoxColumn), "DataGridViewCheckBoxColumn.bmp")> Public Class DataGridViewCheckBoxColumn : Inherits System.Windows.Forms.DataGridViewColumn
     Public Sub New()
-        MyBase.New()
+        MyBase.New(New System.Windows.Forms.DataGridViewCheckBoxCell())
     End Sub
 
 
