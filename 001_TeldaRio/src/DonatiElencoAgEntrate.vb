@@ -85,10 +85,9 @@ Friend Class DonatiElencoAgEntrate
                 .Fields("T18").Value = vbCrLf
 
 
-                ' Resume Next stays in force for the header, the trailer and the datiazienda
-                ' lookups until the On Error GoTo before the copy loop, so failures in those steps
-                ' are passed over silently.
-                On Error Resume Next
+                ' Failures in the header, the trailer and the datiazienda lookups show their
+                ' message through Errore, and execution continues with the following statement.
+                On Error GoTo Errore
                 For VariabiliComuni.i = 1 To 1536 'rimette gli spazi dei campi non usati
                     .Fields("T16").Value = .Fields("T16").Value & " "
                 Next
@@ -125,7 +124,7 @@ Friend Class DonatiElencoAgEntrate
                 .Fields("T18").Value = vbCrLf
 
 
-                On Error Resume Next
+                On Error GoTo Errore
                 For VariabiliComuni.i = 1 To 1536 'rimette gli spazi dei campi non usati
                     .Fields("T16").Value = .Fields("T16").Value & " "
                 Next
@@ -220,6 +219,7 @@ Friend Class DonatiElencoAgEntrate
                 rrcd1.MoveNext()
             Loop
             rrcd1.Close()
+            rrcd4.Close()
 
             ''^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^
             'apre il file da modificare, aggiornato con i dati dei beneficiari.
@@ -230,10 +230,9 @@ Friend Class DonatiElencoAgEntrate
             ' staging table have already been rewritten.
             If IsNt(Directory) = True Then Exit Sub
             Directory = Directory & "\"
-            ' StreamWriter(path) replaces any existing ElencoDonatori.txt and writes UTF-8, so
-            ' non-ASCII characters take more than one byte even though the check below counts
-            ' characters.
-            objStreamWriter = New System.IO.StreamWriter(Directory & "ElencoDonatori.txt")
+            ' The StreamWriter replaces any existing ElencoDonatori.txt and writes the system ANSI
+            ' code page, so each character takes one byte as the check below counts.
+            objStreamWriter = New System.IO.StreamWriter(Directory & "ElencoDonatori.txt", False, System.Text.Encoding.Default)
 
             '^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^^
             With rrcd1
@@ -262,9 +261,9 @@ Friend Class DonatiElencoAgEntrate
                 sql = sql & .Fields("T18").Value '   vblf a capo
 
                 ' A length other than 1800 only shows a message box; the line is still written.
-                If VB.Len(sql) <> 1800 Then MsgBox(Err.Description)
+                If VB.Len(sql) <> 1800 Then MsgBox("Riga di " & VB.Len(sql) & " caratteri invece di 1800")
                 .Close()
-                objStreamWriter.WriteLine(sql)
+                objStreamWriter.Write(sql)
 
             End With
 
@@ -291,8 +290,8 @@ Friend Class DonatiElencoAgEntrate
                     sql = sql & .Fields("C5").Value
                     sql = sql & .Fields("C6").Value
 
-                    If VB.Len(sql) <> 1800 Then MsgBox(Err.Description)
-                    objStreamWriter.WriteLine(sql)
+                    If VB.Len(sql) <> 1800 Then MsgBox("Riga di " & VB.Len(sql) & " caratteri invece di 1800")
+                    objStreamWriter.Write(sql)
                     If PP + P > ProgressBar1.Maximum Then PP = 0
                     PP = PP + P
                     ProgressBar1.Value = PP
@@ -323,8 +322,8 @@ Friend Class DonatiElencoAgEntrate
                 sql = sql & .Fields("T17").Value
                 sql = sql & .Fields("T18").Value '   vblf a capo
 
-                If VB.Len(sql) <> 1800 Then MsgBox(Err.Description)
-                objStreamWriter.WriteLine(sql)
+                If VB.Len(sql) <> 1800 Then MsgBox("Riga di " & VB.Len(sql) & " caratteri invece di 1800")
+                objStreamWriter.Write(sql)
                 .Close()
             End With
             objStreamWriter.Close()
