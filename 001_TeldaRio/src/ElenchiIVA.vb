@@ -274,6 +274,7 @@ Partial Module ElenchiIva
                 rrcd1.Fields("Progressivo").Value = Progressivo
                 rrcd1.Fields("NImponibileEuro").Value = .Fields("ImponibileEuro").Value
                 rrcd1.Fields("ArtNi").Value = .Fields("Aliquota").Value
+                rrcd1.Update()
                 .MoveNext()
             Loop
             .Close()
@@ -311,6 +312,7 @@ Partial Module ElenchiIva
                 rrcd1.Fields("Progressivo").Value = Progressivo
                 rrcd1.Fields("NImponibileEuro").Value = .Fields("ImponibileEuro").Value
                 rrcd1.Fields("ArtNi").Value = .Fields("Aliquota").Value
+                rrcd1.Update()
                 .MoveNext()
             Loop
             .Close()
@@ -352,6 +354,7 @@ Partial Module ElenchiIva
                 rrcd1.Fields("Progressivo").Value = Progressivo
                 rrcd1.Fields("Esente").Value = .Fields("ImponibileEuro").Value
                 rrcd1.Fields("ArtEs").Value = .Fields("Aliquota").Value
+                rrcd1.Update()
                 .MoveNext()
             Loop
             .Close()
