@@ -55,6 +55,7 @@ Partial Module ElenchiIva
             rrcd1!Progressivo = Progressivo
             rrcd1!Esente = rs!ImponibileEuro
             rrcd1!ArtEs = rs!Aliquota
+            rrcd1.Update()
 
             rs.MoveNext()
         Loop
@@ -98,6 +99,7 @@ Partial Module ElenchiIva
             rrcd1!Progressivo = Progressivo
             rrcd1!Escluso = rs!ImponibileEuro
             rrcd1!ArtFC = rs!Aliquota
+            rrcd1.Update()
             rs.MoveNext()
         Loop
         rs.Close()
@@ -140,6 +142,7 @@ Partial Module ElenchiIva
             rrcd1!Progressivo = Progressivo
             rrcd1!Escluso = rs!ImponibileEuro
             rrcd1!ArtFC = rs!Aliquota
+            rrcd1.Update()
             rs.MoveNext()
         Loop
         rs.Close()
@@ -194,6 +197,7 @@ Partial Module ElenchiIva
             rrcd1!Progressivo = Progressivo
             rrcd1!ImponibileNDEuro = rs!ImponibileEuro
             rrcd1!Aliquota = rs!Aliquota
+            rrcd1.Update()
             rs.MoveNext()
         Loop
         rs.Close()
@@ -243,6 +247,7 @@ Partial Module ElenchiIva
             rrcd1!Progressivo = Progressivo
             rrcd1!ImponibileNDEuro = rs!ImponibileEuro
             rrcd1!Aliquota = rs!Aliquota
+            rrcd1.Update()
             rs.MoveNext()
         Loop
         rs.Close()
@@ -294,6 +299,7 @@ Partial Module ElenchiIva
             rrcd1!Progressivo = Progressivo
             rrcd1!ImponibileNDEuro = rs!ImponibileEuro
             rrcd1!Aliquota = rs!Aliquota
+            rrcd1.Update()
             rs.MoveNext()
         Loop
         rs.Close()
