@@ -52,7 +52,7 @@ Partial Module ElenchiIva
             rrcd1.Fields("Progressivo").Value = Progressivo
             rrcd1.Fields("ImponibileNDEuro").Value = rs.Fields("ImponibileEuro").Value
             rrcd1.Fields("Aliquota").Value = rs.Fields("Aliquota").Value
-
+            rrcd1.Update()
             rs.MoveNext()
         Loop
         rs.Close()
@@ -101,7 +101,7 @@ Partial Module ElenchiIva
             rrcd1.Open(Ssql, cn_temp, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             ' A new row is added when no row exists for this rate, or when the lowest-id match
             ' already holds a value in this column. Otherwise the existing row is filled in.
-            If rrcd1.EOF Or (Not IsNt(rrcd1.Fields("ivadeducibile").Value)) Then
+            If rrcd1.EOF OrElse (Not IsNt(rrcd1.Fields("ivadeducibile").Value)) Then
                 rrcd1.AddNew()
                 rrcd1.Fields("Pagina").Value = Pagina
                 rrcd1.Fields("Progressivo").Value = Progressivo
@@ -118,6 +118,7 @@ Uscita:
         Exit Sub
 Errori:
         MsgBox(Err.Description)
+        If rs.State = ADODB.ObjectStateEnum.adStateOpen Then rs.Close()
         Resume Uscita
     End Sub
 
@@ -147,7 +148,7 @@ Errori:
             Ssql = Ssql & " Order by id"
             On Error GoTo Errori
             rrcd1.Open(Ssql, cn_temp, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If rrcd1.EOF Or (Not IsNt(rrcd1.Fields("ivadeducibile").Value)) Then
+            If rrcd1.EOF OrElse (Not IsNt(rrcd1.Fields("ivadeducibile").Value)) Then
                 rrcd1.AddNew()
                 rrcd1.Fields("Pagina").Value = Pagina
                 rrcd1.Fields("Progressivo").Value = Progressivo
@@ -164,6 +165,7 @@ Uscita:
         Exit Sub
 Errori:
         MsgBox(Err.Description)
+        If rs.State = ADODB.ObjectStateEnum.adStateOpen Then rs.Close()
         Resume Uscita
     End Sub
 
@@ -195,7 +197,7 @@ Errori:
             Ssql = Ssql & " Order by id"
             On Error GoTo Errori
             rrcd1.Open(Ssql, cn_temp, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If rrcd1.EOF Or (Not IsNt(rrcd1.Fields("ivanondeducibile").Value)) Then
+            If rrcd1.EOF OrElse (Not IsNt(rrcd1.Fields("ivanondeducibile").Value)) Then
                 rrcd1.AddNew()
                 rrcd1.Fields("Pagina").Value = Pagina
                 rrcd1.Fields("Progressivo").Value = Progressivo
@@ -212,6 +214,7 @@ Uscita:
         Exit Sub
 Errori:
         MsgBox(Err.Description)
+        If rs.State = ADODB.ObjectStateEnum.adStateOpen Then rs.Close()
         Resume Uscita
     End Sub
 
@@ -239,7 +242,7 @@ Errori:
             Ssql = Ssql & " Order by id"
             On Error GoTo Errori
             rrcd1.Open(Ssql, cn_temp, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If rrcd1.EOF Or (Not IsNt(rrcd1.Fields("ivanondeducibile").Value)) Then
+            If rrcd1.EOF OrElse (Not IsNt(rrcd1.Fields("ivanondeducibile").Value)) Then
                 rrcd1.AddNew()
                 rrcd1.Fields("Pagina").Value = Pagina
                 rrcd1.Fields("Progressivo").Value = Progressivo
@@ -256,6 +259,7 @@ Uscita:
         Exit Sub
 Errori:
         MsgBox(Err.Description)
+        If rs.State = ADODB.ObjectStateEnum.adStateOpen Then rs.Close()
         Resume Uscita
     End Sub
 
@@ -288,7 +292,7 @@ Errori:
             Ssql = Ssql & " Order by id"
             On Error GoTo Errori
             rrcd1.Open(Ssql, cn_temp, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If rrcd1.EOF Or (Not IsNt(rrcd1.Fields("ivadeducibile").Value)) Then
+            If rrcd1.EOF OrElse (Not IsNt(rrcd1.Fields("ivadeducibile").Value)) Then
                 rrcd1.AddNew()
                 rrcd1.Fields("Pagina").Value = Pagina
                 rrcd1.Fields("Progressivo").Value = Progressivo
@@ -305,6 +309,7 @@ Uscita:
         Exit Sub
 Errori:
         MsgBox(Err.Description)
+        If rs.State = ADODB.ObjectStateEnum.adStateOpen Then rs.Close()
         Resume Uscita
     End Sub
 
