@@ -47,7 +47,7 @@ Partial Module ElenchiIva
                 ' A new row is added when no row matches or when IsNt of the first row's
                 ' ivadeducibile is false. Otherwise the lowest-id matching row is updated in
                 ' place.
-                If rrcd1.EOF Or Not IsNt(rrcd1!ivadeducibile) Then
+                If rrcd1.EOF OrElse Not IsNt(rrcd1!ivadeducibile) Then
                     rrcd1.AddNew()
                     ' Pagina and Progressivo are set only on new rows. Existing rows keep their
                     ' values.
@@ -67,6 +67,7 @@ Fine:
 Errore:
         ' Resume Fine leaves the sub and does not retry, so the remaining rates are skipped.
         MsgBox(Err.Description)
+        If rs.State <> ADODB.ObjectStateEnum.adStateClosed Then rs.Close()
         Resume Fine
     End Sub
     ''' <summary>
@@ -106,7 +107,7 @@ Errore:
                 rrcd1.Open(Ssql, cn_temp, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
                 ' A new row is added when no row matches or when IsNt of the first row's
                 ' ivadeducibile is false. Otherwise the lowest-id matching row is overwritten.
-                If rrcd1.EOF Or Not IsNt(rrcd1!ivadeducibile) Then
+                If rrcd1.EOF OrElse Not IsNt(rrcd1!ivadeducibile) Then
                     rrcd1.AddNew()
                     rrcd1!Pagina = Pagina
                     rrcd1!Progressivo = Progressivo
@@ -123,6 +124,7 @@ Fine:
         Exit Sub
 Errore:
         MsgBox(Err.Description)
+        If rs.State <> ADODB.ObjectStateEnum.adStateClosed Then rs.Close()
         Resume Fine
     End Sub
     ''' <summary>
