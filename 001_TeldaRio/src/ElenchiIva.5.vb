@@ -86,6 +86,7 @@ Partial Module ElenchiIva
     Public Sub CaricaRTO(ByRef Anno As Integer)
         Ssql = "select * from datiazienda"
         rcdB.Open(Ssql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+        Try
         RTOR.R1 = "0"
         RTOR.R2 = "ECF"
         RTOR.R3 = "00"
@@ -103,8 +104,10 @@ Partial Module ElenchiIva
         RTOR.R25 = "A"
         RTOR.R26 = vbNewLine
 
-        ' If an earlier line throws, rcdB stays open and the next Open on it fails.
+        Finally
+        ' rcdB is closed even if an earlier line throws, so the next Open on it works.
         rcdB.Close()
+        End Try
         AggiungiElenco("RTO")
     End Sub
     Public Sub CaricaRCoda(ByRef Anno As Integer)
