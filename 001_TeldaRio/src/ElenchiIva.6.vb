@@ -1,8 +1,7 @@
 Partial Module ElenchiIva
     ''' <summary>
     ''' Builds one customer record in RtCliR and appends it. The steps are: the tax code and VAT
-    ''' number, totals for Anno, totals for other years, blank slots, filler and line end. A field
-    ''' not assigned on a given path keeps whatever RtCliR held before.
+    ''' number, totals for Anno, totals for other years, blank slots, filler and line end.
     ''' </summary>
     Public Sub CaricaCliente(ByRef Progressivo As Double, ByRef Anno As Integer, ByRef C_Contatto As Double)
         RtCliR.RC0 = CStr(1)
@@ -11,9 +10,11 @@ Partial Module ElenchiIva
         RtCliR.RC21 = "CL002001"
 
 
-        ' When the tax code is null, RC22 is not assigned and keeps its earlier value.
+        ' When the tax code is null, RC22 is filled with spaces.
         If IsDBNull(rrcd1.Fields("Codicefiscale").Value) = False Then
             RtCliR.RC22 = rrcd1.Fields("Codicefiscale").Value
+        Else
+            RtCliR.RC22 = RSet("", Len(RtCliR.RC22))
         End If
         RtCliR.RC31 = "CL003001"
         RtCliR.RC32 = rrcd1.Fields("PartitaIva").Value
@@ -96,8 +97,8 @@ Partial Module ElenchiIva
         rcdB.Open(Ssql, cn, 1, 2)
 
 
-        ' With no such row, RC92 to RC132 and labels RC101 to RC131 are not assigned and keep
-        ' earlier values.
+        ' With no such row, the same labels RC101 to RC131 are written and every amount from
+        ' RC92 to RC132 is "0".
         If rcdB.EOF = False Then
             RtCliR.RC101 = "CL008002"
             RtCliR.RC111 = "CL009001"
@@ -130,6 +131,16 @@ Partial Module ElenchiIva
             Else
                 RtCliR.RC122 = CStr(0)
             End If
+            RtCliR.RC132 = CStr(0)
+        Else
+            RtCliR.RC101 = "CL008002"
+            RtCliR.RC111 = "CL009001"
+            RtCliR.RC121 = "CL010001"
+            RtCliR.RC131 = "CL011001"
+            RtCliR.RC92 = CStr(0)
+            RtCliR.RC102 = CStr(0)
+            RtCliR.RC112 = CStr(0)
+            RtCliR.RC122 = CStr(0)
             RtCliR.RC132 = CStr(0)
         End If
 
