@@ -16,6 +16,8 @@ Partial Module ElenchiIva
         RtCliR.RC21 = "FR002001"
         If (IsDBNull(rrcd1.Fields("Codicefiscale").Value) = False) Then
             RtCliR.RC22 = rrcd1.Fields("Codicefiscale").Value
+        Else
+            RtCliR.RC22 = ""
         End If
         RtCliR.RC31 = "FR003001"
         RtCliR.RC32 = rrcd1.Fields("PartitaIva").Value
@@ -120,6 +122,18 @@ Partial Module ElenchiIva
             RtCliR.RC122 = CStr(0)
             RtCliR.RC152 = CStr(0)
 
+        Else
+            RtCliR.RC111 = "FR009001"
+            RtCliR.RC121 = "FR010001"
+            RtCliR.RC131 = "FR011001"
+            RtCliR.RC141 = "FR012001"
+            RtCliR.RC151 = "FR013001"
+            RtCliR.RC102 = CStr(0)
+            RtCliR.RC112 = CStr(0)
+            RtCliR.RC122 = CStr(0)
+            RtCliR.RC132 = CStr(0)
+            RtCliR.RC142 = CStr(0)
+            RtCliR.RC152 = CStr(0)
         End If
         rcdB.Close()
 
@@ -137,6 +151,8 @@ Partial Module ElenchiIva
         RtCliR.RC112 = RSet(Replace(RtCliR.RC112, " ", ""), Len(RtCliR.RC112))
         RtCliR.RC122 = RSet(Replace(RtCliR.RC122, " ", ""), Len(RtCliR.RC122))
         RtCliR.RC132 = RSet(Replace(RtCliR.RC132, " ", ""), Len(RtCliR.RC132))
+        RtCliR.RC142 = RSet(Replace(RtCliR.RC142, " ", ""), Len(RtCliR.RC142))
+        RtCliR.RC152 = RSet(Replace(RtCliR.RC152, " ", ""), Len(RtCliR.RC152))
 
         RtCliR.RCCont = "A"
         ' The record ends with two CR LF pairs.
