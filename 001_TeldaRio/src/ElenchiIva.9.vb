@@ -64,11 +64,11 @@ Partial Module ElenchiIva
         On Error GoTo Comm_Error
         EseguiSqlComm("create view [TotaliFornitoriAnniPrecedenti] as (" & Ssql & ")")
 
-        ' This sign is the reverse of the other component views. With 100 withdrawn and 0
-        ' deposited, this gives +100, while the taxable view gives -100 for the same line. It
-        ' matches the sign of TotaleFattura.
+        ' This sign is the same as the other component views. With 100 withdrawn and 0
+        ' deposited, this gives -100, as the taxable view does for the same line. It
+        ' is the opposite of the sign of TotaleFattura.
         Ssql = "SELECT"
-        Ssql = Ssql & " cast (SUM(EuroPrelievi  - EuroDepositi)  as money) AS TotaliImponibili, NumeroTransazione"
+        Ssql = Ssql & " cast (SUM(EuroDepositi - EuroPrelievi)  as money) AS TotaliImponibili, NumeroTransazione"
         Ssql = Ssql & " FROM "
         Ssql = Ssql & " partitadoppia INNER JOIN"
         Ssql = Ssql & " IvaTrattamento ON IvaTrattamento.IdNum = partitadoppia.TraIva INNER JOIN"
@@ -286,23 +286,23 @@ Partial Module ElenchiIva
         ' Each AP column sums that contact's rows with an invoice year below the selected one. It
         ' is NULL when there are none.
         Ssql = Ssql & " (SELECT     cast (SUM(TotaliImponibili) as money) "
-        Ssql = Ssql & " FROM          ElencoClientiIvaAnno B"
+        Ssql = Ssql & " FROM          ElencoFornitoriIvaAnno B"
         Ssql = Ssql & " WHERE      A.idcontatto = B.idcontatto AND (b.AnnoFattura < " & Anno & ")) "
         Ssql = Ssql & " AS  TotaliImponibiliAP,"
         Ssql = Ssql & " (SELECT     cast (SUM(TotaleIva) as money) "
-        Ssql = Ssql & " FROM          ElencoClientiIvaAnno B"
+        Ssql = Ssql & " FROM          ElencoFornitoriIvaAnno B"
         Ssql = Ssql & " WHERE      A.idcontatto = B.idcontatto AND (b.AnnoFattura < " & Anno & ")) "
         Ssql = Ssql & " AS TotaleIvaAP, "
         Ssql = Ssql & " (SELECT     cast (SUM(TotaliNonImponibili) as money) "
-        Ssql = Ssql & " FROM          ElencoClientiIvaAnno B"
+        Ssql = Ssql & " FROM          ElencoFornitoriIvaAnno B"
         Ssql = Ssql & " WHERE      A.idcontatto = B.idcontatto AND (b.AnnoFattura < " & Anno & ")) "
         Ssql = Ssql & " AS TotaliNonImponibiliAP, "
         Ssql = Ssql & " (SELECT     cast (SUM(TotaliEsenti) as money) "
-        Ssql = Ssql & " FROM          ElencoClientiIvaAnno B"
+        Ssql = Ssql & " FROM          ElencoFornitoriIvaAnno B"
         Ssql = Ssql & " WHERE      A.idcontatto = B.idcontatto AND (b.AnnoFattura < " & Anno & ")) "
         Ssql = Ssql & " AS TotaliEsentiAP, "
         Ssql = Ssql & " (SELECT     cast (SUM(TotaliFuoriCampoIva) as money) "
-        Ssql = Ssql & " FROM          ElencoClientiIvaAnno B"
+        Ssql = Ssql & " FROM          ElencoFornitoriIvaAnno B"
         Ssql = Ssql & " WHERE      A.idcontatto = B.idcontatto AND (b.AnnoFattura < " & Anno & ")) "
         Ssql = Ssql & " AS  TotaliFuoriCampoIvaAP"
         Ssql = Ssql & " FROM "
