@@ -102,7 +102,7 @@ Partial Module EmissioneFattura
         ' Grouping on descrizione keeps lines with different descriptions apart even when article,
         ' price and discount match. Inizio and Fine then give the first and last DataLavorazione
         ' of each of those groups.
-        sql = sql & vbCrLf & "  TraIva, idpagamento, descrizione,IdTipoOrdine, Idlistino, AliquotaIva, TraIva1, idArticolo, Sigla, Iva, unmisura, Prezzo,"
+        sql = sql & vbCrLf & "  SezIva, TraIva, idpagamento, descrizione,IdTipoOrdine, Idlistino, AliquotaIva, TraIva1, idArticolo, Sigla, Iva, unmisura, Prezzo,"
         sql = sql & vbCrLf & "  ScontoArt, ScontoCliente, Importofattura, ImportoIva, ImportoMerce, RmborsoIncasso, RmborsoSpedizione, ImportoScontoCliente, BancaAppoggio,"
         sql = sql & vbCrLf & "  RitIrpef, RivInps, PercRivInps, PercRitIrpef"
         Call EseguiSqlCommTmp(sql)
@@ -225,7 +225,7 @@ Partial Module EmissioneFattura
 
         ' Errors stay ignored for the drop, so a missing view does not stop the run.
         On Error Resume Next
-        sql = "drop view  FatturaRiepilogo "
+        sql = "drop view  FatturaRiepilogo" & NomePc
         Call EseguiSqlCommTmp(sql)
         ' From here errors jump to L0, which resumes at the statement after the one that failed.
         ' The net effect is still to skip the failing statement.
