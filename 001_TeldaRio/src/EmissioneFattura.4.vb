@@ -136,9 +136,10 @@ Partial Module EmissioneFattura
 64:                 .Fields("IDPagamento").Value = rrcd0.Fields("IDPagamento").Value
 65:                 On Error Resume Next
                     '
-66:                 .Fields("BancaAppoggio").Value = LeggiBanca()
+66:                 .Fields("BancaAppoggio").Value = ""
 67:                 Id_Cliente = .Fields("idContatto").Value
-68:                 .Fields("BancaAppoggio").Value = ""
+68:                 .Fields("BancaAppoggio").Value = LeggiBanca()
+                    On Error GoTo ErrorHandler
                     '
 69:                 .Fields("Idordine").Value = rrcd0.Fields("Idordine").Value
 70:                 .Fields("idtrasportatore").Value = rrcd0.Fields("idtrasportatore").Value
@@ -176,7 +177,7 @@ Partial Module EmissioneFattura
             '
             '
 99:         sql = "Select "
-            sql = sql & vbCrLf & " Round(sum ((ImportoEuro * (100-scontoart))/100),2) as Imponibile, "
+            sql = sql & vbCrLf & " Round(sum (ImportoEuro),2) as Imponibile, "
             sql = sql & vbCrLf & " AliquotaIva, "
             sql = sql & vbCrLf & " Posizione,"
             sql = sql & vbCrLf & " Tipo, "
@@ -184,7 +185,7 @@ Partial Module EmissioneFattura
             sql = sql & vbCrLf & " DesTraiva, "
             sql = sql & vbCrLf & " TipoTrattamento"
             sql = sql & vbCrLf & " FROM "
-            sql = sql & vbCrLf & " Ordine"
+            sql = sql & vbCrLf & " Ordine" & NomePc
             ' One TotaliIva row is produced per distinct combination of position, rate, treatment
             ' type, sigla and description.
             sql = sql & vbCrLf & " group by"
@@ -235,7 +236,7 @@ Partial Module EmissioneFattura
 ' On every path rrcd0 and rrcd1 are still open here, which is why they are closed after the
 ' delete. Rows lacking a sigla or tipo are removed before the refunds and the VAT recalculation.
 CalcolaFatture:
-116:     sql = " delete from TotaliIva where sigla is null or tipo is null"
+116:     sql = " delete from TotaliIva" & NomePc & " where sigla is null or tipo is null"
 117:     Call EseguiSqlCommTmp(sql)
 118:     rrcd0.Close()
 119:     rrcd1.Close()
@@ -250,8 +251,8 @@ CalcolaFatture:
         sql = sql & vbCrLf & " Idordine = " & NumeroFattura
         sql = sql & vbCrLf & " group by"
         sql = sql & vbCrLf & " ordinepiede.Descrizione"
-        ' This restores the message handler. From the Resume Next set during the row copy up to
-        ' here, errors were skipped silently, including those in the totals pass.
+        ' This sets the message handler again. Errors are skipped silently only while the bank
+        ' is read during the row copy.
         On Error GoTo ErrorHandler
         '
 121:     rrcd0.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
@@ -261,24 +262,24 @@ CalcolaFatture:
 			Else
 124:             valore = rrcd0.Fields("Imponibile").Value * 100
 125:             If rrcd0.Fields("descrizione").Value = "Rimborso Spese Spedizione" Then
-126:                 sql = "update ordine set RmborsoSpedizione = " & valore
+126:                 sql = "update Ordine" & NomePc & " set RmborsoSpedizione = " & valore
                     ' The amount goes into the SQL text scaled to hundredths and is divided back
                     ' in SQL, so no decimal separator from the current culture appears in the
                     ' statement when it has at most two decimals. For example, 12.50 is sent as
                     ' 1250 and stored as 12.5. The update has no WHERE, so every row of the
                     ' temporary ordine table gets the value.
                     Call EseguiSqlCommTmp(sql)
-127:                 sql = "update ordine set RmborsoSpedizione = RmborsoSpedizione/100"
+127:                 sql = "update Ordine" & NomePc & " set RmborsoSpedizione = RmborsoSpedizione/100"
                     Call EseguiSqlCommTmp(sql)
 				End If
                 '
 128:             If rrcd0.Fields("descrizione").Value = "Rimborso Spese Incasso" Then
-129:                 sql = "update ordine set RmborsoIncasso = " & valore
+129:                 sql = "update Ordine" & NomePc & " set RmborsoIncasso = " & valore
                     ' This follows the same scaling as the shipping refund: the value is
                     ' multiplied by 100 in code and divided by 100 in SQL, and it is written to
                     ' every row.
                     Call EseguiSqlCommTmp(sql)
-130:                 sql = "update ordine set RmborsoIncasso = RmborsoIncasso/100"
+130:                 sql = "update Ordine" & NomePc & " set RmborsoIncasso = RmborsoIncasso/100"
                     Call EseguiSqlCommTmp(sql)
 				End If
 			End If
@@ -287,7 +288,7 @@ CalcolaFatture:
         '
 132:     Dim rstmp As Recordset
 133:     rstmp = rrcd1
-134:     sql = " select * from totaliiva "
+134:     sql = " select * from totaliiva" & NomePc
 135:     rstmp.Open(sql, cn_temp, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 136:     Do While rstmp.EOF = False
 137:         If rstmp.Fields("TipoTrattamento").Value = "I" Then
