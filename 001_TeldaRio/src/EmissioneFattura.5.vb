@@ -161,10 +161,6 @@ Partial Module EmissioneFattura
                 ' instead of going to errori.
                 On Error Resume Next
                 .Fields("BancaAppoggio").Value = LeggiBanca()
-                ' After the loop Id_Cliente holds the customer of the last copied line, and the
-                ' reimbursement query below filters on it. With no lines copied it keeps its
-                ' incoming value.
-                Id_Cliente = .Fields("idContatto").Value
                 .Fields("Idordine").Value = rrcd0.Fields("Idordine").Value
                 .Fields("idtipoordine").Value = rrcd0.Fields("idtipoordine").Value
                 .Fields("idlistino").Value = rrcd0.Fields("idlistino").Value
@@ -198,7 +194,8 @@ Partial Module EmissioneFattura
 
         rrcd1.Close()
 
-        ' Totals the footer prices of that customer's orders in the range, one row per footer
+        ' Totals the footer prices of that customer's orders (of all customers in all-customers
+        ' mode) in the range, one row per footer
         ' description.
         sql = "Select "
         sql = sql & vbCrLf & " sum(ordinePiede.prezzo) as imponibile, "
@@ -209,8 +206,10 @@ Partial Module EmissioneFattura
         sql = sql & vbCrLf & " ordinePiede "
         sql = sql & vbCrLf & " ON OrdineIntestazione.idordine = ordinePiede.idordine "
         sql = sql & vbCrLf & " where "
-        sql = sql & vbCrLf & " OrdineIntestazione.IdContatto = " & Id_Cliente
-        sql = sql & vbCrLf & " and "
+        If Id_Cliente <> 999999999 Then
+            sql = sql & vbCrLf & " OrdineIntestazione.IdContatto = " & Id_Cliente
+            sql = sql & vbCrLf & " and "
+        End If
         sql = sql & vbCrLf & " OrdineIntestazione.Dataordine between " & StringaData(Datainizio)
         sql = sql & vbCrLf & " and " & StringaData(DataFine)
         sql = sql & vbCrLf & " group by"
@@ -229,16 +228,16 @@ Partial Module EmissioneFattura
             Impo = rrcd0.Fields("Imponibile").Value * 100
             ' Only these two exact descriptions are used; other footer rows are ignored.
             If rrcd0.Fields("descrizione").Value = "Rimborso Spese Spedizione" Then
-                ' No WHERE clause: every row of ordine gets the same total.
-                sql = "update ordine set RmborsoSpedizione = " & Impo
+                ' No WHERE clause: every row of the work table gets the same total.
+                sql = "update Ordine" & NomePc & " set RmborsoSpedizione = " & Impo
                 EseguiSqlCommTmp(sql)
-                sql = "update ordine set RmborsoSpedizione = RmborsoSpedizione/100"
+                sql = "update Ordine" & NomePc & " set RmborsoSpedizione = RmborsoSpedizione/100"
                 EseguiSqlCommTmp(sql)
             End If
             If rrcd0.Fields("descrizione").Value = "Rimborso Spese Incasso" Then
-                sql = "update ordine set RmborsoIncasso = " & Impo
+                sql = "update Ordine" & NomePc & " set RmborsoIncasso = " & Impo
                 EseguiSqlCommTmp(sql)
-                sql = "update ordine set RmborsoIncasso = RmborsoIncasso/100"
+                sql = "update Ordine" & NomePc & " set RmborsoIncasso = RmborsoIncasso/100"
                 EseguiSqlCommTmp(sql)
             End If
 prossimo:
