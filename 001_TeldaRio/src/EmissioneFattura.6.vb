@@ -201,7 +201,7 @@ L0:
 
 
         ' Tabella Totali IVA
-        sql = "CREATE TABLE TotaliIva "
+        sql = "CREATE TABLE TotaliIva" & NomePc
         sql = sql & vbCrLf & " ("
         sql = sql & vbCrLf & " Aliquota decimal(19, 4) NULL,"
         sql = sql & vbCrLf & " Iva decimal(19, 4) NULL,"
@@ -214,7 +214,7 @@ L0:
         sql = sql & vbCrLf & " )"
         EseguiSqlCommTmp(sql)
 
-        sql = "CREATE TABLE PiedeFattura "
+        sql = "CREATE TABLE PiedeFattura" & NomePc
         sql = sql & vbCrLf & " ("
         sql = sql & vbCrLf & " Aliquota decimal(19, 4) NULL,"
         sql = sql & vbCrLf & " Imponibile decimal(19, 4) NULL,"
@@ -227,7 +227,7 @@ L0:
 
 
         ' Tabella Scadenze
-        sql = "CREATE TABLE ScadenzeFattura "
+        sql = "CREATE TABLE ScadenzeFattura" & NomePc
         sql = sql & vbCrLf & " ("
         ' smalldatetime keeps dates only to the minute and covers a narrower range than datetime.
         sql = sql & vbCrLf & " DataScadenza smalldatetime NULL,"
