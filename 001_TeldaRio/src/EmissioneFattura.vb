@@ -339,6 +339,7 @@ L0:
                 .Fields("idBancaSbf").Value = rrcd0.Fields("idBancaSbf").Value
                 .Fields("NumeroRiba").Value = rrcd0.Fields("NumeroRiba").Value
                 .Fields("NFatture").Value = rrcd0.Fields("NFatture").Value
+                .Fields("DataFattura").Value = rrcd0.Fields("DataFattura").Value
                 .Fields("DataScadenza").Value = rrcd0.Fields("DataScadenza").Value
                 .Fields("ImportoRiba").Value = rrcd0.Fields("ImportoRiba").Value
                 .Fields("Abi").Value = rrcd0.Fields("Abi").Value
