@@ -89,22 +89,22 @@ Module ErrorHandling
         End If
         ' The checks run from the longest tail to the shortest. Each check works on the string as
         ' left by the one before it.
-        If Mid(Right(importo, 6), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then
+        If Len(importo) >= 6 AndAlso Mid(Right(importo, 6), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then
             importo = Mid(importo, 1, Len(importo) - 6) & ImpostazioniInternazionali.SeparatoreDecimaleValuta & Right(importo, 5)
         End If
-        If Mid(Right(importo, 5), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then
+        If Len(importo) >= 5 AndAlso Mid(Right(importo, 5), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then
             importo = Mid(importo, 1, Len(importo) - 5) & ImpostazioniInternazionali.SeparatoreDecimaleValuta & Right(importo, 4)
         End If
 
-        If Mid(Right(importo, 4), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then
+        If Len(importo) >= 4 AndAlso Mid(Right(importo, 4), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then
             importo = Mid(importo, 1, Len(importo) - 4) & ImpostazioniInternazionali.SeparatoreDecimaleValuta & Right(importo, 3)
         End If
 
-        If Mid(Right(importo, 3), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then
+        If Len(importo) >= 3 AndAlso Mid(Right(importo, 3), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then
             importo = Mid(importo, 1, Len(importo) - 3) & ImpostazioniInternazionali.SeparatoreDecimaleValuta & Right(importo, 2)
         End If
 
-        If Mid(Right(importo, 2), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then
+        If Len(importo) >= 2 AndAlso Mid(Right(importo, 2), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then
             importo = Mid(importo, 1, Len(importo) - 2) & ImpostazioniInternazionali.SeparatoreDecimaleValuta & Right(importo, 1)
 
         End If
@@ -131,26 +131,26 @@ Module ErrorHandling
             importo = "0" & importo
 
         End If
-        If Mid(Right(importo, 7), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then
+        If Len(importo) >= 7 AndAlso Mid(Right(importo, 7), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then
             importo = Mid(importo, 1, Len(importo) - 7) & ImpostazioniInternazionali.SeparatoreDecimaleValuta & Right(importo, 6)
         End If
 
-        If Mid(Right(importo, 6), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then
+        If Len(importo) >= 6 AndAlso Mid(Right(importo, 6), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then
             importo = Mid(importo, 1, Len(importo) - 6) & ImpostazioniInternazionali.SeparatoreDecimaleValuta & Right(importo, 5)
         End If
-        If Mid(Right(importo, 5), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then
+        If Len(importo) >= 5 AndAlso Mid(Right(importo, 5), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then
             importo = Mid(importo, 1, Len(importo) - 5) & ImpostazioniInternazionali.SeparatoreDecimaleValuta & Right(importo, 4)
         End If
 
-        If Mid(Right(importo, 4), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then
+        If Len(importo) >= 4 AndAlso Mid(Right(importo, 4), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then
             importo = Mid(importo, 1, Len(importo) - 4) & ImpostazioniInternazionali.SeparatoreDecimaleValuta & Right(importo, 3)
         End If
 
-        If Mid(Right(importo, 3), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then
+        If Len(importo) >= 3 AndAlso Mid(Right(importo, 3), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then
             importo = Mid(importo, 1, Len(importo) - 3) & ImpostazioniInternazionali.SeparatoreDecimaleValuta & Right(importo, 2)
         End If
 
-        If Mid(Right(importo, 2), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then
+        If Len(importo) >= 2 AndAlso Mid(Right(importo, 2), 1, 1) = ImpostazioniInternazionali.SeparatoreMigliaiaValuta Then
             importo = Mid(importo, 1, Len(importo) - 2) & ImpostazioniInternazionali.SeparatoreDecimaleValuta & Right(importo, 1)
 
         End If
@@ -218,8 +218,8 @@ L2:     Select Case Err.Number
                 Exit Sub
 
 
-            ' Every error branch closes rrcd30 and resumes at L0. The sub returns only through the
-            ' Exit Sub in Case 0.
+            ' The known error branches close rrcd30 and resume at L0. Any other error shows a
+            ' message, closes rrcd30 and leaves the sub.
             Case 3260
                 rrcd30.Close()
                 Resume L0
@@ -235,7 +235,7 @@ L2:     Select Case Err.Number
             Case Else
                 MsgBox(Err.Number & " " & Err.Description & " Modifica Record  " & Nr_Contatore)
                 rrcd30.Close()
-                Resume L0
+                Exit Sub
 
         End Select
 
@@ -277,7 +277,7 @@ L0:     On Error GoTo L2
         If rrcd30.EOF Then
             rrcd30.AddNew()
             With rrcd30
-                .Fields("Contatore").Value = 1
+                .Fields("Contatore").Value = 0
                 .Fields("iddate").Value = DateSerial(Year(Today) - 2, 12, 31)
                 .Fields("Descrizione").Value = "Contatore Prima Nota" ' riempio solo il primo record
 
@@ -428,8 +428,8 @@ L0:     On Error GoTo L1
             ' change no column.
             rrcd30.Update()
 
-            rrcd30.Close()
         End If
+        rrcd30.Close()
 ' Case 0 is the normal path and does nothing more.
 L1:     Select Case Err.Number
             Case 0
@@ -457,8 +457,8 @@ L1:     Select Case Err.Number
     End Sub
 
     ''' <summary>
-    ''' Same journal counter, without a message. Any error jumps to L1, which only runs the check
-    ''' against F_MAxPn and loops back to L0 while the number is not above the maximum.
+    ''' Same journal counter, without a message. Any error jumps to L1, which closes rrcd30, runs the
+    ''' check against F_MAxPn and loops back to L0 while the number is not above the maximum.
     ''' </summary>
     Public Sub AggiornaProgressivoPrimaNotaserie(ByRef Nr_Contatore As Double)
 L0:     On Error GoTo L1
@@ -493,7 +493,8 @@ L0:     On Error GoTo L1
         End If
         Nr_Contatore = rrcd30.Fields("Contatore").Value
         rrcd30.Close()
-L1:     Dim maxpn As Double
+L1:     If rrcd30.State <> 0 Then rrcd30.Close()
+        Dim maxpn As Double
         maxpn = F_MAxPn()
 
 
@@ -523,6 +524,7 @@ L1:     Dim maxpn As Double
         On Error Resume Next
 
         EseguiSqlComm("alter table contatorend add anno int null")
+        On Error GoTo 0
 
         ' When ControllaDate rejects DataNota, the row for the year after LaDataDef supplies the
         ' date. If there is no such row, the day after DataNota is used. DateSerial rolls over, so
