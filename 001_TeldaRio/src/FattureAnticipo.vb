@@ -94,9 +94,8 @@ Friend Class FattureAnticipo
         FattureAnticipo1.DataCombo1.Text = DataCombo1.Text
         FattureAnticipo1.Data.Text = Data.Text
         FattureAnticipo1.ImportoEmissione.Text = ImportoEmissione.Text
-        ' The next form receives the portfolio total up to the due date, not the sum of the marked
-        ' invoices.
-        FattureAnticipo1.TotaleDistinta.Text = TotalePortafoglio.Text
+        ' The next form receives the sum of the invoices marked by Emissione.
+        FattureAnticipo1.TotaleDistinta.Text = FormatNumber(TotaleDistinta, 2)
         FattureAnticipo1.Activate()
         Me.Hide()
     End Sub
@@ -281,9 +280,15 @@ Uscita:
         rrcd0.Close()
         TotaleCapienza.Text = FormatNumber(TotaleDaUtilizzare, 2)
         ImportoEmissione.Text = TotaleCapienza.Text
-        ' An empty due date is replaced by a fixed date so the portfolio query always has a bound.
+        ' An empty due date is replaced by the latest unpresented invoice date, or today when there
+        ' is none, so the portfolio query always has a bound.
         If IsNt(Data.Text) Then
-            Data.Text = "31/12/2025"
+            rrcd0.Open("SELECT max(DataFattura) as UltimaData From clientianticipofatture WHERE (Presentata =0 or Presentata is null)", cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+            If Not rrcd0.EOF Then
+                If Not IsNt(rrcd0.Fields("UltimaData").Value) Then Data.Text = CDate(rrcd0.Fields("UltimaData").Value).ToShortDateString()
+            End If
+            rrcd0.Close()
+            If IsNt(Data.Text) Then Data.Text = Today.ToShortDateString()
         End If
         
         sql = "SELECT "
@@ -344,7 +349,7 @@ Uscita:
         sql = sql & vbCrLf & " from  banca where IDContobancaAf > 0 and not IDContobancaAf is null"
         sql = sql & vbCrLf & " ORDER BY  NomeBanca "
         ' The value member idconto is IDContobancaAf, so only banks with an AF account appear.
-        CaricaCB(DataCombo1, sql, "nomeconto", "idconto")
+        CaricaCB(DataCombo1, sql, "NomeBanca", "idconto")
 
         On Error Resume Next
 
