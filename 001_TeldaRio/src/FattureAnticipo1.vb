@@ -134,9 +134,9 @@ Friend Class FattureAnticipo1
         sql += vbCrLf & " From "
         sql += vbCrLf & " ClientiAnticipoFatture"
         sql += vbCrLf & " WHERE     "
-        ' Only invoices marked emetti = 1 are taken. Their order by invoice date, then customer,
-        ' sets the item numbers.
-        sql += vbCrLf & " (emetti =1) "
+        ' Only invoices marked emetti = 1 and not yet presented are taken. Their order by invoice
+        ' date, then customer, sets the item numbers.
+        sql += vbCrLf & " (emetti =1) and (DataPresentazione Is Null) "
         sql += vbCrLf & " order by "
         sql += vbCrLf & " DataFattura,  "
         sql += vbCrLf & " idfornitore  "
