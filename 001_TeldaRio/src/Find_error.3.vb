@@ -6,10 +6,9 @@ Partial Friend Class Find_error
 
     Private Sub DataGrid5_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DataGrid5.DoubleClick
         ' This runs before On Error Resume Next, so an error raised here is not suppressed.
-        If IsNt(DataGrid5.Rows.Count) Then Exit Sub
+        If IsNt(DataGrid5.Rows.Count) OrElse DataGrid5.CurrentRow Is Nothing Then Exit Sub
         ' From here on every runtime error is ignored and execution goes on with the next
-        ' statement. An If whose condition raises an error runs into its body, so a missing
-        ' current row does not stop the handler.
+        ' statement. An If whose condition raises an error runs into its body.
         On Error Resume Next
         ' The scroll position and current row are saved first, so they are kept even when the
         ' handler leaves early.
@@ -67,7 +66,7 @@ Partial Friend Class Find_error
     ''' handler, each on its own grid.
     ''' </summary>
     Private Sub DataGrid6_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DataGrid6.DoubleClick
-        If IsNt(DataGrid6.Rows.Count) Then Exit Sub
+        If IsNt(DataGrid6.Rows.Count) OrElse DataGrid6.CurrentRow Is Nothing Then Exit Sub
         On Error Resume Next
         PosStart1 = DataGrid6.FirstDisplayedScrollingRowIndex
         PosDgv1 = DataGrid6.CurrentRow.Index()
@@ -107,7 +106,7 @@ Partial Friend Class Find_error
         End If
     End Sub
     Private Sub DataGrid7_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DataGrid7.DoubleClick
-        If IsNt(DataGrid7.Rows.Count) Then Exit Sub
+        If IsNt(DataGrid7.Rows.Count) OrElse DataGrid7.CurrentRow Is Nothing Then Exit Sub
         On Error Resume Next
         PosStart1 = DataGrid7.FirstDisplayedScrollingRowIndex
         PosDgv1 = DataGrid7.CurrentRow.Index()
@@ -147,7 +146,7 @@ Partial Friend Class Find_error
         End If
     End Sub
     Private Sub DataGrid8_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DataGrid8.DoubleClick
-        If IsNt(DataGrid8.Rows.Count) Then Exit Sub
+        If IsNt(DataGrid8.Rows.Count) OrElse DataGrid8.CurrentRow Is Nothing Then Exit Sub
         On Error Resume Next
         PosStart1 = DataGrid8.FirstDisplayedScrollingRowIndex
         PosDgv1 = DataGrid8.CurrentRow.Index()
@@ -187,7 +186,7 @@ Partial Friend Class Find_error
         End If
     End Sub
     Private Sub DataGrid9_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DataGrid9.DoubleClick
-        If IsNt(DataGrid9.Rows.Count) Then Exit Sub
+        If IsNt(DataGrid9.Rows.Count) OrElse DataGrid9.CurrentRow Is Nothing Then Exit Sub
         On Error Resume Next
         PosStart1 = DataGrid9.FirstDisplayedScrollingRowIndex
         PosDgv1 = DataGrid9.CurrentRow.Index()
@@ -227,7 +226,7 @@ Partial Friend Class Find_error
         End If
     End Sub
     Private Sub DataGrid10_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DataGrid10.DoubleClick
-        If IsNt(DataGrid10.Rows.Count) Then Exit Sub
+        If IsNt(DataGrid10.Rows.Count) OrElse DataGrid10.CurrentRow Is Nothing Then Exit Sub
         On Error Resume Next
         PosStart1 = DataGrid10.FirstDisplayedScrollingRowIndex
         PosDgv1 = DataGrid10.CurrentRow.Index()
