@@ -29,30 +29,39 @@ Partial Friend Class Find_error
         ' pasted.
         If Check1.Checked = True Then
             DataGrid1.SelectAll()
+            If DataGrid1.GetClipboardContent() Is Nothing Then Exit Sub
             Clipboard.SetDataObject(DataGrid1.GetClipboardContent())
         ElseIf Check2.Checked = True Then
             DataGrid2.SelectAll()
+            If DataGrid2.GetClipboardContent() Is Nothing Then Exit Sub
             Clipboard.SetDataObject(DataGrid2.GetClipboardContent())
         ElseIf Check3.Checked = True Then
             DataGrid3.SelectAll()
+            If DataGrid3.GetClipboardContent() Is Nothing Then Exit Sub
             Clipboard.SetDataObject(DataGrid3.GetClipboardContent())
         ElseIf Check4.Checked = True Then
             DataGrid4.SelectAll()
+            If DataGrid4.GetClipboardContent() Is Nothing Then Exit Sub
             Clipboard.SetDataObject(DataGrid4.GetClipboardContent())
         ElseIf Check5.Checked = True Then
             DataGrid5.SelectAll()
+            If DataGrid5.GetClipboardContent() Is Nothing Then Exit Sub
             Clipboard.SetDataObject(DataGrid5.GetClipboardContent())
         ElseIf Check6.Checked = True Then
             DataGrid6.SelectAll()
+            If DataGrid6.GetClipboardContent() Is Nothing Then Exit Sub
             Clipboard.SetDataObject(DataGrid6.GetClipboardContent())
         ElseIf Check7.Checked = True Then
             DataGrid7.SelectAll()
+            If DataGrid7.GetClipboardContent() Is Nothing Then Exit Sub
             Clipboard.SetDataObject(DataGrid7.GetClipboardContent())
         ElseIf Check9.Checked = True Then
             DataGrid9.SelectAll()
+            If DataGrid9.GetClipboardContent() Is Nothing Then Exit Sub
             Clipboard.SetDataObject(DataGrid9.GetClipboardContent())
         ElseIf Check10.Checked = True Then
             DataGrid10.SelectAll()
+            If DataGrid10.GetClipboardContent() Is Nothing Then Exit Sub
             Clipboard.SetDataObject(DataGrid10.GetClipboardContent())
         End If
 
@@ -97,7 +106,9 @@ Partial Friend Class Find_error
         If rrcd0.EOF = False Then
             mastro1 = rrcd0.Fields("IdGruppo").Value
             rrcd0.MoveNext()
-            Mastro2 = rrcd0.Fields("IdGruppo").Value
+            If rrcd0.EOF = False Then
+                Mastro2 = rrcd0.Fields("IdGruppo").Value
+            End If
         End If
         rrcd0.Close()
         Check1.CheckState = System.Windows.Forms.CheckState.Unchecked
