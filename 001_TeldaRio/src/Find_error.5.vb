@@ -191,6 +191,7 @@ Partial Class Find_error
         sql = sql + vbCrLf + " E.NumeroTransazione"
 
 
+        On Error GoTo Ripristina
         Apri_Cs()
 
         DataTable1 = New DataTable
@@ -239,6 +240,15 @@ Partial Class Find_error
         On Error Resume Next
         Enabled = True
         Cursor = Cursors.Default
+        Exit Sub
+
+Ripristina:
+        Dim errore As Exception = Err.GetException()
+        If Command01 IsNot Nothing Then Command01.Dispose()
+        If cs IsNot Nothing Then cs.Close()
+        Enabled = True
+        Cursor = Cursors.Default
+        Throw errore
 
     End Sub
     ''' <summary>
@@ -422,6 +432,7 @@ Partial Class Find_error
 
         SalvaInTxtComando(sql)
 
+        On Error GoTo Ripristina
         Apri_Cs()
 
         DataTable1 = New DataTable
@@ -463,6 +474,15 @@ Partial Class Find_error
         On Error Resume Next
         Enabled = True
         Cursor = Cursors.Default
+        Exit Sub
+
+Ripristina:
+        Dim errore As Exception = Err.GetException()
+        If Command01 IsNot Nothing Then Command01.Dispose()
+        If cs IsNot Nothing Then cs.Close()
+        Enabled = True
+        Cursor = Cursors.Default
+        Throw errore
     End Sub
     ''' <summary>
     ''' Every checkbox handler only calls ScegliGriglia and never re-runs a query.
