@@ -66,9 +66,10 @@ Partial Friend Class Find_error
         ' Cursor type 1 and lock type 2 are adOpenKeyset and adLockPessimistic, which give an
         ' updatable cursor for the per-row writes below.
         rs.Open(cmd, , 1, 2)
+        Try
         While rs.EOF = False
             'calcolo importo totale
-            Dim ImportoTotale As Decimal = rs.Fields("importoprelievi").Value + rs.Fields("importodepositi").Value
+            Dim ImportoTotale As Decimal = If(IsDBNull(rs.Fields("importoprelievi").Value), 0D, CDec(rs.Fields("importoprelievi").Value)) + If(IsDBNull(rs.Fields("importodepositi").Value), 0D, CDec(rs.Fields("importodepositi").Value))
             Dim DataCambio As Date = rs.Fields("DataReport").Value
             Dim idcambio As Double
             idcambio = rs.Fields("IdValuta").Value
@@ -96,8 +97,11 @@ Partial Friend Class Find_error
             rs.Update()
             rs.MoveNext()
         End While
-        rs.Close()
-        rs = Nothing
+        Finally
+            If rs.EditMode <> EditModeEnum.adEditNone Then rs.CancelUpdate()
+            rs.Close()
+            rs = Nothing
+        End Try
     End Sub
 
     ''' <summary>
