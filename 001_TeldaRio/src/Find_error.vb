@@ -397,6 +397,9 @@ ErrHand:
             SalvaInTxtComando(sql)
             On Error GoTo 0
             On Error Resume Next
+            cs.Close()
+            Me.Enabled = True
+            Me.Cursor = Cursors.Default
         End If
 
     End Sub
@@ -438,9 +441,9 @@ ErrHand:
             DataTable.Clear()
             DataGrid5.InitializeLifetimeService()
             bindingSource = New System.Windows.Forms.BindingSource(DataTable, Nothing)
-            ' From here on, a failing statement is skipped. If the query fails, the grid stays
-            ' bound to an empty table and no message is shown.
-            On Error Resume Next
+            ' From here on, a failing statement jumps to ErrHand, which shows the message and
+            ' re-enables the form.
+            On Error GoTo ErrHand
             DataGrid5.DataSource = bindingSource
             Me.Cursor = Cursors.AppStarting
             Me.Enabled = False
@@ -482,6 +485,15 @@ ErrHand:
 
             Me.Enabled = True
             Ridimensiona5()
+            Me.Cursor = Cursors.Default
+            Exit Sub
+ErrHand:
+            MsgBox(Err.Description)
+            SalvaInTxtComando(sql)
+            On Error GoTo 0
+            On Error Resume Next
+            cs.Close()
+            Me.Enabled = True
             Me.Cursor = Cursors.Default
         End If
     End Sub
