@@ -17,6 +17,7 @@ Friend Class Find_error_Iva
     Private StatusStrip1 As StatusStrip = New StatusStrip
     Private FilterStatusLabel As ToolStripStatusLabel = New ToolStripStatusLabel
     Private WithEvents ShowAllLabel As ToolStripStatusLabel = New ToolStripStatusLabel("Show &All")
+    Private FontGriglia As Drawing.Font = New Drawing.Font("Microsoft Sans Serif", 10.2, GraphicsUnit.Pixel)
 
     Private Sub Command4_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command4.Click
         Me.Close()
@@ -27,6 +28,9 @@ Friend Class Find_error_Iva
         Dim ok As Boolean
         Dim fo As String
 
+        If DataGrid1.CurrentRow Is Nothing Then
+            Exit Sub
+        End If
         ' Rows without a transaction number are ignored.
         If IsNt(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("numerotransazione").Value) = False Then
 
@@ -90,7 +94,7 @@ Friend Class Find_error_Iva
         Me.Text = F_Versione()
     End Sub
     Private Sub Ridimensiona()
-        On Error Resume Next
+        On Error GoTo ErroreRidimensiona
         ' Lists one row per transaction, site, VAT section, VAT type and invoice number whose
         ' deposits and withdrawals do not cancel out. For example, 100.00 deposited and 90.00
         ' withdrawn gives a differenza of 10.00 and is listed, while 100.00 against 100.00 gives 0
@@ -145,7 +149,7 @@ Friend Class Find_error_Iva
                 'La prima inizializzazione del nostro filtro è quella dove andremo a sostituire 
                 'l'header di default con il nostro header custumizzato 
                 column.HeaderCell = New DataGridViewAutoFilterColumnHeaderCell(column.HeaderCell)
-                column.DefaultCellStyle.Font = New Drawing.Font("Microsoft Sans Serif", 10.2, GraphicsUnit.Pixel)
+                column.DefaultCellStyle.Font = FontGriglia
             Next
 
         End If
@@ -172,6 +176,12 @@ Friend Class Find_error_Iva
         For i = DataGrid1.Columns.Count - 1 To DataGrid1.Columns.Count - 1
             DataGrid1.Columns(i).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
         Next i
+        Exit Sub
+ErroreRidimensiona:
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
+        If Not cs Is Nothing Then cs.Close()
+        ' The list reloads on every activation, so the form closes rather than show the message again.
+        Me.Close()
     End Sub
 
     Private Sub Find_error_Iva_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
