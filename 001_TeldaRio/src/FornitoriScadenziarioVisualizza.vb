@@ -39,9 +39,9 @@ Friend Class FornitoriScadenziarioVisualizza
 		
 	End Sub
 	Private Sub Ridimensiona()
-        ' Every failure below is silently skipped, including a failed query, which leaves an empty
-        ' grid.
-        On Error Resume Next
+        ' A failed query or binding is reported to the user; later formatting failures are
+        ' skipped.
+        On Error GoTo ErroreCaricamento
         sql = "SELECT  "
         sql += vbCrLf & " FornitoriDebiti.DataEmissione as [Data Em.],"
         sql += vbCrLf & " FornitoriDebiti.Descrizione, "
@@ -69,9 +69,9 @@ Friend Class FornitoriScadenziarioVisualizza
         sql += vbCrLf & " where "
         sql += vbCrLf & " FornitoriDebiti.IDFornitore = @IdFornitore"
         ' The second SELECT adds payments not tied to a debt. Its '' and 0 placeholders keep the
-        ' column count and order equal to the first SELECT, which UNION requires. UNION also drops
+        ' column count and order equal to the first SELECT, which UNION requires. UNION ALL keeps
         ' rows that are identical in every column.
-        sql += vbCrLf & " UNION SELECT  "
+        sql += vbCrLf & " UNION ALL SELECT  "
         sql += vbCrLf & " '',"
         sql += vbCrLf & " '', "
         sql += vbCrLf & " '', "
@@ -174,7 +174,11 @@ Friend Class FornitoriScadenziarioVisualizza
                 .Columns(i).ReadOnly = True
             Next i
         End With
+        Exit Sub
 
+ErroreCaricamento:
+        cs.Close()
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
     End Sub
 	
 	Private Sub FornitoriScadenziarioVisualizza_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
@@ -204,7 +208,9 @@ Friend Class FornitoriScadenziarioVisualizza
 
         ' This copy replaces whatever the user had on the clipboard.
         DataGrid1.SelectAll()
-        Clipboard.SetDataObject(Me.DataGrid1.GetClipboardContent())
+        Dim contenuto As DataObject = Me.DataGrid1.GetClipboardContent()
+        If contenuto Is Nothing Then Exit Sub
+        Clipboard.SetDataObject(contenuto)
 
         xlSheet.Range("A1").Activate()
         xlSheet.Paste()
@@ -230,6 +236,9 @@ Friend Class FornitoriScadenziarioVisualizza
             With DataGrid1
                 ' RowTemplate affects only rows created later, not the rows already shown.
                 .RowTemplate.Height = 19
+                For Each r As DataGridViewRow In .Rows
+                    r.Height = 19
+                Next
             End With
             Exit Sub
         End If
