@@ -15,6 +15,7 @@ Friend Class FrmCercaErroriFornitori
     Dim PosDgv3 As Integer
     Dim PosStart3 As Integer
     Dim StringaExportDataGrid3 As String
+    Dim FontGriglia As New Font("Microsoft Sans Serif", 10.2!, GraphicsUnit.Pixel)
 
     Dim valida As Boolean
     Dim StatusStrip1 As New System.Windows.Forms.StatusStrip
@@ -105,7 +106,7 @@ Friend Class FrmCercaErroriFornitori
 
     Private Sub Ridimensiona()
 
-        On Error Resume Next
+        On Error GoTo ErroreCaricamento
 
         TblInput3 = "SELECT  "
         TblInput3 = TblInput3 & " FornitoriDebiti.idFornitore, "
@@ -122,10 +123,10 @@ Friend Class FrmCercaErroriFornitori
         TblInput3 = TblInput3 & " left join FornitoriPagamenti"
         TblInput3 = TblInput3 & " on FornitoriDebiti.IdDebito = FornitoriPagamenti.IdDebito"
 
-        ' The type filter is added only when the combo's visible text is numeric; any other text
-        ' leaves the query unfiltered by type.
-        If (IsNumeric(DataCombo1.Text) And Not IsNt(DataCombo1.Text)) Then
-            TblInput3 = TblInput3 & " where contatti.IdTipoAnagrafica =" & DataCombo1.Text
+        ' The type filter is added only when a type shows in the combo; its selected value is the
+        ' id. An empty combo leaves the query unfiltered by type.
+        If (IsNumeric(DataCombo1.SelectedValue) And Not IsNt(DataCombo1.Text)) Then
+            TblInput3 = TblInput3 & " where contatti.IdTipoAnagrafica =" & DataCombo1.SelectedValue
         End If
 
         If Nome.Text <> "" Then
@@ -194,7 +195,7 @@ Friend Class FrmCercaErroriFornitori
                 ' The columns are regenerated on every rebind, so the auto-filter headers must be
                 ' reapplied each time.
                 MyColumn.HeaderCell = New DataGridViewAutoFilterColumnHeaderCell(MyColumn.HeaderCell)
-                MyColumn.DefaultCellStyle.Font = New Font("Microsoft Sans Serif", 10.2!, GraphicsUnit.Pixel)
+                MyColumn.DefaultCellStyle.Font = FontGriglia
             Next MyColumn
 
         End If
@@ -250,6 +251,10 @@ Friend Class FrmCercaErroriFornitori
         Me.DataGrid3.Rows(Me.DataGrid3.FirstDisplayedScrollingRowIndex).Selected = False
         Me.DataGrid3.Rows(0).Selected = False
         Me.DataGrid3.Rows(PosDgv3).Selected = True
+        Exit Sub
+
+ErroreCaricamento:
+        MsgBox(Err.Description)
     End Sub
 
     Private Sub FrmCercaErroriFornitori_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
