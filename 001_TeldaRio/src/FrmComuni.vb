@@ -218,7 +218,7 @@ Friend Class FrmComuni
 			
 		End If
 		'aggiorno i campi
-        On Error Resume Next
+        On Error GoTo ErrSalva
 		rrcd1.Fields("DES_COMUNE").Value = DES_COMUNE.Text
 		' The province is written only when it is non-empty, and is cut to two characters.
 		If Not IsNt(Mid(DES_PROVIN.Text, 1, 2)) Then
@@ -238,6 +238,15 @@ Friend Class FrmComuni
 		' picked again.
 		Azzera()
 		Ridimensiona()
+		Cursor = System.Windows.Forms.Cursors.Default
+		Exit Sub
+ErrSalva:
+		MsgBox(Err.Description)
+		Resume SalvaAnnulla
+SalvaAnnulla:
+		On Error Resume Next
+		rrcd1.CancelUpdate()
+		Close_rrcd()
 		Cursor = System.Windows.Forms.Cursors.Default
 	End Sub
 	''' <summary>
@@ -307,7 +316,7 @@ Friend Class FrmComuni
 	End Sub
     Private Sub DataGrid1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGrid1.DoubleClick
 
-        If DataGrid1 Is Nothing Then
+        If DataGrid1 Is Nothing OrElse DataGrid1.CurrentRow Is Nothing Then
 
         Else
             ' These positions are used by Ridimensiona to restore the view after saving.
@@ -343,7 +352,7 @@ Friend Class FrmComuni
         ElseIf IsNt(C_Stato) Then
 
         Else
-            If Not IsNt(C_Comune) And F_DoubleString("comuni", "DES_COMUNE", "IdNum", DES_COMUNE.Text, C_Comune) Then
+            If F_DoubleString("comuni", "DES_COMUNE", "IdNum", DES_COMUNE.Text, C_Comune) Then
                 ' A duplicate name shows the message and nothing is saved.
                 MsgBox(S_DoubledData)
             Else
