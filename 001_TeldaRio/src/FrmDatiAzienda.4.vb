@@ -292,7 +292,7 @@ Partial Class FrmDatiAzienda
     ' The code is upper-cased before it is checked, so lower-case input is accepted.
     CFRappresentanteLegale.Text = UCase(CFRappresentanteLegale.Text)
     ' Only non-numeric codes are passed to CFISC.
-    If Not IsNumeric(CFRappresentanteLegale.Text) Then CFISC(CFRappresentanteLegale.Text, CodiceOk)
+    If Not IsNumeric(CFRappresentanteLegale.Text) Then CFISC(CFRappresentanteLegale.Text, CodiceOk) Else CodiceOk = True
     ' Focus is sent back to the field for as long as CodiceOk is False.
     If Not CodiceOk Then CFRappresentanteLegale.Focus()
   End Sub
@@ -402,7 +402,7 @@ Partial Class FrmDatiAzienda
     Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
     If KeyAscii = 13 And Not IsNothing.IsNt(CodiceINAIL.Text) Then
       eventArgs.Handled = True
-      CodiceINAIL.Focus()
+      DcFisco.Focus()
     End If
   End Sub
 
