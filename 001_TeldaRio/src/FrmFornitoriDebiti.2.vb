@@ -130,9 +130,9 @@ Partial Friend Class FrmFornitoriDebiti
 			EseguiSqlComm(sql)
 			sql = " delete from fornitoripagamenti where IdDebito=" & DataGrid1.Rows.Item(DataGrid1.CurrentRow.Index).Cells("idDebito").Value
 			EseguiSqlComm(sql)
-			' This is table-wide: it removes every instalment payment whose IdRata matches no
-			' remaining FornitoriPagamenti Id, including orphans from other debts.
-			sql = " delete from Fornitoriratepagamenti where not exists (Select id from FornitoriPagamenti where Fornitoriratepagamenti.IdRata = FornitoriPagamenti.Id) "
+			' This removes the current debt's instalment payments whose IdRata matches no
+			' remaining FornitoriPagamenti Id.
+			sql = " delete from Fornitoriratepagamenti where not exists (Select id from FornitoriPagamenti where Fornitoriratepagamenti.IdRata = FornitoriPagamenti.Id) and Fornitoriratepagamenti.IdDebito=" & DataGrid1.Rows.Item(DataGrid1.CurrentRow.Index).Cells("idDebito").Value
 			EseguiSqlComm(sql)
 			Calcola_Saldi()
 		End If
