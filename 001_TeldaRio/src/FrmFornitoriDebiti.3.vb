@@ -97,11 +97,12 @@ Partial Friend Class FrmFornitoriDebiti
         sql = sql & vbCrLf & " FornitoriPagamenti.ImportoPagamento,"
         sql = sql & vbCrLf & " FornitoriRatePagamenti.ImportoPagato as Pagato,"
         sql = sql & vbCrLf & " CondizioniPagamento.Descrizione AS ModoPagamento,  "
-        ' Both flags are 0 only when the invoice total equals this instalment's amount. An invoice
-        ' of 1000 split into two instalments of 500 gives 1 on each row. A missing instalment or
-        ' invoice compares as NULL and also gives 1.
+        ' errScad is 0 only when the invoice total equals this instalment's amount. An invoice of
+        ' 1000 split into two instalments of 500 gives 1 on each row. errPag is 0 when the payments
+        ' recorded for this instalment add up to its amount. A missing instalment, invoice or
+        ' payment compares as NULL and gives 1.
         sql = sql & vbCrLf & " CASE WHEN dbo.FornitoriDebiti.ImportoDebito = dbo.FornitoriPagamenti.ImportoPagamento THEN 0 ELSE 1 END AS errScad, "
-        sql = sql & vbCrLf & " CASE WHEN dbo.FornitoriDebiti.ImportoDebito = dbo.FornitoriPagamenti.ImportoPagamento THEN 0 ELSE 1 END AS errPag, "
+        sql = sql & vbCrLf & " CASE WHEN dbo.FornitoriPagamenti.ImportoPagamento = (SELECT SUM(R2.ImportoPagato) FROM dbo.FornitoriRatePagamenti R2 WHERE R2.IdRata = dbo.FornitoriPagamenti.Id) THEN 0 ELSE 1 END AS errPag, "
         sql = sql & vbCrLf & " FornitoriDebiti.IdPagamento, "
         sql = sql & vbCrLf & " FornitoriDebiti.IDFornitore,"
         sql = sql & vbCrLf & " FornitoriDebiti.IdTransazione,"
@@ -175,7 +176,7 @@ Partial Friend Class FrmFornitoriDebiti
             .Columns(3).HeaderText = "Importo"
             .Columns(6).HeaderText = "Scadenza"
             .Columns(7).HeaderText = "Rata"
-            .Columns(7).HeaderText = "Pagamenti"
+            .Columns(8).HeaderText = "Pagamenti"
 
             .Columns(0).Width = 100
             .Columns(1).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
@@ -267,10 +268,8 @@ Partial Friend Class FrmFornitoriDebiti
             C_Pagamento = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("IDPagamento").Value
 
             ' The payment term falls back in order: the invoice's own term, then the ledger entry
-            ' whose id equals the debt id, then the supplier's default. This overwrites
-            ' C_transazione, so the ledger lookup below uses the debt id.
+            ' of this row's transaction, then the supplier's default.
             If IsNt(C_Pagamento) Then
-                C_transazione = C_Debito
                 C_Pagamento = CaricaValoriControlli.CaricaValore("Partitadoppia", "IDpagamento", "IDTRANSAZIONE", C_transazione)
 
             End If
@@ -302,7 +301,7 @@ Partial Friend Class FrmFornitoriDebiti
 
             ' The recordset is closed right after reading, so the next call can open it again.
             .Open("select * from partitadoppia where idtransazione = " & C_transazione, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-            If Not .EOF Then DcPn.Text = .Fields("idtransazione").Value
+            If Not .EOF Then DcPn.SelectedValue = .Fields("idtransazione").Value
             .Close()
         End With
 
