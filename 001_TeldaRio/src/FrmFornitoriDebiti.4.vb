@@ -33,6 +33,7 @@ Partial Class FrmFornitoriDebiti
         TotFatture.Text = FormatNumber(0, 2)
         TotScadenze.Text = FormatNumber(0, 2)
         TotErr.Text = FormatNumber(0, 2)
+        C_Saldo = 0
 
         If Not IsNt(Id_Fornitore) Then
 
