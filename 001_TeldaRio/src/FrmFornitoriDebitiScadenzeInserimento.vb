@@ -93,11 +93,11 @@ Friend Class FrmFornitoriDebitiScadenzeInserimento
 
             ResiduoPagato.Text = (FormatNumber((Totale_Pagamento) - (rrcd23.Fields("Totale_Registrato").Value), 2))
 
-            ' The selected row's Saldo is proposed when it is not above the registered total;
+            ' The selected row's Saldo is proposed when it is not above the residuo;
             ' otherwise the residuo is proposed. Example: registered 600, Saldo 800 and movement
             ' 1,000 propose 400.
             If IsNt(DataGrid2.Rows.Count) = False And IsNt(DataGrid2.Rows.Item(DataGrid2.CurrentRow.Index).Cells("Saldo").Value) = False Then
-                If DataGrid2.Rows.Item(DataGrid2.CurrentRow.Index).Cells("Saldo").Value < rrcd23.Fields("Totale_Registrato").Value Or DataGrid2.Rows.Item(DataGrid2.CurrentRow.Index).Cells("Saldo").Value = rrcd23.Fields("Totale_Registrato").Value Then
+                If DataGrid2.Rows.Item(DataGrid2.CurrentRow.Index).Cells("Saldo").Value < (Totale_Pagamento - rrcd23.Fields("Totale_Registrato").Value) Or DataGrid2.Rows.Item(DataGrid2.CurrentRow.Index).Cells("Saldo").Value = (Totale_Pagamento - rrcd23.Fields("Totale_Registrato").Value) Then
                     ImportoRataPagato.Text = (FormatNumber((DataGrid2.Rows.Item(DataGrid2.CurrentRow.Index).Cells("Saldo").Value), 2))
 
                 Else
@@ -191,7 +191,14 @@ Friend Class FrmFornitoriDebitiScadenzeInserimento
         rrcd1.Fields("ImportoPagato").Value = FormatNumber((ImportoRataPagato.Text), 2, TriState.False)
 
         rrcd1.Fields("idtransazione").Value = C_transazione
+        Err.Clear()
         rrcd1.Update()
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            rrcd1.CancelUpdate()
+            rrcd1.Close()
+            Exit Sub
+        End If
         rrcd1.Close()
 
         On Error Resume Next
@@ -264,13 +271,8 @@ Friend Class FrmFornitoriDebitiScadenzeInserimento
         FRA = "Reset paiements ?"
         If MsgBox(S_Ask, vbQuestion + MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
 
-            ' Every row allocated to this movement is released: the paid amount is zeroed and the
-            ' transaction link and paid date are cleared.
-            TblInput = "update fornitoripagamenti set ImportoPagato = 0,"
-            TblInput = TblInput & " idTransazione = 0,  datapagato = null"
-            TblInput = TblInput & " where idTransazione = " & C_transazione
-            EseguiSqlComm(TblInput)
-
+            ' The rows of this movement without a debt are deleted; every other row allocated to it
+            ' is released: the paid amount is zeroed and the transaction link and paid date cleared.
             TblInput = "delete from  fornitoripagamenti "
             TblInput = TblInput & " where (idTransazione = " & C_transazione
             TblInput = TblInput & " and  IdDebito = 0)"
@@ -278,6 +280,11 @@ Friend Class FrmFornitoriDebitiScadenzeInserimento
             TblInput = TblInput & " or (idTransazione = " & C_transazione
             TblInput = TblInput & " and  IdDebito is null)"
 
+            EseguiSqlComm(TblInput)
+
+            TblInput = "update fornitoripagamenti set ImportoPagato = 0,"
+            TblInput = TblInput & " idTransazione = 0,  datapagato = null"
+            TblInput = TblInput & " where idTransazione = " & C_transazione
             EseguiSqlComm(TblInput)
             ' After a reset the form returns to the first movement in rrcd8, not the current one.
             rrcd8.MoveFirst()
@@ -759,8 +766,8 @@ Friend Class FrmFornitoriDebitiScadenzeInserimento
 
         ' Every per-movement value is cleared before the next record loads, so no id or total
         ' carries over.
+        If rrcd8.EOF = False Then rrcd8.MoveNext()
         If rrcd8.EOF = False Then
-            rrcd8.MoveNext()
             Totale_Pagamento = 0
             Totale_Registrato = 0
             Rata_Pagato = 0
