@@ -43,16 +43,15 @@ Friend Class FrmScadenziarioManuale
 
         If Option1.Checked = True Then
             'azzera il pagamento precedente cliente
-            Importo = Importo * -1
+            Dim ImportoCliente As Decimal = Importo * -1
             LoadForm("frmScadenziarioManualeCliente", True)
             frmScadenziarioManualeCliente.TotalePagamento.Text =
-                FormatNumber(Importo, 2)
-            ' Takes the current grid row at click time, which can differ from the double-clicked
-            ' row if the selection moved since.
+                FormatNumber(ImportoCliente, 2)
+            ' Takes the grid row recorded at the last double-click.
             frmScadenziarioManualeCliente.DataPagato.Text =
-            DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("DataTransazione").Value
+            DataGrid2.Rows(PosDgv2).Cells("DataTransazione").Value
             frmScadenziarioManualeCliente.Descrizione.Text =
-            DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("Description").Value
+            DataGrid2.Rows(PosDgv2).Cells("Description").Value
             Hide()
         Else
 
@@ -60,9 +59,9 @@ Friend Class FrmScadenziarioManuale
             frmScadenziarioManualeFornitore.TotalePagamento.Text =
                 FormatNumber(Importo, 2)
             frmScadenziarioManualeFornitore.DataPagato.Text =
-                 DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("DataTransazione").Value
+                 DataGrid2.Rows(PosDgv2).Cells("DataTransazione").Value
             frmScadenziarioManualeFornitore.Descrizione.Text =
-                 DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("Description").Value
+                 DataGrid2.Rows(PosDgv2).Cells("Description").Value
 
             Hide()
         End If
