@@ -408,6 +408,7 @@ Friend Class FrmScadenziarioManualeCliente
 
                 DataGrid2.InitializeLifetimeService()
 
+                Bsource = New BindingSource(Scadenze, Nothing)
                 DataGrid2.ReadOnly = False
                 DataGrid2.DataSource = Bsource
                 If (Not DataGrid2.DataSource Is Nothing) Then
@@ -449,7 +450,7 @@ Friend Class FrmScadenziarioManualeCliente
         End If
         ScadenziarioYN = False
         sql = "SELECT " & " * from partitadoppia"
-        sql = sql & vbCrLf & " where idtransizione = " & Id_Transizione
+        sql = sql & vbCrLf & " where idtransazione = " & Id_Transizione
 
         ' ADO cursor type 2 is dynamic and lock type 2 is pessimistic.
         rcTemp.Open(sql, cn, 2, 2)
@@ -653,6 +654,7 @@ Friend Class FrmScadenziarioManualeCliente
 
             DataGrid2.InitializeLifetimeService()
 
+            Bsource = New BindingSource(Scadenze, Nothing)
             DataGrid2.ReadOnly = False
             DataGrid2.DataSource = Bsource
 
@@ -676,6 +678,7 @@ Friend Class FrmScadenziarioManualeCliente
 
     Private Sub FrmScadenziarioManualeCliente_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         On Error Resume Next
+        NomeTabella = "clientiincassi"
         sql = "delete from " & " " & NomeTabella
         sql = sql & vbCrLf & " where" & " (idTransazione = " & Id_Transizione
         sql = sql & vbCrLf & " and " & " IdDebito = 0)"
@@ -800,12 +803,6 @@ Friend Class FrmScadenziarioManualeCliente
             C_Debito = 0
         End If
 
-
-        If IsNt(DataGrid2.Rows.Item(DataGrid2.CurrentRow.Index).Cells("IDPagamento").Value) = False Then
-            ' When IDPagamento is present it replaces the row id in C_Pagamento, and Salvataggio
-            ' looks the record up by that value.
-            C_Pagamento = DataGrid2.Rows.Item(DataGrid2.CurrentRow.Index).Cells("IDPagamento").Value
-        End If
 
         If IsNt(DataGrid2.Rows.Item(DataGrid2.CurrentRow.Index).Cells("iddata").Value) = False Then
             DataPagato.Text = FormatDateTime(DataGrid2.Rows.Item(DataGrid2.CurrentRow.Index).Cells("iddata").Value, DateFormat.ShortDate)
