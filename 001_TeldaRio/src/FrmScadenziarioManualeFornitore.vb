@@ -421,6 +421,7 @@ Friend Class FrmScadenziarioManualeFornitore
                 Scadenze.Load(Command02.ExecuteReader())
                 Command02.Dispose()
                 DataGrid2.InitializeLifetimeService()
+                bSource = New BindingSource(Scadenze, Nothing)
                 DataGrid2.ReadOnly = False
                 DataGrid2.DataSource = bSource
                 If DataGrid2.DataSource IsNot Nothing Then
@@ -471,7 +472,7 @@ Friend Class FrmScadenziarioManualeFornitore
 
         Dim AperturaSottoconto As Boolean
         sql = "SELECT  * from partitadoppia"
-        sql = sql & vbCrLf & " where idtransizione = " & Id_Transizione
+        sql = sql & vbCrLf & " where idtransazione = " & Id_Transizione
 
         rcTemp.Open(sql, cn, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockPessimistic)
         If rcTemp.EOF = False Then
@@ -547,6 +548,7 @@ Friend Class FrmScadenziarioManualeFornitore
     End Sub
     Private Sub FrmScadenziarioManualeFornitore_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         On Error Resume Next
+        NomeTabella = "fornitoripagamenti"
         sql = "delete from  " & NomeTabella
         sql = sql & vbCrLf & " where (idTransazione = " & Id_Transizione
         sql = sql & vbCrLf & " and  IdDebito = 0)"
@@ -697,6 +699,7 @@ Friend Class FrmScadenziarioManualeFornitore
             Command02.Dispose()
             DataGrid2.InitializeLifetimeService()
 
+            bSource = New BindingSource(Scadenze, Nothing)
             DataGrid2.ReadOnly = False
             DataGrid2.DataSource = bSource
             If DataGrid2.DataSource IsNot Nothing Then
@@ -808,12 +811,6 @@ Friend Class FrmScadenziarioManualeFornitore
             C_Debito = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("idDebito").Value
         Else
             C_Debito = 0
-        End If
-
-        ' When the row has an IDPagamento, that value replaces the row id in C_Pagamento, and
-        ' Salvataggio then opens the row whose id equals it.
-        If IsNothing.IsNt(DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("IDPagamento").Value) = False Then
-            C_Pagamento = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("IDPagamento").Value
         End If
 
         If IsNothing.IsNt(DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("iddata").Value) = False Then
