@@ -11,7 +11,7 @@ Partial Class FrmSettori
         Me.Close()
     End Sub
     Private Sub Ridimensiona()
-        On Error Resume Next
+        On Error GoTo ErroreCaricamento
         ' Rows are ordered by Tipo, so after a reload PosDgv1 can point to a different record if
         ' an edit changed the order.
         sql = "select * from settori "
@@ -26,6 +26,8 @@ Partial Class FrmSettori
         elenco.Clear()
         elenco.Load((Command01.ExecuteReader))
         Command01.Dispose()
+        ' The rebinding runs inside CellEndEdit too; its failures are skipped as before.
+        On Error Resume Next
         DataGrid1.InitializeLifetimeService()
 
         Dim dv As New BindingSource(elenco, Nothing)
@@ -53,6 +55,10 @@ Partial Class FrmSettori
             DataGrid1.Rows(0).Selected = False
             DataGrid1.Rows(PosDgv1).Selected = True
         End If
+        Exit Sub
+ErroreCaricamento:
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
+        cs.Close()
     End Sub
 
     Private Sub FrmSettori_FormClosed(ByVal eventSender As Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
