@@ -52,7 +52,6 @@ Module Funzione_Iva
         sql = sql + vbCrLf + " [IdProgettoAdmin] int NULL, "
         sql = sql + vbCrLf + " [ProgressivoEuro] money NULL, "
         sql = sql + vbCrLf + " [ProgressivoLocal] money NULL, "
-        sql = sql + vbCrLf + " [IdProgetto] int NULL, "
         sql = sql + vbCrLf + " [idGruppo] int NULL, "
         sql = sql + vbCrLf + " [SezIva] int NULL, "
         sql = sql + vbCrLf + " [TipoIva] nvarchar (2) NULL, "
@@ -477,8 +476,8 @@ Module Funzione_Iva
         F_contoRivalsaINPS = 0
         With RecordsetR
             .Open("select * from tabellacontiutilifatture where id=7", cn, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockReadOnly)
-            ' Unlike the functions above, this value is assigned without a null check.
-            F_contoRivalsaINPS = .Fields("idconto").Value
+            ' Like the functions above, a null value keeps the fallback of 0.
+            If IsNt(.Fields("idconto").Value) = False Then F_contoRivalsaINPS = .Fields("idconto").Value
             .Close()
         End With
     End Function
@@ -520,7 +519,7 @@ Module Funzione_Iva
         With Rs_Contatti
             .Open(sqlS, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)
             If Not .EOF Then
-                TrattIva = .Fields("IdTraIva").Value
+                If IsNt(.Fields("IdTraIva").Value) = False Then TrattIva = .Fields("IdTraIva").Value
             Else
                 TrattIva = 2 'imposto tratto iva italia esente e non imp
             End If
@@ -714,6 +713,7 @@ Module Funzione_Iva
         Dim Rs_X As New ADODB.Recordset
 
         F_IvaVendite = 0
+        On Error Resume Next
         sqlS = "SELECT idconto FROM ivaTabellaContiUtili"
         sqlS = sqlS & " where id = 2"
         With Rs_X
