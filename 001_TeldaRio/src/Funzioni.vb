@@ -17,6 +17,7 @@ Module Funzioni
 
         On Error Resume Next
         cn_temp.Close()
+        On Error GoTo 0
         cn_temp.Open(ConnServer + "Database=" + Nome_Db)
 
         Dim C As String
