@@ -365,7 +365,7 @@ Vai:
         End With
         Exit Function
 errore:
-        Resume Vai
+        Exit Function
     End Function
 #End Region
 #Region "Descrizioni"
