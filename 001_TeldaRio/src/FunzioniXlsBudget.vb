@@ -367,7 +367,7 @@ errore:
             .Update()
             .Close()
         End With
-        CaricaSalFinJournal(DataInizio, DataFine, 0, Quanti, NoHw)
+        CaricaSalFinJournal(DataInizio, DataFine, C_Sede, Quanti, NoHw)
         Exit Sub
 L0:
         Resume Next
@@ -506,8 +506,8 @@ L0:
                     .MergeCells = False
                 End With
                 MyXl.Application.Selection.Merge()
-                MyXl.Application.Cells(3, Col).Value = "Credit"
-                MyXl.Application.Cells(3, Col + 1).Value = "Debit"
+                MyXl.Application.Cells(3, Col).Value = "Debit"
+                MyXl.Application.Cells(3, Col + 1).Value = "Credit"
 
             Next
         End If
@@ -568,6 +568,8 @@ L0:
         End If
         sql += vbCrLf & ",  numerotransazione"
         ExportRsetInXls("A7", sql)
+        ' The rows exported from A7 end on row N_RigheRset + 6.
+        Riga2 = N_RigheRset + 6
         ' The last used column is 2 × Quanti + 9. With 3 accounts it is column 15.
         Stringa = "A1:" & Lettera(Quanti * 2 + 9) & Riga2
         MyXl.ActiveSheet.PageSetup.PrintArea = Stringa
@@ -1389,8 +1391,8 @@ L0:
         sql += vbCrLf & " ORDER BY"
         sql += vbCrLf & " Branch"
         sql += vbCrLf & ", Project"
-        Ssql += vbCrLf & ",[Date Start]"
-        Ssql += vbCrLf & ",[Date End]"
+        sql += vbCrLf & ",[Date Start]"
+        sql += vbCrLf & ",[Date End]"
         sql += vbCrLf & ", ContoReport"
         sql += vbCrLf & ", Account"
 
@@ -1412,8 +1414,8 @@ L0:
         sql += vbCrLf & " ORDER BY"
         sql += vbCrLf & " Branch"
         sql += vbCrLf & ", Project"
-        Ssql += vbCrLf & ",[Date Start]"
-        Ssql += vbCrLf & ",[Date End]"
+        sql += vbCrLf & ",[Date Start]"
+        sql += vbCrLf & ",[Date End]"
         sql += vbCrLf & ", ContoReport"
         sql += vbCrLf & ", Account"
         ExportRsetInXls("A2", sql)
