@@ -108,8 +108,8 @@ Partial Class Avvia_Bilanci
                 End If
                 CaricaDareBilLocale(ci, IdQ)
             Else
-                ' For area 0 the credit side uses quadro 6; other areas keep the idquadro of the
-                ' last row read.
+                ' The credit side uses quadro 5, but area 0 uses 6.
+                IdQ = 5
                 If ci = 0 Then
                     IdQ = 6
                 End If
@@ -172,7 +172,7 @@ Partial Class Avvia_Bilanci
         sql = " UPDATE BilancioSezioniContra set SaldoCurrPrA = 0 where  SaldoCurrPrA  IS NULL "
         cn.Execute(sql)
 
-        sql = " UPDATE BilancioSezioniContra set IdGruppiRA = IdGruppiA  where not IdGruppiA IS NULL and IdGruppiRD IS NULL"
+        sql = " UPDATE BilancioSezioniContra set IdGruppiRA = IdGruppiA  where not IdGruppiA IS NULL and IdGruppiRA IS NULL"
         cn.Execute(sql)
 
         ' 3
