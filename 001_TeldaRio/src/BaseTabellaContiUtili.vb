@@ -48,6 +48,10 @@ Friend Class BaseTabellaContiUtili
         Id_Tipo = 0
         ' Picks the row by its Id under a pessimistic lock. Assigning a group always resets
         ' IdConto to 0.
+        If rrcd1.State <> 0 Then
+            If rrcd1.EditMode <> 0 Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
         rrcd1.Open("Select * from TabellaContiUtili  where Id = " & C_Autonumber, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic, -1)
         rrcd1("IdGruppo").Value = C_Conto
         rrcd1("IdConto").Value = 0
@@ -58,6 +62,7 @@ Friend Class BaseTabellaContiUtili
         On Error Resume Next
 
         Call Ridimensiona()
+        Err.Clear()
         Exit Sub
 
     End Sub
@@ -116,7 +121,12 @@ Friend Class BaseTabellaContiUtili
         '
         If IsNothing.IsNt(Descrizione.Text) = True Then Exit Sub
         '
+        Err.Clear()
         Call Salvataggio()
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
         Call Azzera()
 
     End Sub
