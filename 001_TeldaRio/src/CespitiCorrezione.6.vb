@@ -37,10 +37,10 @@ Partial Class CespitiCorrezione
         End With
 
 
-        ' From here to the end of the procedure a failing statement is skipped and the next one
-        ' runs, so an unreadable field or failed lookup leaves its cell as the template had it,
-        ' and the export and save still happen.
-        On Error Resume Next
+        ' From here to the end of the procedure a failing statement stops the export: the error
+        ' is shown to the user, the record set is closed if still open, and the workbook is not
+        ' saved.
+        On Error GoTo ErroreEsporta
         With rrcd1
             ' Cursor type 1 and lock type 2 are the ADODB keyset cursor and pessimistic lock; the
             ' record is only read here.
@@ -171,7 +171,10 @@ Partial Class CespitiCorrezione
         ' The file name comes from the form's Titolo text, which may differ from the record's
         ' Titolo written to row 3.
         Call SalvaXls("Cespite_" & Controlla_stringa(Titolo.Text))
-
+        Exit Sub
+ErroreEsporta:
+        MsgBox("Esportazione in Excel non riuscita: " & Err.Description, MsgBoxStyle.Exclamation)
+        If rrcd1.State <> 0 Then rrcd1.Close()
 
     End Sub
 
