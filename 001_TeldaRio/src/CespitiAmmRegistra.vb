@@ -564,7 +564,9 @@ Friend Class CespitiAmmRegistra
 
         ' The grid passes through the clipboard, which replaces whatever the user had there.
         DataGrid1.SelectAll()
-        Clipboard.SetDataObject(DataGrid1.GetClipboardContent())
+        Dim contenuto As DataObject = DataGrid1.GetClipboardContent()
+        If contenuto Is Nothing Then Exit Sub
+        Clipboard.SetDataObject(contenuto)
         xlSheet.Range("A1").Activate()
         xlSheet.Paste()
 
