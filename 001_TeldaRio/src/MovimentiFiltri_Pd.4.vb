@@ -121,7 +121,9 @@ Partial Friend Class MovimentiFiltri_Pd
             DataGrid2.SelectAll()
             ' The grid is copied through the system clipboard, so whatever the user had there is
             ' replaced.
-            Clipboard.SetDataObject(DataGrid2.GetClipboardContent())
+            Dim contenuto As DataObject = DataGrid2.GetClipboardContent()
+            If contenuto Is Nothing Then Exit Sub
+            Clipboard.SetDataObject(contenuto)
             xlSheet.Range("A1").Activate()
             xlSheet.Paste()
             xlSheet.Cells.Select()
@@ -158,7 +160,9 @@ Partial Friend Class MovimentiFiltri_Pd
 
             ' copy the results and paste them into the Excel worksheet that is opened at run time
             DataGrid1.SelectAll()
-            Clipboard.SetDataObject(DataGrid1.GetClipboardContent())
+            Dim contenuto As DataObject = DataGrid1.GetClipboardContent()
+            If contenuto Is Nothing Then Exit Sub
+            Clipboard.SetDataObject(contenuto)
             xlSheet.Range("A1").Activate()
             xlSheet.Paste()
             xlSheet.Cells.Select()
