@@ -1282,7 +1282,9 @@ ErrorHandler:
         Nome_Foglio = "ExpForm"
         Call FocusSheet(Nome_Foglio)
         DataGrid1.SelectAll()
-        System.Windows.Forms.Clipboard.SetDataObject(DataGrid1.GetClipboardContent())
+        Dim contenuto As DataObject = DataGrid1.GetClipboardContent()
+        If contenuto Is Nothing Then Exit Sub
+        System.Windows.Forms.Clipboard.SetDataObject(contenuto)
         xlSheet.Range("A1").Activate()
         xlSheet.Paste()
         xlSheet.Cells.Select()
