@@ -110,7 +110,9 @@ L0:
         FocusSheet(NomeFoglio)
 
         DataGrid1.SelectAll()
-        Clipboard.SetDataObject(DataGrid1.GetClipboardContent())
+        Dim contenuto As DataObject = DataGrid1.GetClipboardContent()
+        If contenuto Is Nothing Then Exit Sub
+        Clipboard.SetDataObject(contenuto)
         xlSheet.Range("A1").Activate()
         xlSheet.Paste()
         xlSheet.Cells.[Select]()
