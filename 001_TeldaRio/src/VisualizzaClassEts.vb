@@ -122,7 +122,9 @@ ErrH:
         ' Selecting every row makes the copy cover the whole list and replaces the user's
         ' selection and the clipboard contents.
         DataGrid1.SelectAll()
-        Clipboard.SetDataObject(DataGrid1.GetClipboardContent())
+        Dim contenuto As DataObject = DataGrid1.GetClipboardContent()
+        If contenuto Is Nothing Then Exit Sub
+        Clipboard.SetDataObject(contenuto)
         xlSheet.Range("A1").Activate()
         xlSheet.Paste()
 
