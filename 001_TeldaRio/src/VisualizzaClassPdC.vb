@@ -126,7 +126,9 @@ Gest_Err:
 
         ' The whole grid is selected because GetClipboardContent copies only the selected cells.
         Me.DataGrid1.SelectAll()
-        System.Windows.Forms.Clipboard.SetDataObject(Me.DataGrid1.GetClipboardContent())
+        Dim contenuto As DataObject = Me.DataGrid1.GetClipboardContent()
+        If contenuto Is Nothing Then Exit Sub
+        System.Windows.Forms.Clipboard.SetDataObject(contenuto)
 
         xlSheet.Range("A1").Activate()
 
