@@ -97,7 +97,7 @@ Dim iii As Double
         RibaEmissione1.Combo1.Text = DCBItem.Text
         RibaEmissione1.Data.Text = Data.Text
         RibaEmissione1.ImportoEmissione.Text = ImportoEmissione.Text
-        RibaEmissione1.TotaleDistinta.Text = TotalePortafoglio.Text
+        RibaEmissione1.TotaleDistinta.Text = FormatNumber(TotaleDistinta, 2)
         RibaEmissione1.Activate()
         ' The form is hidden rather than closed, so FormClosed does not run and Back_Form is not
         ' called.
@@ -271,10 +271,15 @@ prossimo:
         TotaleCapienza.Text = FormatNumber(FidoSbfUtilizzo, 2)
 
 
-        ' An empty date gets a fixed default so that the DateSerial call below has a date to
-        ' parse.
+        ' An empty date gets the latest unpresented due date, or today when there is none, so that
+        ' the DateSerial call below has a date to parse.
         If IsNt(Data.Text) Then
-            Data.Text = "31/12/2025"
+            rrcd0.Open("SELECT max(DataScadenza) as UltimaData From clientiriba WHERE (Presentata =0 or Presentata is null)", cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+            If Not rrcd0.EOF Then
+                If Not IsNt(rrcd0.Fields("UltimaData").Value) Then Data.Text = CDate(rrcd0.Fields("UltimaData").Value).ToShortDateString()
+            End If
+            rrcd0.Close()
+            If IsNt(Data.Text) Then Data.Text = Today.ToShortDateString()
         End If
         sql = "SELECT "
         sql += vbCrLf & " sum(ImportoPagamento) as Totale "
