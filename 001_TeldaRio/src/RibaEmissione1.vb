@@ -122,7 +122,7 @@ Friend Class RibaEmissione1
         sql &= vbCrLf & " From "
         sql &= vbCrLf & " ClientiRiba"
         sql &= vbCrLf & " WHERE     "
-        sql &= vbCrLf & " (emetti =1) "
+        sql &= vbCrLf & " (emetti =1) and (Presentata =0 or Presentata is null) "
         sql &= vbCrLf & " GROUP BY "
         sql &= vbCrLf & " IdFornitore, "
         sql &= vbCrLf & " DataScadenza"
@@ -398,6 +398,8 @@ Friend Class RibaEmissione1
         ' The due date is written as DDMMYY.
         TI14.R14E = Format(DateAndTime.Day(rrcd1.Fields("DataScadenza").Value), "00") & Format(Month(rrcd1.Fields("DataScadenza").Value), "00") & Microsoft.VisualBasic.Right(Format(Year(rrcd1.Fields("DataScadenza").Value), "0000"), 2)
         TI14.R14F = "30000"
+        TI14.R14N = Space(5)
+        TI14.R14O = Space(5)
         On Error Resume Next
         Dim impo As Decimal
         Dim Stringa As String
@@ -627,7 +629,7 @@ Friend Class RibaEmissione1
         Dim LCha As String
 
         ' The batch total is in cents, padded to 15 digits.
-        LDec = Int(CDbl(TotaleDistinta.Text) * 100)
+        LDec = Int(Math.Round(CDbl(TotaleDistinta.Text) * 100))
         LCha = LDec
         TIEF.REFG = Format(LCha, "000000000000000")
         TIEF.REFH = "000000000000000"
