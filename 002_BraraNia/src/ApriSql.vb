@@ -35,8 +35,8 @@ Module ApriSql
     Public Function F_Versione() As String
         StringaVersione = My.Application.Info.ProductName
         StringaVersione = StringaVersione & " - Ver.Nr. " & My.Application.Info.Version.Major
-        StringaVersione = StringaVersione & "." & My.Application.Info.Version.Build
         StringaVersione = StringaVersione & "." & My.Application.Info.Version.Minor
+        StringaVersione = StringaVersione & "." & My.Application.Info.Version.Build
         StringaVersione = StringaVersione & ":" & My.Application.Info.Version.MinorRevision
         F_Versione = StringaVersione
     End Function
@@ -187,8 +187,8 @@ Errore:
             If Not rs.EOF Then
                 C_sede_Sql = rs.Fields("id").Value
             Else
+                rs.Close()
                 sql = "Select * from link_programma "
-                sql = sql & " where  "
                 sql = sql & " ORDER By Id"
                 rs.Open(sql, cn_Aziende, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 If Not rs.EOF Then
@@ -407,7 +407,7 @@ Errore:
                 UID = ""
             Else
                 Fine = InStr(Inizio + 1, Stringa, ";")
-                UID = Mid(Stringa, Inizio + 1, Fine - Inizio - 1)
+                UID = Mid(Stringa, Inizio + 5, Fine - Inizio - 5)
             End If
             Carattere = Mid(Stringa, Inizio + 5, 1)
         Else
@@ -415,11 +415,11 @@ Errore:
             ' Fallback for the "ID utente=" key written by F_NomeIndirizzoMdf. Offset 11 is the
             ' length of ";ID utente=".
             Inizio = InStr(1, ConnServer, ";ID utente=")
-            If Mid(Stringa, Inizio + 11, 1) = ";" Then
+            If Inizio = 0 OrElse Mid(Stringa, Inizio + 11, 1) = ";" Then
                 UID = ""
             Else
                 Fine = InStr(Inizio + 1, Stringa, ";")
-                UID = Mid(Stringa, Inizio + 1, Fine - Inizio - 1)
+                UID = Mid(Stringa, Inizio + 11, Fine - Inizio - 11)
             End If
             Carattere = Mid(Stringa, Inizio + 11, 1)
         End If
@@ -429,15 +429,16 @@ Errore:
         Dim Inizio As Integer
         Dim Fine As Integer
         Dim PWD As String = ""
+        Dim Lk As Integer = 5
         ' Tries the ";PWD=" key first, then ";Password=".
         Inizio = InStr(1, ConnServer, ";PWD=")
-        If IsNothing.IsNt(Inizio) Then Inizio = InStr(1, ConnServer, ";Password=")
+        If IsNothing.IsNt(Inizio) Then Inizio = InStr(1, ConnServer, ";Password=") : Lk = 10
         sql = Mid(ConnServer, Inizio + (Len(ConnServer) - Inizio), 1)
-        If Mid(ConnServer, Inizio + (Len(ConnServer) - Inizio), 1) = ";" Then
+        If Inizio = 0 OrElse Mid(ConnServer, Inizio + Lk, 1) = ";" Then
             PWD = ""
         Else
             Fine = InStr(Inizio + 1, ConnServer, ";")
-            PWD = Mid(ConnServer, Inizio + 1, Fine - Inizio - 1)
+            PWD = Mid(ConnServer, Inizio + Lk, Fine - Inizio - Lk)
         End If
         Return PWD
     End Function
@@ -500,7 +501,7 @@ Errore:
         ' Always returns True. When no folder is found, it uses the fixed Sedi folder.
         Leggi_IndirizzoMdf = False
         Nome_IndirizzoMdf = F_NomeIndirizzoMdf()
-        If Not IsNothing.IsNt(CreaDataBaseTemp.NomeIndirizzoMdf) Then
+        If Not IsNothing.IsNt(Nome_IndirizzoMdf) Then
             Leggi_IndirizzoMdf = True
         Else
             Nome_IndirizzoMdf = "C:\Coge\Sedi\"
