@@ -321,10 +321,11 @@ Public Class CespitiBudgetCambiTests
         Dim menu As Avvio_1 = Azienda.Apri(Ditta)
         ' Negative numbers: the journal's counter (the highest number in use) stays as it is.
         Programma.Valore(Db, "DELETE FROM partitadoppia WHERE NumeroTransazione BETWEEN -9009 AND -9001 " &
-            "INSERT INTO partitadoppia (IDTransazione, NumeroTransazione, IdSede, IdProgetto, IdConto, IdGruppo, IdValuta, DataTransazione, DataReport, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, Description) VALUES " &
-            "(-9003, -9003, 1, 101, 0, 11001, 1001, '" & Today.ToString("yyyyMMdd") & "', '" & Today.ToString("yyyyMMdd") & "', 5, 0, 5, 0, N'Da cancellare'), " &
-            "(-9002, -9002, 1, 101, 0, 12001, 1001, '" & Today.ToString("yyyyMMdd") & "', '" & Today.ToString("yyyyMMdd") & "', 0, 5, 0, 5, N'Da cancellare'), " &
-            "(-9001, -9001, 1, 101, 0, 11001, 1001, '" & Today.ToString("yyyyMMdd") & "', '" & Today.ToString("yyyyMMdd") & "', 7, 0, 7, 0, N'Da tenere')")
+            "INSERT INTO partitadoppia (IDTransazione, NumeroTransazione, IdSede, IdProgetto, IdConto, IdGruppo, IdValuta, DataTransazione, DataReport, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, Description, Spunta) VALUES " &
+            "(-9004, -9004, 1, 101, 0, 11001, 1001, '" & Today.ToString("yyyyMMdd") & "', '" & Today.ToString("yyyyMMdd") & "', 3, 0, 3, 0, N'Spuntata', 1), " &
+            "(-9003, -9003, 1, 101, 0, 11001, 1001, '" & Today.ToString("yyyyMMdd") & "', '" & Today.ToString("yyyyMMdd") & "', 5, 0, 5, 0, N'Da cancellare', 0), " &
+            "(-9002, -9002, 1, 101, 0, 12001, 1001, '" & Today.ToString("yyyyMMdd") & "', '" & Today.ToString("yyyyMMdd") & "', 0, 5, 0, 5, N'Da cancellare', 0), " &
+            "(-9001, -9001, 1, 101, 0, 11001, 1001, '" & Today.ToString("yyyyMMdd") & "', '" & Today.ToString("yyyyMMdd") & "', 7, 0, 7, 0, N'Da tenere', 0)")
         Schermo.Completa(Sub() menu.Command4.PerformClick())
         Dim c As Avvio_contabilita = Schermo.Aperta(Of Avvio_contabilita)()
         Schermo.Completa(Sub()
@@ -333,13 +334,15 @@ Public Class CespitiBudgetCambiTests
                          End Sub)
         Dim f As Cancella_sede = Schermo.Aperta(Of Cancella_sede)()
         Dim m As List(Of String) = Schermo.Completa(Sub()
-                                                        f.Inizio.Text = "-9003"
+                                                        f.Inizio.Text = "-9004"
                                                         f.Fine.Text = "-9002"
                                                         f.Command1.PerformClick()
                                                     End Sub, DialogResult.Yes)
         Assert.Equal({TeldaRio.S_InfoRighe() & "2", TeldaRio.S_SicuroCancella()}, m)
         Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM partitadoppia WHERE Description = N'Da cancellare'")))
         Assert.Equal(1, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM partitadoppia WHERE Description = N'Da tenere'")))
+        ' A reconciled entry in the range is neither counted nor deleted.
+        Assert.Equal(1, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM partitadoppia WHERE Description = N'Spuntata'")))
         Schermo.Completa(Sub() f.Command4.PerformClick())
     End Sub
 

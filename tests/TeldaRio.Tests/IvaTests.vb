@@ -418,6 +418,16 @@ Public Class IvaTests
         Dim progressivo As Integer = CInt(Programma.Valore(DbDef, "SELECT UltimoProgressivoAcquisti FROM ivasezionale WHERE id = 1"))
         ' A number of 14 characters: with the supplier's name the description runs past 45.
         Dim numero As String = Fattura(iva, Nothing, mese.AddDays(14).ToString("dd/MM/yyyy"), "FR-2026-")
+        ' An exempt purchase of the month on two articles: 600 at ES10, 400 at art. 15 (a code the set-up doesn't make).
+        If CInt(Programma.Valore(DbDef, "SELECT COUNT(*) FROM IvaTrattamento WHERE Sigla = N'ES15'")) = 0 Then
+            Programma.Valore(DbDef, "INSERT INTO IvaTrattamento (Sigla, Tipo, Articolo, Aliquota, Descrizione, DetrazioneIva, QuotaDetrazione, Code) VALUES (N'ES15', 4, '15', 0, N'Esente art. 15', 0, 0, 'N4')")
+        End If
+        Dim es As Integer = CInt(Programma.Valore(DbDef, "SELECT IdNum FROM IvaTrattamento WHERE Sigla = N'ES10'"))
+        Dim esente As String = Fattura(iva, Nothing, mese.AddDays(15).ToString("dd/MM/yyyy"), "ES-", es, "1000")
+        Const Colonne As String = "NumeroTransazione, DataTransazione, DataFattura, IdGruppo, IdConto, IdProgetto, IdContatto, IdModulo, IdQuadro, IdMacro, IdAreaBil, IdGruppi, Description, IdValuta, TassoCambio, SezIva, TipoIva, NumeroFattura, NumeroFatturaAcquisto, IdSede, IdPagamento, "
+        Programma.Valore(DbDef, "UPDATE partitadoppia SET EuroDepositi = 600, ImportoDepositi = 600 WHERE NumeroFatturaAcquisto = N'" & esente & "' AND TraIva = " & es & " " &
+            "INSERT INTO partitadoppia (" & Colonne & "TraIva, Aliquota, EuroDepositi, ImportoDepositi, EuroPrelievi, ImportoPrelievi) SELECT " & Colonne &
+            "(SELECT IdNum FROM IvaTrattamento WHERE Sigla = N'ES15'), 15, 400, 400, 0, 0 FROM partitadoppia WHERE NumeroFatturaAcquisto = N'" & esente & "' AND TraIva = " & es)
         Schermo.Completa(Sub()
                              iva.SSTab1.SelectedIndex = 1
                              iva.Command4.PerformClick()
@@ -437,6 +447,8 @@ Public Class IvaTests
         Dim stampa As String = "stampaIvaOr" & Schermo.Leggi(Function() TeldaRio.ApriSql.NomePc)
         Assert.Equal(220D, CDec(Programma.Valore(DbDef, "SELECT IvaDeducibile FROM " & stampa & " WHERE Descrizione LIKE N'%N.Fatt. " & numero & " del %'")))
         Assert.Equal(1000D, CDec(Programma.Valore(DbDef, "SELECT ImponibileEuro FROM " & stampa & " WHERE Descrizione LIKE N'%N.Fatt. " & numero & " del %'")))
+        ' The exempt invoice lists each article with its amount.
+        Assert.Equal("10:600.00,15:400.00", Programma.Valore(DbDef, "SELECT GROUP_CONCAT(CONCAT(ArtEs, ':', CAST(Esente AS DECIMAL(18,2))) ORDER BY ArtEs) FROM " & stampa & " WHERE Esente IS NOT NULL AND Progressivo = (SELECT Progressivo FROM " & stampa & " WHERE Descrizione LIKE N'%N.Fatt. " & esente & " del %')"))
         Assert.Equal(mese.AddMonths(1).AddDays(-1), CDate(Programma.Valore(DbDef, "SELECT UltimaDataAcquistiR FROM ivasezionale WHERE id = 1")))
         Assert.True(CInt(Programma.Valore(DbDef, "SELECT UltimoProgressivoAcquisti FROM ivasezionale WHERE id = 1")) > progressivo)
         Assert.True(CInt(Programma.Valore(DbDef, "SELECT UltimaPaginaAcquisti FROM ivasezionale WHERE id = 1")) > 0)

@@ -294,6 +294,20 @@ Public Class ScadenziarioTests
         Schermo.Completa(Sub() Evento(c.Check11, "OnClick", EventArgs.Empty))
         Assert.Equal(0D, Cella(c.DataGrid3, 0, "Saldo"))
         Schermo.Completa(Sub() c.Command4.PerformClick())
+        ' A collection with nothing open stays unassigned; the next invoice's two collections of a day, as posted, are booked whole on its instalment.
+        Posta("26/11/2026", 51001, "", "56", "Anticipo V12 Cliente Prova")
+        Posta("27/11/2026", 118001, "100", "", "Fattura 2 V12 Cliente Prova")
+        Posta("28/11/2026", 51001, "", "50", "Incasso 2 V12 Cliente Prova")
+        Posta("28/11/2026", 51001, "", "50", "Incasso 2 V12 Cliente Prova")
+        Assert.Equal(100D, CDec(Programma.Valore(Db, "SELECT SUM(R.ImportoPagato) FROM clientirateincassi R INNER JOIN clientiincassi I ON I.ID = R.IdRata WHERE I.IdFornitore = 900002 AND I.ImportoPagamento = 100")))
+        Assert.Equal(56D, CDec(Programma.Valore(Db, "SELECT SUM(ImportoPagato) FROM clientirateincassi WHERE IdFornitore = 900002 AND IdRata = 0")))
+        ' Visualizza lists every collection, the two alike as two rows: 100 + 144 + 50 + 50 + 56.
+        c = Crediti(Menu())
+        Schermo.Completa(Sub() c.Command2.PerformClick())
+        v = Schermo.Aperta(Of ClientiScadenziarioVisualizza)()
+        Assert.Equal(400D, Schermo.Leggi(Function() v.DataGrid1.Rows.Cast(Of DataGridViewRow).Sum(Function(x) CDec(If(IsNumeric(x.Cells("Incasso").Value), x.Cells("Incasso").Value, 0)))))
+        Schermo.Completa(Sub() v.CmdClose.PerformClick())
+        Schermo.Completa(Sub() Schermo.Aperta(Of FrmClientiCrediti_C)().Command4.PerformClick())
     End Sub
 
     <Fact>
@@ -342,6 +356,11 @@ Public Class ScadenziarioTests
         Assert.Equal("V13", Programma.Valore(Db, "SELECT GROUP_CONCAT(NumeroFattura) FROM clienticrediti WHERE IdFornitore = 900002"))
         Schermo.Completa(Sub() f.Command4.PerformClick())
         Schermo.Completa(Sub() Schermo.Aperta(Of FrmClientiCrediti_C)().Command4.PerformClick())
+        ' Dated 30/12 and rebuilt, V13's second instalment falls on the last day of February.
+        Programma.Valore(Db, "UPDATE partitadoppia SET DataTransazione = '20261230', DataFattura = '20261230' WHERE IDTransazione = 900009")
+        s = Schermo.Aperta(Of Avvio_Scadenziario)()
+        Schermo.Completa(Sub() s.Command9.PerformClick(), DialogResult.Yes)
+        Assert.Equal("1 2027-01-29,2 2027-02-28", Programma.Valore(Db, "SELECT GROUP_CONCAT(CONCAT(RataNr, ' ', CAST(DataPagamento AS DATE)) ORDER BY RataNr) FROM clientiincassi WHERE IdDebito IN (SELECT IdDebito FROM clienticrediti WHERE NumeroFattura = N'V13')"))
     End Sub
 
     <Fact>
@@ -520,6 +539,26 @@ Public Class ScadenziarioTests
                          End Sub, DialogResult.Yes)
         Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT (SELECT COUNT(*) FROM fornitoridebiti WHERE IdFornitore = 900001) + (SELECT COUNT(*) FROM fornitoripagamenti WHERE IdFornitore = 900001)")))
         Assert.NotEqual(0, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM ScadenziarioChiuso WHERE NumeroTransazione = 9001 AND IdContatto = 900001")))
+        Schermo.Completa(Sub() f.Command4.PerformClick())
+        Schermo.Completa(Sub() Schermo.Aperta(Of FrmFornitoriDebiti_C)().Command4.PerformClick())
+    End Sub
+
+    ''' <summary>Ctrl+D on a debt in Correzione deletes it with its instalments; another supplier's payment not assigned to an instalment stays.</summary>
+    <Fact>
+    Public Sub ASuppliersDebtDeletedWithCtrlDLeavesOtherSuppliersPayments()
+        Dim s As Avvio_Scadenziario = Menu()
+        Dati()
+        SecondoFornitore(1)
+        Dim g As FrmFornitoriDebiti_C = Debiti(s)
+        Programma.Valore(Db, "INSERT INTO fornitoriratepagamenti (IdRata, IdDebito, IdTransazione, IdFornitore, DataPagato, ImportoPagato, IDBanca) VALUES (0, 0, 900007, 900003, '20261201', 25, 0)")
+        Schermo.Completa(Sub() g.Command1.PerformClick())
+        Dim f As FrmFornitoriDebiti = Schermo.Aperta(Of FrmFornitoriDebiti)()
+        Schermo.Completa(Sub()
+                             f.DataGrid1.CurrentCell = f.DataGrid1.Rows(0).Cells(f.DataGrid1.Columns.Cast(Of DataGridViewColumn).First(Function(x) x.Visible).Index)
+                             Evento(f.DataGrid1, "OnKeyUp", New KeyEventArgs(Keys.Control Or Keys.D))
+                         End Sub)
+        Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT (SELECT COUNT(*) FROM fornitoridebiti WHERE IdFornitore = 900001) + (SELECT COUNT(*) FROM fornitoripagamenti WHERE IdFornitore = 900001)")))
+        Assert.Equal(1, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM fornitoriratepagamenti WHERE IdFornitore = 900003")))
         Schermo.Completa(Sub() f.Command4.PerformClick())
         Schermo.Completa(Sub() Schermo.Aperta(Of FrmFornitoriDebiti_C)().Command4.PerformClick())
     End Sub
