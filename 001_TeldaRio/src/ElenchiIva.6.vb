@@ -97,13 +97,14 @@ Partial Module ElenchiIva
         rcdB.Open(Ssql, cn, 1, 2)
 
 
-        ' With no such row, the same labels RC101 to RC131 are written and every amount from
-        ' RC92 to RC132 is "0".
+        ' The labels RC101 to RC131 are written on both paths. With no such row, every amount
+        ' from RC92 to RC132 is "0".
+        RtCliR.RC101 = "CL008002"
+        RtCliR.RC111 = "CL009001"
+        RtCliR.RC121 = "CL010001"
+        RtCliR.RC131 = "CL011001"
+        RtCliR.RC132 = CStr(0)
         If rcdB.EOF = False Then
-            RtCliR.RC101 = "CL008002"
-            RtCliR.RC111 = "CL009001"
-            RtCliR.RC121 = "CL010001"
-            RtCliR.RC131 = "CL011001"
             If IsDBNull(rcdB.Fields("TotaliImponibili").Value) = False Then
                 ' Label RC91 is set in the current-year block; this block fills only its amount,
                 ' RC92.
@@ -131,17 +132,11 @@ Partial Module ElenchiIva
             Else
                 RtCliR.RC122 = CStr(0)
             End If
-            RtCliR.RC132 = CStr(0)
         Else
-            RtCliR.RC101 = "CL008002"
-            RtCliR.RC111 = "CL009001"
-            RtCliR.RC121 = "CL010001"
-            RtCliR.RC131 = "CL011001"
             RtCliR.RC92 = CStr(0)
             RtCliR.RC102 = CStr(0)
             RtCliR.RC112 = CStr(0)
             RtCliR.RC122 = CStr(0)
-            RtCliR.RC132 = CStr(0)
         End If
 
         rcdB.Close()

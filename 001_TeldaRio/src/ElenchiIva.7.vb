@@ -85,12 +85,16 @@ Partial Module ElenchiIva
         Ssql = Ssql & " and idcontatto = " & C_Contatto
         rcdB.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         ' Only the first row from other years is read, even if several years match.
+        ' The labels RC111 to RC151 are written on both paths. With no such row, every amount
+        ' from RC102 to RC152 is "0".
+        RtCliR.RC111 = "FR009001"
+        RtCliR.RC121 = "FR010001"
+        RtCliR.RC131 = "FR011001"
+        RtCliR.RC141 = "FR012001"
+        RtCliR.RC151 = "FR013001"
+        RtCliR.RC122 = CStr(0)
+        RtCliR.RC152 = CStr(0)
         If (rcdB.EOF = False) Then
-            RtCliR.RC111 = "FR009001"
-            RtCliR.RC121 = "FR010001"
-            RtCliR.RC131 = "FR011001"
-            RtCliR.RC141 = "FR012001"
-            RtCliR.RC151 = "FR013001"
 
             If (IsDBNull(rcdB.Fields("TotaliImponibili").Value) = False) Then
                 RtCliR.RC102 = CStr(Math.Round(rcdB.Fields("TotaliImponibili").Value, 0))
@@ -119,21 +123,12 @@ Partial Module ElenchiIva
             Else
                 RtCliR.RC142 = CStr(0)
             End If
-            RtCliR.RC122 = CStr(0)
-            RtCliR.RC152 = CStr(0)
 
         Else
-            RtCliR.RC111 = "FR009001"
-            RtCliR.RC121 = "FR010001"
-            RtCliR.RC131 = "FR011001"
-            RtCliR.RC141 = "FR012001"
-            RtCliR.RC151 = "FR013001"
             RtCliR.RC102 = CStr(0)
             RtCliR.RC112 = CStr(0)
-            RtCliR.RC122 = CStr(0)
             RtCliR.RC132 = CStr(0)
             RtCliR.RC142 = CStr(0)
-            RtCliR.RC152 = CStr(0)
         End If
         rcdB.Close()
 
