@@ -17,7 +17,7 @@ Partial Module ElenchiIva
         If (IsDBNull(rrcd1.Fields("Codicefiscale").Value) = False) Then
             RtCliR.RC22 = rrcd1.Fields("Codicefiscale").Value
         Else
-            RtCliR.RC22 = ""
+            RtCliR.RC22 = RSet("", Len(RtCliR.RC22))
         End If
         RtCliR.RC31 = "FR003001"
         RtCliR.RC32 = rrcd1.Fields("PartitaIva").Value
