@@ -24,45 +24,55 @@ Partial Friend Class Find_error
         FocusSheet(NomeForm)
 
         DataGrid1.SelectAll()
+        Dim contenuto As DataObject
         ' Only the first checked box in this chain is exported, and Check8 has no branch. If no
         ' box is checked, the clipboard keeps whatever it held before, and that is what gets
         ' pasted.
         If Check1.Checked = True Then
             DataGrid1.SelectAll()
-            If DataGrid1.GetClipboardContent() Is Nothing Then Exit Sub
-            Clipboard.SetDataObject(DataGrid1.GetClipboardContent())
+            contenuto = DataGrid1.GetClipboardContent()
+            If contenuto Is Nothing Then Exit Sub
+            Clipboard.SetDataObject(contenuto)
         ElseIf Check2.Checked = True Then
             DataGrid2.SelectAll()
-            If DataGrid2.GetClipboardContent() Is Nothing Then Exit Sub
-            Clipboard.SetDataObject(DataGrid2.GetClipboardContent())
+            contenuto = DataGrid2.GetClipboardContent()
+            If contenuto Is Nothing Then Exit Sub
+            Clipboard.SetDataObject(contenuto)
         ElseIf Check3.Checked = True Then
             DataGrid3.SelectAll()
-            If DataGrid3.GetClipboardContent() Is Nothing Then Exit Sub
-            Clipboard.SetDataObject(DataGrid3.GetClipboardContent())
+            contenuto = DataGrid3.GetClipboardContent()
+            If contenuto Is Nothing Then Exit Sub
+            Clipboard.SetDataObject(contenuto)
         ElseIf Check4.Checked = True Then
             DataGrid4.SelectAll()
-            If DataGrid4.GetClipboardContent() Is Nothing Then Exit Sub
-            Clipboard.SetDataObject(DataGrid4.GetClipboardContent())
+            contenuto = DataGrid4.GetClipboardContent()
+            If contenuto Is Nothing Then Exit Sub
+            Clipboard.SetDataObject(contenuto)
         ElseIf Check5.Checked = True Then
             DataGrid5.SelectAll()
-            If DataGrid5.GetClipboardContent() Is Nothing Then Exit Sub
-            Clipboard.SetDataObject(DataGrid5.GetClipboardContent())
+            contenuto = DataGrid5.GetClipboardContent()
+            If contenuto Is Nothing Then Exit Sub
+            Clipboard.SetDataObject(contenuto)
         ElseIf Check6.Checked = True Then
             DataGrid6.SelectAll()
-            If DataGrid6.GetClipboardContent() Is Nothing Then Exit Sub
-            Clipboard.SetDataObject(DataGrid6.GetClipboardContent())
+            contenuto = DataGrid6.GetClipboardContent()
+            If contenuto Is Nothing Then Exit Sub
+            Clipboard.SetDataObject(contenuto)
         ElseIf Check7.Checked = True Then
             DataGrid7.SelectAll()
-            If DataGrid7.GetClipboardContent() Is Nothing Then Exit Sub
-            Clipboard.SetDataObject(DataGrid7.GetClipboardContent())
+            contenuto = DataGrid7.GetClipboardContent()
+            If contenuto Is Nothing Then Exit Sub
+            Clipboard.SetDataObject(contenuto)
         ElseIf Check9.Checked = True Then
             DataGrid9.SelectAll()
-            If DataGrid9.GetClipboardContent() Is Nothing Then Exit Sub
-            Clipboard.SetDataObject(DataGrid9.GetClipboardContent())
+            contenuto = DataGrid9.GetClipboardContent()
+            If contenuto Is Nothing Then Exit Sub
+            Clipboard.SetDataObject(contenuto)
         ElseIf Check10.Checked = True Then
             DataGrid10.SelectAll()
-            If DataGrid10.GetClipboardContent() Is Nothing Then Exit Sub
-            Clipboard.SetDataObject(DataGrid10.GetClipboardContent())
+            contenuto = DataGrid10.GetClipboardContent()
+            If contenuto Is Nothing Then Exit Sub
+            Clipboard.SetDataObject(contenuto)
         End If
 
         xlSheet.Range("A1").Activate()
