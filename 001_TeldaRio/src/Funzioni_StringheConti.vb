@@ -26,10 +26,10 @@ Module Funzioni_StringheConti
         ' The recordset is closed only after the loop ends, so an error while reading the fields
         ' leaves it open.
         rsGruppi.Close()
-        ' With no matching account the string is empty, so Len gives -3 and Left raises an
-        ' ArgumentException; the caller gets an exception, not an empty condition. Otherwise this
+        ' With no matching account the string is empty and is returned as an empty condition.
+        ' Otherwise this
         ' cuts the final "or " and leaves one trailing space.
-        condizione = Left(condizione, Len(condizione) - 3)
+        If Len(condizione) > 0 Then condizione = Left(condizione, Len(condizione) - 3)
         Return condizione
     End Function
     ''' <summary>
@@ -47,11 +47,11 @@ Module Funzioni_StringheConti
             rsGruppi.MoveNext()
         End While
         rsGruppi.Close()
-        condizione = Left(condizione, Len(condizione) - 3)
+        If Len(condizione) > 0 Then condizione = Left(condizione, Len(condizione) - 3)
         Return condizione
     End Function
     ''' <summary>
-    ''' Same pattern for group A.1.3 of macro 1. An empty group raises the same exception as in
+    ''' Same pattern for group A.1.3 of macro 1. An empty group gives an empty string, as in
     ''' F_ContiProventi.
     ''' </summary>
     Public Function F_ContiProventiFundRaising(ByRef cc As String) As String
@@ -65,11 +65,11 @@ Module Funzioni_StringheConti
             rsGruppi.MoveNext()
         End While
         rsGruppi.Close()
-        condizione = Left(condizione, Len(condizione) - 3)
+        If Len(condizione) > 0 Then condizione = Left(condizione, Len(condizione) - 3)
         Return condizione
     End Function
     ''' <summary>
-    ''' Same pattern for group A.1.4 of macro 1. An empty group raises the same exception as in
+    ''' Same pattern for group A.1.4 of macro 1. An empty group gives an empty string, as in
     ''' F_ContiProventi.
     ''' </summary>
     Public Function F_ContiProventiAttivitàAccessorie(ByRef cc As String) As String
@@ -83,11 +83,11 @@ Module Funzioni_StringheConti
             rsGruppi.MoveNext()
         End While
         rsGruppi.Close()
-        condizione = Left(condizione, Len(condizione) - 3)
+        If Len(condizione) > 0 Then condizione = Left(condizione, Len(condizione) - 3)
         Return condizione
     End Function
     ''' <summary>
-    ''' Same pattern for group A.1.5 of macro 1. An empty group raises the same exception as in
+    ''' Same pattern for group A.1.5 of macro 1. An empty group gives an empty string, as in
     ''' F_ContiProventi.
     ''' </summary>
     Public Function F_ContiProventiDonazioniPrivati(ByRef cc As String) As String
@@ -101,11 +101,11 @@ Module Funzioni_StringheConti
             rsGruppi.MoveNext()
         End While
         rsGruppi.Close()
-        condizione = Left(condizione, Len(condizione) - 3)
+        If Len(condizione) > 0 Then condizione = Left(condizione, Len(condizione) - 3)
         Return condizione
     End Function
     ''' <summary>
-    ''' Same pattern for group A.1.6 of macro 1. An empty group raises the same exception as in
+    ''' Same pattern for group A.1.6 of macro 1. An empty group gives an empty string, as in
     ''' F_ContiProventi.
     ''' </summary>
     Public Function F_ContiProventiApportoPartnersLocali(ByRef cc As String) As String
@@ -119,11 +119,11 @@ Module Funzioni_StringheConti
             rsGruppi.MoveNext()
         End While
         rsGruppi.Close()
-        condizione = Left(condizione, Len(condizione) - 3)
+        If Len(condizione) > 0 Then condizione = Left(condizione, Len(condizione) - 3)
         Return condizione
     End Function
     ''' <summary>
-    ''' Same pattern for group A.1.7 of macro 1. An empty group raises the same exception as in
+    ''' Same pattern for group A.1.7 of macro 1. An empty group gives an empty string, as in
     ''' F_ContiProventi.
     ''' </summary>
     Public Function F_ContiProventiApportoAltriPartners(ByRef cc As String) As String
@@ -137,11 +137,11 @@ Module Funzioni_StringheConti
             rsGruppi.MoveNext()
         End While
         rsGruppi.Close()
-        condizione = Left(condizione, Len(condizione) - 3)
+        If Len(condizione) > 0 Then condizione = Left(condizione, Len(condizione) - 3)
         Return condizione
     End Function
     ''' <summary>
-    ''' Same pattern for group A.1.8 of macro 1. An empty group raises the same exception as in
+    ''' Same pattern for group A.1.8 of macro 1. An empty group gives an empty string, as in
     ''' F_ContiProventi.
     ''' </summary>
     Public Function F_ContiProventiApportoONG(ByRef cc As String) As String
@@ -155,11 +155,11 @@ Module Funzioni_StringheConti
             rsGruppi.MoveNext()
         End While
         rsGruppi.Close()
-        condizione = Left(condizione, Len(condizione) - 3)
+        If Len(condizione) > 0 Then condizione = Left(condizione, Len(condizione) - 3)
         Return condizione
     End Function
     ''' <summary>
-    ''' Same pattern for group A.1.9 of macro 1. An empty group raises the same exception as in
+    ''' Same pattern for group A.1.9 of macro 1. An empty group gives an empty string, as in
     ''' F_ContiProventi.
     ''' </summary>
     Public Function F_ContiProventiCashPLocali(ByRef cc As String) As String
@@ -173,7 +173,7 @@ Module Funzioni_StringheConti
             rsGruppi.MoveNext()
         End While
         rsGruppi.Close()
-        condizione = Left(condizione, Len(condizione) - 3)
+        If Len(condizione) > 0 Then condizione = Left(condizione, Len(condizione) - 3)
         Return condizione
     End Function
     ''' <summary>
@@ -192,11 +192,11 @@ Module Funzioni_StringheConti
             rsGruppi.MoveNext()
         End While
         rsGruppi.Close()
-        condizione = Left(condizione, Len(condizione) - 3)
+        If Len(condizione) > 0 Then condizione = Left(condizione, Len(condizione) - 3)
         Return condizione
     End Function
     ''' <summary>
-    ''' Same pattern for group B.IV.2 of macro 2. An empty group raises the same exception as in
+    ''' Same pattern for group B.IV.2 of macro 2. An empty group gives an empty string, as in
     ''' F_ContiProventi.
     ''' </summary>
     Public Function F_FondoDonazioniDaPrivati(ByRef cc As String) As String
@@ -210,11 +210,11 @@ Module Funzioni_StringheConti
             rsGruppi.MoveNext()
         End While
         rsGruppi.Close()
-        condizione = Left(condizione, Len(condizione) - 3)
+        If Len(condizione) > 0 Then condizione = Left(condizione, Len(condizione) - 3)
         Return condizione
     End Function
     ''' <summary>
-    ''' Same pattern for group B.IV.3 of macro 2. An empty group raises the same exception as in
+    ''' Same pattern for group B.IV.3 of macro 2. An empty group gives an empty string, as in
     ''' F_ContiProventi.
     ''' </summary>
     Public Function F_FondoDaFundRaising(ByRef cc As String) As String
@@ -228,11 +228,11 @@ Module Funzioni_StringheConti
             rsGruppi.MoveNext()
         End While
         rsGruppi.Close()
-        condizione = Left(condizione, Len(condizione) - 3)
+        If Len(condizione) > 0 Then condizione = Left(condizione, Len(condizione) - 3)
         Return condizione
     End Function
     ''' <summary>
-    ''' Same pattern for group B.IV.4 of macro 2. An empty group raises the same exception as in
+    ''' Same pattern for group B.IV.4 of macro 2. An empty group gives an empty string, as in
     ''' F_ContiProventi.
     ''' </summary>
     Public Function F_FondoDaAttivitaAccessorie(ByRef cc As String) As String
@@ -246,11 +246,11 @@ Module Funzioni_StringheConti
             rsGruppi.MoveNext()
         End While
         rsGruppi.Close()
-        condizione = Left(condizione, Len(condizione) - 3)
+        If Len(condizione) > 0 Then condizione = Left(condizione, Len(condizione) - 3)
         Return condizione
     End Function
     ''' <summary>
-    ''' Same pattern for group B.IV.5 of macro 2. An empty group raises the same exception as in
+    ''' Same pattern for group B.IV.5 of macro 2. An empty group gives an empty string, as in
     ''' F_ContiProventi.
     ''' </summary>
     Public Function F_FondoDaDonazioniPrivati(ByRef cc As String) As String
@@ -264,11 +264,11 @@ Module Funzioni_StringheConti
             rsGruppi.MoveNext()
         End While
         rsGruppi.Close()
-        condizione = Left(condizione, Len(condizione) - 3)
+        If Len(condizione) > 0 Then condizione = Left(condizione, Len(condizione) - 3)
         Return condizione
     End Function
     ''' <summary>
-    ''' Same pattern for group B.IV.6 of macro 2. An empty group raises the same exception as in
+    ''' Same pattern for group B.IV.6 of macro 2. An empty group gives an empty string, as in
     ''' F_ContiProventi.
     ''' </summary>
     Public Function F_FondoDaPartnersLocali(ByRef cc As String) As String
@@ -282,11 +282,11 @@ Module Funzioni_StringheConti
             rsGruppi.MoveNext()
         End While
         rsGruppi.Close()
-        condizione = Left(condizione, Len(condizione) - 3)
+        If Len(condizione) > 0 Then condizione = Left(condizione, Len(condizione) - 3)
         Return condizione
     End Function
     ''' <summary>
-    ''' Same pattern for group B.IV.7 of macro 2. An empty group raises the same exception as in
+    ''' Same pattern for group B.IV.7 of macro 2. An empty group gives an empty string, as in
     ''' F_ContiProventi.
     ''' </summary>
     Public Function F_FondoDaCashPartnersLocali(ByRef cc As String) As String
@@ -300,11 +300,11 @@ Module Funzioni_StringheConti
             rsGruppi.MoveNext()
         End While
         rsGruppi.Close()
-        condizione = Left(condizione, Len(condizione) - 3)
+        If Len(condizione) > 0 Then condizione = Left(condizione, Len(condizione) - 3)
         Return condizione
     End Function
     ''' <summary>
-    ''' Same pattern for group B.IV.9 of macro 2. An empty group raises the same exception as in
+    ''' Same pattern for group B.IV.9 of macro 2. An empty group gives an empty string, as in
     ''' F_ContiProventi.
     ''' </summary>
     Public Function F_FondoApportoCashPartnersLocali(ByRef cc As String) As String
@@ -318,11 +318,11 @@ Module Funzioni_StringheConti
             rsGruppi.MoveNext()
         End While
         rsGruppi.Close()
-        condizione = Left(condizione, Len(condizione) - 3)
+        If Len(condizione) > 0 Then condizione = Left(condizione, Len(condizione) - 3)
         Return condizione
     End Function
     ''' <summary>
-    ''' Same pattern for group B.IV.10 of macro 2. An empty group raises the same exception as in
+    ''' Same pattern for group B.IV.10 of macro 2. An empty group gives an empty string, as in
     ''' F_ContiProventi.
     ''' </summary>
     Public Function F_ContoTransitorioProgetti(ByRef cc As String) As String
@@ -336,12 +336,12 @@ Module Funzioni_StringheConti
             rsGruppi.MoveNext()
         End While
         rsGruppi.Close()
-        condizione = Left(condizione, Len(condizione) - 3)
+        If Len(condizione) > 0 Then condizione = Left(condizione, Len(condizione) - 3)
         Return condizione
     End Function
     ''' <summary>
     ''' Same pattern for group B.01, but searched under macro 4 rather than 1 or 2. An empty group
-    ''' raises the same exception as in F_ContiProventi.
+    ''' gives an empty string, as in F_ContiProventi.
     ''' </summary>
     Public Function F_ChiaveTotaliProgetti(ByRef cc As String) As String
         Dim condizione As String = ""
@@ -354,7 +354,7 @@ Module Funzioni_StringheConti
             rsGruppi.MoveNext()
         End While
         rsGruppi.Close()
-        condizione = Left(condizione, Len(condizione) - 3)
+        If Len(condizione) > 0 Then condizione = Left(condizione, Len(condizione) - 3)
         Return condizione
     End Function
     ''' <summary>
