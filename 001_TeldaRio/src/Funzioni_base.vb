@@ -95,6 +95,8 @@ L0:
                 Se_Cifre = 5
             Case Is < 1000000
                 Se_Cifre = 6
+            Case Else
+                Se_Cifre = CStr(N1).Length
         End Select
 
 
@@ -226,6 +228,7 @@ L0:
         TrovaTempVIEW = True
         Exit Function
 L0:
+        CnOutput.Close()
 
     End Function
     Function TrovaTabella(ByRef TblOutput As String) As Boolean
@@ -259,6 +262,7 @@ L0:
         TrovaTabellaEsterna = True
         Exit Function
 L0:
+        CnOutput.Close()
         TrovaTabellaEsterna = False
     End Function
 
@@ -278,6 +282,7 @@ L0:
         TrovaTabellaSqlTemp = True
         Exit Function
 L0:
+        CnOutput.Close()
     End Function
 
     Structure SHFILEOPSTRUCT
