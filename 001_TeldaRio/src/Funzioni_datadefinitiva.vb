@@ -32,7 +32,7 @@ Module Funzioni_datadefinitiva
 
                     ' DateDiff("d", a, b) < 0 means b falls before a; in that case the R column
                     ' date replaces the one read above.
-                    If DateDiff("d", CDate(rrcd0!UltimaDataAcquisti), CDate(Rs!UltimaDataAcquistir)) < 0 Then
+                    If DateDiff("d", CDate(Rs!UltimaDataAcquisti), CDate(Rs!UltimaDataAcquistir)) < 0 Then
                         Data = !UltimaDataAcquistir
                     End If
 
@@ -41,7 +41,7 @@ Module Funzioni_datadefinitiva
 
                     Data = !UltimaDataAcquisti
 
-                    If DateDiff("d", CDate(rrcd0!UltimaDataAcquisti), CDate(Rs!UltimaDataAcquistir)) < 0 Then
+                    If DateDiff("d", CDate(Rs!UltimaDataAcquisti), CDate(Rs!UltimaDataAcquistir)) < 0 Then
                         Data = !UltimaDataAcquistir
                     End If
 
@@ -54,7 +54,7 @@ Module Funzioni_datadefinitiva
                     End If
 
 
-                    If DateDiff("d", CDate(rrcd0!UltimaDataCorrispettiviV), CDate(Rs!UltimaDataCorrispettiviR)) < 0 Then
+                    If DateDiff("d", CDate(Rs!UltimaDataCorrispettiviV), CDate(Rs!UltimaDataCorrispettiviR)) < 0 Then
                         Data = !UltimaDataCorrispettiviR
                     End If
 
@@ -64,7 +64,7 @@ Module Funzioni_datadefinitiva
 
                     Data = !UltimaDataVendite
 
-                    If DateDiff("d", CDate(rrcd0!UltimaDataVendite), CDate(Rs!UltimaDataVenditeR)) < 0 Then
+                    If DateDiff("d", CDate(Rs!UltimaDataVendite), CDate(Rs!UltimaDataVenditeR)) < 0 Then
                         Data = !UltimaDataVenditeR
                     End If
 
@@ -74,7 +74,7 @@ Module Funzioni_datadefinitiva
 
                     Data = !UltimaDataVendite
 
-                    If DateDiff("d", CDate(rrcd0!UltimaDataVendite), CDate(Rs!UltimaDataVenditeR)) < 0 Then
+                    If DateDiff("d", CDate(Rs!UltimaDataVendite), CDate(Rs!UltimaDataVenditeR)) < 0 Then
                         Data = !UltimaDataVenditeR
                     End If
 
@@ -390,6 +390,7 @@ ErroreNd:
         If rrcd23.EOF Then GoTo fine
         If iddate > rrcd23!iddate Then GoTo fine
 
+        rrcd23.Close()
         DataDefinitivaLeggiNC = False
         Exit Function
 fine:
