@@ -153,8 +153,8 @@ Partial Module Funzioni_leggi_conto_fornitori
 
 
         With Mytable
-            ' From here on, any runtime error skips the failing statement and goes on. An empty or
-            ' failed query leaves the running total as it stands.
+            ' From here on, any runtime error is passed back to the caller. An empty query leaves
+            ' the running total as it stands.
             On Error GoTo RattiRicaviSelez
             .Open(sqll, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
             If Not .EOF Then
@@ -165,7 +165,7 @@ Partial Module Funzioni_leggi_conto_fornitori
             End If
 
         End With
-        ' If Open failed, this Close raises too, and the handler moves past it.
+        ' Close is reached only when Open succeeded.
         Mytable.Close()
         Mytable = Nothing
 
@@ -173,12 +173,14 @@ Partial Module Funzioni_leggi_conto_fornitori
 
         Dim ricordset As New ADODB.Recordset
 
-        ' Selects every row ending before MinoreStringaData(IdFine), with no lower bound on
-        ' DataInizio. Each row is then prorated from Iddate to its DataFine.
+        ' Selects rows that start before Iddate and end from Iddate up to before
+        ' MinoreStringaData(IdFine). Each row is then prorated from Iddate to its DataFine.
         sqll = "select sum(donazione) as donazione, DataInizio, datafine  from donazioniinviate"
         sqll = sqll & " where "
         sqll = sqll & " idDonazione = " & idRigaDonazione & "  and"
 
+        sqll = sqll & " DataInizio < " & StringaData(Iddate) & " and"
+        sqll = sqll & " datafine >= " & StringaData(Iddate) & " and"
         sqll = sqll & " datafine < " & MinoreStringaData(IdFine)
         sqll = sqll & " group by DataInizio, datafine "
 
@@ -213,7 +215,7 @@ Partial Module Funzioni_leggi_conto_fornitori
 
         Exit Function
 RattiRicaviSelez:
-        Resume Next
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Function
 
     Public Function F_Multipli(ByRef id) As Double
@@ -376,7 +378,7 @@ RattiRicaviSelez:
             ' wildcards, LIKE matches the trimmed name as a whole.
             If Not IsNt(nome) Then sql = sql & " nome like  '" & Replace(Trim(nome), "'", "''") & "'"
             If Not IsNt(cognome) Then
-                sql = sql & " and   "
+                If Not IsNt(nome) Then sql = sql & " and   "
                 sql = sql & " cognome like  '" & Replace(Trim(cognome), "'", "''") & "'"
             End If
             ' The second group swaps the two values, so a donor is found even when nome and
@@ -384,7 +386,7 @@ RattiRicaviSelez:
             sql = sql & ") Or ("
             If Not IsNt(cognome) Then sql = sql & " nome like  '" & Replace(Trim(cognome), "'", "''") & "'"
             If Not IsNt(nome) Then
-                sql = sql & " and   "
+                If Not IsNt(cognome) Then sql = sql & " and   "
                 sql = sql & " cognome like  '" & Replace(Trim(nome), "'", "''") & "'"
             End If
             sql = sql & ")"
