@@ -495,7 +495,7 @@ Partial Module Funzioni_leggi_conto_fornitori
             If Not IsNt(rs!DataReport) Then
                 ' This keeps the earlier of the first booking date and the first report date, so a
                 ' report dated before any booking moves the start back.
-                If CDate(rs!DataReport) < CDate(rs!DataRegistrazione) Then
+                If IsNt(rs!DataRegistrazione) OrElse CDate(rs!DataReport) < CDate(rs!DataRegistrazione) Then
                     DataMinProgetto = rs!DataReport
                 End If
             End If
@@ -514,7 +514,7 @@ Partial Module Funzioni_leggi_conto_fornitori
                 DataMinProgetto = rs!DataRegistrazione
             End If
             If Not IsNt(rs!DataReport) Then
-                If CDate(rs!DataReport) < CDate(rs!DataRegistrazione) Then
+                If IsNt(rs!DataRegistrazione) OrElse CDate(rs!DataReport) < CDate(rs!DataRegistrazione) Then
                     DataMinProgetto = rs!DataReport
                 End If
             End If
