@@ -27,9 +27,9 @@ Partial Module Funzioni_leggi_conto_fornitori
 
         If rs.EOF = False Then
             If Not IsNt(rs.Fields("DataReport").Value) Then
-                ' The report date replaces the transaction date only when it is earlier, so the
-                ' result is the earlier of the two minima.
-                If CDate(rs.Fields("DataReport").Value) < DataMinimaProgetto Then DataMinimaProgetto = rs.Fields("DataReport").Value
+                ' The report date replaces the transaction date when it is earlier or when no
+                ' transaction date was found, so the result is the earlier of the two minima.
+                If IsNt(DataMinimaProgetto) OrElse CDate(rs.Fields("DataReport").Value) < DataMinimaProgetto Then DataMinimaProgetto = rs.Fields("DataReport").Value
             End If
         End If
         rs.Close()
@@ -96,7 +96,7 @@ Errore_Funzione_DataMaxProgetto:
                 DataMinima = rs.Fields("DataRegistrazione").Value
             End If
             If Not IsNt(rs.Fields("DataReport").Value) Then
-                If rs.Fields("DataReport").Value < rs.Fields("DataRegistrazione").Value Then DataMinima = rs.Fields("DataReport").Value
+                If IsNt(rs.Fields("DataRegistrazione").Value) OrElse rs.Fields("DataReport").Value < rs.Fields("DataRegistrazione").Value Then DataMinima = rs.Fields("DataReport").Value
             End If
         End If
         rs.Close()
@@ -127,14 +127,14 @@ Errore_Funzione_DataMaxProgetto:
                 DataMinimaGruppo = rs.Fields("DataRegistrazione").Value
             End If
             If Not IsNt(rs.Fields("DataReport").Value) Then
-                If CDate(rs.Fields("DataReport").Value) < CDate(rs.Fields("DataRegistrazione").Value) Then DataMinimaGruppo = rs.Fields("DataReport").Value
+                If IsNt(rs.Fields("DataRegistrazione").Value) OrElse CDate(rs.Fields("DataReport").Value) < CDate(rs.Fields("DataRegistrazione").Value) Then DataMinimaGruppo = rs.Fields("DataReport").Value
             End If
         End If
         rs.Close()
 
         ' Without a group, the minimum over all postings stands. With a group, that value is
         ' replaced only by dates the group query actually returns.
-        If IsNt(Id_gruppoMastro) Then GoTo Errore_Funzione_DataMinimaGruppo
+        If IsNt(Id_gruppoMastro) Then GoTo Valore_Predefinito_DataMinimaGruppo
 
         Sql = "Select min(datatransazione) as DataRegistrazione, min(DataReport) as DataReport from partitadoppia where idgruppo = " & Id_gruppoMastro
         ' The project filter is optional, so an unset project widens the search to the whole
@@ -151,11 +151,12 @@ Errore_Funzione_DataMaxProgetto:
             End If
             If Not IsNt(rs.Fields("DataReport").Value) Then
                 ' Mentre se ce un report più basso della registrazione carico il report, accertati della più piccola data 
-                If CDate(rs.Fields("DataReport").Value) < CDate(rs.Fields("DataRegistrazione").Value) Then DataMinimaGruppo = rs.Fields("DataReport").Value
+                If IsNt(rs.Fields("DataRegistrazione").Value) OrElse CDate(rs.Fields("DataReport").Value) < CDate(rs.Fields("DataRegistrazione").Value) Then DataMinimaGruppo = rs.Fields("DataReport").Value
             End If
         End If
         rs.Close()
 
+Valore_Predefinito_DataMinimaGruppo:
         If IsNt(DataMinimaGruppo) Then
             DataMinimaGruppo = DateSerial(Year(Today), 1, 1)
         End If
