@@ -474,7 +474,7 @@ Partial Module Funzioni_leggi_conto_fornitori
 
         rs.Open(Ssql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
-        If Not rs.EOF Then
+        If Not rs.EOF AndAlso Not IsNothing.IsNt(rs("IdQuadro").Value) Then
             F_IdQuadro = rs("IdQuadro").Value
         End If
 
