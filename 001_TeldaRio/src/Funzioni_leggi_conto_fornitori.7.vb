@@ -165,7 +165,7 @@ Errore:
         
         If Rs.EOF = False Then
             Rs.MoveFirst()
-            If IsNt(Rs.Fields("IdGruppo").Value) = False Then
+            If Rs.EOF = False Then
                 If IsNt(Rs.Fields("IdGruppo").Value) = False Then
                     Rs.Update()
                     F_GruppoCompensazioni = Rs.Fields("IdGruppo").Value
@@ -177,13 +177,13 @@ Errore:
                     If RsTemp.EOF = False Then
                         Rs.Fields("IdGruppo").Value = RsTemp.Fields("IdGruppo").Value
                         Rs.Update()
-                        F_GruppoCompensazioni = Rs.Fields("IdGruppo").Value
+                        If IsNt(Rs.Fields("IdGruppo").Value) = False Then F_GruppoCompensazioni = Rs.Fields("IdGruppo").Value
                     End If
                     RsTemp.Close()
                 End If
             
             End If
-            F_GruppoCompensazioni = Rs.Fields("IdGruppo").Value
+            If IsNt(Rs.Fields("IdGruppo").Value) = False Then F_GruppoCompensazioni = Rs.Fields("IdGruppo").Value
         End If
         Rs.Close()
     End Function
