@@ -61,8 +61,8 @@ Partial Module Funzioni_leggi_conto_fornitori
         Rs2.Open("SELECT  IdGruppo as IdGruppo From TabellaContiUtiliTransfersHq where id = 21 ", cn, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
         If Rs2.EOF = False Then
             Dim C_Temp As Double
-            C_Temp = Rs2.Fields("IdGruppo").Value
             If IsNt(Rs2.Fields("IdGruppo").Value) = False Then
+                C_Temp = Rs2.Fields("IdGruppo").Value
                 ' The stored group is not returned directly. It is mapped through
                 ' Funzioni_base.Conto_Collegato and only the linked value is returned.
                 Id_GruppoIntroiti = Funzioni_base.Conto_Collegato(C_Temp)
@@ -216,7 +216,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         ' converted to Integer.
         sqll = " select * from tabellacontiutili where id = 1"
         rs1.Open(sqll, cn, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
-        If IsNt(rs1.Fields("IdGruppo").Value) = False Then
+        If rs1.EOF = False Then
             If IsNt(rs1.Fields("IdGruppo").Value) = False Then
                 AperturaPatrimoniale = rs1.Fields("IdGruppo").Value
             End If
@@ -399,7 +399,9 @@ Partial Module Funzioni_leggi_conto_fornitori
         Rs2.Open("SELECT  * From TabellaContiUtili where id = 6 ", cn, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
         If Rs2.EOF = False Then
             Rs2.MoveFirst()
-            Id_GruppoAperturaMagazzinoIniziale = Rs2.Fields("IdGruppo").Value
+            If IsNt(Rs2.Fields("IdGruppo").Value) = False Then
+                Id_GruppoAperturaMagazzinoIniziale = Rs2.Fields("IdGruppo").Value
+            End If
         End If
         Rs2.Close()
     End Function
