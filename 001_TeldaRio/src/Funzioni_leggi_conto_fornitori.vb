@@ -162,6 +162,7 @@ ERRORE:
         rs1 = New Recordset
         With rs1
             .Open("select max(NrRicevuta) as Numero from donazioniincassi where year(datadonazione) = " & Anno, cn, adOpenKeyset, adLockPessimistic)
+            If Err.Number <> 0 Then Exit Function
             If .EOF Then
                 F_NumeroRicevuta = (Anno * 1000000) + 1
             Else
@@ -290,7 +291,7 @@ ERRORE:
         Dim rs As Recordset
         rs = New Recordset
         F_StatoContatto = 1
-        If IsNt(Id_Progetto) Then Exit Function
+        If IsNt(C_Contatto) Then Exit Function
         Ssql = "select * from contatti"
         Ssql = Ssql & " where idcontatto =" & C_Contatto
         With rs
