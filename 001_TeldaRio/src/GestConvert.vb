@@ -152,7 +152,11 @@ Module GestionecambiSede
 
         ' Cuts the trailing "or idValuta =" left by the loop; for example, ids 5 and 7 give "
         ' idValuta = 5 or idValuta = 7 ".
-        StringaValuta = Left(StringaValuta, Len(StringaValuta) - 14)
+        If Len(StringaValuta) > 14 Then
+            StringaValuta = Left(StringaValuta, Len(StringaValuta) - 14)
+        Else
+            StringaValuta = " 1 = 0 "
+        End If
 
     End Function
     Private Function StringaValutaStato(ByRef C_Valuta As String) As String
@@ -208,6 +212,7 @@ Module GestionecambiSede
         sql = sql & vbCrLf & " AND ("
         sql = sql & vbCrLf & "( idValuta= " & C_Valuta & ")"
         sql = sql & vbCrLf & " ) "
+        sql = sql & vbCrLf & " ) "
 
         cn.Execute(sql)
 
@@ -253,6 +258,8 @@ Module GestionecambiSede
         ' The currency comes from the current row of rrcd10, not from C_Valuta, so rrcd10 must be
         ' open on a row.
         sql = sql & vbCrLf & " idValuta =" & rrcd10.Fields("IdValuta").Value
+        sql = sql & vbCrLf & " ) "
+        sql = sql & vbCrLf & " ) "
         sql = sql & vbCrLf & " ) "
 
         cn.Execute(sql)
