@@ -6,12 +6,12 @@ Module GestioneAccess
 
     Public Sub AccessReport(ByRef FileMDB As String, ByRef NomeReport As String, ByRef Modalità As Short)
 
-        ' Errors are suppressed, so a missing file or report gives no message and the caller is
-        ' never told.
-        On Error Resume Next
+        ' Errors jump to the handler, so a missing file or report shows its message to the
+        ' user.
+        On Error GoTo ErroreMAX
 
-        Dim Db As New Access.Application
-        On Error Resume Next
+        Dim Db As Access.Application
+        On Error GoTo ErroreMAX
         Db = CreateObject("Access.Application")
         With Db
             ' False opens the database shared rather than exclusive.
@@ -35,10 +35,10 @@ ErroreMAX:
 
     Public Sub AccessReportFatture(ByRef FileMDB As String, ByRef NomeReport As String, ByRef Modalità As Short)
 
-        On Error Resume Next
+        On Error GoTo ErroreMAX
 
-        Dim Db As New Access.Application
-        On Error Resume Next
+        Dim Db As Access.Application
+        On Error GoTo ErroreMAX
 
         Db = CreateObject("Access.Application")
         With Db
@@ -46,6 +46,8 @@ ErroreMAX:
             .Visible = True
             ' Apre il report gestione utenze
             .DoCmd.OpenReport(NomeReport, Modalità)
+            ' A report sent straight to the printer (0) leaves no window to maximize.
+            On Error Resume Next
             .DoCmd.Maximize()
             With .Screen.ActiveReport
                 .Visible = True
