@@ -62,15 +62,15 @@ Friend Class GestioneBudgetVisualizzaSaldi
         ' BudgetProposal.
         Select Case N_revisione
             Case 1
-                sql &= vbCrLf & " (BudgetRevised1 * 1000000) /" & Valuta
+                sql &= vbCrLf & " ((BudgetRevised1 * 1000000) /" & Valuta
             Case 2
-                sql &= vbCrLf & " (BudgetRevised2 * 1000000) /" & Valuta
+                sql &= vbCrLf & " ((BudgetRevised2 * 1000000) /" & Valuta
             Case 3
-                sql &= vbCrLf & " (BudgetRevised3 * 1000000) /" & Valuta
+                sql &= vbCrLf & " ((BudgetRevised3 * 1000000) /" & Valuta
             Case 4
-                sql &= vbCrLf & "  (BudgetRevised4 * 1000000) /" & Valuta
+                sql &= vbCrLf & "  ((BudgetRevised4 * 1000000) /" & Valuta
             Case 5
-                sql &= vbCrLf & " (BudgetRevised5 * 1000000) /" & Valuta
+                sql &= vbCrLf & " ((BudgetRevised5 * 1000000) /" & Valuta
             Case Else
                 ' This parenthesis is closed by the next line.
                 sql &= vbCrLf & " (budgetapproved"
