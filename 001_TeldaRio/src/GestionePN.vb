@@ -315,9 +315,12 @@ L0:
     ''' IdNum and an IDTransazione derived from it.
     ''' </summary>
     Public Sub AggiornaPn()
-        ' Runs before any On Error, so a failed DELETE goes to the caller and nothing else is
+        ' The delete, the inserts and the numbering run in one transaction on cn. A failed
+        ' DELETE rolls it back and goes to the caller, and nothing else is
         ' done. It must come first because the reinserted rows reuse the deleted rows'
         ' IDTransazione and IdNum.
+        cn.BeginTrans()
+        On Error GoTo L3
         sql = "DELETE"
         sql = sql & vbCrLf & " partitadoppia "
         sql = sql & vbCrLf & " WHERE Numerotransazione = " & N_transizione
@@ -513,16 +516,20 @@ L0:
         ' in partitadoppia with a NULL IdTransazione, not only this entry's rows.
         sql = "UPDATE partitadoppia set IdTransazione = IdNum *1000 + " & Id_sedeglobale & " where idtransazione is null"
         cn.Execute(sql)
+        cn.CommitTrans()
 
         Exit Sub
 L1:
         MsgBox(Err.Description)
-        ' Reports the error and continues with the next step, so later inserts and the numbering
-        ' still run after a failed insert.
-        Resume Next
+        ' Reports the error and rolls back, so the entry keeps the rows it had before the delete.
+        cn.RollbackTrans()
+        Exit Sub
 L2:
         MsgBox(Err.Description)
         Resume L0
+L3:
+        cn.RollbackTrans()
+        Throw Err.GetException()
 
     End Sub
 
@@ -553,8 +560,8 @@ L2:
                 colvalore += 1
             Else
                 ' From here Resume Next stays in force for the rest of the sub. A failing field
-                ' assignment is passed over silently, and the following statements, including the
-                ' update, still run for that row.
+                ' assignment is passed over and marks the row in Errore, and the following
+                ' statements, including the update, still run for that row.
                 On Error Resume Next
                 rrcd1.AddNew()
                 With rrcd1
@@ -588,9 +595,9 @@ L2:
                 Loop Until col > 18
                 ' Column X marks an erroneous row. An empty cell converts to 0 and leaves Errore
                 ' unset. A cell that cannot convert to Double raises an error that Resume Next
-                ' skips, so indice keeps the previous row's value.
+                ' skips, and that error marks the row.
                 indice = MyXl.Application.Cells(i, 24).Value
-                If indice <> 0 Then
+                If indice <> 0 Or Err.Number <> 0 Then
                     rrcd1.Fields("Errore").Value = True
                 End If
                 Cn_rcd1Update(rrcd1)
