@@ -26,6 +26,7 @@ Module GestioneTxt
             End If
             .Close()
         End With
+        cnDb.Close()
         If IsNt(InStr(1, Directory, "\")) = False Then
 
             indice = InStr(1, Directory, "\")
