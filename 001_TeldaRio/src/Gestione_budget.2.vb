@@ -187,9 +187,8 @@ Partial Friend Class Gestione_budget
         ' indexes from 9 to 31.
         For i = 8 To (DataGrid1.Columns.Count - 4)
             DataGrid1.Columns(i).ReadOnly = False
-            i = i & 1
-            DataGrid1.Columns(i).ReadOnly = True
             i = i + 1
+            DataGrid1.Columns(i).ReadOnly = True
         Next
         'nasconde le ultime colonne
         For i = (DataGrid1.Columns.Count - 4) To (DataGrid1.Columns.Count - 1)
@@ -253,6 +252,8 @@ Partial Friend Class Gestione_budget
 
     Private Sub CaricaDcBitem()
         If Not IsNt(C_Conto) Then CaricaValore("Conti", "idMacro", "Idnum", C_Conto)
+        If C_IdQuadro = 3 Then RadioButton2.Checked = True
+        If C_IdQuadro = 5 Then RadioButton3.Checked = True
 
 
         ' CheckBox1 lists accounts as code then name, and CheckBox2 as name then code. If neither
@@ -298,13 +299,11 @@ Partial Friend Class Gestione_budget
                 CaricaCB(DCBItem, sql, "NomeConto", "Idconto")
             End If
         End If
-        If C_IdQuadro = 3 Then RadioButton2.Checked = True
-        If C_IdQuadro = 5 Then RadioButton3.Checked = True
 
         If CheckBox1.Checked Then
-            DCBItem.Text = CaricaValore("Conti", "Nomeconto +' ' + Contoreport as Dettagli", "idConto", C_Conto)
-        Else
             DCBItem.Text = CaricaValore("Conti", "Contoreport+' ' + Nomeconto as Dettagli", "idConto", C_Conto)
+        Else
+            DCBItem.Text = CaricaValore("Conti", "Nomeconto +' ' + Contoreport as Dettagli", "idConto", C_Conto)
         End If
         On Error Resume Next
     End Sub
