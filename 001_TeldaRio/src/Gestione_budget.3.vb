@@ -22,9 +22,9 @@ Partial Friend Class Gestione_budget
         If C_IdQuadro = 5 Then RadioButton3.Checked = True
         ' The checkbox decides whether the account name or the report code comes first in DCBItem.
         If CheckBox1.Checked = True Then
-            DCBItem.Text = CaricaValore("Conti", "Nomeconto +' ' + Contoreport as Dettagli", "idConto", C_Conto)
+            DCBItem.Text = CaricaValore("Conti", "Contoreport+' ' + Nomeconto as Dettagli", "idnum", C_Conto)
         Else
-            DCBItem.Text = CaricaValore("Conti", "Contoreport+' ' + Nomeconto as Dettagli", "idConto", C_Conto)
+            DCBItem.Text = CaricaValore("Conti", "Nomeconto +' ' + Contoreport as Dettagli", "idnum", C_Conto)
 
         End If
         Stringa1 = DataGrid1.Columns.Item(e.ColumnIndex).Name
@@ -61,7 +61,7 @@ Partial Friend Class Gestione_budget
         End If
 
 
-        Stringa2 = DataGrid1.Rows(PosDgv1).Cells(Stringa1).Value
+        Stringa2 = Convert.ToString(DataGrid1.Rows(PosDgv1).Cells(Stringa1).Value)
         ' Numeric text is normalized through Double before saving, e.g. "007" becomes "7".
         If IsNumeric(Stringa2) Then
             valnumerico = CDbl(Stringa2)
@@ -72,6 +72,7 @@ Partial Friend Class Gestione_budget
         ' saved. Any other column shows a message and leaves the database untouched.
         If Not LCase(Stringa1) Like "*budget*" And Not LCase(Stringa1) Like "unmisura*" And Not LCase(Stringa1) Like "quant*" And Not LCase(Stringa1) Like "price*" Then
             MsgBox("Si possono modificare solo i valori di Budget e le quantità!")
+            DataGrid1.Rows(PosDgv1).Cells(Stringa1).Value = SalvaValore
             SalvaValore = ""
             Exit Sub
         Else
@@ -89,11 +90,17 @@ Partial Friend Class Gestione_budget
 
                 ' A keyset cursor with a pessimistic lock is needed so the single selected field
                 ' can be assigned and written back with Update.
-                .Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-                .Fields(0).Value = Stringa2
+                Try
+                    .Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+                    .Fields(0).Value = If(IsDBNull(DataGrid1.Rows(PosDgv1).Cells(Stringa1).Value), DBNull.Value, CObj(Stringa2))
 
-                .Update()
-                .Close()
+                    .Update()
+                Finally
+                    If .State = ObjectStateEnum.adStateOpen Then
+                        If .EditMode <> EditModeEnum.adEditNone Then .CancelUpdate()
+                        .Close()
+                    End If
+                End Try
             End With
             'ricarica il datagrid della vista corrente
             PosStart1 = DataGrid1.FirstDisplayedScrollingRowIndex
@@ -122,9 +129,9 @@ Partial Friend Class Gestione_budget
         If C_IdQuadro = 3 Then RadioButton2.Checked = True
         If C_IdQuadro = 5 Then RadioButton3.Checked = True
         If CheckBox1.Checked = True Then
-            DCBItem.Text = CaricaValore("Conti", "Nomeconto +' ' + Contoreport as Dettagli", "idnum", C_Conto)
-        Else
             DCBItem.Text = CaricaValore("Conti", "Contoreport+' ' + Nomeconto as Dettagli", "idnum", C_Conto)
+        Else
+            DCBItem.Text = CaricaValore("Conti", "Nomeconto +' ' + Contoreport as Dettagli", "idnum", C_Conto)
 
         End If
 
