@@ -110,9 +110,9 @@ Partial Module GestionecambiProgetto
         rrcd1.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         Do Until rrcd1.EOF
 
-            If Not rrcd1.Fields("Tasso").Value = 1 And _
-                Not IsNt(rrcd1.Fields("Tasso").Value) And _
-                Not IsNt(rrcd1.Fields("Tasso").Value) Then
+            If Not IsNt(rrcd1.Fields("Tasso").Value) AndAlso _
+                Not IsNt(rrcd1.Fields("Tasso").Value) AndAlso _
+                Not rrcd1.Fields("Tasso").Value = 1 Then
 
                 ValIniz = rrcd1.Fields("IdValuta").Value
                 Tasso = rrcd1.Fields("Tasso").Value
@@ -254,7 +254,7 @@ Partial Module GestionecambiProgetto
             End If
 
             On Error GoTo EO_Form
-            Applica_Temporanea(C_Valuta, rrcd30.Fields("Inizio").Value, rrcd30.Fields("Fine").Value, TassoDocumento, Option5, DataF)
+            Applica_Temporanea(C_Valuta, rrcd30.Fields("Inizio").Value, rrcd30.Fields("Fine").Value, TassoDocumento / 1000000, Option5, DataF)
 
             ' Ledger euro amounts skip rows that are Definito or SezIva and rows dated on or
             ' before LaDataDef.
