@@ -141,9 +141,11 @@ Partial Module GestionecambiProgetto
         TblOutput = TblOutput & " and "
 
         TblOutput = TblOutput & " ( "
-        ' Here only Option5 picks the date column, so with DataF = 1 the groups checked can differ
-        ' from the rows converted above.
-        If Option5 = True Then
+        ' The date column is chosen as in the update above, so the groups checked match the rows
+        ' converted above.
+        If DataF = 1 Then 'DATAFATTURA
+            TblOutput = TblOutput & " datafattura "
+        ElseIf Option5 = True Then
             TblOutput = TblOutput & " DataReport "
         Else
             TblOutput = TblOutput & " datatransazione "
