@@ -347,10 +347,10 @@ Partial Module GestionecambiProgetto
         TblOutput = TblOutput & " group BY "
         TblOutput = TblOutput & " NumeroTransazione,"
         TblOutput = TblOutput & " idsede"
-        TblOutput = TblOutput & " having"
+        TblOutput = TblOutput & " having ("
         TblOutput = TblOutput & " sum(eurodepositi-europrelievi) > 0 "
         TblOutput = TblOutput & " or "
-        TblOutput = TblOutput & " sum(eurodepositi-europrelievi) < 0 "
+        TblOutput = TblOutput & " sum(eurodepositi-europrelievi) < 0 )"
         If Not IsNothing.IsNt(N_RegArr) Then
             TblOutput = TblOutput & " and "
             TblOutput = TblOutput & " ( numerotransazione = " & N_RegArr
