@@ -193,6 +193,7 @@ errore:
         rrcd10 = New ADODB.Recordset
         On Error GoTo ERRore
         rrcd10.Open(sql, cn, 1, 1)
+        If rrcd10.State = 0 Then Exit Sub
 
         P = 0
         PP# = 0
@@ -214,6 +215,7 @@ errore:
         Dim C_Valuta#
         Do While Not rrcd10.EOF
 
+            Tasso = 1
             Tasso = rrcd10.Fields("Tasso").Value
 
             ' Rates above 9999999999 or missing are treated as 1.
@@ -380,6 +382,7 @@ ERRore:
 
             If PP > 10000 Then PP = P
 
+            On Error GoTo errore
             rrcd20.MoveNext()
         Loop
         rrcd20.Close()
