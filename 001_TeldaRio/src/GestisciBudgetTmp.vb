@@ -266,8 +266,7 @@ Module GestisciBudgetTmp
             sql = sql & vbCrLf & " AND (((P.idconto)=?))"
             valori.Add(C_id_conto)
         End If
-        ' Errors are shown in a message box, and execution resumes at the next statement instead
-        ' of raising to the caller.
+        ' Errors are shown in a message box and then raised to the caller.
         On Error GoTo MyERR
         RBudget1.Open(ComandoConParametri(sql, valori.ToArray()), , CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
         Speso_budget = 0
@@ -282,7 +281,7 @@ Module GestisciBudgetTmp
         Exit Function
 MyERR:
         MsgBox(Err.Description)
-        Resume Next
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Function
     ''' <summary>
     ''' Balance of one account counting only transactions dated after F_DataBilancio(). Values are
@@ -322,7 +321,7 @@ MyERR:
         Exit Function
 MyERR:
         MsgBox(Err.Description)
-        Resume Next
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Function
     ''' <summary>
     ''' Same as SaldoConto, but C_id_conto is matched against IdGruppo, so this totals a whole
@@ -363,7 +362,7 @@ MyERR:
         Exit Function
 MyERR:
         MsgBox(Err.Description)
-        Resume Next
+        Err.Raise(Err.Number, Err.Source, Err.Description)
 
     End Function
 
