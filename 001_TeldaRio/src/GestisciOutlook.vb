@@ -28,15 +28,23 @@ Module GestisciOutlook
     Dim OutlookIsRunning As Boolean
 
     Public Sub OutlookProcessKill()
+        Dim failure As Exception = Nothing
         For Each aProcess As System.Diagnostics.Process In System.Diagnostics.Process.GetProcesses
             sql = aProcess.ProcessName.ToString
             ' Like is case-sensitive under the default Option Compare Binary, so only names
             ' beginning with upper-case OUTLOOK match; ProcessName has no ".exe".
             If sql Like "OUTLOOK*" Then
                 ' Kill ends the process without letting it save or close cleanly.
-                aProcess.Kill()
+                Try
+                    aProcess.Kill()
+                Catch ex As Exception
+                    If failure Is Nothing Then failure = ex
+                End Try
             End If
         Next aProcess
+        If failure IsNot Nothing Then
+            Throw New InvalidOperationException("One or more Outlook processes could not be ended.", failure)
+        End If
     End Sub
 
     Private Sub DetectOutlook()
@@ -53,8 +61,8 @@ Module GestisciOutlook
 
     Public Sub CloseOutlook()
 
-        ' Errors raised inside OutlookProcessKill arrive here and are ignored.
-        On Error Resume Next
+        ' Errors raised inside OutlookProcessKill are passed on to the caller.
+        On Error GoTo 0
         If Not OutlookIsRunning Then
             OutlookProcessKill()
             Exit Sub
