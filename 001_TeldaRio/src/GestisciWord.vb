@@ -104,7 +104,7 @@ L0:     ApriFileDoc = False
     Public Sub WDFindReplaceText(Testo As String, NewTesto As String)
         myRange = WordDoc.Content
         With myRange.Find
-            .Execute(FindText:=Testo)
+            If Not .Execute(FindText:=Testo) Then Exit Sub
         End With
         myRange.Select()
 
@@ -117,7 +117,7 @@ L0:     ApriFileDoc = False
     Public Sub WDFindDeleteText(Testo As String)
         myRange = WordDoc.Content
         With myRange.Find
-            .Execute(FindText:=Testo)
+            If Not .Execute(FindText:=Testo) Then Exit Sub
         End With
         myRange.Select()
 
@@ -691,13 +691,13 @@ L0:     MsgBox(Err.Description)
     ''' stays open but invisible.
     ''' </summary>
     Public Sub SalvaDoc(NomeFile As String)
+        Dim ErroreSalva As Boolean
         WordDoc.Application.Visible = False
         On Error Resume Next
 
-        ' Replace compares case-sensitively by default, so only the exact ".Docx" spelling is
-        ' stripped before it is added back. "Lettera.Docx" and "Lettera" both become
-        ' "Lettera.Docx".
-        NomeFile = Replace(NomeFile, ".Docx", "")
+        ' Replace ignores case here, so any spelling of ".Docx" is stripped before it is
+        ' added back. "Lettera.Docx" and "Lettera" both become "Lettera.Docx".
+        NomeFile = Replace(NomeFile, ".Docx", "", 1, -1, CompareMethod.Text)
         CommonDialog1.FileName = NomeFile + ".Docx"
 
         CommonDialog1.Filter = "Doc files(*.Docx)|*.Docx|Doc files(*.Doc)|*.Doc|tutti i files(*.*)|*.*"
@@ -708,12 +708,13 @@ L0:     MsgBox(Err.Description)
             WordDoc.SaveAs2(FileName:=CommonDialog1.FileName)
             CommonDialog1.FileName = CommonDialog1.FileName
             ' Word is closed only after a confirmed save.
-            CloseWord()
+            If Not ErroreSalva Then CloseWord()
 
 
         End If
         Exit Sub
-L0:     MsgBox(Err.Description)
+L0:     ErroreSalva = True
+        MsgBox(Err.Description)
         Resume Next
     End Sub
     ''' <summary>
@@ -753,7 +754,7 @@ L0:
 
         MyWordProcesses = Process.GetProcessesByName("WINWORD")
         For k = 0 To MyWordProcesses.Length - 1
-            If k = MyWordProcessesId Then
+            If MyWordProcesses(k).Id = MyWordProcessesId Then
                 ' Process.Kill ends Word at once, without any save prompt.
                 MyWordProcesses(k).Kill()
             End If
@@ -769,7 +770,7 @@ L0:
         Dim WdName As String
 
         WordWasNotRunning = True
-        WdName = "WINWORD.EXE"
+        WdName = "OpusApp"
         hWnd = FindWindow(WdName, 0)
         If hWnd = 0 Then Exit Sub
         WordWasNotRunning = False
@@ -796,12 +797,19 @@ L0:
 
         ' Creating ApplicationClass with New starts its own Word instance instead of attaching to
         ' one already open.
+        MyWord = Nothing
+        WordDoc = Nothing
         MyWord = New Microsoft.Office.Interop.Word.ApplicationClass()
         WordDoc = MyWord.Application.Documents.Add(NomeFile, , , )
+        If WordDoc Is Nothing Then
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
 
         If WordWasNotRunning = True Then
 
-            MyWordProcessesId = hWnd
+            hWnd = FindWindow("OpusApp", 0)
+            GetWindowThreadProcessId(hWnd, MyWordProcessesId)
             SendMessage(hWnd, WM_USER + 18, 0, 0)
 
         End If
@@ -855,6 +863,7 @@ L0:
     ''' </summary>
     Declare Function FindWindow Lib "user32" Alias "FindWindowA" (ByVal lpClassName As String, ByVal lpWindowName As Integer) As Integer
     Declare Function SendMessage Lib "user32" Alias "SendMessageA" (ByVal hWnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
+    Declare Function GetWindowThreadProcessId Lib "user32" (ByVal hWnd As Integer, ByRef lpdwProcessId As Integer) As Integer
 
 
 End Module
