@@ -138,19 +138,20 @@ Partial Friend Class I_Iva
 
                 C_Valuta = RD.Fields("idvaluta").Value
 
-                ' An amount box is filled only when the field is numeric. It is never cleared, so
-                ' older text remains otherwise.
-                If IsNumeric(RD.Fields("eurodepositi").Value) Then Eurodepositi.Text = FormatNumber(RD.Fields("eurodepositi").Value, 2)
-                If IsNumeric(RD.Fields("europrelievi").Value) Then Europrelievi.Text = FormatNumber(RD.Fields("europrelievi").Value, 2)
+                ' An amount box is filled when the field is numeric and cleared otherwise (the euro
+                ' boxes to 0,00, which saving the line reads as a number), so no older text remains.
+                If IsNumeric(RD.Fields("eurodepositi").Value) Then Eurodepositi.Text = FormatNumber(RD.Fields("eurodepositi").Value, 2) Else Eurodepositi.Text = "0,00"
+                If IsNumeric(RD.Fields("europrelievi").Value) Then Europrelievi.Text = FormatNumber(RD.Fields("europrelievi").Value, 2) Else Europrelievi.Text = "0,00"
 
-                If IsNumeric(RD.Fields("importodepositi").Value) Then ImportoDepositi.Text = FormatNumber(RD.Fields("importodepositi").Value, 2)
-                If IsNumeric(RD.Fields("importoprelievi").Value) Then ImportoPrelievi.Text = FormatNumber(RD.Fields("importoprelievi").Value, 2)
+                If IsNumeric(RD.Fields("importodepositi").Value) Then ImportoDepositi.Text = FormatNumber(RD.Fields("importodepositi").Value, 2) Else ImportoDepositi.Text = ""
+                If IsNumeric(RD.Fields("importoprelievi").Value) Then ImportoPrelievi.Text = FormatNumber(RD.Fields("importoprelievi").Value, 2) Else ImportoPrelievi.Text = ""
 
                 If Not IsNt(RD.Fields("Description").Value) Then Descrizione.Text = RD.Fields("Description").Value
                 If Not IsNt(RD.Fields("Ref_Nr").Value) Then Ref_Nr.Text = RD.Fields("Ref_Nr").Value
 
-                ' C_Progetto is only overwritten when the line has a project. It is not reset
-                ' here.
+                ' The project is cleared first so that a line without one does not inherit the
+                ' previous project.
+                C_Progetto = 0
                 If Not IsNt(RD.Fields("idprogetto").Value) Then C_Progetto = RD.Fields("idprogetto").Value
 
                 C_Valuta = RD.Fields("idValuta").Value
@@ -274,7 +275,7 @@ Partial Friend Class I_Iva
                 End If
             End If
 
-            If CheckBox1.Checked Then
+            If CheckBox2.Checked And Not CheckBox1.Checked Then
                 DCBItem.Text = CaricaValore("Conti", "Nomeconto +' ' + Contoreport as Dettagli", "idConto", C_Conto)
             Else
                 DCBItem.Text = CaricaValore("Conti", "Contoreport+' ' + Nomeconto as Dettagli", "idConto", C_Conto)
