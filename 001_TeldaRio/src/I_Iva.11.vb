@@ -12,7 +12,7 @@ Partial Friend Class I_Iva
     Inherits System.Windows.Forms.Form
 
     Private Sub DCBItem_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles DCBItem.Leave
-        If RadioButton1.Checked = False Then
+        If RadioButton1.Checked = False And IsNt(C_Conto) = False Then
             If IsNt(C_Conto) Then Exit Sub
             TblInput = "select * from Conti where idconto = "
             TblInput = TblInput + CStr(C_Conto)
@@ -57,11 +57,12 @@ Partial Friend Class I_Iva
 
         sql = "SELECT ID,TitoloBreve"
         sql = sql & " From progetti "
-        ' Lists projects that start in or before the year, or whose extension ends in or after it.
-        sql = sql & " WHERE   (YEAR(IdDateStart) <  " & Anno & " ) OR" _
-            & "    (YEAR(IdDateStart) =  " & Anno & " ) OR" _
-            & "     (YEAR(IdDateProroga) >  " & Anno & " ) OR" _
-            & "   (YEAR(IdDateProroga) =  " & Anno & " ) "
+        ' Lists projects that start in or before the year and whose extension ends in or after it
+        ' (or that have no extension date).
+        sql = sql & " WHERE   ((YEAR(IdDateStart) <  " & Anno & " ) OR" _
+            & "    (YEAR(IdDateStart) =  " & Anno & " )) AND" _
+            & "     ((YEAR(IdDateProroga) >  " & Anno & " ) OR" _
+            & "   (YEAR(IdDateProroga) =  " & Anno & " ) OR (IdDateProroga IS NULL)) "
 
         sql = sql & " ORDER BY Titolobreve"
         CaricaCB(DcProgetto, sql, "TitoloBreve", "id")
@@ -82,7 +83,7 @@ Partial Friend Class I_Iva
             TotFValuta.Text = FormatNumber(ImportoPrelievi.Text, 2, TriState.False)
         Else
             If IsNt(TotFValuta.Text) = False And IsNt(DataFattura.Text) = False Then
-                TotFValuta.Text = FormatNumber(Cambio(DataCombo3.Text, TotFValuta.Text, DataFattura.Text), 2, TriState.False)
+                TotFEuro.Text = FormatNumber(Cambio(DataCombo3.Text, TotFValuta.Text, DataFattura.Text), 2, TriState.False)
                 TotFValuta.Text = FormatNumber(TotFValuta.Text, 2, TriState.False)
             End If
         End If
@@ -156,6 +157,7 @@ Partial Friend Class I_Iva
             ' The rate is foreign units per euro, taken from the two totals: 1100,00 in the
             ' foreign currency against 1000,00 euro gives 1,1000. The euro total must be non-zero
             ' here, since this handler has no error trap.
+            If IsNumeric(TotFValuta.Text) = False OrElse CDbl(TotFEuro.Text) = 0 Then Exit Sub
             Dim TassoCamb As Double = TotFValuta.Text / TotFEuro.Text
 
             TassoCambio.Text = FormatNumber(TassoCamb, 4)
