@@ -15,6 +15,9 @@ Partial Friend Class I_Iva
 			TblInput = "SELECT Sum([EuroPrelievi]-[EuroDepositi]) AS TotaleFattura FROM  " & NomeTemp & " WHERE ((( " & NomeTemp & ".TraIva)=1))"
 		ElseIf Tipoiva = "V" Or Tipoiva = "RA" Or Tipoiva = "AR" Then 
 			TblInput = "SELECT Sum([EuroDepositi]-[EuroPrelievi]) AS TotaleFattura FROM  " & NomeTemp & " WHERE ((( " & NomeTemp & ".TraIva)=1))"
+		Else
+			LeggiC_Totalefattura = 0
+			Exit Function
 		End If
 		On Error GoTo Gest_Err
 		rrcd21.Open(TblInput, cn, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
@@ -40,7 +43,7 @@ Gest_Err:
 	
 	Private Sub CaricaTraiva()
 		
-		On Error Resume Next
+		On Error GoTo Gest_Err
 		Dim TipoTrattamento As Double = 0
 		If IsNt(C_traiva) = False Then TipoTrattamento = CaricaValore("ivatrattamento", "Tipo", "IdNum", C_traiva)
 		' Treatment type 1 needs a contact, so focus goes to the contact box first.
@@ -57,6 +60,8 @@ Gest_Err:
 			If rrcd21.EOF = False Then
 				C_Conto = rrcd21.Fields("idconto").Value
 				DataFattura.Focus()
+			Else
+				MsgBox("Conto del contatto non trovato")
 			End If
 			rrcd21.Close()
 			sql = "select idGruppo, Dettagli as NomeConto from Gruppicoge where idGruppo =" & C_Conto
@@ -89,6 +94,11 @@ Gest_Err:
 		End If
 		' Selecting the whole text lets typing replace the suggestion.
 		DCBItem.Select(0, Len(DCBItem.Text))
+		Exit Sub
+		
+Gest_Err: 
+		MsgBox(Err.Description)
+		Resume Next
 	End Sub
 	
 End Class
