@@ -169,9 +169,8 @@ Partial Class I_Iva
                 rrcd1.Fields("IdConto").Value = 0
                 rrcd1.Fields("idprogetto").Value = 0
 
-                ' From here until the method ends, errors are skipped silently and no longer reach
-                ' the errore handler.
-                On Error Resume Next
+                ' From here until the method ends, errors still reach the errore handler.
+                On Error GoTo errore
                 Descrizione.Text = "Iva " & Tipoiva & "  " & rrcd0.Fields("Aliquota").Value & " %"
                 rrcd1.Fields("Description").Value = Strings.Left(Descrizione.Text, 60)
                 rrcd1.Fields("Ref_Nr").Value = ""
@@ -264,6 +263,8 @@ Partial Class I_Iva
                     rrcd1.Fields("NumerofatturaAcquisto").Value = NumeroFattura.Text
                 End If
                 rrcd1.Fields("DataFattura").Value = DataFattura.Text
+                If IsNt(rrcd1.Fields("europrelievi").Value) Then rrcd1.Fields("europrelievi").Value = 0
+                If IsNt(rrcd1.Fields("eurodepositi").Value) Then rrcd1.Fields("eurodepositi").Value = 0
 
 
                 If Tipoiva = "V" Or Tipoiva = "AR" Or Tipoiva = "VD" Then
@@ -339,10 +340,14 @@ Partial Class I_Iva
         End If
         Exit Sub
 errore:
-        ' The error is shown and execution goes on at the next statement, so the rest of the
-        ' method still runs after a failure.
+        ' The error is shown and the method stops, closing any recordset still open.
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd1.State = ADODB.ObjectStateEnum.adStateOpen Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        If rrcd0.State = ADODB.ObjectStateEnum.adStateOpen Then rrcd0.Close()
+        Exit Sub
 
     End Sub
 
