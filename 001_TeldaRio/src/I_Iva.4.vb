@@ -35,6 +35,7 @@ Partial Friend Class I_Iva
                 PosDgv1 = 0
 
                 PosDgv1 = DataGrid1.CurrentRow.Index
+                If DataGrid1.CurrentRow Is Nothing Then Exit Sub
                 ' Cell 0 of the current row holds the idtransazione of the journal line to delete.
                 sql = "delete  from templgg" & NomePc & " where idtransazione=" & DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells(0).Value
                 EseguiSqlComm(sql)
@@ -204,7 +205,7 @@ fine:
                 DataFattura.Text = Val_Data
             End If
             ' The invoice date must be on or before the registration date.
-            If CDate(Data.Text) >= CDate(DataFattura.Text) Then
+            If IsDate(Data.Text) AndAlso CDate(Data.Text) >= CDate(DataFattura.Text) Then
             Else
                 MsgBox(S_WrongData, 16)
                 Exit Sub
