@@ -132,7 +132,7 @@ Partial Friend Class I_Iva
             If Not IsNothing.IsNt(Rs.Fields("euro").Value) Then
                 TotaleCPartite.Text = FormatNumber(Rs.Fields("euro").Value, 2)
             End If
-			If Not IsNothing.IsNt(Rs.Fields("euro").Value) And Not IsNothing.IsNt(Rs.Fields("Valuta").Value) Then
+			If Not IsNothing.IsNt(Rs.Fields("euro").Value) AndAlso Not IsNothing.IsNt(Rs.Fields("Valuta").Value) AndAlso CDec(Rs.Fields("euro").Value) <> 0 Then
 				' The exchange rate is currency over euro for all rows with Tipo above 1, to six
 				' decimals; for example, Valuta 1200 and Euro 1000 give 1,200000.
 				TassoCambio.Text = FormatNumber(Rs.Fields("Valuta").Value / Rs.Fields("euro").Value, 6)
