@@ -110,9 +110,9 @@ Partial Friend Class I_Iva
             C_traiva = 0
             VisualizzaTrattamentoIva()
         Else
-            ' C_tipo here still holds the value from the previous VisualizzaTrattamentoIva call
-            ' and is refreshed at the end of this branch. Tipo above 10 forces RadioButton1, which
-            ' clears the project and goes straight to the account.
+            ' Refreshed first so the tipo test below uses the current treatment. Tipo above 10
+            ' forces RadioButton1, which clears the project and goes straight to the account.
+            VisualizzaTrattamentoIva()
             If C_tipo > 10 Then RadioButton1.Checked = True
             If RadioButton1.Checked = True Then
                 C_Progetto = 0
@@ -274,8 +274,8 @@ Errore:
     End Sub
     Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
         Dim NumeredocumentoAssegnato As Double
-        ' Errors are skipped until the validations are done. After the switch to Errore, its
-        ' Resume Next also skips any failing step of the posting.
+        ' Errors are skipped until the validations are done. After the switch to Errore, a
+        ' failing step of the posting shows the error and stops the posting.
         On Error Resume Next
         Ridimensiona()
         DataGrid1.Rows(0).Selected = True
@@ -334,18 +334,18 @@ MontalaNumerofattura:
         ' limit.
         Call ErrorHandling.AggiornaProgressivoIva(Sezionale_Iva, Tipoiva, NumeredocumentoAssegnato)
         If IsNothing.IsNt(NumeredocumentoAssegnato) = True Then GoTo MontalaNumerofattura
-        On Error Resume Next
+        On Error GoTo Errore
         EseguiSqlComm("Update  " & NomeTemp & " set numerofattura = " & NumeredocumentoAssegnato)
         If Tipoiva = "V" Then
             ' Only rows with traiva 1 or above 97 get the description, e.g. 'Fattura N. 125' for
             ' number 125.
             Call EseguiSqlComm("Update  " & NomeTemp & " set Description = 'Fattura N. " & NumeredocumentoAssegnato & "' where traiva = 1 or traiva > 97")
             ' Single quotes are doubled so the user's invoice number fits inside the SQL literal.
-            If IsDBNull(NumeroFattura.Text) = False Then sql = "UPDATE templgg" & NomePc & " set NumeroFatturaAcquisto = '" & Replace(NumeroFattura.Text, "'", "''") & "'" : cn.Execute(sql)
+            If IsNt(NumeroFattura.Text) = False Then sql = "UPDATE templgg" & NomePc & " set NumeroFatturaAcquisto = '" & Replace(NumeroFattura.Text, "'", "''") & "'" : cn.Execute(sql)
         End If
         If Tipoiva = "VR" Then
             Call EseguiSqlComm("Update  " & NomeTemp & " set Description = 'Accr.N. " & NumeredocumentoAssegnato & "' where traiva = 1 or traiva > 97")
-            If IsDBNull(NumeroFattura.Text) = False Then sql = "UPDATE templgg" & NomePc & " set NumeroFatturaAcquisto = '" & Replace(NumeroFattura.Text, "'", "''") & "'" : cn.Execute(sql)
+            If IsNt(NumeroFattura.Text) = False Then sql = "UPDATE templgg" & NomePc & " set NumeroFatturaAcquisto = '" & Replace(NumeroFattura.Text, "'", "''") & "'" : cn.Execute(sql)
         End If
 Montaladatadefinitiva:
         ' The same variable is now overwritten with the journal transaction number, so the invoice
@@ -397,7 +397,7 @@ Fine:
         Data.Focus()
         Exit Sub
 Errore:
-        Resume Next
+        MsgBox(Err.Description)
         Resume Fine
     End Sub
     Private Sub Descrizione_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Descrizione.Enter
