@@ -262,7 +262,7 @@ L0:
             On Error Resume Next
             ' A line is saved only if the deposit side carries a value. Otherwise focus moves to
             ' the withdrawal field.
-            If CDbl(Eurodepositi.Text) > 0 Or CDbl(ImportoDepositi.Text) > 0 Then
+            If (IsNumeric(Eurodepositi.Text) AndAlso CDbl(Eurodepositi.Text) > 0) Or (IsNumeric(ImportoDepositi.Text) AndAlso CDbl(ImportoDepositi.Text) > 0) Then
 
                 ' The withdrawal side is zeroed before saving, so a deposit line never carries
                 ' both sides.
@@ -469,13 +469,12 @@ L0:
         sql = "SELECT ID,TitoloBreve"
 
         sql = sql & " From progetti "
-        ' A project is listed if it started in or before the current year, or if its extension
-        ' date falls in or after it. Because of the OR, every project started up to this year
-        ' qualifies whatever its extension.
-        sql = sql & " WHERE   (YEAR(IdDateStart) <  " & AnnoCorrente & " ) OR" &
-            "    (YEAR(IdDateStart) =  " & AnnoCorrente & " ) OR" &
-            "     (YEAR(IdDateProroga) >  " & AnnoCorrente & " ) OR" &
-            "   (YEAR(IdDateProroga) =  " & AnnoCorrente & " ) "
+        ' A project is listed if it started in or before the current year and its extension
+        ' date falls in or after it (or it has no extension date).
+        sql = sql & " WHERE   ((YEAR(IdDateStart) <  " & AnnoCorrente & " ) OR" &
+            "    (YEAR(IdDateStart) =  " & AnnoCorrente & " )) AND" &
+            "     ((YEAR(IdDateProroga) >  " & AnnoCorrente & " ) OR" &
+            "   (YEAR(IdDateProroga) =  " & AnnoCorrente & " ) OR (IdDateProroga IS NULL)) "
 
         sql = sql & " ORDER BY Titolobreve"
 
