@@ -73,7 +73,7 @@ Partial Class I_Iva
         End If
 
 
-        If IsDBNull(DataFattura.Text) = False Then
+        If IsNt(DataFattura.Text) = False Then
             sql = "UPDATE templgg" & NomePc & " set DataFattura = " & StringaData(DataFattura.Text)
             cn.Execute(sql)
         Else
@@ -82,13 +82,11 @@ Partial Class I_Iva
                 cn.Execute(sql)
             End If
         End If
-        If IsDBNull(NumeroFattura.Text) = False Then
+        If IsNt(NumeroFattura.Text) = False Then
             sql = "UPDATE templgg" & NomePc & " set NumeroFatturaAcquisto = ?"
             Dim cmd As New ADODB.Command
             cmd.ActiveConnection = cn
             cmd.CommandText = sql
-            ' The declared size is kept at least 1, so an empty invoice number still produces a
-            ' valid parameter.
             cmd.Parameters.Append(cmd.CreateParameter("NumeroFattura", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, Math.Max(1, Len(NumeroFattura.Text)), NumeroFattura.Text))
             cmd.Execute()
         End If
@@ -288,9 +286,13 @@ Partial Class I_Iva
         End If
         CodiciRiga(C_Progetto)
 
-        rrcd1.Fields("idContatto").Value = C_Contatto
-        rrcd1.Fields("importodepositi").Value = FormatNumber(ImportoDepositi.Text, 2)
-        rrcd1.Fields("importoprelievi").Value = FormatNumber(ImportoPrelievi.Text, 2)
+        If C_traiva <> 1 Then rrcd1.Fields("idContatto").Value = C_Contatto
+        If IsNt(ImportoDepositi.Text) = False Then
+            rrcd1.Fields("importodepositi").Value = FormatNumber(ImportoDepositi.Text, 2)
+        End If
+        If IsNt(ImportoPrelievi.Text) = False Then
+            rrcd1.Fields("importoprelievi").Value = FormatNumber(ImportoPrelievi.Text, 2)
+        End If
         rrcd1.Fields("eurodepositi").Value = FormatNumber(Eurodepositi.Text, 2)
         rrcd1.Fields("europrelievi").Value = FormatNumber(Europrelievi.Text, 2)
 
@@ -361,7 +363,14 @@ Partial Class I_Iva
         Exit Sub
 Errore_e:
         MsgBox(Err.Description)
-        Resume Next
+        Errore = True
+        Resume Errore_fine
+Errore_fine:
+        On Error Resume Next
+        If rrcd1.State <> 0 Then
+            rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
     End Sub
 
     ''' <summary>
