@@ -121,11 +121,16 @@ Partial Friend Class I_Iva
     DCBItem.Text = ""
     N_riga = 0
     Exit Sub
-' After the message, execution resumes at the statement after the failing one, so the remaining
-' steps still run.
+' After the message, the header is marked as not saved, the pending row is dropped and the cursor
+' closed; the remaining steps do not run.
 ErrorHandler:
     MsgBox(Err.Description)
-    Resume Next
+    Errore = True
+    Resume ErroreUscita
+ErroreUscita:
+    On Error Resume Next
+    rrcd1.CancelUpdate()
+    rrcd1.Close()
   End Sub
   Private Sub I_Iva_FormClosed(ByVal eventSender As Object, ByVal eventArgs As FormClosedEventArgs) Handles Me.FormClosed
     On Error Resume Next
@@ -185,9 +190,9 @@ ErrorHandler:
         ImportoPrelievi.Text = FormatNumber(ImportoConVirgola, 2)
       End If
       If Not IsNumeric(ImportoPrelievi.Text) Then ImportoPrelievi.Text = FormatNumber(0, 2)
-      ' Any deposit text takes precedence and sends focus to the euro deposit, even if a
+      ' A positive deposit takes precedence and sends focus to the euro deposit, even if a
       ' withdrawal was typed.
-      If Not IsNothing.IsNt(ImportoDepositi.Text) Then
+      If IsNumeric(ImportoDepositi.Text) AndAlso CDbl(ImportoDepositi.Text) > 0 Then
         Eurodepositi.Enabled = True
         Eurodepositi.Focus()
       ElseIf ImportoPrelievi.Text > 0 Then
@@ -387,8 +392,8 @@ ErrorHandler:
     DataGrid1.Columns(0).Visible = False
     ' Column 1 holds budgetitem and column 2 holds NomeConto; these are the headers shown for
     ' them.
-    DataGrid1.Columns(1).HeaderText = "Conto"
-    DataGrid1.Columns(2).HeaderText = "Budget Item"
+    DataGrid1.Columns(1).HeaderText = "Budget Item"
+    DataGrid1.Columns(2).HeaderText = "Conto"
     DataGrid1.Columns(3).HeaderText = "Descrizione"
     DataGrid1.Columns(4).Visible = False
     DataGrid1.Columns(5).HeaderText = "DARE"
