@@ -171,8 +171,8 @@ Friend Class I_IvaCorrispettivi
         ApriSql.Errore = False
 
 
-        ' AlIva and Quota must hold numbers here. They are filled only when a VAT treatment is
-        ' committed in the list or confirmed with Enter, not by the treatment set at load.
+        ' AlIva and Quota must hold numbers here. They are filled at load for the treatment set
+        ' there, and again when a VAT treatment is committed in the list or confirmed with Enter.
         Errore_Dati = False
         ' The taxable share is the gross divided by (100 + rate) times the deductible quota, and
         ' VAT is that share times the rate, rounded to cents. With 122,00 at rate 22 and quota
@@ -450,9 +450,11 @@ Friend Class I_IvaCorrispettivi
         Sezionale_Iva = 1
 
         ' This replaces the treatment CaricaDcTraiva chose after its text was already shown.
-        ' DCTraiva_Enter brings the text back in line. AlIva and Quota stay empty until the
-        ' treatment box is used.
+        ' DCTraiva_Enter brings the text back in line. AlIva and Quota are filled here for this
+        ' treatment.
         C_traiva = F_TraivaCorr()
+        AlIva.Text = FormatNumber(F_AliquotaIva(C_traiva), 2)
+        Quota.Text = FormatNumber(F_QuotaDetr(C_traiva), 2)
 
         C_Valuta = 1001
         DCValute.Text = CaricaValore("valute", "descrizione", "id", C_Valuta)
@@ -596,11 +598,8 @@ Friend Class I_IvaCorrispettivi
 
 
         On Error Resume Next
-        If CheckBox1.Checked = True Then
-            DCBitem1.Text = CaricaValore("Conti", "Nomeconto +' ' + Contoreport as Dettagli", "idConto", C_ContoR)
-        Else
-            DCBitem1.Text = CaricaValore("Conti", "Contoreport+' ' + Nomeconto as Dettagli", "idConto", C_ContoR)
-        End If
+        ' The list above is always code first, so the text is too.
+        DCBitem1.Text = CaricaValore("Conti", "Contoreport+' ' + Nomeconto as Dettagli", "idConto", C_ContoR)
 
     End Sub
 
@@ -629,7 +628,7 @@ Friend Class I_IvaCorrispettivi
         If IsNothing.IsNt(C_Conto) Then C_Conto = 0
 
 
-        DCBItem.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", C_Conto)
+        DCBItem.Text = CaricaValore("Gruppicoge", If(CheckBox1.Checked, "BudgetItem + ' ' + Dettagli", "Dettagli + ' ' + BudgetItem"), "idGruppo", C_Conto)
         With DCBItem
             .Select(0, Len(DCBItem.Text))
         End With
@@ -817,9 +816,8 @@ Friend Class I_IvaCorrispettivi
     ''' </summary>
     Private Sub Registra()
 
-        ' Any failing step is skipped and the rest still runs, so a failed assignment or Update
-        ' does not stop the other rows from being written.
-        On Error Resume Next
+        ' A failing step stops the save, undoes the rows written so far and sets ApriSql.Errore.
+        On Error GoTo ErroreRegistra
 
         ' Both counters are obtained before any row is written, so all three rows carry the same
         ' numbers. Each call repeats until it yields a value.
@@ -832,6 +830,7 @@ Friend Class I_IvaCorrispettivi
         Loop Until Not IsNothing.IsNt(Nr_Contatore)
 
         Close_rrcd()
+        cn.BeginTrans()
         ' This recordset is opened only to append with AddNew; the rows it selects are not read.
         ' The arguments 1 and 2 are adOpenKeyset and adLockPessimistic.
         rrcd1.Open("select * from partitadoppia where idtransazione =0", cn, 1, 2)
@@ -1097,6 +1096,15 @@ Friend Class I_IvaCorrispettivi
 
 
         MemorizzaData()
+        cn.CommitTrans()
+        Exit Sub
+
+ErroreRegistra:
+        ApriSql.Errore = True
+        On Error GoTo -1
+        On Error Resume Next
+        cn.RollbackTrans()
+        Close_rrcd()
 
     End Sub
 
