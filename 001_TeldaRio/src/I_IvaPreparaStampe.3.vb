@@ -98,7 +98,7 @@ Partial Friend Class I_IvaPreparaStampe
 
         rrcd2.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
-        TblInput = " select * from Ivamensile where iddata = " & Mese_Adesso
+        TblInput = " select * from Ivamensile where iddata = '" & VB.Format(CDate(Mese_Adesso), "yyyyMMdd") & "'"
 
 		rrcd1.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
@@ -162,7 +162,7 @@ Partial Friend Class I_IvaPreparaStampe
 
         ' ElaboraMensile has already run when these checks exit; only the steps below are skipped.
         If IsNothing.IsNt(Anno.Text) Then Exit Sub
-        If IsNothing.IsNt(Mese.Text) Then Exit Sub
+        If IsNothing.IsNt(Mese.Text) OrElse Not IsNumeric(Mese.Text) Then Exit Sub
 
         EseguiSqlComm("update liquidazioneiva set AImponibileValuta = 0 where AImponibileValuta is null")
         EseguiSqlComm("update liquidazioneiva set AImponibileEuro = 0 where AImponibileEuro is null")
@@ -209,7 +209,7 @@ Partial Friend Class I_IvaPreparaStampe
 
         rrcd2.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
-        TblInput = " select * from Ivamensile where iddata = " & Mese_Adesso
+        TblInput = " select * from Ivamensile where iddata = '" & VB.Format(CDate(Mese_Adesso), "yyyyMMdd") & "'"
 
         rrcd1.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
