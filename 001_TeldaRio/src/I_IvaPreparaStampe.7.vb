@@ -64,6 +64,7 @@ Partial Friend Class I_IvaPreparaStampe
 
 
         DataGrid1.ReadOnly = False
+        DataGrid1.RowTemplate.Height = 19
         DataGrid1.DataSource = ImpSor
 
 
@@ -76,7 +77,6 @@ Partial Friend Class I_IvaPreparaStampe
                 col.DefaultCellStyle.Font = New Font("Microsoft Sans Serif", 10.2, FontStyle.Regular, GraphicsUnit.Pixel)
             Next
         End If
-        DataGrid1.RowTemplate.Height = 19
 
 
         cs.Close()
@@ -216,6 +216,9 @@ ADODB.LockTypeEnum.adLockPessimistic)
         If DataGrid1 Is Nothing Then Return
         If eventArgs.KeyCode = Keys.F12 Then
             DataGrid1.RowTemplate.Height = 19
+            For Each r As DataGridViewRow In DataGrid1.Rows
+                r.Height = 19
+            Next
 
         End If
 
