@@ -25,8 +25,12 @@ Friend Class I_Iva_sezionali
 
         If MsgBox("Sei sicuro?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             ' The first row by id supplies the dates and settlement period for the saved row. With
-            ' an empty table, MoveFirst raises before anything is written.
+            ' an empty table nothing is written here.
             rrcd1.Open("select * from IvaSezionale order by id", cn, 1, 2)
+            If rrcd1.EOF Then
+                Close_rrcd()
+                Exit Sub
+            End If
             rrcd1.MoveFirst()
             Dim UltimaDataAcquisti As Date = rrcd1.Fields("UltimaDataAcquisti").Value
             Dim UltimaDataAcquistir As Date = rrcd1.Fields("UltimaDataAcquistir").Value
@@ -49,8 +53,8 @@ Friend Class I_Iva_sezionali
                 .Fields("id").Value = NSezionale.Text
                 .Fields("idsede").Value = 1
                 .Fields("UltimaDataAcquisti").Value = UltimaDataAcquisti
-                .Fields("UltimaDatavendite").Value = UltimaDataAcquistir
-                .Fields("UltimaDataAcquistir").Value = UltimaDatavendite
+                .Fields("UltimaDatavendite").Value = UltimaDatavendite
+                .Fields("UltimaDataAcquistir").Value = UltimaDataAcquistir
                 .Fields("UltimaDatavenditer").Value = UltimaDatavenditer
 
                 ' Counters and monthly amounts restart at zero, even when an existing section is
@@ -119,7 +123,7 @@ Friend Class I_Iva_sezionali
         If MsgBox(pregunta, MsgBoxStyle.YesNo) <> MsgBoxResult.Yes Then
             Exit Sub
         End If
-        TblInput = " select * from ivasezionale where id = " & Id_Sezionale
+        TblInput = " select * from ivasezionale where idautonumber = " & Id_Sezionale
         rrcd0.Open(TblInput, cn, 1, 2)
         If rrcd0.EOF = False Then
             rrcd0.MoveFirst()
@@ -151,7 +155,7 @@ Friend Class I_Iva_sezionali
         If MsgBox(pregunta, MsgBoxStyle.YesNo) <> MsgBoxResult.Yes Then
             Exit Sub
         End If
-        TblInput = " select * from ivasezionale where id = " & Id_Sezionale
+        TblInput = " select * from ivasezionale where idautonumber = " & Id_Sezionale
         rrcd0.Open(TblInput, cn, 1, 2)
         If rrcd0.EOF = False Then
             rrcd0.MoveFirst()
