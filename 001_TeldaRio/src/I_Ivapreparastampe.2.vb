@@ -325,8 +325,8 @@ Partial Friend Class I_IvaPreparaStampe
             Exit Sub
         End If
         ' Only an upper bound is checked. A zero or negative month passes, and non-numeric text
-        ' makes CDbl throw.
-        If CDbl(Mese.Text) > 12 Then
+        ' is rejected before CDbl runs.
+        If Not IsNumeric(Mese.Text) OrElse CDbl(Mese.Text) > 12 Then
             MsgBox("Seleziona il mese")
             Mese.Focus()
             Exit Sub
@@ -364,7 +364,7 @@ Partial Friend Class I_IvaPreparaStampe
                     Mese.Focus()
                     Exit Sub
                 End If
-                If CDbl(Mese.Text) > 12 Then
+                If Not IsNumeric(Mese.Text) OrElse CDbl(Mese.Text) > 12 OrElse CDbl(Mese.Text) < 1 Then
                     MsgBox("Seleziona il mese")
                     Mese.Focus()
                     Exit Sub
@@ -375,7 +375,7 @@ Partial Friend Class I_IvaPreparaStampe
                     Mese.Focus()
                     Exit Sub
                 End If
-                If CDbl(Mese.Text) > 4 Then
+                If Not IsNumeric(Mese.Text) OrElse CDbl(Mese.Text) > 4 OrElse CDbl(Mese.Text) < 1 Then
                     MsgBox("Seleziona il trimestre")
                     Mese.Focus()
                     Exit Sub
