@@ -335,8 +335,8 @@ L0:
             .Close()
         End With
         Nr_ContatorePn = NumeroPrimaNota.Text
-        ' The read is repeated while IsNt holds for the number.
-        If IsNt(Nr_ContatorePn) Then GoTo L0
+        ' The save stops while IsNt holds for the number.
+        If IsNt(Nr_ContatorePn) Then Exit Sub
 
 ErroreNota:
         With rrcd1
@@ -355,6 +355,7 @@ ErroreNota:
             Else
 
                 .AddNew()
+                .Fields("anno").Value = Year(CDate(Data.Text))
                 .Fields("Descrizione").Value = "Note di Debito "
                 .Fields("iddate").Value = Data.Text
                 .Fields("Contatore").Value = 1
@@ -364,8 +365,9 @@ ErroreNota:
             .Close()
         End With
 
+        ' The save stops while IsNt holds for the note number.
         If IsNt(NumeroNota) Then
-            GoTo ErroreNota
+            Exit Sub
         End If
 
 
@@ -377,6 +379,7 @@ ErroreNota:
         sql = sql & vbCrLf & " contatore= " & NumeroPrimaNota.Text
         EseguiSqlComm(sql)
         Call Aggiorna_Iva()
+        If Errore Then Exit Sub
         Call Aggiorna_Archivi()
         Call Close_rrcd()
 
@@ -393,8 +396,12 @@ ErroreNota:
 
         Err.Clear()
         ' Cancelling this second dialog skips only the second report call. The note is already
-        ' saved, Command1 stays enabled and the form is not cleared.
-        If Not Me.CommonDialog1.ShowDialog() = DialogResult.OK Then Exit Sub
+        ' saved, so Command1 is disabled and the form is cleared.
+        If Not Me.CommonDialog1.ShowDialog() = DialogResult.OK Then
+            Command1.Enabled = False
+            Azzera()
+            Exit Sub
+        End If
 
         If IsNt(Err) = False Then Exit Sub
         On Error GoTo ErrorePrimaNota
@@ -499,10 +506,10 @@ ErrorePrimaNota:
         ' The filter only serves to get an updatable recordset to AddNew into; this code adds rows
         ' and changes no existing ones. Close_rrcd runs first because an ADODB recordset that is
         ' still open cannot be opened again.
-        rrcd1.Open("select * from partitadoppia where  idtransazione =0", cn, 1, 2)
-        ' Any failing assignment jumps to err_, which resumes at the next statement. The row is
-        ' still written, with that field left as it was.
+        ' Any failing step jumps to err_, which shows the error, sets Errore and stops the save.
+        Errore = False
         On Error GoTo err_
+        rrcd1.Open("select * from partitadoppia where  idtransazione =0", cn, 1, 2)
 
         rrcd1.AddNew()
 
@@ -520,7 +527,6 @@ ErrorePrimaNota:
         rrcd1.Fields("idContatto").Value = C_Contatto
 
         rrcd1.Fields("idGruppo").Value = IdGruppoRiLeggi(rrcd1.Fields("idContatto").Value)
-        rrcd1.Fields("IdGruppo").Value = Conto_Collegato(rrcd1.Fields("idconto").Value)
 
         ' This customer row and the account row below put the amount in opposite columns, so the
         ' two rows of one entry balance. "V" puts it in eurodepositi here; every other type puts
@@ -605,7 +611,7 @@ ErrorePrimaNota:
             rrcd1.Fields("NumeroFattura").Value = NumeroNota.Text
 
         Else
-            rrcd1.Fields("NumeroFattura").Value = Nr_Contatore_Reso
+            rrcd1.Fields("NumeroFattura").Value = NumeroNota.Text
 
 
         End If
@@ -706,7 +712,9 @@ ErrorePrimaNota:
         MsgBox(Err.Description)
         Resume Next
 err_:
-        Resume Next
+        MsgBox(Err.Description)
+        Errore = True
+        Close_rrcd()
 
     End Sub
     Private Sub Aggiorna_Archivi()
