@@ -284,6 +284,7 @@ Friend Class I_Nota_Modifica
         ' The ledger lines and due dates are written before the note tables. Both steps read the
         ' current screen values, not the stored note.
         Aggiorna_Iva()
+        If Errore Then Exit Sub
         Aggiorna_Archivi()
         Close_rrcd()
 
@@ -405,7 +406,8 @@ Err_ControlliArchivi:
     End Sub
 
     Private Sub Aggiorna_Iva()
-        On Error Resume Next
+        Errore = False
+        On Error GoTo Err_Iva
 
         ' Only lines with a contact are deleted first. The select below may then find a remaining
         ' line of this transaction and sede, usually the previous account line with idContatto 0.
@@ -435,8 +437,6 @@ Err_ControlliArchivi:
         rrcd1.Fields("idContatto").Value = C_Contatto
         rrcd1.Fields("idGruppo").Value = IdGruppoRiLeggi(rrcd1.Fields("idContatto").Value)
 
-
-        rrcd1.Fields("IdGruppo").Value = Conto_Collegato(rrcd1.Fields("idconto").Value)
         ' The customer line goes in the deposit columns for V, AR, RA and VD and in the withdrawal
         ' columns otherwise. The account line below uses the opposite side, so the two lines
         ' offset each other.
@@ -590,9 +590,11 @@ Err_ControlliArchivi:
 
         Close_rrcd()
         Exit Sub
-
+Err_Iva:
         MsgBox(Err.Description)
-        Resume Next
+        Errore = True
+        Close_rrcd()
+        Exit Sub
         MsgBox(Err.Description)
         Resume Next
 
@@ -669,7 +671,7 @@ Err_ControlliArchivi:
             .Fields("idprogetto").Value = C_Progetto
             .Fields("idconto").Value = c_conto1
 
-            .Fields("Importo").Value = PrezzoUnitario.Text
+            .Fields("PrezzoUnitario").Value = PrezzoUnitario.Text
             .Update()
         End With
         rrcd1.Close()
