@@ -32,6 +32,7 @@ Friend Class I_TrattamentoIva
             rrcd1.MoveFirst()
         End If
 
+        On Error GoTo AnnullaSalvataggio
 		rrcd1.Fields.Item("Sigla").Value = Sigla.Text
 		rrcd1.Fields.Item("descrizione").Value = Descrizione.Text
 		' CheckState is 0 when unchecked, 1 when checked and 2 when indeterminate, so the stored
@@ -51,12 +52,18 @@ Friend Class I_TrattamentoIva
 			rrcd1.Fields.Item("Articolo").Value = Aliquota.Text
 		End If
 		rrcd1.Update()
+        On Error GoTo 0
         Close_rrcd()
         ' This clears the inputs and reloads the grid. Once the record has been written, errors
         ' from the reload are skipped.
         Azzera()
         On Error Resume Next
         Ridimensiona()
+        Exit Sub
+AnnullaSalvataggio:
+        rrcd1.CancelUpdate()
+        Close_rrcd()
+        MsgBox(S_WrongData)
 
     End Sub
 
@@ -72,8 +79,9 @@ Friend Class I_TrattamentoIva
         C_tipo = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("tipo").Value
         Sigla.Text = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("Sigla").Value
         Combo4.Text = CaricaValore("ivatipotrattamento", "descrizione", "tipo", C_tipo)
-        ' When a row is loaded, only type 6 shows the non-deductible box checked.
+        ' When a row is loaded, the box shows the stored flag, and type 6 always shows it checked.
         DetrazioneIva.CheckState = System.Windows.Forms.CheckState.Unchecked
+        If DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("DetrazioneIva").Value Then DetrazioneIva.CheckState = System.Windows.Forms.CheckState.Checked
         If C_tipo = 2 Or C_tipo = 6 Or C_tipo = 7 Then
             Aliquota.Text = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("Aliquota").Value
             If C_tipo = 6 Then DetrazioneIva.CheckState = System.Windows.Forms.CheckState.Checked
@@ -92,13 +100,14 @@ Friend Class I_TrattamentoIva
 
     ''' <summary>
     ''' Azzera resets the inputs to their defaults: no type, a deduction of 100,00 and both
-    ''' deduction controls enabled. N_riga is left unchanged.
+    ''' deduction controls enabled. N_riga is reset to 0, so the next save adds a record.
     ''' </summary>
     Private Sub Azzera()
         DetrazioneIva.Enabled = True
         Detrazione.Enabled = True
         Aliquota.Text = ""
         C_tipo = 0
+        N_riga = 0
         Sigla.Text = ""
         With Combo4
             .Text = "Seleziona"
@@ -196,6 +205,7 @@ Friend Class I_TrattamentoIva
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
         ' 13 is Enter and 9 is Tab; both move focus forward.
         If KeyAscii = 13 Or KeyAscii = 9 Then
+            On Error Resume Next
             If C_tipo = 2 Or C_tipo = 6 Or C_tipo = 7 Then
                 Aliquota.Text = FormatNumber(Aliquota.Text, 2, TriState.False)
 
@@ -295,6 +305,7 @@ Friend Class I_TrattamentoIva
             Sigla.Focus()
             Exit Sub
         End If
+        On Error Resume Next
         If IsNt(Descrizione.Text) Then
             ' The default text is the type description, a space, the rate rounded to a whole
             ' number and "%". Math.Round rounds halves to even, so with a comma decimal culture
@@ -448,6 +459,7 @@ Friend Class I_TrattamentoIva
         ' A click on a row header gives ColumnIndex -1. The error is skipped, NomeColonna stays
         ' Nothing, and no case matches.
         Dim NomeColonna As String = DataGrid2.Columns(e.ColumnIndex).Name
+        If e.RowIndex < 0 Then Exit Sub
         Dim I As Integer
         Select Case LCase(NomeColonna)
             Case "detrazioneiva"
