@@ -73,8 +73,8 @@ Partial Friend Class I_partita_doppia_ConValuta
 		' No message here, and Errore stays unchanged, so a caller cannot tell this exit from a
 		' successful save.
 		If IsNt(C_Conto) Or IsNt(C_Valuta) Then Exit Sub
-		' From here on, any error shows its text and resumes at the next statement. A failed field
-		' assignment does not abort the Update.
+		' From here on, any error shows its text, sets Errore and abandons the save without
+		' updating the row.
 		On Error GoTo e_Salvataggio
 
 		' N_riga 0 means a new row in the user's templgg table. Any other value edits the row
@@ -166,7 +166,12 @@ Partial Friend Class I_partita_doppia_ConValuta
 		Exit Sub
 e_Salvataggio: 
 		MsgBox(Err.Description)
-		Resume Next
+		Errore = True
+		Resume e_Annulla
+e_Annulla:
+		On Error Resume Next
+		rrcd1.CancelUpdate()
+		rrcd1.Close()
 	End Sub
 #End Region
 
@@ -246,9 +251,9 @@ e_Salvataggio:
 			If IsNumeric(ImportoPrelievi.Text) = False Then
 				ImportoPrelievi.Text = FormatNumber(0, 2)
 			End If
-			' When the deposit field is not empty, it takes precedence and focus goes to the euro
-			' deposit, whatever the withdrawal.
-			If IsNt(ImportoDepositi.Text) = False Then
+			' When the deposit field holds a positive amount, it takes precedence and focus goes to
+			' the euro deposit, whatever the withdrawal.
+			If IsNumeric(ImportoDepositi.Text) AndAlso CDbl(ImportoDepositi.Text) > 0 Then
 				Eurodepositi.Enabled = True ' rende attivo, altrimenti è false.
 				Eurodepositi.Focus() ' ci si posiziona
 				' se importo prelievo diverso da zero
