@@ -15,6 +15,7 @@ Partial Class I_partita_doppia_ConValuta
             TblInput = "select * from Conti where idconto = "
             TblInput &= C_Conto
             rrcd0.Open(TblInput, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+            Try
             If Not rrcd0.EOF Then
                 ' Accounts with IdMacro 4 show FirstBudget as stored. All others show it with the
                 ' sign flipped.
@@ -27,9 +28,11 @@ Partial Class I_partita_doppia_ConValuta
                 End If
 
             End If
+            Finally
             ' rrcd0 is reused on every leave, and ADO will not open a Recordset that is still
             ' open.
             rrcd0.Close()
+            End Try
         End If
         If Not IsNt(C_Conto) Then
             If Not RadioButton1.Checked Then
@@ -61,12 +64,13 @@ Partial Class I_partita_doppia_ConValuta
         End If
         sql = "SELECT ID,TitoloBreve"
         sql &= " From progetti "
-        ' A project is listed when it started in or before the year, or its extension runs into or
-        ' past it. For 2024, a project started in 2022 and extended to 2025 matches.
-        sql = sql & " WHERE   (YEAR(IdDateStart) <  " & motosl & " ) OR " & _
-            "   (YEAR(IdDateStart) =  " & motosl & " ) OR " & _
-            "    (YEAR(IdDateProroga) >  " & motosl & " ) OR " & _
-            "  (YEAR(IdDateProroga) =  " & motosl & " ) "
+        ' A project is listed when it started in or before the year and its extension runs into or
+        ' past it (or it has no extension date). For 2024, a project started in 2022 and extended to
+        ' 2025 matches.
+        sql = sql & " WHERE   ((YEAR(IdDateStart) <  " & motosl & " ) OR " & _
+            "   (YEAR(IdDateStart) =  " & motosl & " )) AND " & _
+            "    ((YEAR(IdDateProroga) >  " & motosl & " ) OR " & _
+            "  (YEAR(IdDateProroga) =  " & motosl & " ) OR (IdDateProroga IS NULL)) "
 
         sql &= " ORDER BY Titolobreve"
         CaricaCB(DcProgetto, sql, "TitoloBreve", "id")
@@ -99,8 +103,8 @@ Partial Class I_partita_doppia_ConValuta
         DataGrid1.ReadOnly = True
         On Error Resume Next
         DataGrid1.Columns(0).Visible = False
-        DataGrid1.Columns(1).HeaderText = "Conto"
-        DataGrid1.Columns(2).HeaderText = "Budget Item"
+        DataGrid1.Columns(1).HeaderText = "Budget Item"
+        DataGrid1.Columns(2).HeaderText = "Conto"
         DataGrid1.Columns(3).HeaderText = "Descrizione"
         DataGrid1.Columns(4).Visible = False
         DataGrid1.Columns(5).HeaderText = "DARE"
@@ -154,6 +158,8 @@ Partial Class I_partita_doppia_ConValuta
             If C_idMacro = 3 Then RadioButton2.Checked = True
             If C_idMacro = 5 Then RadioButton3.Checked = True
             C_Conto = RsApp.Fields("IdConto").Value
+            C_Progetto = 0
+            If Not IsNt(RsApp.Fields("idprogetto").Value) Then C_Progetto = RsApp.Fields("idprogetto").Value
             CaricaDcBitem()
             DCBItem.Text = CaricaValore("Conti", "Contoreport+' ' + Nomeconto as Dettagli", "idConto", C_Conto)
         Else
@@ -170,6 +176,7 @@ Partial Class I_partita_doppia_ConValuta
         If IsNumeric(RsApp.Fields("importoprelievi").Value) Then ImportoPrelievi.Text = FormatNumber(RsApp.Fields("importoprelievi").Value, 2)
         If Not IsNt(RsApp.Fields("Description").Value) Then Descrizione.Text = RsApp.Fields("Description").Value
         If Not IsNt(RsApp.Fields("Ref_Nr").Value) Then Ref_Nr.Text = RsApp.Fields("Ref_Nr").Value
+        C_Progetto = 0
         If Not IsNt(RsApp.Fields("idprogetto").Value) Then C_Progetto = RsApp.Fields("idprogetto").Value
         C_Valuta = RsApp.Fields("idValuta").Value
         If Not IsNt(RsApp.Fields("NumerofatturaAcquisto").Value) Then NumeroFattura.Text = RsApp.Fields("NumerofatturaAcquisto").Value
@@ -199,7 +206,7 @@ Partial Class I_partita_doppia_ConValuta
             If RadioButton2.Checked Then sql &= " and (conti.idmacro=3)" Else sql &= " and (conti.idmacro=5)"
             sql &= " ORDER BY " & Nome
             CaricaCB(DCBItem, sql, "NomeConto", "Idconto")
-            If CheckBox1.Checked Then
+            If CheckBox2.Checked And Not CheckBox1.Checked Then
                 DCBItem.Text = CaricaValore("Conti", "Nomeconto +' ' + Contoreport as Dettagli", "idConto", C_Conto)
             Else
                 DCBItem.Text = CaricaValore("Conti", "Contoreport+' ' + Nomeconto as Dettagli", "idConto", C_Conto)
