@@ -181,7 +181,8 @@ e:
 		If IsNothing.IsNt(Eurodare.Text) And IsNothing.IsNt(Euroavere.Text) Then
 			Exit Sub
 		End If
-		' The entry is refused unless IsNt holds for both the euro and the currency balance.
+		' The entry is refused when neither the euro nor the currency balance is empty; the euro
+		' balance alone is checked below, as the currency balance adds up different currencies.
 		If Not IsNothing.IsNt(saldoeuro.Text) And Not IsNothing.IsNt(saldo.Text) Then
 			MsgBox(S_WrongBalance)
 			Me.Cursor = System.Windows.Forms.Cursors.Default
@@ -203,8 +204,8 @@ e:
 			End If
 
 		End If
-		' From here on any failing statement jumps to L1, which resumes at the next line, so the
-		' remaining save steps still run.
+		' From here on any failing statement jumps to L1, which shows the error and resumes at L0,
+		' so the remaining save steps are skipped.
 		On Error GoTo L1
 		
 		If Not VB.IsNumeric(saldoeuro.Text) Then
@@ -226,6 +227,7 @@ e:
 			Me.Cursor = System.Windows.Forms.Cursors.Default
 			Exit Sub
 		End If
+		SaldoVerifica = CDec(saldoeuro.Text)
 		If SaldoVerifica <> 0 Then
 			MsgBox(S_WrongBalance)
 			Me.Cursor = System.Windows.Forms.Cursors.Default
@@ -277,7 +279,7 @@ L0:
 			Exit Sub
 		End If
 L1: 
-		Resume Next
+		MsgBox(Err.Description)
 		Resume L0
 
 		
