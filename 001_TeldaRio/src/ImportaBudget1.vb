@@ -24,12 +24,13 @@ Module ImportaBudget1
                 ' Only column A decides whether a row counts as empty.
                 If IsNt(MyXl.Application.Cells(Rig, 1).Value) Then
                     Saltati = Saltati + 1
-                    ' Saltati counts every empty row seen so far, not only consecutive ones, so
-                    ' the 201st empty row anywhere ends the import.
+                    ' Saltati counts consecutive empty rows only, so 201 empty rows in a row
+                    ' end the import.
                     If Saltati > 200 Then
                         Exit Do
                     End If
                 Else
+                    Saltati = 0
                     .AddNew()
                     Col = Col + 1
                     MyXl.Application.Cells(Rig, Col).select()
