@@ -25,7 +25,7 @@ Module ImportaTabelleCambi
         GetExcel(NomeFile)
         On Error GoTo L0
         With rrcd1
-            .Open("InforEuro" + NomePc, cn_temp, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+            .Open("InforEuro", cn_temp, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             On Error GoTo L0
             For i = 7 To 300
                 MyXl.Application.Cells(i, 2).Select
@@ -75,7 +75,7 @@ L0:
                     For z1 = 1 To Len(Stringa)
                         z2 = z1
                         z1 = InStr(z2, Stringa, ";")
-                        If IsNt(z1) Then z1 = Len(Stringa)
+                        If IsNt(z1) Then z1 = Len(Stringa) + 1
                         .Fields(i).Value = Mid(Stringa, z2, z1 - z2)
                         i = i + 1
                     Next
@@ -87,6 +87,7 @@ L0:
         Close_rrcd()
         Exit Sub
 L0:
+        MsgBox(Err.Description)
         Resume Next
     End Sub
     Public Sub ImportazioneUNTxt(ByRef Nometxt As String)
@@ -107,7 +108,7 @@ L0:
                     For z1 = 1 To Len(Stringa)
                         z2 = z1
                         z1 = InStr(z2, Stringa, ";")
-                        If IsNt(z1) Then z1 = Len(Stringa)
+                        If IsNt(z1) Then z1 = Len(Stringa) + 1
                         .Fields(i).Value = Mid(Stringa, z2, z1 - z2)
                         i = i + 1
                     Next
@@ -119,6 +120,7 @@ L0:
         Close_rrcd()
         Exit Sub
 L0:
+        MsgBox(Err.Description)
         Resume Next
     End Sub
     Public Sub ImportazioneInforEuroTxt(ByRef Nometxt As String)
@@ -139,7 +141,7 @@ L0:
                     For z1 = 1 To Len(Stringa)
                         z2 = z1
                         z1 = InStr(z2, Stringa, ";")
-                        If IsNt(z1) Then z1 = Len(Stringa)
+                        If IsNt(z1) Then z1 = Len(Stringa) + 1
                         .Fields(i).Value = Mid(Stringa, z2, z1 - z2)
                         i = i + 1
                     Next
@@ -190,6 +192,7 @@ L0:
                     C1 = C1 + 1
                     If C1 > 5 Then Exit For
                 Else
+                    C1 = 0
                     .AddNew()
                     MyXl.Application.Cells(i, 1).Select
                     .Fields("Progetto").Value = Trim(MyXl.Application.Cells(i, 1).Value)
@@ -239,7 +242,7 @@ L0:
                 NomeValuta1 = .Fields("Valuta").Value
                 NomeValuta1 = Controlla_Likestringa(NomeValuta1)
                 IdValuta2 = F_Valuta(NomeValuta1)
-                If Not IsNt(IdProgetto2) Then
+                If Not IsNt(IdValuta2) Then
                     cn.Execute("update CambiFissi" & NomePc & " set IdValuta = " & IdValuta2 & " where Valuta like '" & NomeValuta1 & "'")
                 End If
                 .MoveNext()
@@ -255,7 +258,7 @@ L0:
                 NomeValuta1 = Controlla_Likestringa(NomeValuta1)
                 IdValuta2 = F_Valuta(NomeValuta1)
 
-                If Not IsNt(IdProgetto2) Then
+                If Not IsNt(IdValuta2) Then
                     cn.Execute("update CambiFissi" & NomePc & " set IdValutaReport = " & IdValuta2 & " where ValutaReport like '" & NomeValuta1 & "'")
                 End If
                 .MoveNext()
