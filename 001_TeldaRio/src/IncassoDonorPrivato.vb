@@ -32,10 +32,9 @@ Friend Class IncassoDonorPrivato
     ''' deposit side. Rows 2 and 3 mirror each other in the same way.
     ''' </summary>
     Private Sub Aggiorna_Lgg()
-        ' With Resume Next in force for the whole routine, a failing assignment or Update does not
-        ' stop the posting. The remaining rows are still attempted and the record number message
-        ' still appears.
-        On Error Resume Next
+        ' Outside the short Resume Next sections, a failing assignment or Update stops the posting
+        ' and shows the error, and the record number message does not appear.
+        On Error GoTo ERR1
 
         If ControllaDate(Iddate.Text) = False Then
             MsgBox(S_WrongDate, MsgBoxStyle.Critical)
@@ -95,6 +94,7 @@ Friend Class IncassoDonorPrivato
 
         rrcd4.Fields("DValuta").Value = rrcd4.Fields("importodepositi").Value * 0
         rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
+        On Error GoTo ERR1
         rrcd4.Update()
 
         rrcd4.AddNew()
@@ -105,7 +105,6 @@ Friend Class IncassoDonorPrivato
         rrcd4.Fields("Ref_Nr").Value = Ref_Nr.Text
 
         rrcd4.Fields("idconto").Value = C_contobanca
-        rrcd4.Fields("IdConto").Value = Conto_Collegato(rrcd4.Fields("idGruppo").Value)
         rrcd4.Fields("DataReport").Value = Iddate.Text
         rrcd4.Fields("IdValuta").Value = C_Valuta_2
         rrcd4.Fields("definito").Value = True
@@ -129,6 +128,7 @@ Friend Class IncassoDonorPrivato
 
         rrcd4.Fields("DValuta").Value = rrcd4.Fields("importodepositi").Value * 0
         rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
+        On Error GoTo ERR1
         rrcd4.Update()
 
         rrcd4.AddNew()
@@ -140,7 +140,6 @@ Friend Class IncassoDonorPrivato
         rrcd4.Fields("DataReport").Value = Iddate.Text
 
         rrcd4.Fields("idconto").Value = C_contoRicavo
-        rrcd4.Fields("IdConto").Value = Conto_Collegato(rrcd4.Fields("idGruppo").Value)
         rrcd4.Fields("importodepositi").Value = 0
         If C_Valuta_2 <> 1001 Then
             rrcd4.Fields("importoprelievi").Value = grossbirr.Text
@@ -163,6 +162,7 @@ Friend Class IncassoDonorPrivato
 
         rrcd4.Fields("DValuta").Value = rrcd4.Fields("importodepositi").Value * 0
         rrcd4.Fields("AValuta").Value = rrcd4.Fields("importoprelievi").Value * 0
+        On Error GoTo ERR1
         rrcd4.Update()
 
 
@@ -199,6 +199,7 @@ Friend Class IncassoDonorPrivato
             rrcd4.Fields("importoprelievi").Value = rrcd4.Fields("europrelievi").Value
         End If
 
+        On Error GoTo ERR1
         rrcd4.Update()
 
         rrcd4.Close()
@@ -209,6 +210,7 @@ Uscita:
         Exit Sub
 ERR1:
         MsgBox(Err.Description)
+        If rrcd4.State = ObjectStateEnum.adStateOpen AndAlso rrcd4.EditMode <> EditModeEnum.adEditNone Then rrcd4.CancelUpdate()
         Resume Uscita
     End Sub
 
@@ -784,10 +786,12 @@ EventExitSub:
             ' gross and 800 net give 1.250000. Otherwise gross is cleared and the rate is shown as
             ' 1.
             If Not IsNt(NetTransferred.Text) And C_Valuta_2 > 1001 Then
-                xRate = Round(grossbirr.Text / NetTransferred.Text, 6)
-                ' The rate is only displayed. Aggiorna_Lgg stores the gross and net amounts, not
-                ' xRate.
-                ExchangeRate.Text = FormatNumber(xRate, 6)
+                If CDbl(NetTransferred.Text) <> 0 Then
+                    xRate = Round(grossbirr.Text / NetTransferred.Text, 6)
+                    ' The rate is only displayed. Aggiorna_Lgg stores the gross and net amounts, not
+                    ' xRate.
+                    ExchangeRate.Text = FormatNumber(xRate, 6)
+                End If
             Else
                 grossbirr.Text = "0,00"
                 ExchangeRate.Text = FormatNumber(1, 6)
