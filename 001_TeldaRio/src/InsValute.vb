@@ -73,7 +73,17 @@ Friend Class InsValute
 		End If
 		If Not LCase(Trim(Descrizione.Text)) Like "*eur*" Then
 			TblInput = "select * from valute where  " & "descrizione ='" & Replace(Trim(Descrizione.Text), "'", "''") & "'"
-			rrcd1.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+			ScriviValuta()
+			sql = "delete  from valute where descrizione is null"
+			EseguiSqlComm(sql)
+			C_Valuta = 0
+			On Error Resume Next
+			Descrizione.Text = ""
+		End If
+	End Sub
+	Private Sub ScriviValuta()
+		rrcd1.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+		Try
 			If rrcd1.EOF Then
 				rrcd1.AddNew()
 				rrcd1.Fields("id").Value = F_MaxIdValuta() + 1
@@ -81,13 +91,10 @@ Friend Class InsValute
 			End If
 			rrcd1.Fields("Descrizione").Value = Trim(Descrizione.Text)
 			rrcd1.Update()
+		Finally
+			If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
 			rrcd1.Close()
-			sql = "delete  from valute where descrizione is null"
-			EseguiSqlComm(sql)
-			C_Valuta = 0
-			On Error Resume Next
-			Descrizione.Text = ""
-		End If
+		End Try
 	End Sub
 	Private Sub InsValute_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 		On Error Resume Next
