@@ -211,13 +211,13 @@ Friend Class Iva_Visualizza
         On Error Resume Next
         Calcola_totali()
         On Error Resume Next
-        ' The reload restores the scroll position but leaves every row unselected.
+        ' The reload restores the scroll position and selects the saved row again.
         DataGrid1.Rows(0).Selected = False
         If Not IsNt(PosDgv1) Then
             DataGrid1.FirstDisplayedScrollingRowIndex = PosStart1
             DataGrid1.Rows(DataGrid1.FirstDisplayedScrollingRowIndex).Selected = False
             DataGrid1.Rows(0).Selected = False
-            DataGrid1.Rows(PosDgv1).Selected = False
+            DataGrid1.Rows(PosDgv1).Selected = True
         End If
         Me.Cursor = Windows.Forms.Cursors.AppStarting
         Me.Cursor = Windows.Forms.Cursors.Default
@@ -257,6 +257,7 @@ L0:     MsgBox(Err.Description)
         If DataGrid1 Is Nothing Then Exit Sub
         If IsNt(DataGrid1.Rows.Count) Then Exit Sub
         Dim Riga As Integer
+        If e.RowIndex < 0 Then Exit Sub
 
         Select Case LCase(DataGrid1.Columns(e.ColumnIndex).Name)
 
