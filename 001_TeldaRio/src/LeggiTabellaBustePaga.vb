@@ -24,7 +24,7 @@ Module LeggiTabellaBustePaga
             ' changes nothing in it.
             .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset,
                 ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF And Not IsNt(![Idcontonpw].Value) Then
+            If Not .EOF AndAlso Not IsNt(![Idcontonpw].Value) Then
                 FF_L66 = !Idcontonpw.Value
             End If
             ' There is no error handler, so a failed Open or field read passes its error to the
@@ -381,7 +381,7 @@ Module LeggiTabellaBustePaga
         With rs1
             .Open("select * from bustetabellacontiutili where id = 1", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             ' A missing row or an empty idconto leaves 0 in place.
-            If Not .EOF And Not IsNt(!idconto.Value) Then
+            If Not .EOF AndAlso Not IsNt(!idconto.Value) Then
                 F_ContoDipendenti = !idconto.Value
             End If
 
@@ -393,7 +393,7 @@ Module LeggiTabellaBustePaga
         F_ContoCoCoCo = 0
         With rs1
             .Open("select * from bustetabellacontiutili where id = 2", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF And Not IsNt(!idconto.Value) Then
+            If Not .EOF AndAlso Not IsNt(!idconto.Value) Then
                 F_ContoCoCoCo = !idconto.Value
             End If
 
@@ -406,7 +406,7 @@ Module LeggiTabellaBustePaga
         F_ContoInpsDebitoPersonale = 0
         With rs1
             .Open("select * from bustetabellacontiutili where id = 3", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF And Not IsNt(!idconto.Value) Then
+            If Not .EOF AndAlso Not IsNt(!idconto.Value) Then
                 F_ContoInpsDebitoPersonale = !idconto.Value
             End If
 
@@ -423,7 +423,7 @@ Module LeggiTabellaBustePaga
         F_ContoIrpefDebitoPersonale = 0
         With rs1
             .Open("select * from bustetabellacontiutili where id = 4", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF And Not IsNt(!idconto.Value) Then
+            If Not .EOF AndAlso Not IsNt(!idconto.Value) Then
                 F_ContoIrpefDebitoPersonale = !idconto.Value
             End If
 
@@ -436,7 +436,7 @@ Module LeggiTabellaBustePaga
         F_ContoInailDebitoPersonale = 0
         With rs1
             .Open("select * from bustetabellacontiutili where id = 5", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF And Not IsNt(!idconto.Value) Then
+            If Not .EOF AndAlso Not IsNt(!idconto.Value) Then
                 F_ContoInailDebitoPersonale = !idconto.Value
             End If
 
@@ -450,7 +450,7 @@ Module LeggiTabellaBustePaga
         F_ContoPagamentiModellounico = 0
         With rs1
             .Open("select * from bustetabellacontiutili where id = 6", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF And Not IsNt(!idconto.Value) Then
+            If Not .EOF AndAlso Not IsNt(!idconto.Value) Then
                 F_ContoPagamentiModellounico = !idconto.Value
             End If
 
@@ -463,7 +463,7 @@ Module LeggiTabellaBustePaga
         F_ContoInpsPersonaleEconomico = 0
         With rs1
             .Open("select * from bustetabellacontiutili where id = 7", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF And Not IsNt(!idconto.Value) Then
+            If Not .EOF AndAlso Not IsNt(!idconto.Value) Then
                 F_ContoInpsPersonaleEconomico = !idconto.Value
             End If
 
@@ -476,7 +476,7 @@ Module LeggiTabellaBustePaga
         F_ContoInailPersonaleEconomico = 0
         With rs1
             .Open("select * from bustetabellacontiutili where id = 8", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF And Not IsNt(!idconto.Value) Then
+            If Not .EOF AndAlso Not IsNt(!idconto.Value) Then
                 F_ContoInailPersonaleEconomico = !idconto.Value
             End If
 
@@ -489,7 +489,7 @@ Module LeggiTabellaBustePaga
         F_ContoDonazione = 0
         With rs1
             .Open("select * from bustetabellacontiutili where id = 9", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF And Not IsNt(!idconto.Value) Then
+            If Not .EOF AndAlso Not IsNt(!idconto.Value) Then
                 F_ContoDonazione = !idconto.Value
             End If
 
@@ -502,7 +502,7 @@ Module LeggiTabellaBustePaga
         F_ContoFdoGaranzia = 0
         With rs1
             .Open("select * from bustetabellacontiutili where id = 9", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF And Not IsNt(!idconto.Value) Then
+            If Not .EOF AndAlso Not IsNt(!idconto.Value) Then
                 F_ContoFdoGaranzia = !idconto.Value
             End If
 
@@ -519,7 +519,7 @@ Module LeggiTabellaBustePaga
         F_ContoIrpefAddizionaleComunale = 0
         With rs1
             .Open("select * from bustetabellacontiutili where id = 10", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF And Not IsNt(!idconto.Value) Then
+            If Not .EOF AndAlso Not IsNt(!idconto.Value) Then
                 F_ContoIrpefAddizionaleComunale = !idconto.Value
             End If
 
@@ -532,7 +532,7 @@ Module LeggiTabellaBustePaga
         F_ContoIrpefAddizionaleRegionale = 0
         With rs1
             .Open("select * from bustetabellacontiutili where id = 11", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF And Not IsNt(!idconto.Value) Then
+            If Not .EOF AndAlso Not IsNt(!idconto.Value) Then
                 F_ContoIrpefAddizionaleRegionale = !idconto.Value
             End If
 
@@ -545,7 +545,7 @@ Module LeggiTabellaBustePaga
         F_ContoIrpefDebitoCoCoCo = 0
         With rs1
             .Open("select * from bustetabellacontiutili where id = 12", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF And Not IsNt(!idconto.Value) Then
+            If Not .EOF AndAlso Not IsNt(!idconto.Value) Then
                 F_ContoIrpefDebitoCoCoCo = !idconto.Value
             End If
 
@@ -558,7 +558,7 @@ Module LeggiTabellaBustePaga
         F_ContoInpsDebitoCoCoCo = 0
         With rs1
             .Open("select * from bustetabellacontiutili where id = 13", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF And Not IsNt(!idconto.Value) Then
+            If Not .EOF AndAlso Not IsNt(!idconto.Value) Then
                 F_ContoInpsDebitoCoCoCo = !idconto.Value
             End If
 
@@ -571,7 +571,7 @@ Module LeggiTabellaBustePaga
         F_ContoInailDebitoCoCoCo = 0
         With rs1
             .Open("select * from bustetabellacontiutili where id = 14", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF And Not IsNt(!idconto.Value) Then
+            If Not .EOF AndAlso Not IsNt(!idconto.Value) Then
                 F_ContoInailDebitoCoCoCo = !idconto.Value
             End If
 
@@ -588,7 +588,7 @@ Module LeggiTabellaBustePaga
         F_ContoIrpefDebitoApprendisti = 0
         With rs1
             .Open("select * from bustetabellacontiutili where id = 15", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF And Not IsNt(!idconto.Value) Then
+            If Not .EOF AndAlso Not IsNt(!idconto.Value) Then
                 F_ContoIrpefDebitoApprendisti = !idconto.Value
             End If
 
@@ -605,7 +605,7 @@ Module LeggiTabellaBustePaga
         F_ContoInpsEconomicoPERSONALEESPATRIATO = 0
         With rs1
             .Open("select * from bustetabellacontiutili where id = 16", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF And Not IsNt(!idconto.Value) Then
+            If Not .EOF AndAlso Not IsNt(!idconto.Value) Then
                 F_ContoInpsEconomicoPERSONALEESPATRIATO = !idconto.Value
             End If
 
@@ -618,7 +618,7 @@ Module LeggiTabellaBustePaga
         F_ContoInailEconomicoPERSONALEESPATRIATO = 0
         With rs1
             .Open("select * from bustetabellacontiutili where id = 17", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF And Not IsNt(!idconto.Value) Then
+            If Not .EOF AndAlso Not IsNt(!idconto.Value) Then
                 F_ContoInailEconomicoPERSONALEESPATRIATO = !idconto.Value
             End If
 
@@ -631,7 +631,7 @@ Module LeggiTabellaBustePaga
         F_ContoOneriLocali = 0
         With rs1
             .Open("select * from bustetabellacontiutili where id = 18", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF And Not IsNt(!idconto.Value) Then
+            If Not .EOF AndAlso Not IsNt(!idconto.Value) Then
                 F_ContoOneriLocali = !idconto.Value
             End If
 
@@ -645,7 +645,7 @@ Module LeggiTabellaBustePaga
         F_ContoInpsDebitoPERSONALEESPATRIATO = 0
         With rs1
             .Open("select * from bustetabellacontiutili where id = 19", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF And Not IsNt(!idconto.Value) Then
+            If Not .EOF AndAlso Not IsNt(!idconto.Value) Then
                 F_ContoInpsDebitoPERSONALEESPATRIATO = !idconto.Value
             End If
 
@@ -658,7 +658,7 @@ Module LeggiTabellaBustePaga
         F_ContoIrpefDebitoPERSONALEESPATRIATO = 0
         With rs1
             .Open("select * from bustetabellacontiutili where id = 20", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF And Not IsNt(!idconto.Value) Then
+            If Not .EOF AndAlso Not IsNt(!idconto.Value) Then
                 F_ContoIrpefDebitoPERSONALEESPATRIATO = !idconto.Value
             End If
 
@@ -671,7 +671,7 @@ Module LeggiTabellaBustePaga
         F_ContoInailDebitoPERSONALEESPATRIATO = 0
         With rs1
             .Open("select * from bustetabellacontiutili where id = 21", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF And Not IsNt(!idconto.Value) Then
+            If Not .EOF AndAlso Not IsNt(!idconto.Value) Then
                 F_ContoInailDebitoPERSONALEESPATRIATO = !idconto.Value
             End If
 
@@ -684,7 +684,7 @@ Module LeggiTabellaBustePaga
         F_ContoInpsDebitoApprendisti = 0
         With rs1
             .Open("select * from bustetabellacontiutili where id = 22", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF And Not IsNt(!idconto.Value) Then
+            If Not .EOF AndAlso Not IsNt(!idconto.Value) Then
                 F_ContoInpsDebitoApprendisti = !idconto.Value
             End If
 
@@ -697,7 +697,7 @@ Module LeggiTabellaBustePaga
         F_ContoInailDebitoApprendisti = 0
         With rs1
             .Open("select * from bustetabellacontiutili where id = 23", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF And Not IsNt(!idconto.Value) Then
+            If Not .EOF AndAlso Not IsNt(!idconto.Value) Then
                 F_ContoInailDebitoApprendisti = !idconto.Value
             End If
 
@@ -710,7 +710,7 @@ Module LeggiTabellaBustePaga
         F_ContoInpsApprendistiEconomico = 0
         With rs1
             .Open("select * from bustetabellacontiutili where id = 24", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF And Not IsNt(!idconto.Value) Then
+            If Not .EOF AndAlso Not IsNt(!idconto.Value) Then
                 F_ContoInpsApprendistiEconomico = !idconto.Value
             End If
 
@@ -723,7 +723,7 @@ Module LeggiTabellaBustePaga
         F_ContoInailApprendistiEconomico = 0
         With rs1
             .Open("select * from bustetabellacontiutili where id = 25", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF And Not IsNt(!idconto.Value) Then
+            If Not .EOF AndAlso Not IsNt(!idconto.Value) Then
                 F_ContoInailApprendistiEconomico = !idconto.Value
             End If
 
@@ -740,7 +740,7 @@ Module LeggiTabellaBustePaga
         F_ContoOperai = 0
         With rs1
             .Open("select * from bustetabellacontiutili where id = 26", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF And Not IsNt(!idconto.Value) Then
+            If Not .EOF AndAlso Not IsNt(!idconto.Value) Then
                 F_ContoOperai = !idconto.Value
             End If
 
@@ -753,7 +753,7 @@ Module LeggiTabellaBustePaga
         F_ContoInpsDebitoOperai = 0
         With rs1
             .Open("select * from bustetabellacontiutili where id = 27", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF And Not IsNt(!idconto.Value) Then
+            If Not .EOF AndAlso Not IsNt(!idconto.Value) Then
                 F_ContoInpsDebitoOperai = !idconto.Value
             End If
 
@@ -766,7 +766,7 @@ Module LeggiTabellaBustePaga
         F_ContoIrpefDebitoOperai = 0
         With rs1
             .Open("select * from bustetabellacontiutili where id = 28", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF And Not IsNt(!idconto.Value) Then
+            If Not .EOF AndAlso Not IsNt(!idconto.Value) Then
                 F_ContoIrpefDebitoOperai = !idconto.Value
             End If
 
@@ -779,7 +779,7 @@ Module LeggiTabellaBustePaga
         F_ContoInailDebitoOperai = 0
         With rs1
             .Open("select * from bustetabellacontiutili where id = 29", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF And Not IsNt(!idconto.Value) Then
+            If Not .EOF AndAlso Not IsNt(!idconto.Value) Then
                 F_ContoInailDebitoOperai = !idconto.Value
             End If
 
@@ -792,7 +792,7 @@ Module LeggiTabellaBustePaga
         F_ContoInpsOperaiEconomico = 0
         With rs1
             .Open("select * from bustetabellacontiutili where id = 30", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF And Not IsNt(!idconto.Value) Then
+            If Not .EOF AndAlso Not IsNt(!idconto.Value) Then
                 F_ContoInpsOperaiEconomico = !idconto.Value
             End If
 
@@ -805,7 +805,7 @@ Module LeggiTabellaBustePaga
         F_ContoInailOperaiEconomico = 0
         With rs1
             .Open("select * from bustetabellacontiutili where id = 31", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF And Not IsNt(!idconto.Value) Then
+            If Not .EOF AndAlso Not IsNt(!idconto.Value) Then
                 F_ContoInailOperaiEconomico = !idconto.Value
             End If
 
@@ -822,7 +822,7 @@ Module LeggiTabellaBustePaga
         F_ContoInpsCoCoCo = 0
         With rs1
             .Open("select * from bustetabellacontiutili where id = 32", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF And Not IsNt(!idconto.Value) Then
+            If Not .EOF AndAlso Not IsNt(!idconto.Value) Then
                 F_ContoInpsCoCoCo = !idconto.Value
             End If
 
@@ -836,7 +836,7 @@ Module LeggiTabellaBustePaga
         F_ContoInailCoCoCo = 0
         With rs1
             .Open("select * from bustetabellacontiutili where id = 33", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            If Not .EOF And Not IsNt(!idconto.Value) Then
+            If Not .EOF AndAlso Not IsNt(!idconto.Value) Then
                 F_ContoInailCoCoCo = !idconto.Value
             End If
 
