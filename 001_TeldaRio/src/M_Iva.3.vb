@@ -146,10 +146,9 @@ Partial Friend Class M_Iva
             rrcd1.Fields("IdConto").Value = 0
             rrcd1.Fields("idprogetto").Value = 0
 
-            ' From here to the end of the procedure, errors no longer go to Errore. A failing
-            ' statement is simply skipped, in this pass, in every later pass of the loop and in
-            ' the updates below.
-            On Error Resume Next
+            ' From here to the end of the procedure, errors still go to Errore, which reports
+            ' them and carries on with the next statement.
+            On Error GoTo Errore
             Descrizione.Text = "Iva " & C_TipoIva & "  " & rrcd0.Fields("Aliquota").Value & " %"
             ' The description is cut to 60 characters.
             rrcd1.Fields("Description").Value = Strings.Left(Descrizione.Text, 60)
@@ -237,6 +236,12 @@ SCAP0:
                 rrcd1.Fields("NumerofatturaAcquisto").Value = NumeroFattura.Text
             End If
             rrcd1.Fields("DataFattura").Value = DataFattura.Text
+            If IsNt(rrcd1.Fields("europrelievi").Value) Then
+                rrcd1.Fields("europrelievi").Value = 0
+            End If
+            If IsNt(rrcd1.Fields("eurodepositi").Value) Then
+                rrcd1.Fields("eurodepositi").Value = 0
+            End If
             If C_TipoIva = "V" Or C_TipoIva = "AR" Or C_TipoIva = "VD" Then
                 rrcd1.Fields("europrelievi").Value = rrcd1.Fields("europrelievi").Value + Calcolo_Iva - Calcolo_Iva_Deducibile
                 If C_Valuta > 1001 And Not IsNt(TassoCambio.Text) Then
