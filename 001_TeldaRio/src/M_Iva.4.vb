@@ -108,7 +108,7 @@ Partial Friend Class M_Iva
                 If Not IsNt(.Fields("euro").Value) Then
                     TotaleCPartite.Text = FormatNumber(.Fields("euro").Value, 2)
                 End If
-                If Not IsNt(.Fields("euro").Value) And Not IsNt(.Fields("Valuta").Value) Then
+                If Not IsNt(.Fields("euro").Value) AndAlso Not IsNt(.Fields("Valuta").Value) AndAlso .Fields("euro").Value <> 0 Then
                     ' Exchange rate is currency amount per euro to 6 decimals. For example, Valuta
                     ' 1100 and Euro 1000 give 1,100000. With no currency lines the sums are Null
                     ' and the rate stays at "1,00".
@@ -267,8 +267,9 @@ Errore_Handler:
             Call VisualizzaTrattamentoIva()
             Exit Sub
         End If
-        ' C_tipo still holds the type shown before this selection, since VisualizzaTrattamentoIva
-        ' only refreshes it further down.
+        ' This call refreshes C_tipo for the selected treatment before the type check below
+        ' reads it.
+        Call VisualizzaTrattamentoIva()
         If C_tipo > 10 Then
             RadioButton1.Checked = True
         End If
