@@ -122,7 +122,8 @@ Partial Friend Class M_Iva
 		Me.Close()
 		Exit Sub
 Err_Dimenticato:
-		Resume Next
+		MsgBox(Err.Description, MsgBoxStyle.Critical)
+		Cursor = Cursors.Default
 	End Sub
 
 	Private Sub Descrizione_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Descrizione.Enter
@@ -350,7 +351,7 @@ EndProc:
 			On Error Resume Next
 			' A positive deposit clears both withdrawal fields, so the saved line carries one side
 			' only. With no deposit, focus moves on to the withdrawal.
-			If Eurodepositi.Text > 0 Or ImportoDepositi.Text > 0 Then
+			If (IsNumeric(Eurodepositi.Text) AndAlso Eurodepositi.Text > 0) Or (IsNumeric(ImportoDepositi.Text) AndAlso ImportoDepositi.Text > 0) Then
 				Europrelievi.Text = 0
 				ImportoPrelievi.Text = 0
 				Errore = False
@@ -486,12 +487,12 @@ EndProc:
 
 		sql = "SELECT ID,TitoloBreve"
 		sql = sql & " From progetti "
-		' Lists every project that started in or before the current year, plus any whose extension
-		' year is the current one or later.
-		sql = sql & " WHERE   (YEAR(IdDateStart) <  " & Anno & " ) OR  " & _
-		             "  (YEAR(IdDateStart) =  " & Anno & " ) OR  " & _
-		        "   (YEAR(IdDateProroga) >  " & Anno & " ) OR  " & _
-		        " (YEAR(IdDateProroga) =  " & Anno & " ) "
+		' Lists every project that started in or before the current year and whose extension
+		' year is the current one or later (or that has no extension date).
+		sql = sql & " WHERE   ((YEAR(IdDateStart) <  " & Anno & " ) OR  " & _
+		             "  (YEAR(IdDateStart) =  " & Anno & " )) AND  " & _
+		        "   ((YEAR(IdDateProroga) >  " & Anno & " ) OR  " & _
+		        " (YEAR(IdDateProroga) =  " & Anno & " ) OR (IdDateProroga IS NULL)) "
 		sql = sql & " ORDER BY Titolobreve"
 
 		Call CaricaCB(DcProgetto, sql, "TitoloBreve", "id")
