@@ -102,7 +102,7 @@ Partial Friend Class M_Iva
             rrcd1.Fields("idGruppi").Value = F_IdGruppiC(rrcd1.Fields("IdConto").Value)
         End If
 
-        rrcd1.Fields("idContatto").Value = C_Contatto
+        If Not C_traiva = 1 Then rrcd1.Fields("idContatto").Value = C_Contatto
         rrcd1.Fields("importodepositi").Value = FormatNumber(ImportoDepositi.Text, 2)
         rrcd1.Fields("importoprelievi").Value = FormatNumber(ImportoPrelievi.Text, 2)
         rrcd1.Fields("eurodepositi").Value = FormatNumber(Eurodepositi.Text, 2)
@@ -156,11 +156,16 @@ Partial Friend Class M_Iva
         N_riga = 0
 
         Exit Sub
-' The handler shows the error and resumes at the following statement, so the remaining fields are
-' still written.
+' The handler shows the error, marks the save as failed and discards the pending row, so
+' nothing after the failure is written or recalculated.
 Errore:
         MsgBox(Err.Description)
-        Resume Next
+        Errore = True
+        Resume Annulla
+Annulla:
+        On Error Resume Next
+        rrcd1.CancelUpdate()
+        rrcd1.Close()
 
     End Sub
 
