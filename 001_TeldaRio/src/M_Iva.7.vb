@@ -255,8 +255,8 @@ Partial Class M_Iva
 		' These indexes follow the SELECT order in this method. Reordering the columns above
 		' shifts headers, formats and visibility onto the wrong fields.
 		DataGrid1.Columns(0).Visible = False 'COLONNA DELL'IDNum
-		DataGrid1.Columns(1).HeaderText = "Conto"
-		DataGrid1.Columns(2).HeaderText = "Budget Item"
+		DataGrid1.Columns(1).HeaderText = "Budget Item"
+		DataGrid1.Columns(2).HeaderText = "Conto"
 		DataGrid1.Columns(3).HeaderText = "Descrizione"
 		DataGrid1.Columns(4).Visible = False 'reference
 		DataGrid1.Columns(5).HeaderText = "DARE"
