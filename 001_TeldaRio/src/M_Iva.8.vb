@@ -49,18 +49,27 @@ Partial Friend Class M_Iva
 			C_Valuta = rrc.Fields("idvaluta").Value
 			If IsNumeric(rrc.Fields("eurodepositi").Value) Then
 				Eurodepositi.Text = FormatNumber(rrc.Fields("eurodepositi").Value, 2)
+			Else
+				Eurodepositi.Text = "0,00"
 			End If
 			If IsNumeric(rrc.Fields("europrelievi").Value) Then
 				Europrelievi.Text = FormatNumber(rrc.Fields("europrelievi").Value, 2)
+			Else
+				Europrelievi.Text = "0,00"
 			End If
 			If IsNumeric(rrc.Fields("importodepositi").Value) Then
 				ImportoDepositi.Text = FormatNumber(rrc.Fields("importodepositi").Value, 2)
+			Else
+				ImportoDepositi.Text = "0,00"
 			End If
 			If IsNumeric(rrc.Fields("importoprelievi").Value) Then
 				ImportoPrelievi.Text = FormatNumber(rrc.Fields("importoprelievi").Value, 2)
+			Else
+				ImportoPrelievi.Text = "0,00"
 			End If
 			If Not IsNt(rrc.Fields("Description").Value) Then Descrizione.Text = rrc.Fields("Description").Value
 			If Not IsNt(rrc.Fields("Ref_Nr").Value) Then Ref_Nr.Text = rrc.Fields("Ref_Nr").Value
+			C_Progetto = 0
 			If Not IsNt(rrc.Fields("idprogetto").Value) Then C_Progetto = rrc.Fields("idprogetto").Value
 
 			C_Valuta = rrc.Fields("idValuta").Value
@@ -172,7 +181,7 @@ Partial Friend Class M_Iva
 					CaricaCB(DCBItem, sql, "NomeConto", "Idconto")
 				End If
 			End If
-			If CheckBox1.Checked Then
+			If Not CheckBox1.Checked And CheckBox2.Checked Then
 				DCBItem.Text = CaricaValore("Conti", "Nomeconto +' ' + Contoreport as Dettagli", "idConto", C_Conto)
 			Else
 				DCBItem.Text = CaricaValore("Conti", "Contoreport+' ' + Nomeconto as Dettagli", "idConto", C_Conto)
@@ -293,13 +302,12 @@ Partial Friend Class M_Iva
 		End If
 		sql = "SELECT ID,TitoloBreve"
 		sql = sql & " From progetti "
-		' A project is kept if its start year is at or before anno, or its extension year is at or
-		' after anno. With anno 2023, a project starting in 2025 appears only if its IdDateProroga
-		' year is 2023 or later. A null IdDateProroga fails both extension tests.
-		sql = sql & " WHERE   (YEAR(IdDateStart) <  " & anno & " ) OR "
-		sql = sql & "   (YEAR(IdDateStart) =  " & anno & " ) OR  "
-		sql = sql & "   (YEAR(IdDateProroga) >  " & anno & " ) OR  "
-		sql = sql & " (YEAR(IdDateProroga) =  " & anno & " ) "
+		' A project is kept if its start year is at or before anno and its extension year is at or
+		' after anno (or it has no extension date).
+		sql = sql & " WHERE   ((YEAR(IdDateStart) <  " & anno & " ) OR "
+		sql = sql & "   (YEAR(IdDateStart) =  " & anno & " )) AND  "
+		sql = sql & "   ((YEAR(IdDateProroga) >  " & anno & " ) OR  "
+		sql = sql & " (YEAR(IdDateProroga) =  " & anno & " ) OR (IdDateProroga IS NULL)) "
 		sql = sql & " ORDER BY Titolobreve"
 		CaricaCB(DcProgetto, sql, "TitoloBreve", "id")
 	End Sub
@@ -322,7 +330,7 @@ Partial Friend Class M_Iva
 		Else
 			If Not IsNt(TotFValuta.Text) And Not IsNt(DataFattura.Text) Then
 
-				TotFValuta.Text = FormatNumber(Cambio(DataCombo3.Text, TotFValuta.Text, DataFattura.Text), 2, TriState.False)
+				TotFEuro.Text = FormatNumber(Cambio(DataCombo3.Text, TotFValuta.Text, DataFattura.Text), 2, TriState.False)
 				TotFValuta.Text = FormatNumber(TotFValuta.Text, 2, TriState.False)
 
 			End If
