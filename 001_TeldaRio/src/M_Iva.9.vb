@@ -50,9 +50,11 @@ Partial Friend Class M_Iva
             If C_Valuta = 1001 Then TotFValuta.Text = TotFEuro.Text
             ' The rate is the foreign total divided by the euro total. For example, 1100 / 1000
             ' gives 1.1000. With C_Valuta 1001 the two totals are equal.
-            App = CDbl(TotFValuta.Text) / CDbl(TotFEuro.Text)
-			TassoCambio.Text = FormatNumber(App, 4)
-			' The rate is set before saving, so the header is stored with it.
+            If CDbl(TotFEuro.Text) <> 0 Then
+                App = CDbl(TotFValuta.Text) / CDbl(TotFEuro.Text)
+                TassoCambio.Text = FormatNumber(App, 4)
+            End If
+			' With a non-zero euro total the rate is set before saving, so the header is stored with it.
 			Call SalvataggioIntestazione()
 			Call Prepara_inserimento()
 			Me.Cursor = System.Windows.Forms.Cursors.Default
