@@ -45,7 +45,7 @@ Partial Friend Class M_Partitadoppia_Errori
 
 			' Saving happens only when one side is above zero. Otherwise focus moves to
 			' withdrawals so the entry can be made there.
-			If CDbl(Eurodepositi.Text) > 0 Or CDbl(ImportoDepositi.Text) > 0 Then
+			If (IsNumeric(Eurodepositi.Text) AndAlso CDbl(Eurodepositi.Text) > 0) Or (IsNumeric(ImportoDepositi.Text) AndAlso CDbl(ImportoDepositi.Text) > 0) Then
 				' The withdrawal fields are zeroed before saving, so the entry is stored as a
 				' deposit only.
 				Europrelievi.Text = 0
@@ -178,9 +178,9 @@ Partial Friend Class M_Partitadoppia_Errori
 		A = Year(CDate(Data.Text))
 
 		sql = "SELECT ID,TitoloBreve"
-		' Lists projects that started in the transaction year or earlier, or whose extension ends
-		' in that year or later.
-		sql = sql & " From progetti " & " WHERE " & "  (YEAR(IdDateStart) <  " & CStr(A) & " )" & " OR " & "   (YEAR(IdDateStart) =  " & CStr(A) & " )" & " OR  " & "   (YEAR(IdDateProroga) >  " & CStr(A) & " )" & " OR " & "  (YEAR(IdDateProroga) =  " & CStr(A) & " ) "
+		' Lists projects that started in the transaction year or earlier and whose extension ends
+		' in that year or later (or that have no extension date).
+		sql = sql & " From progetti " & " WHERE " & "  ((YEAR(IdDateStart) <  " & CStr(A) & " )" & " OR " & "   (YEAR(IdDateStart) =  " & CStr(A) & " ))" & " AND  " & "   ((YEAR(IdDateProroga) >  " & CStr(A) & " )" & " OR " & "  (YEAR(IdDateProroga) =  " & CStr(A) & " ) OR (IdDateProroga IS NULL)) "
 		sql = sql & " ORDER BY Titolobreve"
 
 		CaricaCB(DcProgetto, sql, "TitoloBreve", "id")
@@ -296,7 +296,7 @@ Partial Friend Class M_Partitadoppia_Errori
 			sql = "UPDATE templgg" & NomePc & " set Datatransazione = " & StringaData(Data.Text)
 			cn.Execute(sql)
 		End If
-		If IsDBNull(DataFattura.Text) = False Then
+		If IsNt(DataFattura.Text) = False Then
 			sql = "UPDATE templgg" & NomePc & " set DataFattura = " & StringaData(DataFattura.Text)
 			cn.Execute(sql)
 		Else
@@ -305,7 +305,7 @@ Partial Friend Class M_Partitadoppia_Errori
 				cn.Execute(sql)
 			End If
 		End If
-		If IsDBNull(NumeroFattura.Text) = False Then
+		If IsNt(NumeroFattura.Text) = False Then
 			' Single quotes are doubled so the invoice number cannot end the SQL string literal
 			' early.
 			sql = "UPDATE templgg" & NomePc & " set NumeroFatturaAcquisto = '" & Replace(NumeroFattura.Text, "'", "''") & "'"
