@@ -184,10 +184,15 @@ Partial Friend Class M_Partitadoppia_Errori
         ' next save does not go back to the row just written.
         N_riga = 0
         Exit Sub
-' Resume Next carries on with the statement after the one that failed. A failed Open, AddNew or
-' Update shows the message, and the rest of the save, including the resets below, still runs.
+' A failed Open, AddNew or Update shows the message, marks the save as failed, releases the
+' recordset and leaves the row number and codes as they were.
 errori: MsgBox(Err.Description)
-        Resume Next
+        Errore = True
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
+        Exit Sub
     End Sub
 
     Private Sub M_Partitadoppia_Errori_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
