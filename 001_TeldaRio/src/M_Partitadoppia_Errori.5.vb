@@ -90,8 +90,8 @@ Partial Friend Class M_Partitadoppia_Errori
         ' Description, 4 Ref_Nr, 5 to 8 the four amounts, then the ids. Reordering the SELECT
         ' moves these headers and formats.
         DataGrid1.Columns(0).Visible = False
-        DataGrid1.Columns(1).HeaderText = "Conto"
-        DataGrid1.Columns(2).HeaderText = "Budget Item"
+        DataGrid1.Columns(1).HeaderText = "Budget Item"
+        DataGrid1.Columns(2).HeaderText = "Conto"
         DataGrid1.Columns(3).HeaderText = "Descrizione"
         DataGrid1.Columns(4).Visible = False
         DataGrid1.Columns(5).HeaderText = "DARE"
@@ -185,6 +185,8 @@ Partial Friend Class M_Partitadoppia_Errori
             End If
 
             C_Conto = RsApp.Fields("IdConto").Value
+            C_Progetto = 0
+            If IsNt(RsApp.Fields("idprogetto").Value) = False Then C_Progetto = RsApp.Fields("idprogetto").Value
             CaricaDcBitem()
             DCBItem.Text = CaricaValore("Conti", "Contoreport+' ' + Nomeconto as Dettagli", "idConto", C_Conto)
         Else
@@ -200,20 +202,28 @@ Partial Friend Class M_Partitadoppia_Errori
 
         If IsNumeric(RsApp.Fields("eurodepositi").Value) = True Then
             Eurodepositi.Text = FormatNumber(RsApp.Fields("eurodepositi").Value, 2)
+        Else
+            Eurodepositi.Text = "0,00"
         End If
 
         If IsNumeric(RsApp.Fields("europrelievi").Value) = True Then
             Europrelievi.Text = FormatNumber(RsApp.Fields("europrelievi").Value, 2)
+        Else
+            Europrelievi.Text = "0,00"
         End If
 
 
 
         If IsNumeric(RsApp.Fields("importodepositi").Value) = True Then
             ImportoDepositi.Text = FormatNumber(RsApp.Fields("importodepositi").Value, 2)
+        Else
+            ImportoDepositi.Text = "0,00"
         End If
 
         If IsNumeric(RsApp.Fields("importoprelievi").Value) = True Then
             ImportoPrelievi.Text = FormatNumber(RsApp.Fields("importoprelievi").Value, 2)
+        Else
+            ImportoPrelievi.Text = "0,00"
         End If
 
         If IsNt(RsApp.Fields("Description").Value) = False Then
@@ -221,6 +231,7 @@ Partial Friend Class M_Partitadoppia_Errori
         End If
 
         If IsNt(RsApp.Fields("Ref_Nr").Value) = False Then Me.Ref_Nr.Text = RsApp.Fields("Ref_Nr").Value
+        C_Progetto = 0
         If IsNt(RsApp.Fields("idprogetto").Value) = False Then
             C_Progetto = RsApp.Fields("idprogetto").Value
         End If
@@ -328,7 +339,7 @@ Partial Friend Class M_Partitadoppia_Errori
                 CaricaCB(DCBItem, sql, "NomeConto", "Idconto")
             End If
 
-            If CheckBox1.Checked = True Then
+            If CheckBox1.Checked = False And CheckBox2.Checked = True Then
                 DCBItem.Text = CaricaValore("Conti", "Nomeconto +' ' + Contoreport as Dettagli", "idConto", C_Conto)
             Else
                 DCBItem.Text = CaricaValore("Conti", "Contoreport+' ' + Nomeconto as Dettagli", "idConto", C_Conto)
