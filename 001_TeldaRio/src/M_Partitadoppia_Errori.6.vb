@@ -51,8 +51,8 @@ Partial Friend Class M_Partitadoppia_Errori
         End If
         sql = "SELECT ID,TitoloBreve"
         sql = sql & " From progetti "
-        ' Keeps projects started in or before year A, or extended into or past it.
-        sql = sql & " WHERE   (YEAR(IdDateStart) <  " & A & " ) OR    (YEAR(IdDateStart) =  " & A & " ) OR     (YEAR(IdDateProroga) >  " & A & " ) OR   (YEAR(IdDateProroga) =  " & A & " ) "
+        ' Keeps projects started in or before year A and extended into or past it (or with no extension date).
+        sql = sql & " WHERE   ((YEAR(IdDateStart) <  " & A & " ) OR    (YEAR(IdDateStart) =  " & A & " )) AND     ((YEAR(IdDateProroga) >  " & A & " ) OR   (YEAR(IdDateProroga) =  " & A & " ) OR (IdDateProroga IS NULL)) "
         sql = sql & " ORDER BY Titolobreve"
         CaricaCB(DcProgetto, sql, "TitoloBreve", "id")
     End Sub
