@@ -216,6 +216,8 @@ scrittura:
             Exit Sub
         End If
 
+        ' The euro balance must be zero; only the currency balance may still hold a value.
+        saldoeuroprova = CDec(saldoeuro.Text)
         If saldoeuroprova <> 0 Then
             MsgBox(S_WrongBalance(), MsgBoxStyle.OkOnly)
             Cursor = System.Windows.Forms.Cursors.Default
@@ -239,8 +241,9 @@ ferma:
         Close()
         Exit Sub
 ErrHand:
-        Resume Next
-        Resume ferma
+        MsgBox(Err.Description, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly)
+        Cursor = System.Windows.Forms.Cursors.Default
+        Exit Sub
     End Sub
 
     Private Sub Command3_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles _
