@@ -65,6 +65,7 @@ Module ModValute
 
         rs = New Recordset
         rs2 = New Recordset
+        Try
         With rs
             .Open("inforeuro" & NomePc, cn, 1, 2)
             Do While Not .EOF
@@ -76,21 +77,23 @@ Module ModValute
                 sql &= vbCrLf & " descstato like '%" & Replace(.Fields("col001").Value & "", "'", "''") & "%'"
                 With rs2
                     .Open(sql, cn, 1, 2)
-                    Stringa = .Fields("DescStato").Value
-                    .Fields("IsoValuta").Value = Trim(.Fields("IsoValuta").Value)
                     If Not .EOF Then
+                        Stringa = .Fields("DescStato").Value
+                        .Fields("IsoValuta").Value = Trim(.Fields("IsoValuta").Value)
                         ' Only the first matching country row gets col003 as its currency code.
                         .Fields("IsoValuta").Value = Trim(rs.Fields("col003").Value)
-                    Else
-                        Stringa = .Fields("DescStato").Value
+                        .Update()
                     End If
-                    .Update()
                     .Close()
                 End With
                 .MoveNext()
             Loop
             .Close()
         End With
+        Finally
+            If rs2.State <> ObjectStateEnum.adStateClosed Then rs2.Close()
+            If rs.State <> ObjectStateEnum.adStateClosed Then rs.Close()
+        End Try
     End Sub
 
 End Module
