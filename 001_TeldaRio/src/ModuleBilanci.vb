@@ -164,6 +164,8 @@ Module ModuleBilanci
         memoryGruppi = ""
         memoryQuadro = ""
         MemoryArea = 0
+        RigaAttivo = 0
+        RigaPassivo = 0
 
         ' With no rows only the sheet header is written; L0 still closes the recordset and hides
         ' Excel.
@@ -271,10 +273,12 @@ Module ModuleBilanci
             TotaleQuadro()
 
             ' After the loop a second result line is written one row below the last total, again
-            ' from RigaAttivo and RigaPassivo. If this run had no Attivo or Passivo section, these
-            ' still hold rows from an earlier run or 0.
-            Stringa = "=E" & RigaAttivo & "-E" & RigaPassivo
-            MyXl.Application.Cells(i + 1, 5).Value = Stringa
+            ' from RigaAttivo and RigaPassivo. If this run had no Attivo section, only its label is
+            ' written.
+            If RigaAttivo > 0 Then
+                Stringa = "=E" & RigaAttivo & "-E" & RigaPassivo
+                MyXl.Application.Cells(i + 1, 5).Value = Stringa
+            End If
             MyXl.Application.Cells(i + 1, 2).Value = "Utile (Perdita) Esercizio (Patrimoniale) "
 
 
@@ -414,6 +418,8 @@ L2:
         memoryGruppi = ""
         memoryQuadro = ""
         MemoryArea = 0
+        RigaAttivo = 0
+        RigaPassivo = 0
 
         If rrcd1.EOF Then
             GoTo L0
@@ -505,8 +511,10 @@ L2:
             TotaleArea()
             TotaleQuadro()
 
-            Stringa = "=E" & RigaAttivo & "-E" & RigaPassivo
-            MyXl.Application.Cells(i + 1, 5).Value = Stringa
+            If RigaAttivo > 0 Then
+                Stringa = "=E" & RigaAttivo & "-E" & RigaPassivo
+                MyXl.Application.Cells(i + 1, 5).Value = Stringa
+            End If
             MyXl.Application.Cells(i + 1, 2).Value = "Utile (Perdita) Esercizio (Patrimoniale) "
 
 
@@ -765,19 +773,19 @@ L2:
         Next
         ' The section total sums only column C from the row after the section title to the current
         ' row. Lower-level subtotals sit in columns D and H, so they are never counted twice. With
-        ' the title on row 7 and i = 40 the formula is "=somma(C8:C40)".
-        Stringa = "=somma(C" & RigaInizioQuadro & ":C" & i & ")"
+        ' the title on row 7 and i = 40 the formula is "=SUM(C8:C40)".
+        Stringa = "=SUM(C" & RigaInizioQuadro & ":C" & i & ")"
         MyXl.Application.Cells(i, 5).Value = Stringa
         MyXl.Application.Cells(i, 2).Value = "Totale  " & memoryQuadro
 
 
-        Stringa = "=somma(G" & RigaInizioQuadro & ":G" & i & ")"
+        Stringa = "=SUM(G" & RigaInizioQuadro & ":G" & i & ")"
         MyXl.Application.Cells(i, 9).Value = Stringa
 
         ' The rows of the section totals are kept only by exact text match on Natura. A section
-        ' named differently leaves RigaAttivo, RigaPassivo, RigaProventi or RigaOneri holding a
-        ' row from an earlier run, or 0, because these module fields are never reset, and the
-        ' result formulas then point there.
+        ' named differently leaves RigaProventi or RigaOneri holding a row from an earlier run,
+        ' or 0, because these module fields are not reset, and the result formulas then point
+        ' there. RigaAttivo and RigaPassivo are reset to 0 at the start of each run.
         If memoryQuadro = "Patrimonio Attivo" Then RigaAttivo = i
 
         If memoryQuadro = "Patrimonio Passivo" Then
@@ -811,12 +819,14 @@ L2:
                     .ColorIndex = 44
                 End With
             Next
-            Stringa = "=E" & RigaAttivo & "-E" & RigaPassivo
-            MyXl.Application.Cells(i, 5).Value = Stringa
+            If RigaAttivo > 0 Then
+                Stringa = "=E" & RigaAttivo & "-E" & RigaPassivo
+                MyXl.Application.Cells(i, 5).Value = Stringa
 
-            Stringa = "=I" & RigaAttivo & "-I" & RigaPassivo
+                Stringa = "=I" & RigaAttivo & "-I" & RigaPassivo
 
-            MyXl.Application.Cells(i, 9).Value = Stringa
+                MyXl.Application.Cells(i, 9).Value = Stringa
+            End If
 
             MyXl.Application.Cells(i, 2).Value = "Utile (Perdita) Esercizio  "
 
@@ -906,11 +916,11 @@ L2:
         Next
         MyXl.Application.Cells(i, 1).Value = memoryIdCodice
 
-        Stringa = "=somma(C" & RigaInizioIdCodice & ":C" & i & ")"
+        Stringa = "=SUM(C" & RigaInizioIdCodice & ":C" & i & ")"
         MyXl.Application.Cells(i, 4).Value = Stringa
 
 
-        Stringa = "=somma(G" & RigaInizioIdCodice & ":G" & i & ")"
+        Stringa = "=SUM(G" & RigaInizioIdCodice & ":G" & i & ")"
         MyXl.Application.Cells(i, 8).Value = Stringa
 
         MyXl.Application.Cells(i, 2).Value = "Totale  " & memoryIdCodice & " " & MemoryConto
@@ -936,9 +946,9 @@ L2:
                 .ColorIndex = 36
             End With
         Next
-        Stringa = "=somma(C" & RigaInizioGruppi & ":C" & i & ")"
+        Stringa = "=SUM(C" & RigaInizioGruppi & ":C" & i & ")"
         MyXl.Application.Cells(i, 4).Value = Stringa
-        Stringa = "=somma(G" & RigaInizioGruppi & ":G" & i & ")"
+        Stringa = "=SUM(G" & RigaInizioGruppi & ":G" & i & ")"
         MyXl.Application.Cells(i, 8).Value = Stringa
 
         MyXl.Application.Cells(i, 2).Value = "Totale  " & memoryGruppi
@@ -967,10 +977,10 @@ L2:
                 .ColorIndex = 40
             End With
         Next
-        Stringa = "=somma(C" & RigaInizioArea & ":C" & i & ")"
+        Stringa = "=SUM(C" & RigaInizioArea & ":C" & i & ")"
         MyXl.Application.Cells(i, 4).Value = Stringa
 
-        Stringa = "=somma(G" & RigaInizioArea & ":G" & i & ")"
+        Stringa = "=SUM(G" & RigaInizioArea & ":G" & i & ")"
         MyXl.Application.Cells(i, 8).Value = Stringa
 
         MyXl.Application.Cells(i, 2).Value = "Totale  " & CaricaValore("areebilanci", "descrizione", "idareabil", MemoryArea)
@@ -995,10 +1005,10 @@ L2:
 
             End With
         Next
-        Stringa = "=somma(C" & RigaInizioSottoGruppi & ":C" & i & ")"
+        Stringa = "=SUM(C" & RigaInizioSottoGruppi & ":C" & i & ")"
         MyXl.Application.Cells(i, 4).Value = Stringa
 
-        Stringa = "=somma(G" & RigaInizioSottoGruppi & ":G" & i & ")"
+        Stringa = "=SUM(G" & RigaInizioSottoGruppi & ":G" & i & ")"
         MyXl.Application.Cells(i, 8).Value = Stringa
 
         MyXl.Application.Cells(i, 2).Value = "Totale  " & memorySottoGruppi
