@@ -807,13 +807,15 @@ ProssimoChiusi:
         rrcd1.Close()
 
 Uscita:
+        On Error Resume Next
         Call Close_rrcd()
         MyXl.Application.Visible = False
         Exit Sub
-' Resume Next continues with the statement after the one that failed, so the annex is still
-' produced. Cells whose write or query failed keep whatever they held.
+' The error is shown to the user and the build stops at Uscita, so an incomplete annex is
+' not passed off as complete.
 errore:
-        Resume Next
+        MsgBox("Errore: " & Err.Description)
+        Resume Uscita
 
     End Sub
 
