@@ -33,7 +33,7 @@ Partial Module ModuleBilancioAllegati
         rrcd0.Close()
 
         ' Project blocks rely on each project's rows arriving together. The order is by title
-        ' rather than by id, and the change check compares ids. The WHERE tests on tmpbilancio and
+        ' and then by id, and the change check compares ids. The WHERE tests on tmpbilancio and
         ' gruppicoge drop unmatched rows, so projects with no Idmacro 4 items are not listed.
         sql = " SELECT  " _
               & vbCrLf & " gruppicoge.BudgetItem," _
@@ -72,13 +72,13 @@ Partial Module ModuleBilancioAllegati
               & vbCrLf & " gruppicoge.idgruppi" _
               & vbCrLf & " ORDER BY " _
               & vbCrLf & " progetti.TitoloBreve," _
+              & vbCrLf & " tmpbilancio.IdProgetto," _
               & vbCrLf & " gruppicoge.idgruppi," _
               & vbCrLf & " gruppicoge.Gruppi, " _
               & vbCrLf & " gruppicoge.Sottogruppi," _
               & vbCrLf & " gruppicoge.dettagli "
-        ' From here on, any runtime error jumps to L0 and resumes at the statement after the
-        ' failing one. A failed query or cell write leaves the sheet partly filled instead of
-        ' stopping the export.
+        ' From here on, any runtime error jumps to L0, which stops the export and passes the
+        ' error to the caller.
         On Error GoTo L0
         rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
@@ -326,15 +326,33 @@ Partial Module ModuleBilancioAllegati
                   & vbCrLf & " gruppicoge.Gruppi, " _
                   & vbCrLf & " gruppicoge.Sottogruppi," _
                   & vbCrLf & " gruppicoge.dettagli as Nomeconto, " _
-                  & vbCrLf & " sum(tmpbilancio.ParzialeEuroConto) as ParzialeEuroConto " _
+                  & vbCrLf & " sum(Europrelievi-eurodepositi) as ParzialeEuroConto " _
                   & vbCrLf & " FROM " _
-                  & vbCrLf & " tmpbilancio " _
+                  & vbCrLf & " partitadoppia " _
                   & vbCrLf & " INNER JOIN gruppicoge " _
-                  & vbCrLf & " ON tmpbilancio.idGruppo = gruppicoge.Idgruppo " _
+                  & vbCrLf & " ON partitadoppia.idgruppo = gruppicoge.Idgruppo " _
                   & vbCrLf & " where " _
-                  & vbCrLf & " ( gruppicoge.idgruppi like  'A.1%' )" _
+                  & vbCrLf & " ( gruppicoge.idgruppi like 'A.1%' )" _
                   & vbCrLf & " and " _
-                  & vbCrLf & " IdProgetto = " & Progetto _
+                  & vbCrLf & " (gruppicoge.Idmacro=1)" _
+                  & vbCrLf & " and not (partitadoppia.idGruppo=" & Id_GruppoProventi() & " )" _
+                  & vbCrLf & " and " _
+                  & vbCrLf & " partitadoppia.IdProgetto = " & Progetto _
+                  & vbCrLf & " and " _
+                  & vbCrLf & " partitadoppia.datatransazione between  " & StringaData(Datainizio) _
+                  & " and " & StringaData(DataFine) _
+                  & vbCrLf & " and (NOT EXISTS" _
+                  & vbCrLf & " (SELECT  * FROM  partitadoppia AS B " _
+                  & vbCrLf & "  WHERE" _
+                  & vbCrLf & " (B.numerotransazione = partitadoppia.numerotransazione" _
+                  & vbCrLf & " and B.idsede = partitadoppia.idsede)" _
+                  & vbCrLf & " and (" _
+                  & vbCrLf & " b.IdGruppo = " & Id_GruppoApertura() _
+                  & vbCrLf & " or" _
+                  & vbCrLf & " b.IdGruppo = " & Id_GruppoChiusuraP() _
+                  & vbCrLf & " or" _
+                  & vbCrLf & " b.IdGruppo = " & Id_GruppoChiusuraE() _
+                  & vbCrLf & "))) " _
                   & vbCrLf & " group BY " _
                   & vbCrLf & " gruppicoge.idgruppi," _
                   & vbCrLf & " gruppicoge.Gruppi, " _
@@ -345,7 +363,7 @@ Partial Module ModuleBilancioAllegati
                   & vbCrLf & " gruppicoge.Gruppi, " _
                   & vbCrLf & " gruppicoge.Sottogruppi," _
                   & vbCrLf & " gruppicoge.dettagli," _
-                  & vbCrLf & " ParzialeEuroConto desc "
+                  & vbCrLf & " sum(europrelievi-eurodepositi) desc "
             Incremento = Primo
             rrcd2.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             Do Until rrcd2.EOF
@@ -582,12 +600,11 @@ Partial Module ModuleBilancioAllegati
 
         ' Excel is hidden again at the end. It was made visible while the cells were written.
         MyXl.Application.Visible = False
-        ' Without this, normal flow would reach Resume Next with no active error, which itself
-        ' raises an error.
+        ' Without this, normal flow would reach the handler below with no active error.
         Exit Sub
 L0:
-        ' Execution continues at the statement after the one that raised the error.
-        Resume Next
+        ' The error is raised again so that the caller sees the failure.
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Sub
 
 End Module
