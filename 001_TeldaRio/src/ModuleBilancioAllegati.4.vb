@@ -58,12 +58,12 @@ Partial Module ModuleBilancioAllegati
         ' DataFine and whose extension ends after this date.
         DataInizioAnno = DateSerial(Year(DataFine), 1, 1)
 
-        sql &= vbCrLf & " where           "
-        sql &= vbCrLf & "   ( "
-        sql &= vbCrLf & "    (progetti.IdDateStart < " & MinoreStringaData(DataFine) & ")"
-        sql &= vbCrLf & "   and "
-        sql &= vbCrLf & "   (progetti.IdDateProroga > " & MaggioreStringaData(DataInizioAnno) & " )"
-        sql &= vbCrLf & "    )"
+        TblInput &= vbCrLf & " where           "
+        TblInput &= vbCrLf & "   ( "
+        TblInput &= vbCrLf & "    (progetti.IdDateStart < " & MinoreStringaData(DataFine) & ")"
+        TblInput &= vbCrLf & "   and "
+        TblInput &= vbCrLf & "   (progetti.IdDateProroga > " & MaggioreStringaData(DataInizioAnno) & " )"
+        TblInput &= vbCrLf & "    )"
 
 
         ' The join with partitadoppia can return one row per matching record. Grouping on every
@@ -273,6 +273,20 @@ Partial Module ModuleBilancioAllegati
             ' A new project gets a title row with columns A to E highlighted; the row below it is
             ' then used.
             If IsNt(memoria_b) Or memoria_b <> rsEL.Fields(0).Value Then
+                ' The last currency group of the previous project is closed before the new title.
+                If Not IsNt(ValutaAtt) Then
+                    w1 = riga - kk1
+                    Stringa = "=Average(R[-" & w1 & "]C:R[-1]C)"
+                    riga = riga + 1
+                    MyXl.Application.Cells(riga, 2).Value = "Media"
+                    MyXl.Application.Cells(riga, 2).Font.Bold = True
+                    MyXl.Application.Cells(riga, 4).Value = Stringa
+                    MyXl.Application.Cells(riga, 4).Font.Bold = True
+                    MyXl.Application.Cells(riga, 5).Value = Stringa
+                    MyXl.Application.Cells(riga, 5).Font.Bold = True
+                    riga = riga + 2
+                    ValutaAtt = ""
+                End If
                 memoria_b = rsEL.Fields(0).Value
 
                 MyXl.Application.Cells(riga, 1).Select()
@@ -425,10 +439,10 @@ Partial Module ModuleBilancioAllegati
 
         ' After the loop riga is the last data row and has not been advanced. Example: title row
         ' 10, data rows 11 to 13, riga 13. w1 is 3, and Media on row 14 averages rows 11 to 13.
+        If kk1 > 0 Then
         w1 = riga - kk1
 
-        ' With an empty result the loop never runs: kk1 is 0 and riga is 3, so Media goes to row 4
-        ' and averages rows 1 to 3.
+        ' With an empty result the loop never runs and kk1 stays 0, so no Media row is written.
         Stringa = "=Average(R[-" & w1 & "]C:R[-1]C)"
 
         'primo giro metto la media
@@ -448,6 +462,7 @@ Partial Module ModuleBilancioAllegati
 
         MyXl.Application.Cells(riga, 5).Value = Stringa
         MyXl.Application.Cells(riga, 5).Font.Bold = True
+        End If
 
         rsEL.Close() 'gennaio-10
 Uscita_Elenco:
@@ -456,6 +471,7 @@ Uscita_Elenco:
 Errore_Elenco:
 
         MsgBox(Err.Description)
+        If rsEL.State <> ADODB.ObjectStateEnum.adStateClosed Then rsEL.Close()
 
         Resume Uscita_Elenco
 
