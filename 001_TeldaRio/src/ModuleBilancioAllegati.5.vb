@@ -38,13 +38,13 @@ Partial Module ModuleBilancioAllegati
         sql = " SELECT"
         sql += vbCrLf + " progetti.Id, "
         sql += vbCrLf + " progetti.titolobreve as Dettagli, "
-        ' Grouped by Nomeconto so the scalar subquery yields one value; if the group holds more
-        ' than one account name the subquery returns several rows and the query fails.
-        sql += vbCrLf + " (select Nomeconto "
+        ' Aggregated per project so the scalar subquery yields one value; if the project holds more
+        ' than one account name in the group, the highest one is shown.
+        sql += vbCrLf + " (select max(Nomeconto) "
         sql += vbCrLf + " from TmpBilancio "
         sql += vbCrLf + " where "
         sql += vbCrLf + " TmpBilancio.idGruppo=" & Funzioni_leggi_conto_fornitori.Id_GruppoRimanenze()
-        sql += vbCrLf + " group by Nomeconto "
+        sql += vbCrLf + " and TmpBilancio.IdProgetto = progetti.Id "
         sql += vbCrLf + " ) as Nomeconto,"
         sql += vbCrLf + " case when (select sum(ParzialeEuroConto) as expr1 "
         sql += vbCrLf + " from TmpBilancio "
