@@ -15,9 +15,8 @@ Partial Module ModuleBilancioAllegati
         Dim RIgaInizio As Integer
         Riga = 0
         MyXl.Application.Visible = True
-        ' Together with Resume Next in the handler, any failing statement shows its message and
-        ' execution continues with the following statement, so a failed query leaves the sheet
-        ' partly filled.
+        ' Any failing statement shows its message in the handler, the recordsets are closed and
+        ' the routine ends.
         On Error GoTo ERR_CERCA
         TblInput = "select * from datiazienda"
         rrcd0.Open(TblInput, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
@@ -96,9 +95,10 @@ On Error GoTo ERR_CERCA
         sql = sql & vbCrLf & " progetti.titolobreve "
         sql = sql & vbCrLf & " ORDER BY "
         sql = sql & vbCrLf & " progetti.titolobreve, "
+        sql = sql & vbCrLf & " partitadoppia.IdProgetto, "
         ' Grouping is per project and per income group, so a project with income in several groups
-        ' yields several rows. Each row opens its own block and repeats the earlier-cost, revenue
-        ' and cost lookups.
+        ' yields several adjacent rows. Each row opens its own block; only the first row of a
+        ' project runs the earlier-cost, revenue and cost lookups.
         sql = sql & vbCrLf & " ParzialeEuroConto desc "
 
         rrcd1.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
@@ -122,6 +122,8 @@ On Error GoTo ERR_CERCA
                         MyXl.Application.Cells(Riga, N + 1).Value = .Fields(N).Value
                     Next N
                     MyXl.Application.Cells(Riga, 4).Value = .Fields(3).Value
+                    StringaUPFind = CStr(.Fields("IdProgetto").Value)
+                    If StringaUPFind <> stringaUPbef Then
                     MyXl.Application.Cells(Riga, 1).Select()
                     On Error GoTo ERR_CERCA
                     sql = " SELECT"
@@ -216,7 +218,9 @@ On Error GoTo ERR_CERCA
                         Loop
 
                     End If
-                    ' Riga is now the row after the last cost, and it becomes the block total row.
+                    End If
+                    ' Riga is now the row after the last cost (or the block's first row when the
+                    ' lookups were skipped), and it becomes the block total row.
                     ' For example, a block starting on row 8 with revenues on rows 8–9 and costs
                     ' on rows 10–11 totals on row 12 with =sum(G8:G12).
                     ApriSql.Stringa = "=sum(G" & RIgaInizio & ":G" & Riga & ") "
@@ -236,7 +240,8 @@ On Error GoTo ERR_CERCA
                         MyXl.Application.Selection.Interior.ColorIndex = 36
                     Next I
                     RIgaInizio = Riga
-                    rrcd2.Close()
+                    If StringaUPFind <> stringaUPbef Then rrcd2.Close()
+                    stringaUPbef = StringaUPFind
                     .MoveNext()
                 Loop
 
@@ -327,8 +332,9 @@ On Error GoTo ERR_CERCA
         Exit Sub
 ERR_CERCA:
         MsgBox(Err.Description)
-        ' Continues with the statement after the one that failed.
-        Resume Next
+        ' Closes the recordsets and ends the routine.
+        Close_rrcd()
+        Exit Sub
     End Sub
 
 End Module
