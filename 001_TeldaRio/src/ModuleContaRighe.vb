@@ -444,8 +444,9 @@ On Error Resume Next
             End If
 
             ' Every matching row is fetched in ascending order and only the first is read. SQL
-            ' Server puts NULL first in ascending order, so a single entry in range with a NULL
-            ' code makes that NULL the value tested.
+            ' Server puts NULL first in ascending order, so entries with a NULL code are left
+            ' out and the first row read holds the lowest code.
+            Ssql = Ssql & " and IdProgetto is not null"
             Ssql = Ssql & " Order by  Con"
 
 
@@ -479,7 +480,7 @@ On Error Resume Next
 
             Ssql = "select IdSedeCompetenza as Con"
             Ssql = Ssql & " from partitadoppia  "
-            Ssql = Ssql & " where "
+            Ssql = Ssql & " where IdSedeCompetenza is not null and "
 
             Ssql = Ssql & " datatransazione between " & StringaData(DataInizio)
             Ssql = Ssql & " and " & StringaData(DataFine)
@@ -523,7 +524,7 @@ On Error Resume Next
 
             Ssql = "select IdSedeAmm as Con"
             Ssql = Ssql & " from partitadoppia  "
-            Ssql = Ssql & " where "
+            Ssql = Ssql & " where IdSedeAmm is not null and "
 
             Ssql = Ssql & " datatransazione between " & StringaData(DataInizio)
             Ssql = Ssql & " and " & StringaData(DataFine)
@@ -567,7 +568,7 @@ On Error Resume Next
 
             Ssql = "select IdValuta as Con"
             Ssql = Ssql & " from partitadoppia  "
-            Ssql = Ssql & " where "
+            Ssql = Ssql & " where IdValuta is not null and "
             Ssql = Ssql & " datatransazione between " & StringaData(DataInizio)
             Ssql = Ssql & " and " & StringaData(DataFine)
 
@@ -596,8 +597,8 @@ On Error Resume Next
     End Function
 #Region "Contatti"
     ''' <summary>
-    ''' Without C_Contatto there is no WHERE, so the query returns one row per contact and only the
-    ''' first returned is read. C_Conto takes part only in the guard, never in the query.
+    ''' Without C_Contatto the distinct currencies of C_Conto are counted from RaggruppaValuteConti,
+    ''' over contacts above zero as in the contact views.
     ''' </summary>
     Public Function F_CountidContattoValute(ByRef DataInizio As Date, ByRef DataFine As Date, ByRef C_Valuta As Double, ByRef C_Conto As Double, ByRef C_Contatto As Double) As Double
 On Error Resume Next
@@ -624,9 +625,14 @@ On Error Resume Next
                 Ssql = Ssql & " where "
                 Ssql = Ssql & " ( idcontatto =" & C_Contatto
                 Ssql = Ssql & " ) "
+            Else
+                Ssql = "select count(distinct IdValuta) as Con"
+                Ssql = Ssql & " from RaggruppaValuteConti  "
+                Ssql = Ssql & " where ( idConto =" & C_Conto
+                Ssql = Ssql & " ) and ( IDContatto > 0 ) "
             End If
 
-            Ssql = Ssql & " group by idcontatto"
+            If IsNt(C_Contatto) = False Then Ssql = Ssql & " group by idcontatto"
 
             .Open(Ssql, cn, 1, 2)
             If .EOF = False Then
@@ -638,7 +644,7 @@ On Error Resume Next
 
     End Function
     ''' <summary>
-    ''' Same as F_CountidContattoValute, over RaggruppaProgettiContatti. Here errors raise to the
+    ''' Same as F_CountidContattoValute, over RaggruppaProgettiContatti and RaggruppaProgettiConti. Here errors raise to the
     ''' caller, and an early exit returns 0 through the unassigned function name.
     ''' </summary>
     Public Function F_CountidContattoProgetti(ByRef DataInizio As Date, ByRef DataFine As Date, ByRef C_Progetto As Double, ByRef C_Conto As Double, ByRef C_Contatto As Double) As Double
@@ -661,8 +667,13 @@ On Error Resume Next
                 Ssql = Ssql & " where "
                 Ssql = Ssql & " ( idcontatto =" & C_Contatto
                 Ssql = Ssql & " ) "
+            Else
+                Ssql = "select count(distinct IdProgetto) as Con"
+                Ssql = Ssql & " from RaggruppaProgettiConti  "
+                Ssql = Ssql & " where ( idConto =" & C_Conto
+                Ssql = Ssql & " ) and ( IDContatto > 0 ) "
             End If
-            Ssql = Ssql & " group by idcontatto"
+            If IsNt(C_Contatto) = False Then Ssql = Ssql & " group by idcontatto"
 
             .Open(Ssql, cn, 1, 2)
             If .EOF = False Then
@@ -697,8 +708,13 @@ On Error Resume Next
                 Ssql = Ssql & " where "
                 Ssql = Ssql & " ( idcontatto =" & C_Contatto
                 Ssql = Ssql & " ) "
+            Else
+                Ssql = "select count(distinct IdSedeCompetenza) as Con"
+                Ssql = Ssql & " from RaggruppaBranchConti  "
+                Ssql = Ssql & " where ( idConto =" & C_Conto
+                Ssql = Ssql & " ) and ( IDContatto > 0 ) "
             End If
-            Ssql = Ssql & " group by idcontatto"
+            If IsNt(C_Contatto) = False Then Ssql = Ssql & " group by idcontatto"
 
             .Open(Ssql, cn, 1, 2)
             If .EOF = False Then
@@ -729,8 +745,13 @@ On Error Resume Next
                 Ssql = Ssql & " where "
                 Ssql = Ssql & " ( idcontatto =" & C_Contatto
                 Ssql = Ssql & " ) "
+            Else
+                Ssql = "select count(distinct idsedeamm) as Con"
+                Ssql = Ssql & " from RaggruppaFieldConti  "
+                Ssql = Ssql & " where ( idConto =" & C_Conto
+                Ssql = Ssql & " ) and ( IDContatto > 0 ) "
             End If
-            Ssql = Ssql & " group by idcontatto"
+            If IsNt(C_Contatto) = False Then Ssql = Ssql & " group by idcontatto"
 
             .Open(Ssql, cn, 1, 2)
             If .EOF = False Then
@@ -763,7 +784,7 @@ On Error Resume Next
 
             Ssql = "select IdProgetto as Con"
             Ssql = Ssql & " from partitadoppia  "
-            Ssql = Ssql & " where "
+            Ssql = Ssql & " where IdProgetto is not null and "
             Ssql = Ssql & " datatransazione between " & StringaData(DataInizio)
             Ssql = Ssql & " and " & StringaData(DataFine)
 
@@ -864,7 +885,7 @@ On Error Resume Next
 
             Ssql = "select IdSedeAmm as Con"
             Ssql = Ssql & " from partitadoppia  "
-            Ssql = Ssql & " where "
+            Ssql = Ssql & " where IdSedeAmm is not null and "
 
             Ssql = Ssql & " datatransazione between " & StringaData(DataInizio)
             Ssql = Ssql & " and " & StringaData(DataFine)
@@ -910,7 +931,7 @@ On Error Resume Next
 
             Ssql = "select IdValuta as Con"
             Ssql = Ssql & " from partitadoppia  "
-            Ssql = Ssql & " where "
+            Ssql = Ssql & " where IdValuta is not null and "
 
             Ssql = Ssql & " datatransazione between " & StringaData(DataInizio)
             Ssql = Ssql & " and " & StringaData(DataFine)
