@@ -72,17 +72,17 @@ errore:
         comando = comando & " (Minimo < " & n & " ) AND (Massimo > " & n & " ) OR"
         comando = comando & " (Minimo < " & n & " ) AND (Massimo = " & n & " )"
         If Not IsNt(C_tipo) Then
-            comando = comando & " and idtipo = " & C_tipo
+            comando = comando & ") and idtipo = " & C_tipo
         Else
-            comando = comando & " and idtipo = 1"
+            comando = comando & ") and idtipo = 1"
         End If
 
         If Not IsNt(C_finanziatore) Then
             ' Doubling quotes keeps the funder a single SQL literal, but % and _ in it still act
             ' as Like wildcards.
-            comando = comando & ") and finanziatore like '" & Replace(C_finanziatore, "'", "''") & "'"
+            comando = comando & " and finanziatore like '" & Replace(C_finanziatore, "'", "''") & "'"
         Else
-            comando = comando & ") and finanziatore like 'ONG'"
+            comando = comando & " and finanziatore like 'ONG'"
         End If
 
         Dim ric As New Recordset
