@@ -157,7 +157,7 @@ Module ModuliDortevan
 		'******************************************************************************
 		'******************************************************************************
 		'******************************************************************************        
-		F_ImpegnoDesClienti = 0
+		F_ImpegnoDesClienti = ""
 		If IsNt(C_Riga) = True Then Exit Function
 		Dim rec As New Recordset
 		Dim Sqllocal As String
@@ -183,7 +183,7 @@ Module ModuliDortevan
 		'******************************************************************************
 		'******************************************************************************
 		'******************************************************************************        
-		F_ImpegnoDesFornitori = 0
+		F_ImpegnoDesFornitori = ""
 		If IsNt(C_Riga) = True Then Exit Function
 		Dim rec As New Recordset
 		Dim Sqllocal As String
