@@ -22,7 +22,7 @@ Module ModuloExcel
 		MyXl.Application.Visible = False
 		MyXl.Application.Visible = True
 
-		' Any error from here jumps to L1, which ends the function.
+		' Any error from here jumps to L1, which quits Excel and ends the function.
 		On Error GoTo L1
 
 		xlBook.Close(True)
@@ -99,6 +99,10 @@ Ltag:
 
 		End Select
 L1:
+		On Error GoTo -1
+		On Error Resume Next
+		xlBook.Close(False)
+		MyXl.Application.Quit()
 
 	End Function
 End Module
