@@ -27,7 +27,9 @@ Module ModuloNomeUtente
 		Dim lPnlenght As Integer
 		lPnlenght = 255
 		
-		WNetGetUserA(NOMEPc, sNomeUtente, lPnlenght)
-		NomeUtente = Left(sNomeUtente, InStr(sNomeUtente, Chr(0)) - 1)
+		Dim lEsito As Integer = WNetGetUserA(NOMEPc, sNomeUtente, lPnlenght)
+		Dim lFine As Integer = InStr(sNomeUtente, Chr(0))
+		If lEsito <> 0 Or lFine = 0 Then Return ""
+		NomeUtente = Left(sNomeUtente, lFine - 1)
 	End Function
 End Module
