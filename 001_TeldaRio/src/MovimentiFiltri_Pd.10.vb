@@ -156,8 +156,6 @@ Partial Class MovimentiFiltri_Pd
             SqlCampi = SqlCampi & vbCrLf & " , EstraiBilancioTutto.IdQuadro"
             SqlCampi = SqlCampi & vbCrLf & " , EstraiBilancioTutto.BudgetItem"
             SqlCampi = SqlCampi & vbCrLf & " , EstraiBilancioTutto.Dettagli"
-            SqlCampi = SqlCampi & vbCrLf & " , Gruppicoge.Gruppi"
-            SqlCampi = SqlCampi & vbCrLf & " , Gruppicoge.Sottogruppi"
 
             If Check15.CheckState = CheckState.Checked Then
                 SqlCampi = SqlCampi & vbCrLf & ", C.contoreport"
