@@ -232,7 +232,7 @@ Partial Class MovimentiFiltri_Pd
         End If
 
 
-        sql = sql & vbCrLf & " HAVING NOT (sum(ImportoDepositi-ImportoPrelievi) is null)"
+        sql = sql & vbCrLf & " HAVING NOT (sum(EuroDepositi-Europrelievi) is null)"
         On Error GoTo errore
         rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If Not rrcd0.EOF Then
@@ -315,7 +315,7 @@ Partial Class MovimentiFiltri_Pd
         End If
 
 
-        sql = sql & vbCrLf & " HAVING NOT (sum(ImportoDepositi-ImportoPrelievi) is null)"
+        sql = sql & vbCrLf & " HAVING NOT (sum(EuroDepositi-Europrelievi) is null)"
         On Error GoTo errore
         rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If Not rrcd0.EOF Then
