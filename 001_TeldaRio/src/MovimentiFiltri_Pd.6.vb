@@ -13,9 +13,8 @@ Partial Friend Class MovimentiFiltri_Pd
 
         ' VB's And does not short-circuit, so every later condition runs CDate on DataInizio.Text.
         ' The first two branches cover every case where IsNt holds for the start, so they must
-        ' stay first. A start before C_DataEsercizio but not before C_DataBilancio, with an end
-        ' date set, matches no branch, and the function then returns an empty string with no date
-        ' condition.
+        ' stay first. Every other start, with or without an end date, matches one of the later
+        ' branches.
         If IsNt(DataInizio.Text) And Not IsNt(DataFine.Text) Then
 
             ' The WHERE/AND choice reads sqlTemp, so sqlTemp must hold the query this filter is
@@ -160,7 +159,7 @@ Partial Friend Class MovimentiFiltri_Pd
 
             End If
 
-        ElseIf Not IsNt(DataInizio.Text) And CDate(DataInizio.Text) < C_DataBilancio And Not IsNt(DataFine.Text) Then
+        ElseIf Not IsNt(DataInizio.Text) And CDate(DataInizio.Text) < C_DataEsercizio And Not IsNt(DataFine.Text) Then
 
             n = InStr(1, sqlTemp, "where")
 
@@ -277,7 +276,7 @@ Partial Friend Class MovimentiFiltri_Pd
 
             End If
 
-        ElseIf Not IsNt(DataInizio.Text) And CDate(DataInizio.Text) < C_DataBilancio And IsNt(DataFine.Text) Then
+        ElseIf Not IsNt(DataInizio.Text) And CDate(DataInizio.Text) <= C_DataBilancio And IsNt(DataFine.Text) Then
 
             n = InStr(1, sqlTemp, "where")
 
