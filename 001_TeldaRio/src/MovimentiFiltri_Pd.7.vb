@@ -317,7 +317,7 @@ Partial Friend Class MovimentiFiltri_Pd
         'SELEZIONA SOLO LA RIGA CHE INTERESSA nel datagrid2
 
         DataGrid1.Rows(DataGrid1.FirstDisplayedScrollingRowIndex).Selected = False
-        DataGrid1.Rows(PosDgv1).Selected = False
+        DataGrid1.Rows(PosDgv1).Selected = True
 
 
         Calcola_totali()
