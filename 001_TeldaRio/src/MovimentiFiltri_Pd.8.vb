@@ -27,6 +27,7 @@ Partial Class MovimentiFiltri_Pd
         Dim DataDa As Date
         Dim DataA As Date
         DataConfronto = F_DataEsercizio()
+        On Error GoTo ErroreEsportazione
         DataDa = CDate(DataInizio1.Text)
         DataA = CDate(DataFine1.Text)
 
@@ -39,6 +40,7 @@ Partial Class MovimentiFiltri_Pd
         ' The Cells writes below go to whichever sheet is active. Each FocusSheet call must come
         ' before the writes meant for that sheet.
         MyXl.Application.Worksheets("Movimenti").Select
+        On Error Resume Next
 
         sql = ""
 
@@ -75,6 +77,9 @@ Partial Class MovimentiFiltri_Pd
             DataSet &= ValutaEc.Text
         End If
         SalvaXls((DataSet))
+        Exit Sub
+ErroreEsportazione:
+        MsgBox("Error - " & Err.Description)
     End Sub
 
 
@@ -204,6 +209,7 @@ PassaggioA:
         Dim DataDa As Date
         Dim DataA As Date
         DataConfronto = F_DataEsercizio()
+        On Error GoTo ErroreEsportazione
         DataDa = CDate(DataInizio1.Text)
         DataA = CDate(DataFine1.Text)
 
@@ -216,6 +222,7 @@ PassaggioA:
         GetExcel(NomeFile)
         MyXl.Application.Visible = True
         MyXl.Application.Worksheets("Movimenti").Select
+        On Error Resume Next
 
         sql = ""
 
@@ -241,6 +248,9 @@ PassaggioA:
             DataSet &= ValutaEc.Text
         End If
         SalvaXls((DataSet))
+        Exit Sub
+ErroreEsportazione:
+        MsgBox("Error - " & Err.Description)
     End Sub
     Private Sub PrintDgBotton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintDgBotton.Click
         Dim NomeTitolo As String
