@@ -275,7 +275,7 @@ errLeggiDati:
         On Error Resume Next
         ' Rows with a null Spunta are set to 0 before loading; with a project chosen only its rows
         ' are touched.
-        sql = "update partitadoppia set spunta = 0 where spunta is null "
+        sql = "update " & NomeContabilità & " set spunta = 0 where spunta is null "
         If IsNt(Id_Progetto) = False Then
             sql = sql & vbCrLf & " and  "
             sql = sql & vbCrLf & " IdProgetto = " & Id_Progetto
@@ -323,7 +323,7 @@ errLeggiDati:
                 Case Else
                     sql = sql & vbCrLf & " and "
             End Select
-            sql = sql & vbCrLf & " (  P.idsedeamm = " & C_Sede & ")"
+            sql = sql & vbCrLf & " (  P.IdSedecompetenza = " & C_Sede & ")"
         End If
         If IsNt(C_Valuta) = False Then
             Select Case InStr(1, sql, "where")
@@ -338,7 +338,12 @@ errLeggiDati:
         ' both ends inclusive; the outer parentheses keep the OR as one condition beside the other
         ' filters.
         If IsNt(DataInizio.Text) = False And IsNt(DataFine.Text) = False Then
-            sql = sql & vbCrLf & " and "
+            Select Case InStr(1, sql, "where")
+                Case 0
+                    sql = sql & vbCrLf & " where "
+                Case Else
+                    sql = sql & vbCrLf & " and "
+            End Select
             sql = sql & vbCrLf & " ("
             sql = sql & vbCrLf & " ("
             sql = sql & vbCrLf & " p.datatransazione between "
