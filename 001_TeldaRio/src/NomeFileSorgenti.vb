@@ -11,6 +11,7 @@ Module NomeFileSorgenti
 	Public Function Leggi_Backup() As String
 		Dim nome_Backup As String
         nome_Backup = ""
+        lineoftext = ""
         On Error Resume Next
 		' True makes the reader detect the text encoding from a byte order mark.
 		ApriSql.objStreamReader = New StreamReader("C:\coge\FilesETS\DirectoryBackup.txt", True)    
@@ -25,6 +26,7 @@ Module NomeFileSorgenti
 	''' </summary>
 	Public Sub NomeDirectoryDati(ByRef NAME As String)
 		On Error Resume Next
+		lineoftext = ""
 		
         ApriSql.objStreamReader = New StreamReader("C:\coge\FilesETS\IndirizzoServerCoge.txt", True)
         lineoftext = ApriSql.objStreamReader.ReadLine()
@@ -34,6 +36,7 @@ Module NomeFileSorgenti
 	End Sub
 	Public Sub LeggiDirectoryHq(ByRef NAME As String)
 		On Error Resume Next
+		lineoftext = ""
 		ApriSql.objStreamReader = New StreamReader("C:\coge\FilesETS\DirectoryHq.txt", True)
 		lineoftext = ApriSql.objStreamReader.ReadLine()
 		NAME = lineoftext
@@ -43,6 +46,7 @@ Module NomeFileSorgenti
 
     Public Sub LeggiDirectory(ByRef NAME As String)
         On Error Resume Next
+        lineoftext = ""
         ApriSql.objStreamReader = New StreamReader("C:\coge\FilesETS\Indirizzocogedati.txt", True)
         lineoftext = ApriSql.objStreamReader.ReadLine()
         NAME = lineoftext
