@@ -51,7 +51,9 @@ Function F_DataProroga(ByRef C_Progetto As Double) As String
     With Dbp
         .Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If Not .EOF Then
-            F_DataProroga = !IdDateProroga
+            If Not IsDBNull(.Fields("IdDateProroga").Value) Then
+                F_DataProroga = !IdDateProroga
+            End If
         End If
         .Close()
     End With
