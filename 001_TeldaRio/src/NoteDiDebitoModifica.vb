@@ -179,7 +179,11 @@ Friend Class NoteDiDebitoModifica
                 MsgBox(ModuleTraduzioni.S_WrongDate(), MsgBoxStyle.Critical)
                 rrcd4.Close()
                 VariabiliComuni.Id_Nota = 0
+                VariabiliComuni.N_transizione = 0
+                VariabiliComuni.Sede_Passaggio = 0
+                Command2.Enabled = False
                 Nrmov.Text = ""
+                Me.Cursor = Cursors.Default
                 Exit Sub
             End If
             rrcd4.Close()
@@ -190,7 +194,7 @@ Friend Class NoteDiDebitoModifica
         End If
         rrcd4.Close()
         MsgBox(ModuleTraduzioni.S_WrongData())
-        Command2.Enabled = True
+        Command2.Enabled = False
         Me.Cursor = Cursors.Default
     End Sub
 
