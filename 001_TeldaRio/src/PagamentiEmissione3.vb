@@ -128,11 +128,6 @@ Partial Friend Class PagamentiEmissione3
         Ridimensiona()
         CalcolaTotale()
         StampaDistinta()
-        On Error Resume Next
-        On Error Resume Next
-        Ridimensiona()
-        CalcolaTotale()
-        StampaDistinta()
 
 
         Me.Close()
@@ -970,10 +965,11 @@ Errore:
 
         sql = "select * from contatti where idcontatto = " & Id_banca
         rcd.Open(sql, cn, 1, 2)
-        TPG16.R16E = rcd!IBAN
-
-
-        rcd.Close()
+        Try
+            TPG16.R16E = rcd!IBAN
+        Finally
+            rcd.Close()
+        End Try
         TPG16.R16L = Space(83)
         AggiungiPagamento("TPG16R")
 
@@ -1222,7 +1218,7 @@ Errore:
         ' The batch total in cents, read from the text box, so it must already hold the sum of
         ' every payment. For example, 1234.56 becomes 123456, which is padded to
         ' "000000000123456".
-        Importo = Int(TotaleDistinta.Text * 100)
+        Importo = Int(Round(TotaleDistinta.Text * 100))
         StringaImporto = Importo
         TPGEF.REFG = "000000000000000"
         TPGEF.REFH = Format(StringaImporto, "000000000000000")
