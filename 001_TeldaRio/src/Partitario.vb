@@ -197,15 +197,14 @@ Friend Class Partitario
         Next
 
 
-        ' Runs after the grid is bound because Calcola_totali reads DataGrid1.CurrentRow.
         Calcola_totali()
         On Error Resume Next
-        ' Restores the scroll position saved in DataGrid1_Click and clears the selection the
+        ' Restores the scroll position and row saved in DataGrid1_Click, clearing the selection the
         ' rebinding makes.
         DataGrid1.FirstDisplayedScrollingRowIndex = PosStart1
         DataGrid1.Rows(DataGrid1.FirstDisplayedScrollingRowIndex).Selected = False
         DataGrid1.Rows(0).Selected = False
-        DataGrid1.Rows(PosDgv1).Selected = False
+        DataGrid1.Rows(PosDgv1).Selected = True
 
 	End Sub
 	Private Sub Calcola_totali()
@@ -229,8 +228,8 @@ Friend Class Partitario
         Pagato_euro = 0
 
 
-        If Not IsNothing.IsNt(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("EuroDare").Value) Then Ricevuto_euro = CDbl(rrcd0.Fields("EuroDare").Value)
-        If Not IsNothing.IsNt(DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("EuroDare").Value) Then Pagato_euro = CDbl(rrcd0.Fields("EuroAvere").Value)
+        If Not IsNothing.IsNt(rrcd0.Fields("EuroDare").Value) Then Ricevuto_euro = CDbl(rrcd0.Fields("EuroDare").Value)
+        If Not IsNothing.IsNt(rrcd0.Fields("EuroAvere").Value) Then Pagato_euro = CDbl(rrcd0.Fields("EuroAvere").Value)
 
         rrcd0.Close()
 
