@@ -370,19 +370,21 @@ Partial Module Per_ExcelBudget
             Col = Col + 1 'Tipo
             MyXl.Application.Cells(Rig, Col).Value = rrcd1.Fields("DescrizioneFunzione").Value
 
+            Col = Col + 1
+            MyXl.Application.Cells(Rig, Col).Value = rrcd1.Fields("descrizione").Value
             Col = 9
             MyXl.Application.Cells(Rig, Col).Value = rrcd1.Fields("DescrizioneFunzione").Value
             Col = 10
             MyXl.Application.Cells(Rig, Col).Value = rrcd1.Fields("Città").Value
             Col = Col + 1
             MyXl.Application.Cells(Rig, Col).Value = rrcd1.Fields("DataStart").Value
-            If CDate(rrcd1.Fields("DataStart").Value) < CDate("01/01/" & AnnoPrev) Then
-                MyXl.Application.Cells(Rig, Col).Value = "01/01/" & AnnoPrev
+            If CDate(rrcd1.Fields("DataStart").Value) < CDate("01/01/" & CInt(AnnoPrev - 1)) Then
+                MyXl.Application.Cells(Rig, Col).Value = "01/01/" & CInt(AnnoPrev - 1)
             End If
             Col = Col + 1
             MyXl.Application.Cells(Rig, Col).Value = rrcd1.Fields("DataFine").Value
-            If CDate(rrcd1.Fields("DataFine").Value) > CDate("31/12/" & AnnoPrev) Then
-                MyXl.Application.Cells(Rig, Col).Value = "31/12/" & AnnoPrev
+            If CDate(rrcd1.Fields("DataFine").Value) > CDate("31/12/" & CInt(AnnoPrev - 1)) Then
+                MyXl.Application.Cells(Rig, Col).Value = "31/12/" & CInt(AnnoPrev - 1)
             End If
             Col = Col + 1
             MyXl.Application.Cells(Rig, Col).Value = rrcd1.Fields("ImportoNetto").Value
@@ -512,8 +514,8 @@ L0:
         sql = sql & vbCrLf & " elencosedi.Città"
         On Error GoTo L1
         rrcd1.Open(sql, cn, 1, ADODB.LockTypeEnum.adLockPessimistic)
-        ' Writing restarts at row 7 of the same sheet.
-        Rig = 6
+        ' Writing continues below the staff rows already written on the same sheet.
+        If Rig < 6 Then Rig = 6
         rrD = 0
         Do While Not rrcd1.EOF
             i = 0
