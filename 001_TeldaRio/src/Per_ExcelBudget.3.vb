@@ -47,7 +47,7 @@ Partial Module Per_ExcelBudget
                     If ContaLivelli > 3 Then GoTo FineControllaLivelli1
 
                     LivelloN = LivelloN + 1
-                    arrayLivelli(LivelloN) = (iii)
+                    arrayLivelli(LivelloN) = (iii - 1)
 
                 End If
             Next
