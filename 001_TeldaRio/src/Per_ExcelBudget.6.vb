@@ -184,12 +184,7 @@ Partial Module Per_ExcelBudget
                         Totali_B(N_revisione, N_Interim, DateArray)
                     End If
 
-                    If Riga_InizioD = 10 Then
-                        Totali_D(N_revisione, N_Interim, DateArray)
-                        Totali_C(N_revisione, N_Interim, DateArray)
-                    Else
-                        Totali_A(N_revisione, N_Interim, DateArray)
-                    End If
+                    Totali_A(N_revisione, N_Interim, DateArray)
 
                     Intestazione_A(N_revisione, N_Interim, DateArray)
 
