@@ -54,21 +54,23 @@ Partial Module Per_ExcelBudget
         sql = "update ProgettiDettaglioRecuperi set tasso = 1 where tasso is null or tasso =0"
         EseguiSqlComm(sql)
 
-        Dim Tasso As Integer, VarIsoValuta As String
+        Dim Tasso As Long, VarIsoValuta As String, InCursore As Boolean
 
         With rrcd1
             ' Only currencies used in PrevisionaleAnno with an id above 1001 are refreshed.
             sql = "select id from valute where id > 1001 and exists (select idValuta from previsionaleanno where idValuta=valute.id)"
+            InCursore = True
             .Open(sql, cn, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
             Do While Not .EOF
+                InCursore = False
                 VarIsoValuta = F_ValutaIso(.Fields("id").Value)
                 ' The rate is cut to six decimals by scaling it to an integer. For example,
-                ' 1.08234567 becomes 1082345 here and 1.082345 after the later division. Integer
-                ' limits the scaled value, so rates above about 2147 do not fit.
+                ' 1.08234567 becomes 1082345 here and 1.082345 after the later division. Long
+                ' holds the scaled value.
                 Tasso = Int(F_CambioMedioInforEuro(AnnoPrev, VarIsoValuta) * 1000000)
-                ' The previous year's average is used only when the scaled rate comes out as
+                ' The previous year's average is used only when the rate comes out as zero or
                 ' exactly 1.
-                If Tasso = 1 Then Tasso = Int(F_CambioMedioInforEuro(AnnoPrev - 1, VarIsoValuta) * 1000000)
+                If Tasso = 0 OrElse Tasso = 1000000 Then Tasso = Int(F_CambioMedioInforEuro(AnnoPrev - 1, VarIsoValuta) * 1000000)
                 sql = "update previsionaleanno set tasso = " & Tasso & "  where anno = " & AnnoPrev & " and idValuta = " & .Fields("id").Value
                 ' With no current project, rows of every project for that year are updated.
                 If Not IsNt(Id_Progetto) Then
@@ -121,6 +123,7 @@ Partial Module Per_ExcelBudget
                 End If
                 EseguiSqlComm(sql)
 
+                InCursore = True
                 .MoveNext()
             Loop
             .Close()
@@ -129,9 +132,10 @@ Partial Module Per_ExcelBudget
         Exit Sub
 
 ' A failing statement shows its message, and Resume Next carries on with the following statement,
-' so the remaining updates and currencies still run.
+' so the remaining updates and currencies still run. A failure of the cursor itself ends the routine.
 errore:
         MsgBox(Err.Description)
+        If InCursore Then Exit Sub
         Resume Next
     End Sub
    
