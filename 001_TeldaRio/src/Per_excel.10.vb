@@ -110,8 +110,8 @@ Partial Module Per_excel
         sql = sql & vbCrLf & " OrdineBilancio.Natura, "
         sql = sql & vbCrLf & " budgetitem , "
         sql = sql & vbCrLf & " idcodice, "
-        ' Within the same group keys, rows come out by descending balance.
-        sql = sql & vbCrLf & " TmpBilancio.gruppi, saldo desc "
+        ' Within the same group and account keys, rows come out by descending balance.
+        sql = sql & vbCrLf & " TmpBilancio.gruppi, Sottogruppi, saldo desc "
 
         rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
