@@ -89,9 +89,9 @@ Partial Module Per_excel
         TblInput = TblInput & " ON tmpbilancio.idsedecompetenza = elencosedi.IdSede"
         TblInput = TblInput & " ORDER BY tmpbilancio.IdChiave"
         rsconti.Open(TblInput)
-        ' From here on, any failing statement is skipped and execution continues with the next
-        ' one.
-        On Error Resume Next
+        ' From here on, a failing statement shows its message and the sub goes on at Fine, which
+        ' closes the recordsets and offers the report for saving.
+        On Error GoTo Errore_Bilancio
 
         With rsconti
             If .RecordCount > 0 Then
@@ -187,10 +187,10 @@ Partial Module Per_excel
 
 
         rrcd1.Open(TblInput, cn, 1, 2)
-        ' With no entries in the range, the sub returns here. It skips Close_rrcd and SalvaXls, so
-        ' the workbook stays open and unsaved.
+        ' With no entries in the range, the sub jumps to Fine, which runs Close_rrcd and SalvaXls
+        ' on the empty report.
         If rrcd1.EOF() = True Then
-            Exit Sub
+            GoTo Fine
         End If
         ' With eight fields this writes only the header "Importo", into column G.
         For N = 7 To CShort(rrcd1.Fields.Count - 1)
@@ -323,7 +323,7 @@ Partial Module Per_excel
 
             ' A subgroup total is written only once a previous subgroup exists, so the first
             ' subgroup gets no total line ahead of it.
-            If Not MemoryConto = rrcd1.Fields("sottogruppi").Value() And Not IsNt(MemoryConto) Then
+            If Not MemoryConto = rrcd1.Fields("sottogruppi").Value() Then
                 'scrive il totale del gruppo precedente
                 'e il nome dell'attuale
                 i = i + 1
@@ -379,7 +379,43 @@ Partial Module Per_excel
             End With
 
         End While
+        'scrive i totali dell'ultimo sottogruppo, gruppo e macro
+        i = i + 1
+        If Not IsNt(MemoryConto) Then
+            Stringa = "=sum(C" & RigaConto & ":C" & i & ")"
+            MyXl.Application.Cells(i, 4).Value = Stringa
+            MyXl.Application.Cells(i, 2).Value = "Totale  " & MemoryConto
+        End If
+        i = i + 1
+        If Not IsNt(memoryMastro) Then
+            For N = 1 To CShort(rrcd1.Fields.Count - 1)
+                MyXl.Application.Cells(i, N).Font.Bold = True
+            Next N
+            Stringa = "=sum(C" & RigaMastro & ":C" & i & ")"
+            MyXl.Application.Cells(i, 4).Value = Stringa
+            MyXl.Application.Cells(i, 2).Value = "Totale  " & memoryMastro
+        End If
+        i = i + 3
+        If Not IsNt(IdMacroOld) Then
+            For N = 1 To CShort(rrcd1.Fields.Count - 1)
+                MyXl.Application.Cells(i, N).Font.Bold = True
+            Next N
+            Stringa = "=sum(C" & rr & ":C" & i & ")"
+            MyXl.Application.Cells(i, 5).Value = Stringa
+            MyXl.Application.Cells(i, 2).Value = "Totale  " & IdMacroOld
+            If IdMacroOld = "Patrimonio Passivo" Then
+                Stringa = "=E" & EOld & "-E" & i
+                MyXl.Application.Cells(i + 1, 5).Value = Stringa
+                MyXl.Application.Cells(i + 1, 2).Value = "Utile (Perdita) Esercizio  "
+            End If
+            If IdMacroOld = "Proventi" Then
+                Stringa = "=E" & RigaFinali & "-E" & i
+                MyXl.Application.Cells(i + 1, 5).Value = Stringa
+                MyXl.Application.Cells(i + 1, 2).Value = "Utile (Perdita) Esercizio  "
+            End If
+        End If
 Fine:
+        On Error Resume Next
         Call Close_rrcd()
 
         ' Excel is hidden before the save so the workbook is not shown while SalvaXls runs.
@@ -391,6 +427,8 @@ Fine:
         NomeFile = Percorso1 & "Bilancio.xlsx"
         SalvaXls(NomeFile)
         Exit Sub
+Errore_Bilancio:
+        MsgBox(Err.Description)
         Resume Fine
 
     End Sub
