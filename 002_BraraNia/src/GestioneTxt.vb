@@ -20,6 +20,7 @@ Module GestioneTxt
         End If
         TbDefinizione.Close()
         TbDefinizione = Nothing
+        CDb.Close()
         'Ottengo un indirizzo del tipo C:/Program FIles/...../master.mdf
         If Not IsNothing.IsNt(InStr(1, lS, "\")) Then
             ' The loop stops on the last backslash, so Left keeps the folder with its trailing
