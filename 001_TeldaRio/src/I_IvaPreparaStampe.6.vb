@@ -19,7 +19,7 @@ Partial Friend Class I_IvaPreparaStampe
         Select Case Liquidazione
 
             Case 1
-                If CDbl(Mese.Text) > 12 Then
+                If Not IsNumeric(Mese.Text) OrElse CDbl(Mese.Text) > 12 Then
                     MsgBox("Seleziona il mese")
                     Mese.Focus()
                     Exit Sub
@@ -29,7 +29,7 @@ Partial Friend Class I_IvaPreparaStampe
                     Exit Sub
                 End If
             Case 3
-                If CDbl(Mese.Text) > 4 Then
+                If Not IsNumeric(Mese.Text) OrElse CDbl(Mese.Text) > 4 Then
                     MsgBox("Seleziona il trimestre")
                     Mese.Focus()
                     Exit Sub
