@@ -594,13 +594,8 @@ uscita:
 
         Call CaricaCB(DCBitem1, sql, "NomeConto", "idconto")
         On Error Resume Next
-        ' The displayed text order follows CheckBox1, matching the sort order chosen for the group
-        ' list.
-        If CheckBox1.Checked Then
-            DCBitem1.Text = CaricaValore("Conti", "Nomeconto +' ' + Contoreport as Dettagli", "idConto", C_ContoR)
-        Else
-            DCBitem1.Text = CaricaValore("Conti", "Contoreport+' ' + Nomeconto as Dettagli", "idConto", C_ContoR)
-        End If
+        ' The list above is always code first, so the text is too.
+        DCBitem1.Text = CaricaValore("Conti", "Contoreport+' ' + Nomeconto as Dettagli", "idConto", C_ContoR)
     End Sub
     Private Sub DCBItem_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DCBItem.SelectionChangeCommitted
         If DCBItem.SelectedValue Is Nothing Then Exit Sub
@@ -738,10 +733,11 @@ uscita:
     End Sub
 
     Private Sub Registra()
-        On Error Resume Next
+        On Error GoTo ErroreRegistra
         ' An edit deletes every row of this transaction number and site before writing the three
-        ' new rows, so saving again replaces the entry instead of adding to it. Under On Error
-        ' Resume Next, a failing step is skipped and the following steps still run.
+        ' new rows, so saving again replaces the entry instead of adding to it. A failing step
+        ' stops the save, undoes the delete and the rows written so far and sets Errore.
+        cn.BeginTrans()
         cn.Execute("delete from partitadoppia where Numerotransazione  =" & N_transizione & " and idsede = " & Sede_Passaggio)
         ' This recordset serves only as an updatable target for AddNew. No row it returns is read.
         rrcd1.Open("select * from partitadoppia where idtransazione =0", cn, 1, 2)
@@ -976,6 +972,14 @@ uscita:
 
         rrcd1.Update()
         Call Close_rrcd()
+        cn.CommitTrans()
+        Exit Sub
 
+ErroreRegistra:
+        Errore = True
+        On Error GoTo -1
+        On Error Resume Next
+        cn.RollbackTrans()
+        Call Close_rrcd()
     End Sub
 End Class
