@@ -72,7 +72,7 @@ Partial Friend Class I_partita_doppia_ConValuta
             On Error Resume Next
             ' A row holds one side only, so saving a deposit clears both withdrawal fields first;
             ' with no deposit amount, focus moves to the withdrawal field instead.
-            If Eurodepositi.Text > 0 Or ImportoDepositi.Text > 0 Then
+            If (IsNumeric(Eurodepositi.Text) AndAlso Eurodepositi.Text > 0) Or (IsNumeric(ImportoDepositi.Text) AndAlso ImportoDepositi.Text > 0) Then
                 Europrelievi.Text = 0
                 ImportoPrelievi.Text = 0
 
