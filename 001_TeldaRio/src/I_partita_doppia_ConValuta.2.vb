@@ -311,9 +311,9 @@ Partial Friend Class I_partita_doppia_ConValuta
 
         sql = "SELECT ID,TitoloBreve"
         sql = sql & " From progetti "
-        ' A project is listed when it started in or before the current year, or when its extension
-        ' year is the current year or later.
-        sql = sql & " WHERE   (YEAR(IdDateStart) <  " & CurrentYear & " ) OR    (YEAR(IdDateStart) =  " & CurrentYear & " ) OR     (YEAR(IdDateProroga) >  " & CurrentYear & " ) OR   (YEAR(IdDateProroga) =  " & CurrentYear & " ) "
+        ' A project is listed when it started in or before the current year and its extension
+        ' year is the current year or later (or it has no extension date).
+        sql = sql & " WHERE   ((YEAR(IdDateStart) <  " & CurrentYear & " ) OR    (YEAR(IdDateStart) =  " & CurrentYear & " )) AND     ((YEAR(IdDateProroga) >  " & CurrentYear & " ) OR   (YEAR(IdDateProroga) =  " & CurrentYear & " ) OR (IdDateProroga IS NULL)) "
 
         sql = sql & " ORDER BY Titolobreve"
         Call CaricaCB(DcProgetto, sql, "TitoloBreve", "id")
