@@ -550,6 +550,7 @@ Errore:
 
 
         If LCase(NomeColonna) <> "spunta" Then Exit Sub
+        If e.RowIndex < 0 Then Exit Sub
         ValoreSpunta = ControllaCheckCell(DataGrid1, e.ColumnIndex)
         ' Scroll position and current row are saved before Ridimensiona reloads the grid, so the
         ' same rows can be shown and selected again afterwards.
