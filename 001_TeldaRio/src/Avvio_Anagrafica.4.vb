@@ -453,6 +453,7 @@ ErrHandler:
         If IsNt(DataGrid1.Rows.Count) Then
             Exit Sub
         End If
+        If e.RowIndex < 0 Then Exit Sub
         ' The row with id 101 is never updated from here.
         If DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("id").Value = 101 Then
             Exit Sub
