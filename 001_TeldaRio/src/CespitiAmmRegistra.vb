@@ -615,6 +615,7 @@ Friend Class CespitiAmmRegistra
         On Error Resume Next
         If DataGrid1 Is Nothing Then Exit Sub
         If IsNt(DataGrid1.Rows.Count) Then Exit Sub
+        If e.RowIndex < 0 Then Exit Sub
         If LCase(DataGrid1.Columns(e.ColumnIndex).Name) <> "seleziona" Then Exit Sub
 
         Dim SavCheck As Integer
