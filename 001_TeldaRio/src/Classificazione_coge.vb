@@ -705,6 +705,7 @@ ERR_Renamed:
     Private Sub DataGrid1_CellMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles DataGrid1.CellMouseClick
         On Error Resume Next
         If IsNt(DataGrid1.Rows.Count) Then Exit Sub
+        If e.RowIndex < 0 Then Exit Sub
         Dim ColumnB As String = DataGrid1.Columns(e.ColumnIndex).Name
 
         Select Case ColumnB
