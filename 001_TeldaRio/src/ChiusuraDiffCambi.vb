@@ -723,6 +723,7 @@ errore:
         Campo = DataGrid1.Columns.Item(e.ColumnIndex).Name
 
         If LCase(Campo) <> "spunta" Then Exit Sub
+        If e.RowIndex < 0 Then Exit Sub
         Valore = ControllaCheckCell(DataGrid1, e.ColumnIndex)
 
         PosStart1 = DataGrid1.FirstDisplayedScrollingRowIndex
