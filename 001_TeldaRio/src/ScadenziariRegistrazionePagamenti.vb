@@ -293,6 +293,7 @@ Friend Class ScadenziariRegistrazionePagamenti
         If IsNt(DataGrid1.Rows.Count) Then
             Exit Sub
         End If
+        If e.RowIndex < 0 Then Exit Sub
         Dim ColName As String = DataGrid1.Columns(e.ColumnIndex).Name
         Select Case LCase(ColName)
             Case "seleziona"
