@@ -66,7 +66,7 @@ Partial Module Per_ExcelBudget
             Col = Colonne1
             ' Example: Riga_InizioA 5 and z 20 give ff 15, and the formula covers rows 5 to 19.
             ff = CShort(z - Riga_InizioA)
-            Stringa = "=Somma(R[-" & ff & "]C:R[-1]C)"
+            Stringa = "=SUM(R[-" & ff & "]C:R[-1]C)"
             arrayRighe(rr) = z
             ' The counter stops at 100, so any later row overwrites that same slot.
             If rr < 100 Then
@@ -150,7 +150,7 @@ Partial Module Per_ExcelBudget
             arrayRigheB(0) = 0
         Else
             ff = CShort(z - Riga_InizioB)
-            Stringa = "=Somma(R[-" & ff & "]C:R[-1]C)"
+            Stringa = "=SUM(R[-" & ff & "]C:R[-1]C)"
         End If
         If rrB > 0 Then
             For i = 1 To rrB - 1
