@@ -33,7 +33,7 @@ Partial Module Per_ExcelBudget
 
             ' With no D subtotals, the sum covers the section's detail rows. For example, z = 20
             ' and Riga_InizioC = 12 give ff = 8, which sums rows 12 to 19.
-            Stringa = "=Somma(R[-" & ff & "]C:R[-1]C)"
+            Stringa = "=SUM(R[-" & ff & "]C:R[-1]C)"
 
         End If
 
@@ -122,7 +122,7 @@ Partial Module Per_ExcelBudget
 
         ff = z - Riga_InizioD
 
-        Stringa = "=Somma(R[-" & ff & "]C:R[-1]C)"
+        Stringa = "=SUM(R[-" & ff & "]C:R[-1]C)"
 
         ' This row is stored so the enclosing C total adds it as a separate term.
         arrayRigheD(rrD) = z
