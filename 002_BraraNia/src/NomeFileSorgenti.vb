@@ -12,6 +12,7 @@ Module NomeFileSorgenti
         ' Nothing, not an empty string.
         On Error Resume Next
         Dim stringreader As System.IO.StreamReader
+        lineoftext = ""
         stringreader = New System.IO.StreamReader("C:\coge\FilesETS\DirectoryBackup.txt", True)
         lineoftext = stringreader.ReadLine
         Name = lineoftext
@@ -27,6 +28,7 @@ Module NomeFileSorgenti
     Sub NomeDirectoryDati(ByRef NAME As String)
         On Error Resume Next
         Dim stringreader As System.IO.StreamReader
+        lineoftext = ""
         stringreader = New System.IO.StreamReader("C:\coge\FilesETS\IndirizzoServerCoge.txt", True)
         lineoftext = stringreader.ReadLine
         NAME = lineoftext
@@ -37,6 +39,7 @@ Module NomeFileSorgenti
     Sub LeggiDirectoryHq(ByRef NAME As String)
         On Error Resume Next
         Dim stringreader As System.IO.StreamReader
+        lineoftext = ""
         stringreader = New System.IO.StreamReader("C:\coge\FilesETS\DirectoryHq.txt", True)
         lineoftext = stringreader.ReadLine
         NAME = lineoftext
@@ -47,6 +50,7 @@ Module NomeFileSorgenti
     Sub LeggiDirectory(ByRef NAME As String)
         On Error Resume Next
         Dim stringreader As System.IO.StreamReader
+        lineoftext = ""
         stringreader = New System.IO.StreamReader("C:\coge\FilesETS\Indirizzocogedati.txt", True)
         lineoftext = stringreader.ReadLine
         NAME = lineoftext
