@@ -19,7 +19,7 @@ Module ModuloNomeUtente
         Utente = Space(255)
         lpName = vbNullString
         Len = 255
-        WNetGetUserA(lpName, Utente, Len)
+        If WNetGetUserA(lpName, Utente, Len) <> 0 Or InStr(Utente, Chr(0)) = 0 Then Return ""
         ' The user name is the text before the first null character.
         Utente = Left(Utente, InStr(Utente, Chr(0)) - 1)
         Return Utente
