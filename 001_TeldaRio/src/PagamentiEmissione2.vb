@@ -348,8 +348,11 @@ Partial Friend Class PagamentiEmissione2
         ' This is the IBAN of the own bank, the contact Id_banca.
         sql = "select * from contatti where idcontatto = " & Id_banca
         rcd.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-        TPG16.R16E = rcd.Fields("IBAN").Value
-        rcd.Close()
+        Try
+            TPG16.R16E = rcd.Fields("IBAN").Value
+        Finally
+            rcd.Close()
+        End Try
         TPG16.R16L = Space(83)
         AggiungiPagamento("TPG16R")
     End Sub
