@@ -176,11 +176,30 @@ Public Class ContabilitaTests
 
     <Fact>
     Public Sub ADollarEntryKeepsItsDollarAndEuroAmounts()
-        Dim n As Integer = Registra(Contabilita(), "100", 1003, "110")
+        Dim m As Avvio_contabilita = Contabilita()
+        Dim n As Integer = Registra(m, "100", 1003, "110")
         Assert.Equal(110D, Somma("ImportoDepositi", n))
         Assert.Equal(110D, Somma("ImportoPrelievi", n))
         Assert.Equal(100D, Somma("EuroDepositi", n))
         Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM partitadoppia WHERE IdValuta <> 1003 AND NumeroTransazione = " & n)))
+        ' Its deposit's euro raised in the correction, the dollars still balance but the euro don't: the save is refused.
+        Schermo.Completa(Sub() m.Command8.PerformClick())
+        Dim c As Correzione_contabilità = Schermo.Aperta(Of Correzione_contabilità)()
+        Schermo.Completa(Sub()
+                             DoppioClic(c.DataGrid1, "NumeroTransazione", n)
+                             c.Command3.PerformClick()
+                         End Sub)
+        Dim e As M_Partitadoppia_Errori = Schermo.Aperta(Of M_Partitadoppia_Errori)()
+        Assert.Equal({TeldaRio.S_WrongBalance()}, Schermo.Completa(Sub()
+                                                                     DoppioClic(e.DataGrid1, "euroDepositi", 100)
+                                                                     e.Eurodepositi.Text = "150" : Schermo.Tasto(e.Eurodepositi, ChrW(13))
+                                                                     e.Command1.PerformClick()
+                                                                 End Sub, DialogResult.Yes))
+        Assert.Equal(100D, Somma("EuroDepositi", n))
+        Schermo.Completa(Sub()
+                             e.Close()
+                             c.Close()
+                         End Sub)
     End Sub
 
     ''' <summary>A sale of 200 cashed in 2021, the year after the company's last closed one (31/12/2020), on a project of area 1.</summary>
@@ -467,6 +486,15 @@ Public Class ContabilitaTests
                              End Sub)
         Assert.Equal({TeldaRio.S_NonCompleto()}, t)
         Assert.Equal(0, Schermo.Leggi(Function() f.DataGrid1.Rows.Count))
+        ' Lines whose dollars balance while their euro don't: the entry is refused.
+        Dim ultimo As Integer = CInt(Programma.Valore(Db, "SELECT MAX(NumeroTransazione) FROM partitadoppia"))
+        t = Schermo.Completa(Sub()
+                                 Riga(f, 50001, "Cambio", "100", "", 1003, "110")
+                                 Riga(f, 51001, "Cambio", "", "90", 1003, "110")
+                                 f.Command1.PerformClick()
+                             End Sub, DialogResult.Yes)
+        Assert.Equal({TeldaRio.S_WrongBalance()}, t)
+        Assert.Equal(ultimo, CInt(Programma.Valore(Db, "SELECT MAX(NumeroTransazione) FROM partitadoppia")))
         Schermo.Completa(Sub() f.Command4.PerformClick())
     End Sub
 

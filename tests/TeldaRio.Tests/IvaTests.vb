@@ -406,6 +406,9 @@ Public Class IvaTests
         Assert.Matches("\tLiquidazioneIvaRiepilogoEuro(ND)?\t", Rapporti(prima))
         Assert.True(CDec(Programma.Valore(DbDef, "SELECT Credito FROM Ivamensile WHERE IdData = '20261231'")) >= 220D)
         Assert.Equal(New Date(2026, 12, 31), CDate(Programma.Valore(DbDef, "SELECT IdDataRiepilogativo FROM contatorepd")))
+        ' Run again, it overwrites the year's row and adds no second one.
+        Schermo.Completa(Sub() p.Command8.PerformClick(), DialogResult.No)
+        Assert.Equal(1, CInt(Programma.Valore(DbDef, "SELECT COUNT(*) FROM Ivamensile WHERE IdData = '20261231'")))
         Schermo.Esegui(Sub() p.Close())
     End Sub
 
