@@ -44,6 +44,17 @@ Public Class ContabilitaTests
         Return CDec(Programma.Valore(Db, "SELECT SUM(" & colonna & ") FROM partitadoppia WHERE NumeroTransazione = " & n))
     End Function
 
+    ''' <summary>Opens the entry's correction form from the corrections list; returns it.</summary>
+    Private Shared Function Correggi(ByVal m As Avvio_contabilita, ByVal n As Integer) As M_Partitadoppia_Errori
+        Schermo.Completa(Sub() m.Command8.PerformClick())
+        Dim c As Correzione_contabilità = Schermo.Aperta(Of Correzione_contabilità)()
+        Schermo.Completa(Sub()
+                             DoppioClic(c.DataGrid1, "NumeroTransazione", n)
+                             c.Command3.PerformClick()
+                         End Sub)
+        Return Schermo.Aperta(Of M_Partitadoppia_Errori)()
+    End Function
+
     <Fact>
     Public Sub AnEntryIsPostedCorrectedAndDeleted()
         Dim m As Avvio_contabilita = Contabilita()
@@ -53,13 +64,7 @@ Public Class ContabilitaTests
         Dim senzaSede As String = "SELECT COUNT(*) FROM partitadoppia WHERE NumeroTransazione = " & n & " AND (IdSedeCompetenza IS NULL OR IdSedeCompetenza <> IDSede)"
         Assert.Equal(0, CInt(Programma.Valore(Db, senzaSede)))
 
-        Schermo.Completa(Sub() m.Command8.PerformClick())
-        Dim c As Correzione_contabilità = Schermo.Aperta(Of Correzione_contabilità)()
-        Schermo.Completa(Sub()
-                             DoppioClic(c.DataGrid1, "NumeroTransazione", n)
-                             c.Command3.PerformClick()
-                         End Sub)
-        Dim e As M_Partitadoppia_Errori = Schermo.Aperta(Of M_Partitadoppia_Errori)()
+        Dim e As M_Partitadoppia_Errori = Correggi(m, n)
         Schermo.Completa(Sub()
                                                                   DoppioClic(e.DataGrid1, "euroDepositi", 100)
                                                                   e.Eurodepositi.Text = "150" : Schermo.Tasto(e.Eurodepositi, ChrW(13))
@@ -71,7 +76,7 @@ Public Class ContabilitaTests
         Assert.Equal(150D, Somma("EuroPrelievi", n))
         Assert.Equal(0, CInt(Programma.Valore(Db, senzaSede)))
 
-        c = Schermo.Aperta(Of Correzione_contabilità)()
+        Dim c As Correzione_contabilità = Schermo.Aperta(Of Correzione_contabilità)()
         Schermo.Completa(Sub()
                              DoppioClic(c.DataGrid1, "NumeroTransazione", n)
                              c.Command2.PerformClick()
@@ -183,23 +188,16 @@ Public Class ContabilitaTests
         Assert.Equal(100D, Somma("EuroDepositi", n))
         Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM partitadoppia WHERE IdValuta <> 1003 AND NumeroTransazione = " & n)))
         ' Its deposit's euro raised in the correction, the dollars still balance but the euro don't: the save is refused.
-        Schermo.Completa(Sub() m.Command8.PerformClick())
-        Dim c As Correzione_contabilità = Schermo.Aperta(Of Correzione_contabilità)()
-        Schermo.Completa(Sub()
-                             DoppioClic(c.DataGrid1, "NumeroTransazione", n)
-                             c.Command3.PerformClick()
-                         End Sub)
-        Dim e As M_Partitadoppia_Errori = Schermo.Aperta(Of M_Partitadoppia_Errori)()
+        Dim e As M_Partitadoppia_Errori = Correggi(m, n)
         Assert.Equal({TeldaRio.S_WrongBalance()}, Schermo.Completa(Sub()
                                                                      DoppioClic(e.DataGrid1, "euroDepositi", 100)
                                                                      e.Eurodepositi.Text = "150" : Schermo.Tasto(e.Eurodepositi, ChrW(13))
                                                                      e.Command1.PerformClick()
                                                                  End Sub, DialogResult.Yes))
         Assert.Equal(100D, Somma("EuroDepositi", n))
-        Schermo.Completa(Sub()
-                             e.Close()
-                             c.Close()
-                         End Sub)
+        Schermo.Completa(Sub() e.Close())
+        Dim c As Correzione_contabilità = Schermo.Aperta(Of Correzione_contabilità)()
+        Schermo.Completa(Sub() c.Close())
     End Sub
 
     ''' <summary>A sale of 200 cashed in 2021, the year after the company's last closed one (31/12/2020), on a project of area 1.</summary>
