@@ -166,7 +166,7 @@ Public Module Schermo
     End Function
 
     Private Function ChiudiMessaggio(ByVal risposta As DialogResult) As String
-        For Each f As Form In Application.OpenForms
+        For Each f As Form In Aperte()
             If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible Then
                 Dim testo As Object = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
                 f.DialogResult = risposta
@@ -176,10 +176,20 @@ Public Module Schermo
         Return Nothing
     End Function
 
+    ''' <summary>The open forms, read from the test's thread while the UI thread may open or close one (then read again).</summary>
+    Private Function Aperte() As Form()
+        Do
+            Try
+                Return Application.OpenForms.Cast(Of Form)().ToArray()
+            Catch ex As InvalidOperationException
+            End Try
+        Loop
+    End Function
+
     ''' <summary>The open form of the given type, once it is on screen (Nothing after the seconds given).</summary>
     Public Function Aperta(Of T As Form)(Optional ByVal secondi As Integer = 60) As T
         For n As Integer = 0 To secondi * 10
-            Dim f As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
+            Dim f As T = Aperte().OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
             If f IsNot Nothing Then Return f
             Thread.Sleep(100)
         Next
