@@ -177,7 +177,7 @@ Public Module Schermo
     End Function
 
     ''' <summary>The open forms, read from the test's thread while the UI thread may open or close one (then read again).</summary>
-    Private Function Aperte() As Form()
+    Public Function Aperte() As Form()
         Do
             Try
                 Return Application.OpenForms.Cast(Of Form)().ToArray()

@@ -326,11 +326,8 @@ Public Class ContabilitaTests
         Dim m As Avvio_contabilita = Contabilita()
         Threading.Tasks.Task.Run(Sub()
                                      For k = 1 To 600
-                                         Try
-                                             Dim i As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Visible AndAlso x.Text = "Anno da elaborare")
-                                             If i IsNot Nothing Then i.DialogResult = DialogResult.OK : Return
-                                         Catch ex As InvalidOperationException
-                                         End Try
+                                         Dim i As Form = Schermo.Aperte().FirstOrDefault(Function(x) x.Visible AndAlso x.Text = "Anno da elaborare")
+                                         If i IsNot Nothing Then i.DialogResult = DialogResult.OK : Return
                                          Threading.Thread.Sleep(100)
                                      Next
                                  End Sub)
