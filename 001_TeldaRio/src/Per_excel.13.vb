@@ -68,10 +68,12 @@ L0: 'Code for handling the error.
                 If iTries < 25 Then
                     On Error Resume Next
                     xlBook = MyXl.Workbooks.Open(txtFile)
+                    On Error GoTo L0
                     Resume
                 Else
                     On Error Resume Next
                     MsgBox("File locked ???")
+                    CloseExcel()
                     xlBook = Nothing
                     MyXl = Nothing
                     Exit Sub
@@ -79,6 +81,7 @@ L0: 'Code for handling the error.
             Case 361
                 GoTo L11
         End Select
+        Resume L1
 L1:
         On Error GoTo L3
         FocusSheet("Expat")
@@ -310,9 +313,11 @@ L1:
                 ia = ia + 1
                 rrcd1.Fields("Curr").Value = Trim(CStr(MyXl.Application.Cells(i, ia).Value))
                 ia = ia + 1
-                rrcd1.Fields("salario").Value = Trim(CStr(MyXl.Application.Cells(i, ia).Value))
+                rrcd1.Fields("salario").Value = 0
+                If Trim(CStr(MyXl.Application.Cells(i, ia).Value)) <> "" Then rrcd1.Fields("salario").Value = Trim(CStr(MyXl.Application.Cells(i, ia).Value))
                 ia = ia + 1
-                rrcd1.Fields("Diaria").Value = Trim(CStr(MyXl.Application.Cells(i, ia).Value))
+                rrcd1.Fields("Diaria").Value = 0
+                If Trim(CStr(MyXl.Application.Cells(i, ia).Value)) <> "" Then rrcd1.Fields("Diaria").Value = Trim(CStr(MyXl.Application.Cells(i, ia).Value))
                 ia = ia + 1
                 rrcd1.Fields("DataInizio").Value = Trim(CStr(MyXl.Application.Cells(i, ia).Value))
                 ia = ia + 1
@@ -384,6 +389,10 @@ L1:
                 If IsNt(rrcd1.Fields("Mese11").Value) Then rrcd1.Fields("Mese11").Value = 0
                 If IsNt(rrcd1.Fields("Mese12").Value) Then rrcd1.Fields("Mese12").Value = 0
 
+                varAppo = rrcd1.Fields("mese1").Value
+                varAppo = varAppo + rrcd1.Fields("mese2").Value + rrcd1.Fields("mese3").Value + rrcd1.Fields("mese4").Value + rrcd1.Fields("Mese5").Value + rrcd1.Fields("Mese6").Value + rrcd1.Fields("Mese7").Value + rrcd1.Fields("Mese8").Value + rrcd1.Fields("Mese9").Value + rrcd1.Fields("Mese10").Value + rrcd1.Fields("Mese11").Value + rrcd1.Fields("Mese12").Value
+                rrcd1.Fields("importo").Value = varAppo
+
                 MyXl.Application.Cells(i, 1).Select()
 
                 Cn_rcd1Update(rrcd1)
@@ -404,7 +413,7 @@ L1:
         sql = "delete from tempPersonale" & NomePc & " where "
         sql = sql & vbCrLf & " not titolobreve > '0'"
         sql = sql & vbCrLf & " and  not sede > '0'"
-        sql = sql & vbCrLf & " and not  (mese1+mese2+mese3+mese4+mese5+Mese6+mese7+mese8+mese9+Mese10+mese11+mese12+Precedente+Successivo) > 0 "
+        sql = sql & vbCrLf & " and not  (mese1+mese2+mese3+mese4+mese5+Mese6+mese7+mese8+mese9+Mese10+mese11+mese12) > 0 "
         sql = sql & vbCrLf & " and not  (salario+diaria)>0 "
         EseguiSqlComm(sql)
         With rrcd1
@@ -463,8 +472,8 @@ L1:
                     rrcd2.Fields("ContrMae").Value = 0
                     rrcd2.Fields("Donazione").Value = 0
                     rrcd2.Fields("Annullamento").Value = 0
-                    ' Annullamento is set only when chiuso is not null and does not start with N.
-                    If Not IsNt(rrcd1.Fields("chiuso").Value) And Not rrcd1.Fields("chiuso").Value Like "N*" Then
+                    ' Annullamento is set only when chiuso is not null and is true.
+                    If Not IsNt(rrcd1.Fields("chiuso").Value) AndAlso CBool(rrcd1.Fields("chiuso").Value) Then
                         rrcd2.Fields("Annullamento").Value = True
                     End If
 
