@@ -42,7 +42,7 @@ L0:     ApriSql.Stringa = Err.Number
             Case 361
         End Select
 L1:
-        On Error GoTo L3
+        On Error GoTo L2
 
         FocusSheet("Banche")
 
