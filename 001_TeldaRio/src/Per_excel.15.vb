@@ -40,6 +40,12 @@ errGetExcel:
                     Exit Sub
                 End If
             Case 361
+                Resume Prosegui
+            Case Else
+                On Error Resume Next
+                xlBook = Nothing
+                MyXl = Nothing
+                Exit Sub
         End Select
 
 Prosegui:
@@ -151,6 +157,7 @@ OutNorec:
 ' closed.
 Chiudi:
 
+        If rrcd1.State <> 0 Then rrcd1.Close()
         MyXl.Application.Visible = False
         CloseExcel()
         On Error Resume Next
