@@ -11,6 +11,7 @@ Partial Module Per_excel
         ' ************************************************************
         Dim Selezioni As Object
         Dim Sfondi As Object
+        Dim RigaFineMastro As Long
 
         Riga = Riga + 1
         If IsNt(NomeTabExc) = True Then
@@ -21,6 +22,7 @@ Partial Module Per_excel
         ' remembered yet.
         If IsNt(MemoryConto) = False Then
             Riga = Riga + 1
+            RigaFineMastro = Riga - 1
 
             ' Sums from the account's first row to the row above. For example, RigaInizioConto 3
             ' and Riga 10 give "=sum(C3:C9)" in row 10.
@@ -49,6 +51,7 @@ Partial Module Per_excel
 
         Else
             RigaInizioConto = 3
+            RigaFineMastro = Riga
         End If
         '' ************************************************************
         '' ''''FINE  TOTALE CONTO
@@ -83,16 +86,16 @@ Partial Module Per_excel
                     Sfondi = Nothing
                 Next N
 
-                ApriSql.Stringa = "=sum(C" & RigaInizioMastro & ":C" & Riga - 1 & ")"
+                ApriSql.Stringa = "=sum(C" & RigaInizioMastro & ":C" & RigaFineMastro & ")"
                 MyXl.Application.Cells(Riga, 3).Value = ApriSql.Stringa
 
-                ApriSql.Stringa = "=sum(D" & RigaInizioMastro & ":D" & Riga - 1 & ")"
+                ApriSql.Stringa = "=sum(D" & RigaInizioMastro & ":D" & RigaFineMastro & ")"
                 MyXl.Application.Cells(Riga, 4).Value = ApriSql.Stringa
 
-                ApriSql.Stringa = "=sum(E" & RigaInizioMastro & ":E" & Riga - 1 & ")"
+                ApriSql.Stringa = "=sum(E" & RigaInizioMastro & ":E" & RigaFineMastro & ")"
                 MyXl.Application.Cells(Riga, 5).Value = ApriSql.Stringa
 
-                ApriSql.Stringa = "=sum(F" & RigaInizioMastro & ":F" & Riga - 1 & ")"
+                ApriSql.Stringa = "=sum(F" & RigaInizioMastro & ":F" & RigaFineMastro & ")"
                 MyXl.Application.Cells(Riga, 6).Value = ApriSql.Stringa
 
                 MyXl.Application.Cells(Riga, 2).Value = "Totale  " & memoryMastro
