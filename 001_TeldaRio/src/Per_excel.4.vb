@@ -198,6 +198,7 @@ Partial Module Per_excel
             rrcd2.Close()
 NonTrovato:
 
+            On Error GoTo -1
             On Error Resume Next
 
             rrcd0.MoveNext()
