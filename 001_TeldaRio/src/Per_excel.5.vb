@@ -27,10 +27,11 @@ Partial Module Per_excel
         'apertura archivio dati per lettura parametri
 
         rs.Open("Select * from progetti where id = " & CDbl(C_Progetto), cn, 1, 2)
-        ' When no project matches, this jumps to loopcall, skipping the workbook load and every
-        ' data step.
+        ' When no project matches, the recordset is closed and the routine ends without loading
+        ' or saving the workbook.
         If rs.EOF = True Then
-            GoTo loopcall
+            rs.Close()
+            Exit Sub
         End If
         rs.MoveFirst()
         IDSede = rs.Fields("idsede").Value
@@ -112,6 +113,7 @@ Partial Module Per_excel
         TblInput = TblInput & " FROM partitadoppia "
         TblInput = TblInput & " inner join conti on partitadoppia.idconto = conti.idconto "
         TblInput = TblInput & " where partitadoppia.IDConto = " & Nome_Tabella & ".IDConto "
+        TblInput = TblInput & " and partitadoppia.idprogetto = " & C_Progetto
         TblInput = TblInput & " and conti.idchiave not like 'Z%')  "
 
 
@@ -199,8 +201,8 @@ riprova:
 
         MyXl.Cells(6, 6).Value = "Currencies :"
 
-        ' This recordset is still read after the paste, when the Input sheet loop walks it for
-        ' transfer totals, so it is closed only there.
+        ' This recordset is reopened with the currency ids after the paste, when the Input sheet
+        ' loop walks it for transfer totals, so it is closed only there.
         rs.Open(TblInput, cn, 1, 2)
         MyXl.Visible = True
 
@@ -210,6 +212,11 @@ riprova:
         ' Currency names are pasted downward from F9, one row per record.
         xlSheet.Range("F9").CopyFromRecordset(rs)
         rs.Close()
+        Dim CmdValute As New Command
+        CmdValute.ActiveConnection = cn
+        CmdValute.CommandText = "SELECT min(valuteloco.id) AS id FROM valuteloco where (valuteloco.IdSede = ?) or (valuteloco.id = 1001) GROUP BY valuteloco.Descrizione order by valuteloco.Descrizione"
+        CmdValute.Parameters.Append(CmdValute.CreateParameter("IdSede", DataTypeEnum.adDouble, ParameterDirectionEnum.adParamInput, 8, IDSede))
+        rs.Open(CmdValute, , 1, 2)
 
 
         X = 6
@@ -290,7 +297,7 @@ riprova:
                 i = 0
             End If
         End With
-' Reached both after normal flow and when the project is not found.
+' Reached after normal flow.
 loopcall:
         Close_rrcd()
 
