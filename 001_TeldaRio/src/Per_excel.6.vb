@@ -243,14 +243,20 @@ Partial Module Per_excel
                     For N = rrcd1.Fields.Count - 2 To rrcd1.Fields.Count - 1
                         MyXl.Application.Cells(i, N + 1).Value = rrcd1.Fields(N).Value
                     Next
-                    For N = 0 To rrcd1.Fields.Count - 1
-                        MyXl.Application.Cells(i + 1, N + 1).Value = rrcd1.Fields(N).Value
-                    Next
-
-                    N = N + 1
+                    N = rrcd1.Fields.Count
                 End With
                 rrcd1.MoveNext()
             End While
+            i = i + 1
+            ApriSql.Stringa = "=sum(K" & StartSommaProgressiv & ":K" & i - 1 & ")"
+            MyXl.Application.Cells(i, N + 1).Value = ApriSql.Stringa
+            ApriSql.Stringa = "=sum(L" & StartSommaCategory & ":L" & i - 1 & ")"
+            MyXl.Application.Cells(i, N + 1 + 1).Value = ApriSql.Stringa
+            ApriSql.Stringa = "=sum(M" & StartLivSup & ":M" & i - 1 & ")"
+            MyXl.Application.Cells(i, N + 1 + 1 + 1).Value = ApriSql.Stringa
+            ApriSql.Stringa = "=sum(N" & LinStartMastro & ":N" & i - 1 & ")"
+            MyXl.Application.Cells(i, N + 1 + 1 + 1 + 1).Value = ApriSql.Stringa
+            MyXl.Application.Cells(i, N - 1).Value = "Totale  " & Livello & "." & LivelloPrec & "." & Categoria & "." & MemoryConto
         End If
 
 L0:
