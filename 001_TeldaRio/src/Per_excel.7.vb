@@ -212,6 +212,7 @@ Errore2:
         ' The application is hidden again before saving, since it was made visible while the
         ' sheets were being filled.
         GestisciExcel.MyXl.Application.Visible = False
+        NomeFileSorgenti.NomeDirectoryDati(NewFileXls)
         Mid(NewFileXls, 1, 1) = "C"
         NomeFileXls = NewFileXls & "Bilancio.xlsx"
         GestisciExcel.SalvaXls(NomeFileXls)
