@@ -47,8 +47,8 @@ Partial Module Per_excel
 
         ExportRsetInXls("A5", sql)
 
-        ' Selection starts at row 4, one row above the export anchor; e.g. 10 rows give "A4:U13".
-        Stringa = "A4:U" + CStr(N_RigheRset + 3)
+        ' Selection starts at row 4, one row above the export anchor; e.g. 10 rows give "A4:U14".
+        Stringa = "A4:U" + CStr(N_RigheRset + 4)
         MyXl.Application.Visible = True
 
         MyXl.Application.Cells(2, 1).select()
