@@ -43,6 +43,7 @@ Partial Module Per_excel
         Next iii
         Do While Not rrcd30.EOF
             rrcd30.MoveNext()
+            If rrcd30.EOF Then Exit Do
             ' Scanning starts past the deepest dot found so far, so a later code adds levels only
             ' for dots beyond it.
             For iii = arrayLivelli(LivelloN) + 2 To Len(rrcd30.Fields("ContoReport").Value)
@@ -50,7 +51,7 @@ Partial Module Per_excel
                     ContaLivelli = ContaLivelli + 1
                     If ContaLivelli > 3 Then GoTo esci0
                     LivelloN = LivelloN + 1
-                    arrayLivelli(LivelloN) = iii
+                    arrayLivelli(LivelloN) = iii - 1
                 End If
             Next iii
 
