@@ -125,6 +125,7 @@ Module Per_excel_BilancioBi
         memoryMastro = ""
         memoryQuadro = ""
         RigaInizioQuadro = 0
+        Per_excel_BilancioBi.memoryQuadro = Nothing
 
         While rrcd1.EOF = False
             With rrcd1
@@ -138,9 +139,9 @@ Module Per_excel_BilancioBi
                     memoryGruppo = " "
                     memoryMastro = " "
                     IntestazioneMastro()
-                    memoryGruppo = rrcd1.Fields("gruppi").Value
+                    memoryGruppo = rrcd1.Fields("gruppi").Value & ""
                     IntestazioneConto()
-                    memoryMastro = rrcd1.Fields("sottogruppi").Value
+                    memoryMastro = rrcd1.Fields("sottogruppi").Value & ""
                     ' The start rows are set after the headings, so the next detail row, written
                     ' at Riga + 1, falls inside every subtotal range.
                     RigaInizioMastro = Riga
@@ -150,18 +151,18 @@ Module Per_excel_BilancioBi
 
                 ' A change of Gruppi within a section writes new group and account headings, and
                 ' the start rows then move past a blank row.
-                If (memoryGruppo <> rrcd1.Fields("gruppi").Value) And IsNt(memoryGruppo) = False Then
+                If (memoryGruppo <> rrcd1.Fields("gruppi").Value & "") And IsNt(memoryGruppo) = False Then
                     If IsNt(memoryMastro) = False Then
                         IntestazioneMastro()
                         memoryMastro = " "
                         IntestazioneConto()
-                        memoryGruppo = rrcd1.Fields("gruppi").Value
-                        memoryMastro = rrcd1.Fields("sottogruppi").Value
+                        memoryGruppo = rrcd1.Fields("gruppi").Value & ""
+                        memoryMastro = rrcd1.Fields("sottogruppi").Value & ""
                         RigaInizioMastro = Riga
                         RigaInizioConto = Riga
                     End If
-                    memoryMastro = rrcd1.Fields("sottogruppi").Value
-                    memoryGruppo = rrcd1.Fields("gruppi").Value
+                    memoryMastro = rrcd1.Fields("sottogruppi").Value & ""
+                    memoryGruppo = rrcd1.Fields("gruppi").Value & ""
 
                     ' Leaves a blank row between groups.
                     Riga = Riga + 1
@@ -171,9 +172,9 @@ Module Per_excel_BilancioBi
 
 
                 ' A change of Sottogruppi alone only writes a new account heading.
-                If (memoryMastro <> rrcd1.Fields("sottogruppi").Value) And IsNt(memoryMastro) = False Then
+                If (memoryMastro <> rrcd1.Fields("sottogruppi").Value & "") And IsNt(memoryMastro) = False Then
                     IntestazioneConto()
-                    memoryMastro = rrcd1.Fields("sottogruppi").Value
+                    memoryMastro = rrcd1.Fields("sottogruppi").Value & ""
                     RigaInizioConto = Riga
                 End If
                 Riga = Riga + 1
@@ -510,7 +511,7 @@ vaialebligrez:
         MyXl.Cells(Riga, 7).Value = ApriSql.Stringa
         ApriSql.Stringa = "=sum(H6:H" & Riga - 1 & ") "
         MyXl.Cells(Riga, 8).Value = ApriSql.Stringa
-        ApriSql.Stringa = "=sum(I6:I" & Riga - 1 & ") "
+        ApriSql.Stringa = "=D" & Riga & "/H" & Riga & "*100 "
         MyXl.Cells(Riga, 9).Value = ApriSql.Stringa
         For i = 1 To 9
             MyXl.Cells(Riga, i).Font.Bold = True
@@ -756,7 +757,7 @@ vaialebligrez:
 
         ' A total is written only when the Sottogruppi value changes. Otherwise only the start row
         ' moves.
-        If IsNt(MemoryConto) = False And MemoryConto <> rrcd1.Fields("sottogruppi").Value Then
+        If IsNt(MemoryConto) = False And MemoryConto <> rrcd1.Fields("sottogruppi").Value & "" Then
 
             Riga = Riga + 1
             ApriSql.Stringa = "=sum(C" & RigaInizioConto & ":C" & Riga & ")"
@@ -772,7 +773,7 @@ vaialebligrez:
             RigaInizioConto = Riga
         End If
 
-        MemoryConto = rrcd1.Fields("sottogruppi").Value
+        MemoryConto = rrcd1.Fields("sottogruppi").Value & ""
 
 
         Riga = Riga + 1
@@ -864,7 +865,7 @@ vaialebligrez:
 
         End If
 
-        memoryMastro = rrcd1.Fields("gruppi").Value
+        memoryMastro = rrcd1.Fields("gruppi").Value & ""
         For N = 1 To rrcd1.Fields.Count - 1
             MyXl.Cells(Riga, N).Font.Bold = True
         Next N
@@ -1055,10 +1056,10 @@ vaialebligrez:
                         .ColorIndex = 44
                     End With
                 Next N
-                ' Here the result is the Oneri total minus the Proventi total: Oneri 80,000 and
-                ' Proventi 95,000 give -15,000. RigaProventi is set only when a Proventi section
+                ' Here the result is the Proventi total minus the Oneri total: Oneri 80,000 and
+                ' Proventi 95,000 give 15,000. RigaProventi is set only when a Proventi section
                 ' closes, so that section must come before Oneri.
-                ApriSql.Stringa = "=E" & RigaOneri & "-E" & RigaProventi
+                ApriSql.Stringa = "=E" & RigaProventi & "-E" & RigaOneri
                 MyXl.Cells(Riga, 5).Value = ApriSql.Stringa
                 MyXl.Cells(Riga, 2).Value = "Utile (Perdita) Esercizio  "
             End If
@@ -1243,7 +1244,7 @@ vaialebligrez:
                         .ColorIndex = 44
                     End With
                 Next N
-                ApriSql.Stringa = "=E" & RigaOneri & "-E" & RigaProventi
+                ApriSql.Stringa = "=E" & RigaProventi & "-E" & RigaOneri
                 MyXl.Cells(Riga, 5).Value = ApriSql.Stringa
                 MyXl.Cells(Riga, 2).Value = "Utile (Perdita) Esercizio  "
             End If
