@@ -355,6 +355,7 @@ Partial Module Per_excel_mastri
         Exit Sub
 
 Prob14:
+        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
         Resume 1000
 
     End Sub
