@@ -311,9 +311,9 @@ Partial Module Per_excel_mastri
 
       rrecset.Close()
 
-      ' colonna now comes from the second query (17 + its field count), but MaxRighe still comes
-      ' from the first query. If the second query had no rows, colonna stays 43.
-      xlSheet.Range("A7:" & Lettera(colonna) & MaxRighe).Select()
+      ' colonna now comes from the second query (17 + its field count) and rigo is its last row.
+      ' If the second query had no rows, colonna stays 43.
+      xlSheet.Range("R3:" & Lettera(colonna) & rigo).Select()
 
 
       With MyXl.Application.Selection.Borders(XlBordersIndex.xlDiagonalDown)
@@ -363,6 +363,7 @@ fine:
 
 errore:
       ' Resume clears the pending error before leaving, so the caller never sees it.
+      If (rrecset.State And ADODB.ObjectStateEnum.adStateOpen) <> 0 Then rrecset.Close()
       Resume fine
 
    End Sub
