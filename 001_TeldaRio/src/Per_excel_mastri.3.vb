@@ -64,8 +64,8 @@ Partial Module Per_excel_mastri
         SaldoRow = 0
         q = 0
         RRCD = New ADODB.Recordset
-        ' From here on, any failing statement is skipped and execution continues with the next
-        ' one, so a bad field or query leaves cells blank instead of stopping the export.
+        ' From here on, any failing statement stops the export and the error is passed on to the
+        ' caller.
         On Error GoTo ErrHandler
         With RRCD
             .ActiveConnection = cn
@@ -173,9 +173,25 @@ Partial Module Per_excel_mastri
             MyXl.Application.Cells(liv, i1).Value = Stringa
             RRCD.MoveNext()
         End While
+        ' The last group ends with the recordset, so its total goes into column Q of row liv.
+        If liv > 4 Then
+            sql = "select sum(importodepositi) as importodepositi from partitadoppia "
+            sql = sql & vbCrLf & " where numerotransazione = " & t
+            sql = sql & vbCrLf & " and idsede = " & k
+            sql = sql & vbCrLf & " and description like '%IGV%' and importodepositi > 0"
+            rrcd3.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+            While Not rrcd3.EOF
+                MyXl.Application.Cells(liv, 17).Value = rrcd3.Fields("importodepositi").Value
+                rrcd3.MoveNext()
+            End While
+            rrcd3.Close()
+        End If
         RRCD.Close()
         Exit Sub
 ErrHandler:
-        Resume Next
+        If rrcd0.State <> 0 Then rrcd0.Close()
+        If rrcd2.State <> 0 Then rrcd2.Close()
+        If rrcd3.State <> 0 Then rrcd3.Close()
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Sub
 End Module
