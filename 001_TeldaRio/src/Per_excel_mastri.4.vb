@@ -98,7 +98,7 @@ Partial Module Per_excel_mastri
         rrcd0.MoveFirst()
         wStringa = rrcd0.Fields("number").Value
 
-        If Not IsNt(rrcd0.Fields("projectlocation").Value) Then
+        If Not IsNt(rrcd0.Fields("titolobreve").Value) Then
             MyXl.Application.Cells(1, 2).Value = "Project :"
 
             MyXl.Application.Cells(1, 3).Value = rrcd0.Fields("titolobreve").Value
@@ -465,6 +465,7 @@ Partial Module Per_excel_mastri
         sql = sql & vbCrLf & " INNER JOIN valute "
         sql = sql & vbCrLf & " ON valute.Id= " & NomeContabilità & ".IDValuta"
         sql = sql & vbCrLf & " WHERE not conti.IdMacro = 4 "
+        sql = sql & vbCrLf & " and (" & NomeContabilità & ".Idcontatto Is Null Or not (" & NomeContabilità & ".Idcontatto>0))"
         ' The period clause is added only when IsNt is false for both dates. A movement is
         ' included when either its transaction date or its report date falls in the period.
         If Not IsNt(DataInizio) And Not IsNt(DataFine) Then
@@ -517,8 +518,8 @@ Partial Module Per_excel_mastri
         sql = sql & vbCrLf & " Conti.idprogetto,"
         sql = sql & vbCrLf & " Conti.NomeConto As Conto,"
         sql = sql & vbCrLf & " Conti.ContoReport As [Budget Item],"
-        sql = sql & DataInizio & " as [Data Mov],"
-        sql = sql & DataInizio & " as [Data Report],"
+        sql = sql & " " & StringaData(DataInizio) & " as [Data Mov],"
+        sql = sql & " " & StringaData(DataInizio) & " as [Data Report],"
         sql = sql & vbCrLf & " 0 as [N Trans],"
         sql = sql & vbCrLf & "  'From previous period' as Desription,"
         sql = sql & vbCrLf & "' ' as Ref_Nr,"
@@ -551,6 +552,10 @@ Partial Module Per_excel_mastri
             sql = sql & vbCrLf & " ("
             sql = sql & vbCrLf & " " & NomeContabilità & ".DataReport < " & StringaData(DataInizio)
             sql = sql & vbCrLf & " )"
+            sql = sql & vbCrLf & " )"
+            sql = sql & vbCrLf & " And Not ("
+            sql = sql & vbCrLf & " ISNULL(" & NomeContabilità & ".datatransazione, " & NomeContabilità & ".DataReport) between " & StringaData(DataInizio) & " and " & StringaData(DataFine)
+            sql = sql & vbCrLf & " Or ISNULL(" & NomeContabilità & ".DataReport, " & NomeContabilità & ".datatransazione) between " & StringaData(DataInizio) & " and " & StringaData(DataFine)
             sql = sql & vbCrLf & " )"
         End If
         sql = sql & vbCrLf & " And"
@@ -1045,8 +1050,8 @@ Partial Module Per_excel_mastri
         TblInput = TblInput & " Contatti.Nomesocietà As Conto,"
         TblInput = TblInput & " Conti.ContoReport As [Budget Item],"
 
-        TblInput = TblInput & DataInizio & " as [Data Mov],"
-        TblInput = TblInput & DataInizio & " as [Data Report],"
+        TblInput = TblInput & " " & StringaData(DataInizio) & " as [Data Mov],"
+        TblInput = TblInput & " " & StringaData(DataInizio) & " as [Data Report],"
         TblInput = TblInput & " 0 as [N Trans],"
         TblInput = TblInput & "  'From previous period' as Desription,"
         TblInput = TblInput & "' ' as Ref_Nr,"
@@ -1078,6 +1083,10 @@ Partial Module Per_excel_mastri
             TblInput = TblInput & " ("
             TblInput = TblInput & " " & NomeContabilità & ".DataReport < " & StringaData(DataInizio)
             TblInput = TblInput & " )"
+            TblInput = TblInput & " )"
+            TblInput = TblInput & " And Not ("
+            TblInput = TblInput & " ISNULL(" & NomeContabilità & ".datatransazione, " & NomeContabilità & ".DataReport) between " & StringaData(DataInizio) & " and " & StringaData(DataFine)
+            TblInput = TblInput & " Or ISNULL(" & NomeContabilità & ".DataReport, " & NomeContabilità & ".datatransazione) between " & StringaData(DataInizio) & " and " & StringaData(DataFine)
             TblInput = TblInput & " )"
         End If
         TblInput = TblInput & " And"
