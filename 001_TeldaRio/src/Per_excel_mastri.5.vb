@@ -601,12 +601,12 @@ Partial Module Per_excel_mastri
         TblInput = TblInput & " INNER JOIN valute "
         TblInput = TblInput &
         " ON valute.Id= " & NomeContabilità & ".IDValuta"
-        TblInput = TblInput & " WHERE"
+        TblInput = TblInput & " WHERE (1=1)"
         ' A row counts for the period if either its transaction date or its report date falls
         ' between DataInizio and DataFine.
         If Not IsNt(DataInizio) And Not IsNt(DataFine) Then
 
-            TblInput = TblInput & "  ("
+            TblInput = TblInput & " And ("
 
             TblInput = TblInput & " ("
             TblInput = TblInput & " " & NomeContabilità & ".datatransazione between "
@@ -653,7 +653,8 @@ Partial Module Per_excel_mastri
         TblInput = TblInput & " )))"
 
         ' The second part adds one "From previous period" row per project, supplier, budget item,
-        ' currency and site, summing everything dated before DataInizio. UNION also drops rows
+        ' currency and site, summing everything dated before DataInizio that is not listed as a
+        ' movement above. UNION also drops rows
         ' that are identical in every selected column.
         TblInput = TblInput & " UNION Select "
         TblInput = TblInput &
@@ -663,8 +664,8 @@ Partial Module Per_excel_mastri
         TblInput = TblInput &
         " Conti.ContoReport As [Budget Item],"
         ' Carried-over rows show DataInizio as both their movement date and their report date.
-        TblInput = TblInput & DataInizio & " as [Data Mov],"
-        TblInput = TblInput & DataInizio & " as [Data Report],"
+        TblInput = TblInput & " " & StringaData(DataInizio) & " as [Data Mov],"
+        TblInput = TblInput & " " & StringaData(DataInizio) & " as [Data Report],"
         ' Transaction number 0 marks carried-over rows.
         TblInput = TblInput & " 0 as [N Trans],"
         TblInput = TblInput & "  'From previous period' as Desription,"
@@ -692,9 +693,9 @@ Partial Module Per_excel_mastri
         TblInput = TblInput & " INNER JOIN valute "
         TblInput = TblInput &
         " ON valute.Id= " & NomeContabilità & ".IDValuta"
-        TblInput = TblInput & " WHERE  "
+        TblInput = TblInput & " WHERE (1=1) "
         If Not IsNt(DataInizio) And Not IsNt(DataFine) Then
-            TblInput = TblInput & "  ("
+            TblInput = TblInput & " And ("
 
             TblInput = TblInput & " ("
             TblInput = TblInput & " " & NomeContabilità & ".datatransazione < "
@@ -706,6 +707,10 @@ Partial Module Per_excel_mastri
             TblInput = TblInput & " " & NomeContabilità & ".DataReport < "
             TblInput = TblInput & StringaData(DataInizio)
             TblInput = TblInput & " )"
+            TblInput = TblInput & " )"
+            TblInput = TblInput & " And Not ("
+            TblInput = TblInput & " ISNULL(" & NomeContabilità & ".datatransazione, " & NomeContabilità & ".DataReport) between " & StringaData(DataInizio) & " and " & StringaData(DataFine)
+            TblInput = TblInput & " Or ISNULL(" & NomeContabilità & ".DataReport, " & NomeContabilità & ".datatransazione) between " & StringaData(DataInizio) & " and " & StringaData(DataFine)
             TblInput = TblInput & " )"
         End If
         TblInput = TblInput & " And"
