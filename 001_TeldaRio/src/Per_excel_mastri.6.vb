@@ -13,9 +13,9 @@ Partial Module Per_excel_mastri
     ''' </summary>
     Public Sub Crea_Excel_DettUe(ByRef Stringa As String, ByRef N_revisione As Integer, ByRef N_Interim As Integer, ByRef DateArray() As Date, Optional ByRef DataInizio As Date = Nothing, Optional ByRef DataFine As Date = Nothing)
         Dim NR2 As Integer
-        Dim B As Integer, headern As Integer, somma As Double, valore As String, j As Integer, m As Integer, i As Short, Jj As Short
+        Dim B As Integer, headern As Integer, somma As Double, valore As String, j As Integer, m As Integer, i As Short, Jj As Integer
         Dim IdFattura As Short
-        Dim rcdTot As Short, Numr_r As Short
+        Dim rcdTot As Integer, Numr_r As Short
 
         Dim Codice2 As String
         Dim stringb As String
@@ -62,8 +62,7 @@ Partial Module Per_excel_mastri
         rcdTot = 0
         rcd = New ADODB.Recordset
 
-        ' Every error shows its message and resumes at the next statement, so the export carries
-        ' on past failing reads or cell writes and may leave cells blank.
+        ' Any error shows its message, closes the recordset and ends the export.
         On Error GoTo Errore
         ' Fields are read both by position (0 to 10) and by name, so the column layout depends on
         ' the field order of TblInput. It also needs the fields SezIva, tipoiva, NumeroFattura,
@@ -381,10 +380,13 @@ Partial Module Per_excel_mastri
             GestisciExcel.MyXl.Application.Cells(rcdTot, i).Font.Size = 14
         Next i
 
+        If rcd.State <> 0 Then rcd.Close()
         Exit Sub
 Errore:
         MsgBox(Err.Description)
-        Resume Next
+        If rcd.State <> 0 Then rcd.Close()
+        If rrcd0.State <> 0 Then rrcd0.Close()
+        Exit Sub
     End Sub
 
 
