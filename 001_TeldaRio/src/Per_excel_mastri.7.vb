@@ -165,7 +165,7 @@ Partial Module Per_excel_mastri
         B = 0
         Y = 8
         C = 0
-        Do While rrcd.EOF = False
+        Do While rrcd.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd.EOF = False
             With rrcd
                 Y = Y + 1
                 ' A group breaks when field 2, the budget item, changes. This check runs before
@@ -292,9 +292,9 @@ Partial Module Per_excel_mastri
                 MyXl.Application.Cells(Y, B).Interior.ColorIndex = 34
 
                 B = B + 1
-                ' Column 13 is column 10 divided by column 11. The literal 1 is used instead when
+                ' Column 13 is column 9 divided by column 11. The literal 1 is used instead when
                 ' IsNt holds for the divisor two columns left, or for column 9 four columns left.
-                If IsNt(MyXl.Application.Cells(Y, B - 2).Value) = False Then Stringa = "=RC[-3]/RC[-2]" Else Stringa = "1"
+                If IsNt(MyXl.Application.Cells(Y, B - 2).Value) = False Then Stringa = "=RC[-4]/RC[-2]" Else Stringa = "1"
                 If IsNt(MyXl.Application.Cells(Y, B - 4).Value) = True Then Stringa = "1"
                 MyXl.Application.Cells(Y, B).Value = Stringa
                 MyXl.Application.Cells(Y, B).Font.Bold = True
@@ -607,7 +607,7 @@ Partial Module Per_excel_mastri
             a(J) = 0
         Next J
 
-        Do While rrcd.EOF = False
+        Do While rrcd.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd.EOF = False
             With rrcd
                 Y = Y + 1
                 If Not IsNt(Contoreport) = True And Contoreport <> (rrcd.Fields(2).Value) Then
@@ -622,7 +622,7 @@ Partial Module Per_excel_mastri
                     MyXl.Application.Cells(Y, 6).Font.Bold = True
                     MyXl.Application.Cells(Y, 9).Value = Stringa
                     MyXl.Application.Cells(Y, 9).Font.Bold = True
-                    MyXl.Application.Cells(Y, 11).Value = Stringa
+                    MyXl.Application.Cells(Y, 11).Value = "=SUM(R[-" & I1 & "]C[-1]:R[-1]C[-1])"
                     MyXl.Application.Cells(Y, 11).Font.Bold = True
                     v = Y
                     Y = Y + 2
@@ -691,7 +691,7 @@ Partial Module Per_excel_mastri
                     MyXl.Application.Cells(Y, 6).Font.Bold = True
                     MyXl.Application.Cells(Y, 9).Value = Stringa
                     MyXl.Application.Cells(Y, 9).Font.Bold = True
-                    MyXl.Application.Cells(Y, 11).Value = Stringa
+                    MyXl.Application.Cells(Y, 11).Value = "=SUM(R[-" & I1 & "]C[-1]:R[-1]C[-1])"
                     MyXl.Application.Cells(Y, 11).Font.Bold = True
                     v = Y
                     Y = Y + 2
@@ -779,14 +779,13 @@ Partial Module Per_excel_mastri
         MyXl.Application.Cells(Y, 6).Font.Bold = True
         MyXl.Application.Cells(Y, 9).Value = Stringa
         MyXl.Application.Cells(Y, 9).Font.Bold = True
-        MyXl.Application.Cells(Y, 11).Value = Stringa
+        MyXl.Application.Cells(Y, 11).Value = "=SUM(R[-" & I1 & "]C[-1]:R[-1]C[-1])"
         MyXl.Application.Cells(Y, 11).Font.Bold = True
 
         rrcd.Close()
-        ' C restarts at zero while a keeps its earlier entries, and the contact loop overwrites
-        ' slots from index zero. Y and v carry on, so this section is appended below the
+        ' C and a carry on, so the contact subtotals are recorded after the no-contact ones.
+        ' Y and v carry on, so this section is appended below the
         ' no-contact section on the same sheet.
-        C = 0
         TblInput = "Select "
         TblInput = TblInput & " Conti.idprogetto,"
         TblInput = TblInput & " Contatti.Nomesocietà As Conto,"
@@ -835,10 +834,10 @@ Partial Module Per_excel_mastri
         TblInput = TblInput & " or"
         TblInput = TblInput & " b.IdGruppo = " & Id_GruppoChiusuraP()
         TblInput = TblInput & " )))"
-        ' Rows are sorted by budget item, then by contact name, and the break on field 1 relies on
+        ' Rows are sorted by contact name, then by budget item, and the break on field 1 relies on
         ' this order.
         TblInput = TblInput & " ORDER BY"
-        TblInput = TblInput & " conti.idprogetto desc, Conti.ContoReport,contatti.nomesocietà,"
+        TblInput = TblInput & " conti.idprogetto desc, contatti.nomesocietà,Conti.ContoReport,"
         TblInput = TblInput & " " & NomeContabilità & ".DataReport,"
         TblInput = TblInput & " " & NomeContabilità & ".NumeroTransazione,"
         TblInput = TblInput & " " & NomeContabilità & ".idsede,"
@@ -847,7 +846,7 @@ Partial Module Per_excel_mastri
 
         Contoreport = ""
         rrcd.Open(TblInput, cn, 1, 2)
-        Do While rrcd.EOF = False
+        Do While rrcd.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd.EOF = False
             With rrcd
                 Y = Y + 1
                 ' In this section the group key is field 1, the contact's company name, rather
@@ -975,19 +974,21 @@ Partial Module Per_excel_mastri
             rrcd.MoveNext()
         Loop
 
-        I1 = (Y - v)
-        Stringa = "=SUM(R[-" & I1 & "]C:R[-1]C)"
-        Y = Y + 1
-        a(C) = Y
-        If C < 500 Then
-            C = C + 1
+        If Not IsNt(Contoreport) Then
+            I1 = (Y - v)
+            Stringa = "=SUM(R[-" & I1 & "]C:R[-1]C)"
+            Y = Y + 1
+            a(C) = Y
+            If C < 500 Then
+                C = C + 1
+            End If
+            MyXl.Application.Cells(Y, 6).Value = "Total"
+            MyXl.Application.Cells(Y, 6).Font.Bold = True
+            MyXl.Application.Cells(Y, 9).Value = Stringa
+            MyXl.Application.Cells(Y, 9).Font.Bold = True
+            MyXl.Application.Cells(Y, 11).Value = Stringa
+            MyXl.Application.Cells(Y, 11).Font.Bold = True
         End If
-        MyXl.Application.Cells(Y, 6).Value = "Total"
-        MyXl.Application.Cells(Y, 6).Font.Bold = True
-        MyXl.Application.Cells(Y, 9).Value = Stringa
-        MyXl.Application.Cells(Y, 9).Font.Bold = True
-        MyXl.Application.Cells(Y, 11).Value = Stringa
-        MyXl.Application.Cells(Y, 11).Font.Bold = True
 
         '''''''''''''''''' effettua eventuale totale breve
 
