@@ -57,8 +57,8 @@ Partial Module Per_excel_mastri
         Amm = 0
         cc = 0
         w = New ADODB.Recordset
-        ' From here on any runtime error resumes at the next statement, so a failed open, a
-        ' missing field or an empty result set leaves cells blank instead of stopping the export.
+        ' From here on any runtime error is raised to the caller, so a failed open, a
+        ' missing field or an empty result set stops the export.
         On Error GoTo L0
         With w
             .ActiveConnection = cn
@@ -75,7 +75,7 @@ Partial Module Per_excel_mastri
         rrcd0.Open(tblinput1, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         rrcd0.MoveFirst()
         NumeroFattura = rrcd0("number").Value
-        If Not IsNt(rrcd0("projectlocation").Value) Then
+        If Not IsNt(rrcd0("titolobreve").Value) Then
             MyXl.Application.Cells(1, 2).Value = "Project :"
             MyXl.Application.Cells(1, 3).Value = rrcd0("titolobreve").Value
         End If
@@ -242,28 +242,26 @@ Partial Module Per_excel_mastri
             ccc += 1
             MyXl.Application.Cells(cc, ccc).Value = w.Fields(15).Value
 
-            ' The origin project column is added only when a match exists, so the account and
-            ' project columns after it can shift left on some rows.
+            ' The origin project column is always added and is left blank when no match exists.
             rrcd5.Open("select * from partitadoppia where numerotransazione =" & w.Fields(5).Value & " and idsede =" & w.Fields("idsede").Value, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
+            ccc += 1
             If Not rrcd5.EOF Then
-                ccc += 1
                 MyXl.Application.Cells(cc, ccc).Value = CaricaValore("progetti", "titolobreve", "id", rrcd5.Fields("IdProgetto").Value)
             End If
             rrcd5.Close()
-            ' Origin account and project appear only when idorigine is set and found. Column
-            ' positions past the invoice date therefore vary from row to row.
+            ' Origin account and project appear only when idorigine is set and found. Their
+            ' columns are kept on every row, left blank otherwise.
             If Not IsNt(w.Fields("idorigine").Value) Then
                 sql = "select * from partitadoppia where idtransazione =" & w.Fields("idorigine").Value
                 rrcd5.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 If Not rrcd5.EOF Then
-                    ccc += 1
-                    MyXl.Application.Cells(cc, ccc).Value = CaricaValore("conti", "Contoreport + ' ' + nomeconto", "idconto", rrcd5.Fields("idconto").Value)
-                    ccc += 1
-                    MyXl.Application.Cells(cc, ccc).Value = CaricaValore("progetti", "titolobreve", "id", rrcd5.Fields("IdProgetto").Value)
+                    MyXl.Application.Cells(cc, ccc + 1).Value = CaricaValore("conti", "Contoreport + ' ' + nomeconto", "idconto", rrcd5.Fields("idconto").Value)
+                    MyXl.Application.Cells(cc, ccc + 2).Value = CaricaValore("progetti", "titolobreve", "id", rrcd5.Fields("IdProgetto").Value)
                 End If
                 rrcd5.Close()
             End If
+            ccc += 2
             ImportoTotale = 0
 
 
@@ -286,7 +284,9 @@ Partial Module Per_excel_mastri
         w.Close()
         Exit Sub
 L0:
-        Resume Next
+        If rrcd0.State <> 0 Then rrcd0.Close()
+        If rrcd5.State <> 0 Then rrcd5.Close()
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Sub
 
 End Module
