@@ -197,7 +197,7 @@ Partial Module Per_excel_mastri
 
         ' Rows must arrive sorted by the key in field 2. A key that reappears later starts another
         ' group with its own subtotal and page.
-        Do While rs.EOF = False
+        Do While rs.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rs.EOF = False
             With rs
 
                 Riga = Riga + 1
@@ -221,7 +221,7 @@ Partial Module Per_excel_mastri
                     MyXl.Application.Cells(Riga, 9).Value = Stringa
                     MyXl.Application.Cells(Riga, 9).Font.Bold = True
 
-                    MyXl.Application.Cells(Riga, 11).Value = Stringa
+                    MyXl.Application.Cells(Riga, 11).Value = "=SUM(R[-" & I & "]C[-1]:R[-1]C[-1])"
                     MyXl.Application.Cells(Riga, 11).Font.Bold = True
                     Ptotale = Riga
                     ' Two rows down: one blank row after the total, then the new header, which
@@ -347,13 +347,12 @@ Partial Module Per_excel_mastri
                 MyXl.Application.Cells(Riga, J1).Value = rs.Fields("DataFattura").Value
 
                 ' Writes the short title of the project found on the first partitadoppia line with
-                ' this transaction number and sede. Column positions are not fixed: when this
-                ' lookup finds nothing, the account from the next lookup lands in column 18
-                ' instead of 19.
+                ' this transaction number and sede. When this lookup finds nothing, column 18
+                ' stays empty and the account from the next lookup still lands in column 19.
                 rrcd5.Open("select * from partitadoppia where numerotransazione =" & .Fields("N Trans").Value & " and idsede =" & .Fields("idsede").Value, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
+                J1 = J1 + 1
                 If rrcd5.EOF = False Then
-                    J1 = J1 + 1
                     MyXl.Application.Cells(Riga, J1).Value = CaricaValore("progetti", "titolobreve", "id", rrcd5.Fields("IdProgetto").Value)
                 End If
                 rrcd5.Close()
@@ -384,7 +383,7 @@ Partial Module Per_excel_mastri
         MyXl.Application.Cells(Riga, 6).Font.Bold = True
         MyXl.Application.Cells(Riga, 9).Value = Stringa
         MyXl.Application.Cells(Riga, 9).Font.Bold = True
-        MyXl.Application.Cells(Riga, 11).Value = Stringa
+        MyXl.Application.Cells(Riga, 11).Value = "=SUM(R[-" & I & "]C[-1]:R[-1]C[-1])"
         MyXl.Application.Cells(Riga, 11).Font.Bold = True
 
         ' Grand total: adds the cells in columns 9 and 11 of each subtotal row recorded in
@@ -504,10 +503,10 @@ Partial Module Per_excel_mastri
         TblInput = TblInput & " )"
         TblInput = TblInput & " And"
         ' Pairs with the contact block below: this query takes rows without Idcontatto>0, the
-        ' later one takes rows with it. A NULL Idcontatto makes both conditions unknown in SQL, so
-        ' such rows appear in neither block.
+        ' later one takes rows with it. A NULL Idcontatto counts as 0 here, so such rows fall in
+        ' this block.
         TblInput = TblInput & " not ("
-        TblInput = TblInput & " " & NomeContabilità & ".Idcontatto>0"
+        TblInput = TblInput & " ISNULL(" & NomeContabilità & ".Idcontatto, 0)>0"
         TblInput = TblInput & " )"
         ' Drops every line of a transaction (same NumeroTransazione and idsede) when any of its
         ' lines belongs to the opening group or to either closing group, not only the lines of
@@ -671,7 +670,7 @@ Partial Module Per_excel_mastri
         For J = 0 To 500
             RigHeader(J) = 0
         Next
-        Do While rs.EOF = False
+        Do While rs.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rs.EOF = False
             With rs
 
                 Riga = Riga + 1
@@ -689,7 +688,7 @@ Partial Module Per_excel_mastri
                     MyXl.Application.Cells(Riga, 9).Value = Stringa
                     MyXl.Application.Cells(Riga, 9).Font.Bold = True
 
-                    MyXl.Application.Cells(Riga, 11).Value = Stringa
+                    MyXl.Application.Cells(Riga, 11).Value = "=SUM(R[-" & I & "]C[-1]:R[-1]C[-1])"
                     MyXl.Application.Cells(Riga, 11).Font.Bold = True
 
 
@@ -776,7 +775,7 @@ Partial Module Per_excel_mastri
                     MyXl.Application.Cells(Riga, 9).Value = Stringa
                     MyXl.Application.Cells(Riga, 9).Font.Bold = True
 
-                    MyXl.Application.Cells(Riga, 11).Value = Stringa
+                    MyXl.Application.Cells(Riga, 11).Value = "=SUM(R[-" & I & "]C[-1]:R[-1]C[-1])"
                     MyXl.Application.Cells(Riga, 11).Font.Bold = True
                     Ptotale = Riga
                     Riga = Riga + 2
@@ -888,7 +887,7 @@ Partial Module Per_excel_mastri
         MyXl.Application.Cells(Riga, 9).Value = Stringa
         MyXl.Application.Cells(Riga, 9).Font.Bold = True
 
-        MyXl.Application.Cells(Riga, 11).Value = Stringa
+        MyXl.Application.Cells(Riga, 11).Value = "=SUM(R[-" & I & "]C[-1]:R[-1]C[-1])"
         MyXl.Application.Cells(Riga, 11).Font.Bold = True
 
         rs.Close()
@@ -897,6 +896,9 @@ Partial Module Per_excel_mastri
         ' grand total written at the end therefore adds only contact subtotals; the subtotals
         ' above on this sheet get no grand total.
         w = 0
+        For J = 0 To 500
+            RigHeader(J) = 0
+        Next
         TblInput = "Select "
 
         TblInput = TblInput & " Conti.idprogetto,"
@@ -967,7 +969,7 @@ Partial Module Per_excel_mastri
 
         rs.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
-        Do While rs.EOF = False
+        Do While rs.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rs.EOF = False
             With rs
 
                 Riga = Riga + 1
@@ -989,7 +991,7 @@ Partial Module Per_excel_mastri
                     MyXl.Application.Cells(Riga, 9).Value = Stringa
                     MyXl.Application.Cells(Riga, 9).Font.Bold = True
 
-                    MyXl.Application.Cells(Riga, 11).Value = Stringa
+                    MyXl.Application.Cells(Riga, 11).Value = "=SUM(R[-" & I & "]C[-1]:R[-1]C[-1])"
                     MyXl.Application.Cells(Riga, 11).Font.Bold = True
 
 
@@ -1074,23 +1076,11 @@ Partial Module Per_excel_mastri
                 Loop Until J2 > 8
 
 
-                ' From here the contact block no longer matches the headings on row 7. Column 9 is
-                ' Amount, 10 its running total, 11 Converted, 12 its running total and 13 the
-                ' rate, and columns 14 to 18 hold the VAT and invoice fields. The subtotal
-                ' formulas in columns 9 and 11 therefore sum Amount and Converted.
+                ' As on row 7: column 9 is Amount, 10 Converted, 11 its running total and 12 the
+                ' rate, and columns 13 to 17 hold the VAT and invoice fields.
                 J1 = J1 + 1
                 MyXl.Application.Cells(Riga, J1).Value = rs.Fields("Amount").Value
 
-
-                J1 = J1 + 1
-                MyXl.Application.Cells(Riga, J1).Font.Bold = True
-
-                ' colore sfondo exchange
-                MyXl.Application.Cells(Riga, J1).Interior.ColorIndex = 34
-
-
-                Stringa = "=R[-1]C+RC[-1]"
-                MyXl.Application.Cells(Riga, J1).Value = Stringa
 
                 J2 = 10
                 J1 = J1 + 1
@@ -1106,10 +1096,10 @@ Partial Module Per_excel_mastri
 
 
                 J1 = J1 + 1
-                ' With the two extra columns, this is column 9 (Amount) over column 11
-                ' (Converted). The guards test column 11 and column 10, the running Amount.
+                ' This is column 9 (Amount) over column 10 (Converted). The guards test column 10
+                ' and column 9.
                 If Not IsNt(MyXl.Application.Cells(Riga, J1 - 2).Value) Then
-                    Stringa = "=RC[-4]/RC[-2]"
+                    Stringa = "=RC[-3]/RC[-2]"
                 Else
                     Stringa = "1"
                 End If
@@ -1150,7 +1140,7 @@ Partial Module Per_excel_mastri
         MyXl.Application.Cells(Riga, 9).Value = Stringa
         MyXl.Application.Cells(Riga, 9).Font.Bold = True
 
-        MyXl.Application.Cells(Riga, 11).Value = Stringa
+        MyXl.Application.Cells(Riga, 11).Value = "=SUM(R[-" & I & "]C[-1]:R[-1]C[-1])"
         MyXl.Application.Cells(Riga, 11).Font.Bold = True
 
         Riga = Riga + 2
