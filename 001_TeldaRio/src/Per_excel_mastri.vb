@@ -51,10 +51,10 @@ Partial Module Per_excel_mastri
 
         ReDim arrayString(NumeroLivelli)
         ReDim arrayGruppo(NumeroLivelli)
-        ReDim s(NumeroLivelli)
+        ReDim Preserve s(NumeroLivelli)
 
         arrayString(0) = Trim(Mid(idchiave, 1, CInt(s(1) - s(0) - 2)))
-        For i = 1 To NumeroLivelli
+        For i = 1 To NumeroLivelli - 1
             arrayString(i) = Trim(Mid(idchiave, CInt(s(i)), CInt(s(i + 1) - s(i) - 2)))
         Next
 
