@@ -62,9 +62,9 @@ Partial Friend Class PreparaMastri_Acces
 
         ExportRsetInXls("A5", sql)
 
-        ' The header is in row 4 and data starts at A5, so 20 rows give "A4:M28", running through
+        ' The header is in row 4 and data starts at A5, so 20 rows give "A4:M24", running through
         ' column M.
-        Stringa = "A4:M" & N_RigheRset + 8
+        Stringa = "A4:M" & N_RigheRset + 4
 
         MyXl.Application.Visible = True
 
@@ -111,9 +111,9 @@ Partial Friend Class PreparaMastri_Acces
 
         Me.Cursor = System.Windows.Forms.Cursors.AppStarting
 
-        ' From here on any runtime error, including date text that CDate cannot parse, is skipped
-        ' and the next statement runs, so the report may still print with stale dates or accounts.
-        On Error Resume Next
+        ' From here on any runtime error, including date text that CDate cannot parse, stops the
+        ' routine before the report prints and is shown to the user.
+        On Error GoTo ErrHandler
 
         Carica_Date_Bilancio()
 
@@ -171,6 +171,11 @@ Partial Friend Class PreparaMastri_Acces
         AccessReport(Percorso_db, "ContiSaldi2018", 2)
 
         Me.Cursor = System.Windows.Forms.Cursors.Default
+        Exit Sub
+
+ErrHandler:
+        Me.Cursor = System.Windows.Forms.Cursors.Default
+        MsgBox(Err.Description)
 
     End Sub
 End Class
