@@ -6,10 +6,10 @@ Partial Class PreparaMastri_Acces
 
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
+        If Not IsDate(DataInizio0.Text) Or Not IsDate(DataInizio1.Text) Or Not IsDate(DataFine.Text) Then Exit Sub
         On Error Resume Next
 
-        ' Errors are still ignored here, so unreadable date text leaves the previous value in the
-        ' variable.
+        ' Errors are still ignored here. The date text has already been checked above.
         DataComodo = DateSerial(Year(DataInizio0.Text), Month(DataInizio0.Text), Microsoft.VisualBasic.DateAndTime.Day(DataInizio0.Text))
         DateStart = DateSerial(Year(DataInizio1.Text), Month(DataInizio1.Text), Microsoft.VisualBasic.DateAndTime.Day(DataInizio1.Text))
         DateEnd = DateSerial(Year(DataFine.Text), Month(DataFine.Text), Microsoft.VisualBasic.DateAndTime.Day(DataFine.Text))
@@ -37,8 +37,7 @@ Partial Class PreparaMastri_Acces
 
         cn.Execute(sql)
 
-        ' From here on, errors go to L0, which shows the message and carries on with the next
-        ' statement.
+        ' From here on, errors go to L0, which shows the message and stops.
         On Error GoTo L0
 
         'creo la vista di gestione
@@ -73,7 +72,7 @@ Partial Class PreparaMastri_Acces
             Dim TotalCollo As Integer() = {12, 13, 14, 15, 16}
             ' Row 4 is the first row of the subtotal range, and Excel treats that row as the
             ' header. The data starts at A5.
-            Stringa = "A4:AH" & (N_RigheRset + 5)
+            Stringa = "A4:AH" & (N_RigheRset + 4)
             MyXl.Application.Visible = True
 
             MyXl.Application.Cells(2, 1).select()
@@ -162,7 +161,7 @@ Partial Class PreparaMastri_Acces
 
                 sql = sql + vbCrLf & "  EstraiMastri" + NomePc
                 sql += vbCrLf + " where "
-                sql += vbCrLf + " datatransazione >  " & StringaData(DatIn)
+                sql += vbCrLf + " datatransazione >=  " & StringaData(DatIn)
                 sql += vbCrLf + " ORDER BY"
                 sql += vbCrLf + "  datatransazione"
 
@@ -209,8 +208,9 @@ Partial Class PreparaMastri_Acces
         Exit Sub
 L0:
         MsgBox(Err.Description)
+        If rrcd3.State <> 0 Then rrcd3.Close()
 
-        Resume Next
+        Exit Sub
     End Sub
 
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
