@@ -65,18 +65,26 @@ Public Class PrintDG
                 result = False 'mark headers printed
 
                 rowNumber = rowNumber + 1
-                ' The height of the row just drawn stands in for the next row's height. i is not
-                ' advanced here, so the next page starts from this same row.
+                ' The height of the row just drawn stands in for the next row's height. i is
+                ' advanced before returning, so the next page starts from the following row.
                 If (y + height) > e.MarginBounds.Bottom Then 'check if can out of bounds
                     e.HasMorePages = True
                     rowNumber = rowNumber - 1         'the current row did not print
                     result = True                   'reprint headers
+                    VariabiliComuni.i = VariabiliComuni.i + 1
+                    sf.Dispose()
                     Return
                 End If
                 VariabiliComuni.i = VariabiliComuni.i + 1
             End While
             rowNumber = 0
+            sf.Dispose()
         End With
+    End Sub
+
+    Private Sub PrintDocument1_BeginPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles PrintDocument1.BeginPrint
+        ' Restart from the first row for each print run.
+        VariabiliComuni.i = 0
     End Sub
 
     Private Sub PrintDG_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
