@@ -488,37 +488,36 @@ L0:
         Dim strSql As String
         On Error GoTo L0
 
-        ' All columns go in one ALTER, so the statement is all-or-nothing. If any one of them
-        ' already exists, the whole statement fails, L0 discards the error, and none of the others
-        ' are added. A column appended here will therefore not reach databases that already have
-        ' the earlier ones.
-        strSql = "ALTER  TABLE  DatiAzienda ADD"
-        strSql = strSql & vbCrLf & "  IdPaese nvarchar (2)  NULL"
-        strSql = strSql & vbCrLf & " ,NumeroREA nvarchar (20)  NULL"
-        strSql = strSql & vbCrLf & " ,Codice_FattEl nvarchar (7)  NULL"
-        strSql = strSql & vbCrLf & " ,CodiceINPS nvarchar (20)  NULL"
-        strSql = strSql & vbCrLf & " ,CodiceINAIL nvarchar (20)  NULL"
-        strSql = strSql & vbCrLf & " ,CapitaleSociale Decimal(18,2)  NULL"
+        ' Each column is added by its own ALTER, and only when it is missing, so databases that
+        ' already have some of the columns still receive the others.
+        strSql = "IF COL_LENGTH('DatiAzienda','IdPaese') IS NULL ALTER  TABLE  DatiAzienda ADD IdPaese nvarchar (2)  NULL"
+        strSql = strSql & vbCrLf & "IF COL_LENGTH('DatiAzienda','NumeroREA') IS NULL ALTER  TABLE  DatiAzienda ADD NumeroREA nvarchar (20)  NULL"
+        strSql = strSql & vbCrLf & "IF COL_LENGTH('DatiAzienda','Codice_FattEl') IS NULL ALTER  TABLE  DatiAzienda ADD Codice_FattEl nvarchar (7)  NULL"
+        strSql = strSql & vbCrLf & "IF COL_LENGTH('DatiAzienda','CodiceINPS') IS NULL ALTER  TABLE  DatiAzienda ADD CodiceINPS nvarchar (20)  NULL"
+        strSql = strSql & vbCrLf & "IF COL_LENGTH('DatiAzienda','CodiceINAIL') IS NULL ALTER  TABLE  DatiAzienda ADD CodiceINAIL nvarchar (20)  NULL"
+        strSql = strSql & vbCrLf & "IF COL_LENGTH('DatiAzienda','CapitaleSociale') IS NULL ALTER  TABLE  DatiAzienda ADD CapitaleSociale Decimal(18,2)  NULL"
         ' On SQL Server, NOT NULL columns added with a DEFAULT fill existing rows with that
         ' default: SocioUnico gets 0, and StatoLiquidazione and OrganoGoverno get 'LN'.
-        strSql = strSql & vbCrLf & " ,SocioUnico Bit not null default'0'"
-        strSql = strSql & vbCrLf & " ,PEC nvarchar (255)  NULL"
-        strSql = strSql & vbCrLf & " ,RegimeFiscale nvarchar (4)  NULL"
-        strSql = strSql & vbCrLf & " ,StatoLiquidazione nvarchar (2) NOT NULL Default 'LN'"
-        strSql = strSql & vbCrLf & " ,AttivitaIG ntext NULL "
-        strSql = strSql & vbCrLf & " ,SezioneRU ntext NULL"
-        strSql = strSql & vbCrLf & " ,RegimeFisco nvarchar (100) NULL"
-        strSql = strSql & vbCrLf & " ,Sedi ntext NULL"
-        strSql = strSql & vbCrLf & " ,Attivita ntext NULL"
-        strSql = strSql & vbCrLf & " ,OrganoGoverno nvarchar (100) NOT NULL Default 'LN'"
-        strSql = strSql & vbCrLf & " ,RappresentanteLegale nvarchar (100) NULL "
-        strSql = strSql & vbCrLf & " ,CFRappresentanteLegale nvarchar(16) NULL "
+        strSql = strSql & vbCrLf & "IF COL_LENGTH('DatiAzienda','SocioUnico') IS NULL ALTER  TABLE  DatiAzienda ADD SocioUnico Bit not null default'0'"
+        strSql = strSql & vbCrLf & "IF COL_LENGTH('DatiAzienda','PEC') IS NULL ALTER  TABLE  DatiAzienda ADD PEC nvarchar (255)  NULL"
+        strSql = strSql & vbCrLf & "IF COL_LENGTH('DatiAzienda','RegimeFiscale') IS NULL ALTER  TABLE  DatiAzienda ADD RegimeFiscale nvarchar (4)  NULL"
+        strSql = strSql & vbCrLf & "IF COL_LENGTH('DatiAzienda','StatoLiquidazione') IS NULL ALTER  TABLE  DatiAzienda ADD StatoLiquidazione nvarchar (2) NOT NULL Default 'LN'"
+        strSql = strSql & vbCrLf & "IF COL_LENGTH('DatiAzienda','AttivitaIG') IS NULL ALTER  TABLE  DatiAzienda ADD AttivitaIG ntext NULL "
+        strSql = strSql & vbCrLf & "IF COL_LENGTH('DatiAzienda','SezioneRU') IS NULL ALTER  TABLE  DatiAzienda ADD SezioneRU ntext NULL"
+        strSql = strSql & vbCrLf & "IF COL_LENGTH('DatiAzienda','RegimeFisco') IS NULL ALTER  TABLE  DatiAzienda ADD RegimeFisco nvarchar (100) NULL"
+        strSql = strSql & vbCrLf & "IF COL_LENGTH('DatiAzienda','Sedi') IS NULL ALTER  TABLE  DatiAzienda ADD Sedi ntext NULL"
+        strSql = strSql & vbCrLf & "IF COL_LENGTH('DatiAzienda','Attivita') IS NULL ALTER  TABLE  DatiAzienda ADD Attivita ntext NULL"
+        strSql = strSql & vbCrLf & "IF COL_LENGTH('DatiAzienda','OrganoGoverno') IS NULL ALTER  TABLE  DatiAzienda ADD OrganoGoverno nvarchar (100) NOT NULL Default 'LN'"
+        strSql = strSql & vbCrLf & "IF COL_LENGTH('DatiAzienda','RappresentanteLegale') IS NULL ALTER  TABLE  DatiAzienda ADD RappresentanteLegale nvarchar (100) NULL "
+        strSql = strSql & vbCrLf & "IF COL_LENGTH('DatiAzienda','CFRappresentanteLegale') IS NULL ALTER  TABLE  DatiAzienda ADD CFRappresentanteLegale nvarchar(16) NULL "
         cn.Execute(strSql)
 
         Exit Sub
 
 L0:
-        ' Errors here are dropped silently, unlike the other routines, which show and save them.
+        ' Errors here are shown and saved, as in the other routines.
+        MsgBox(Err.Description)
+        SalvaInTxtComando(strSql)
         Resume Next
     End Sub
 

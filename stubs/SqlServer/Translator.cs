@@ -330,7 +330,7 @@ class Translator
     static readonly HashSet<string> StrFuncs = new(CI) { "LEFT","RIGHT","SUBSTRING","LTRIM","RTRIM","TRIM","UPPER","LOWER","REPLACE","CONCAT",
         "CHAR","NCHAR","SPACE","REPLICATE","STR","QUOTENAME","DATENAME","REVERSE","STUFF","FORMAT","DB_NAME","SUSER_SNAME","HOST_NAME","NEWID" };
     static readonly HashSet<string> IntFuncs = new(CI) { "LEN","DATALENGTH","CHARINDEX","PATINDEX","YEAR","MONTH","DAY","DATEDIFF","DATEPART",
-        "COUNT","COUNT_BIG","ASCII","UNICODE","SIGN","OBJECT_ID","DB_ID","ISNUMERIC","ISDATE" };
+        "COUNT","COUNT_BIG","ASCII","UNICODE","SIGN","OBJECT_ID","COL_LENGTH","DB_ID","ISNUMERIC","ISDATE" };
     static readonly HashSet<string> DateFuncs = new(CI) { "GETDATE","GETUTCDATE","DATEADD","SYSDATETIME","EOMONTH","CURRENT_TIMESTAMP" };
     static readonly HashSet<string> FirstArgFuncs = new(CI) { "ISNULL","COALESCE","NULLIF","MAX","MIN","SUM","ABS","ROUND","FLOOR","CEILING","IFNULL" };
 
@@ -828,6 +828,13 @@ class Translator
                     var parts = a[0][0].T.T.Split('.').Select(x => x.Trim('[', ']', '"')).Where(x => x.Length > 0 && !x.Equals("dbo", StringComparison.OrdinalIgnoreCase)).ToList();
                     string obj = parts.Count > 0 ? parts[^1] : "";
                     return L(N.Grp(L(R("SELECT object_id FROM mssql_sys.objects WHERE name ="), S(obj), R("LIMIT 1"))));
+                }
+            case "COL_LENGTH":
+                {
+                    if (a.Count != 2 || a[1].Count != 1 || a[1][0].K != TK.Str) return null;
+                    var table = Func("OBJECT_ID", new List<List<N>> { a[0] }, null);
+                    if (table == null) return null;
+                    return L(N.Grp(L(R("SELECT max_length FROM mssql_sys.columns WHERE object_id ="), N.Grp(table), R("AND name ="), S(a[1][0].T.T), R("LIMIT 1"))));
                 }
             case "DATEDIFF":
                 {
