@@ -149,9 +149,10 @@ Partial Public Class RelazioneMissione
 
         Exit Sub
 ' After showing the message, execution resumes at the statement after the one that failed, so the
-' rest of the table is still written.
+' rest of the table is still written. If the recordset is not open, the sub ends instead.
 errorHandler:
         MsgBox(Err.Description)
+        If rrcd2.State = ADODB.ObjectStateEnum.adStateClosed Then Exit Sub
         Resume Next
     End Sub
 
