@@ -261,6 +261,7 @@ Partial Public Class RelazioneMissione
         End If
 
             Id_Tipo = 0
+            On Error GoTo L1
 
             ' ADODB cursor 1 is adOpenKeyset and lock 2 is adLockPessimistic, so the row can be
             ' updated in place.
@@ -281,6 +282,13 @@ Partial Public Class RelazioneMissione
         Ridimensiona()
 
         Exit Sub
+L1:
+        MsgBox(Err.Description)
+        Errore = True
+        If rrcd1.State <> 0 Then
+            rrcd1.CancelUpdate()
+            rrcd1.Close()
+        End If
 
     End Sub
     Private Sub Azzera()
@@ -329,7 +337,7 @@ Partial Public Class RelazioneMissione
             If IsDBNull(rrcd0("DataCons").Value) = False Then
                 .Text = .Text & "Data Costituzione " & rrcd0("DataCons").Value & vbCrLf
             Else
-                .Text = .Text & "Data Costituzione  ????"
+                .Text = .Text & "Data Costituzione  ????" & vbCrLf
             End If
             .Text = .Text & "Regime fiscale  " & rrcd0("RegimeFisco").Value & vbCrLf
             .Text = .Text & "PEC " & rrcd0("PEC").Value & vbCrLf
