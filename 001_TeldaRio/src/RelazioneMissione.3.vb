@@ -27,7 +27,7 @@ Partial Public Class RelazioneMissione
             Me.TextBox1.Text = Me.TextBox1.Text & rrcd0.Fields("NomeSociet" & ChrW(224)).Value & vbCrLf
             Me.TextBox1.Text = Me.TextBox1.Text & rrcd0.Fields("Indirizzo").Value & vbCrLf
             ' IdStato is kept so CaricaValore can look up the state description in Stati.
-            Sezione = rrcd0.Fields("IdStato").Value
+            If IsDBNull(rrcd0.Fields("IdStato").Value) Then Sezione = 0 Else Sezione = rrcd0.Fields("IdStato").Value
             Me.TextBox1.Text = Me.TextBox1.Text & rrcd0.Fields("CAP").Value _
             & " " & rrcd0.Fields("Città").Value & " " & rrcd0.Fields("StatoOProvincia").Value & " - " & CaricaValore("Stati", "Descstato", "IdStato", Sezione) & vbCrLf & vbCrLf
             rrcd0.MoveNext()
@@ -83,7 +83,7 @@ Partial Public Class RelazioneMissione
         sql = sql & vbCrLf & " and (year(partitadoppia.datatransazione) =" & Val(AnnoB.Text) & ")"
         ' The subqueries are tied only to idgruppo, so every description row of one group repeats
         ' that group's yearly totals. SUM gives NULL when nothing matches.
-        sql = sql & vbCrLf & " GROUP BY A.Mastro, GC.BudgetItem, GC.Dettagli, A.Id, A.IdQuadro, partitadoppia.Description"
+        sql = sql & vbCrLf & " GROUP BY A.Mastro, GC.BudgetItem, GC.Dettagli, A.Id, A.IdQuadro, partitadoppia.Description, partitadoppia.IDGruppo"
         ' IdQuadro is in GROUP BY so this HAVING can filter on it.
         sql = sql & vbCrLf & " HAVING      (A.IdQuadro = 1)"
         sql = sql & vbCrLf & " ORDER BY A.Id, GC.BudgetItem, A.IdQuadro"
