@@ -6,8 +6,8 @@ Partial Public Class RelazioneMissione
     ''' in the year typed in AnnoB. Each table gets a header row plus one row per sub-account.
     ''' </summary>
     Private Sub WDDatiTipo4()
-        ' On any error the message is shown and execution resumes at the statement after the
-        ' failing one, so the report carries on past a failed step.
+        ' On any error the message is shown, the open recordsets are closed and the report
+        ' stops at the failed step.
         On Error GoTo ErrTrack
 
         Dim i As Integer
@@ -118,7 +118,7 @@ Partial Public Class RelazioneMissione
             sql = sql & vbCrLf & " , GC.BudgetItem"
 
             rrcd2.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-            Dim NumRec As Integer
+            Dim NumRec As Integer = 0
             ' The keyset cursor allows MoveLast, so RecordCount is the real row count. The +1 adds
             ' the header row, so 3 sub-accounts give a 4-row table.
             If rrcd2.EOF = False Then
@@ -176,7 +176,11 @@ Partial Public Class RelazioneMissione
 
                     Do While rrcd2.EOF = False
                         Part1 = rrcd2.Fields("IdGruppi").Value
-                        Part2 = rrcd2.Fields("Dettagli").Value
+                        If IsDBNull(rrcd2.Fields("Dettagli").Value) = False Then
+                            Part2 = rrcd2.Fields("Dettagli").Value
+                        Else
+                            Part2 = ""
+                        End If
 
                         ' SUM over no matching rows returns NULL, which is shown as zero with two
                         ' decimals.
@@ -230,7 +234,9 @@ Partial Public Class RelazioneMissione
         Exit Sub
 ErrTrack:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd2.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd2.Close()
+        If rrcd3.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd3.Close()
+        Exit Sub
     End Sub
     ''' <summary>
     ''' Runs only when C_Tipo is 5. It builds the same three columns as WDDatiTipo4, but for exactly
