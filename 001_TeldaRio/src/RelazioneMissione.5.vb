@@ -8,8 +8,8 @@ Partial Public Class RelazioneMissione
     Private Sub WDDatiTipo5()
         Dim Righe As Integer
 
-' Every error shows its message and execution resumes at the statement after the one that failed,
-' so a single failure can produce several messages before the routine ends.
+' Every error shows its message. Unless the outer recordset is closed, execution resumes at the
+' statement after the one that failed, so a single failure can produce several messages before the routine ends.
 On Error GoTo Err_
 
         ' Val and CInt reduce the text to a whole number, so only digits reach the SQL. Text with
@@ -19,17 +19,17 @@ On Error GoTo Err_
         sql = "SELECT     TOP (100) PERCENT "
         sql = sql & vbCrLf & " A.Mastro"
         sql = sql & vbCrLf & " , A.Conto"
-        sql = sql & vbCrLf & " , A.Par1 + '.' + A.Par2 + '.' As IdGruppi"
+        sql = sql & vbCrLf & " , A.IdGruppi As IdGruppi"
         sql = sql & vbCrLf & " FROM         BilancioRiclETSConn AS A "
         sql = sql & vbCrLf & "              INNER JOIN   Gruppicoge AS GC ON A.Id = GC.IDBilETS "
         sql = sql & vbCrLf & "              INNER JOIN   partitadoppia ON GC.IDGruppo = partitadoppia.IDGruppo"
-        ' This gives one row per account prefix in groups B.I.1 and B.I.2. For example, Par1 'B'
-        ' and Par2 'I' give 'B.I.', and that value feeds the LIKE filter of the detail query.
+        ' This gives one row per group, B.I.1 or B.I.2, and that value feeds the LIKE filter of
+        ' the detail query.
         sql = sql & vbCrLf & " WHERE     (A.IdGruppi = 'B.I.1' OR A.IdGruppi = 'B.I.2') "
         sql = sql & vbCrLf & " and (year(partitadoppia.datatransazione) =" & AnnoSel & ")"
-        sql = sql & vbCrLf & " GROUP BY A.Mastro, A.Conto, A.Par1 + '.' + A.Par2 + '.'"
+        sql = sql & vbCrLf & " GROUP BY A.Mastro, A.Conto, A.IdGruppi"
         sql = sql & vbCrLf & " ORDER BY "
-        sql = sql & vbCrLf & " A.Par1 + '.' + A.Par2 + '.'"
+        sql = sql & vbCrLf & " A.IdGruppi"
         ' Cursor type 1 is adOpenKeyset and lock type 2 is adLockPessimistic. A keyset cursor is
         ' what lets RecordCount below return a real count.
         rrcd3.Open(sql, cn, 1, 2)
@@ -123,6 +123,7 @@ On Error GoTo Err_
             
             ' Moving to the last record fills RecordCount. The extra row is for the heading.
             rrcd2.Open(sql, cn, 1, 2)
+            Righe = 1
             If Not rrcd2.EOF Then
                 rrcd2.MoveLast()
                 Righe = rrcd2.RecordCount + 1
@@ -169,7 +170,11 @@ On Error GoTo Err_
 
                     Do While Not rrcd2.EOF
                         Idgruppi1 = rrcd2("IdGruppi").Value
-                        descrizione = rrcd2("Dettagli").Value
+                        If Not IsDBNull(rrcd2("Dettagli").Value) Then
+                            descrizione = rrcd2("Dettagli").Value
+                        Else
+                            descrizione = ""
+                        End If
 
                         ' A sum over no matching rows is NULL. It prints as 0 formatted with two
                         ' decimals in the current culture's separators.
@@ -216,6 +221,7 @@ On Error GoTo Err_
         Exit Sub
 Err_:
         MsgBox(Err.Description)
+        If rrcd3.State = 0 Then Exit Sub
         Resume Next
 
     End Sub
