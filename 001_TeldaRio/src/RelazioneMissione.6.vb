@@ -22,8 +22,9 @@ Partial Public Class RelazioneMissione
     ''' </summary>
     Private Sub WDDatiTipo6()
         Dim Riga As Integer
+        Dim ErroreApertura As Boolean
         ' Each error is shown and execution resumes at the next statement, so one failure does not
-        ' stop the later headings and tables.
+        ' stop the later headings and tables; a query that fails to open ends the method.
         On Error GoTo errori
         sql = "SELECT     TOP (100) PERCENT "
         sql = sql & vbCrLf & " A.Mastro"
@@ -99,7 +100,9 @@ Partial Public Class RelazioneMissione
         ' subqueries correlate on.
         sql = sql & vbCrLf & " GROUP BY A.Mastro, A.Conto, partitadoppia.IDGruppi, GC.BudgetItem, GC.Dettagli, GC.IDGruppo"
         sql = sql & vbCrLf & " , partitadoppia.IDGruppo"
+        ErroreApertura = False
         rrcd2.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        If ErroreApertura Then Exit Sub
         If Not rrcd2.EOF Then
             ' RecordCount is read after MoveLast so the keyset cursor has counted every row.
             ' MoveFirst then rewinds for the fill loop.
@@ -160,7 +163,7 @@ Partial Public Class RelazioneMissione
                 Do While Not rrcd2.EOF
 
                     Conto = rrcd2.Fields("Conto").Value
-                    C_Sottoconto = rrcd2.Fields("Dettagli").Value
+                    C_Sottoconto = If(IsDBNull(rrcd2.Fields("Dettagli").Value), "", rrcd2.Fields("Dettagli").Value)
 
 
                     ' A SUM over no matching rows returns NULL, which is written as 0 with two
@@ -266,7 +269,9 @@ Partial Public Class RelazioneMissione
         sql = sql & vbCrLf & " ORDER BY "
         sql = sql & vbCrLf & "  IDGruppi"
         sql = sql & vbCrLf & " , BudgetItem"
+        ErroreApertura = False
         rrcd2.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        If ErroreApertura Then Exit Sub
         ' Reset so an empty payables result does not reuse the receivables row count.
         Riga = 0
         If Not rrcd2.EOF Then
@@ -323,7 +328,7 @@ Partial Public Class RelazioneMissione
                 Do While Not rrcd2.EOF
 
                     Conto = rrcd2.Fields("Conto").Value
-                    C_Sottoconto = rrcd2.Fields("Dettagli").Value
+                    C_Sottoconto = If(IsDBNull(rrcd2.Fields("Dettagli").Value), "", rrcd2.Fields("Dettagli").Value)
 
 
                     If Not IsDBNull(rrcd2.Fields("Apertura").Value) Then
@@ -359,6 +364,7 @@ Partial Public Class RelazioneMissione
         Exit Sub
 errori:
         MsgBox(Err.Description)
+        ErroreApertura = True
         Resume Next
     End Sub
 #End Region
