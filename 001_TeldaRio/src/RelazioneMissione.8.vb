@@ -153,11 +153,10 @@ Partial Public Class RelazioneMissione
                 .Cell(i, 6).Range.Text = "Decrementi"
                 i = i + 1
                 Do While Not rrcd2.EOF
-                    ' These three fields have no DBNull check. A null one raises an error, the
-                    ' handler shows it, and execution carries on at the next line.
-                    LConto = rrcd2("IdGr").Value
-                    deta = rrcd2("Dettagli").Value
-                    descr = rrcd2("Description").Value
+                    ' A null field is written as an empty cell.
+                    If IsDBNull(rrcd2("IdGr").Value) Then LConto = "" Else LConto = rrcd2("IdGr").Value
+                    If IsDBNull(rrcd2("Dettagli").Value) Then deta = "" Else deta = rrcd2("Dettagli").Value
+                    If IsDBNull(rrcd2("Description").Value) Then descr = "" Else descr = rrcd2("Description").Value
 
                     ' A null sum means no matching lines and is shown as zero. FormatNumber uses
                     ' the regional separators, so 1234.5 becomes "1,234.50" or "1.234,50".
@@ -204,9 +203,10 @@ Partial Public Class RelazioneMissione
         Exit Sub
 
 errore:
-        ' Every error is shown and then skipped, so the table can end up partly filled.
+        ' Every error is shown and the rest of the table is left out, so it can end up partly filled.
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd2.State <> ObjectStateEnum.adStateClosed Then rrcd2.Close()
+        Exit Sub
     End Sub
 
     ''' <summary>
