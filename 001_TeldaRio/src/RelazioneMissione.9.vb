@@ -142,8 +142,8 @@ Partial Public Class RelazioneMissione
             Dim OnerAFV As String
 
             Do While Not rrcd2.EOF
-                cont = rrcd2.Fields("Conto").Value
-                budg = rrcd2.Fields("Dettagli").Value
+                cont = If(IsDBNull(rrcd2.Fields("Conto").Value), "", CStr(rrcd2.Fields("Conto").Value))
+                budg = If(IsDBNull(rrcd2.Fields("Dettagli").Value), "", CStr(rrcd2.Fields("Dettagli").Value))
                 ' SUM over no matching lines returns NULL, for example for a group with no
                 ' opening transaction. Such cells show 0 with two decimals.
                 If Not IsDBNull(rrcd2.Fields("Apertura").Value) Then
@@ -269,7 +269,7 @@ ERR1:
         sql = sql & vbCrLf & "                       and ("
         sql = sql & vbCrLf & "                          b.idGruppo = " & Id_GruppoApertura()
         sql = sql & vbCrLf & "                   )))  "
-        sql = sql & vbCrLf & ")  as Debito"
+        sql = sql & vbCrLf & ")  as Movimenti"
         sql = sql & vbCrLf & " , CAST(SUM(partitadoppia.EuroPrelievi-partitadoppia.EuroDepositi) AS Decimal(18, 2)) AS Debito"
         sql = sql & vbCrLf & " , partitadoppia.IDGruppi"
         sql = sql & vbCrLf & " , partitadoppia.IDGruppo"
@@ -284,6 +284,7 @@ ERR1:
         sql = sql & vbCrLf & "  partitadoppia.IDGruppi"
         sql = sql & vbCrLf & " , GC.BudgetItem"
         rrcd2.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+        If rrcd2.State = ObjectStateEnum.adStateClosed Then Exit Sub
         ' The row count again includes one extra row for the headings, and NR stays 0 when
         ' nothing is found.
         If rrcd2.EOF = False Then
