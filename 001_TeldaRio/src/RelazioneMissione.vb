@@ -381,11 +381,11 @@ Imports word = Microsoft.Office.Interop.Word
         Ridimensiona()
 
         Exit Sub
-' The error message is shown and execution resumes at the next statement, so a failing first
-' insert does not stop the second insert or Ridimensiona.
+' The error message is shown and the procedure ends, so a failing first insert does not
+' let the second insert or Ridimensiona run.
 pEH:
         MsgBox(Err.Description)
-        Resume Next
+        Exit Sub
     End Sub
 
 
