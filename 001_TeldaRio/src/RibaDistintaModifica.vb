@@ -118,8 +118,7 @@ Friend Class RibaDistintaModifica
         If IsNt(N_transizione) = True Then Exit Sub
         If MsgBox(S_Sicuro, MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
 
-        ' A failing statement shows its message and execution resumes at the next line, so the
-        ' remaining statements still run.
+        ' A failing statement shows its message and the remaining statements are skipped.
         On Error GoTo altro
         ' The receivables, the accounting entries and the batch rows are matched on the
         ' N_transizione and Id_Distinta values taken from the last double-clicked row, not the row
@@ -128,20 +127,20 @@ Friend Class RibaDistintaModifica
         sql = sql & vbCrLf & "  SET  IDBanca = 0, Abi = 0, Cab = 0, idTransazione = 0, Presentata = 0, NumeroRiba = 0"
         sql = sql & vbCrLf & " where "
         sql = sql & vbCrLf & " idTransazione = " & N_transizione
-        EseguiSqlComm(sql)
+        EseguiSqlParam(sql)
 
         sql = "delete "
         sql = sql & vbCrLf & " FROM partitadoppia"
         sql = sql & vbCrLf & " where "
         sql = sql & vbCrLf & " idTransazione = " & N_transizione
-        EseguiSqlComm(sql)
+        EseguiSqlParam(sql)
 
         sql = "delete "
         sql = sql & vbCrLf & " FROM "
         sql = sql & vbCrLf & " ribadistinte  "
         sql = sql & vbCrLf & " where "
         sql = sql & vbCrLf & " NumeroDistinta = " & Id_Distinta
-        EseguiSqlComm(sql)
+        EseguiSqlParam(sql)
 
         ' Keep the scroll offset and current row so Ridimensiona can reselect the same position
         ' after the reload.
@@ -152,10 +151,12 @@ Friend Class RibaDistintaModifica
         End If
 
         Ridimensiona()
+        Command2.Enabled = False
+        Command1.Enabled = False
         Exit Sub
 altro:
         MsgBox(Err.Description)
-        Resume Next
+        Exit Sub
 
     End Sub
 
