@@ -114,6 +114,9 @@ Dim iii As Double
         QuanteRiba = 0
         NumeroRibaDistinta = 0
 
+        sql = "update clientiriba set emetti = 0"
+        EseguiSqlComm(sql)
+
         ' The day after the chosen date is used with a strict "<" so that receivables due on the
         ' chosen date itself are included. DateSerial rolls over month and year ends, so the 31st
         ' of December becomes the 1st of January.
@@ -388,8 +391,8 @@ prossimo:
         Dim mm As Recordset
         CaricaConti()
         Id_GruppoBanca = 0
-        ' Every emetti flag is cleared when the form loads, because Emissione only ever sets flags
-        ' to 1 and never resets them.
+        ' Every emetti flag is cleared when the form loads, so no flag from an earlier session
+        ' remains.
         sql = "update clientiriba set emetti = 0"
         EseguiSqlComm(sql)
         On Error Resume Next
@@ -564,6 +567,7 @@ prossimo:
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
         If KeyAscii = System.Windows.Forms.Keys.Return Or KeyAscii = System.Windows.Forms.Keys.Tab Then
             ' Err is cleared so that the check below reflects only the formatting done here.
+            On Error Resume Next
             Err.Clear()
 
             If Not IsNt(ImportoEmissione.Text) Then
