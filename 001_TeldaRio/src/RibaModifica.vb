@@ -29,7 +29,7 @@ Friend Class RibaModifica
 	End Sub
 
 	Private Sub Ridimensiona()
-        On Error Resume Next
+        On Error GoTo ErroreRidimensiona
 
         sql = "SELECT  "
 
@@ -158,6 +158,9 @@ Friend Class RibaModifica
             ' PosDgv1 is a Double and is converted to a row index implicitly.
             DataGrid1.Rows(PosDgv1).Selected = True
         End If
+        Exit Sub
+ErroreRidimensiona:
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
 	End Sub
 	Private Sub Command2_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command2.Click
 		' The edit form opens only once a counterparty has been chosen in the combo or by a
