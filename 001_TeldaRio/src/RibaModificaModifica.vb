@@ -82,8 +82,8 @@ Friend Class RibaModificaModifica
             Descrizione.Focus()
             Exit Sub
         End If
-        ' From here on, a step that raises an error is skipped and every later step still runs.
-        On Error Resume Next
+        ' From here on, a step that raises an error stops the save and the error is reported.
+        On Error GoTo ErroreSalvataggio
 
         ' With no Id_Pagamento loaded through Visualizza, a new clientiriba row is appended for
         ' Id_Fornitore. Otherwise the loaded row is opened for editing.
@@ -91,7 +91,7 @@ Friend Class RibaModificaModifica
             Sql = " select * from clientiriba"
             rrcd1.Open(Sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             rrcd1.AddNew()
-            On Error Resume Next
+            On Error GoTo ErroreSalvataggio
             rrcd1.Fields("idDebito").Value = Id_Debito
             rrcd1.Fields("idFornitore").Value = Id_Fornitore
         Else
@@ -197,12 +197,12 @@ Friend Class RibaModificaModifica
 
 
         'numero rata
-        Sql = " select count(rataNr) as NumeroRate from ClientiIncassi where idDebito = " & Id_Debito
+        Sql = " select count(rataNr) as NumeroRate from ClientiIncassi where idDebito = " & C_Riga
         rrcd0.Open(Sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         rrcd0.MoveFirst()
         NrRate.Text = rrcd0.Fields("NumeroRate").Value
 
-        Sql = "Update ClientiIncassi set nrrate = " & NrRate.Text & " where idDebito = " & Id_Debito
+        Sql = "Update ClientiIncassi set nrrate = " & NrRate.Text & " where idDebito = " & C_Riga
         EseguiSqlComm(Sql)
         Close_rrcd()
 		
@@ -216,6 +216,10 @@ Friend Class RibaModificaModifica
         ' again first.
         Azzera()
 
+        Exit Sub
+ErroreSalvataggio:
+        MsgBox(Err.Description)
+        Close_rrcd()
     End Sub
 
     ''' <summary>
@@ -228,6 +232,7 @@ Friend Class RibaModificaModifica
         RataNr.Text = ""
         NrRate.Text = ""
         FatturaNr.Text = ""
+        DataFattura.Text = ""
         ImportoRata.Text = FormatNumber(0, 2)
         SaldoFattura.Text = FormatNumber(0, 2)
 
@@ -245,6 +250,7 @@ Friend Class RibaModificaModifica
 	Private Sub Command3_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command3.Click
 		
 		Id_Pagamento = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("id").Value
+		C_Riga = 0
         If Not IsNothing.IsNt(DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("IdScadenziario").Value) Then
             Id_Debito = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("IdScadenziario").Value
             C_Riga = DataGrid2.Rows(DataGrid2.CurrentRow.Index).Cells("IdScadenziario").Value
@@ -580,7 +586,7 @@ Friend Class RibaModificaModifica
     ''' Customer balance is the sum of ImportoDebito over ClientiCrediti minus the sum of
     ''' ImportoPagamento over ClientiIncassi for Id_Fornitore. For example, invoices of 1,000.00 and
     ''' 500.00 against instalments of 600.00 show 900.00. The invoice balance repeats the same
-    ''' calculation restricted to iddebito = Id_Debito. C_Saldo holds both results in turn.
+    ''' calculation restricted to the invoice of the instalment Id_Debito. C_Saldo holds both results in turn.
     ''' </summary>
     Private Sub Calcola_Saldi()
         Dim Stringa_Somma As String
@@ -613,10 +619,11 @@ Friend Class RibaModificaModifica
         End If
 
         Saldo.Text = FormatNumber(C_Saldo, 2)
+        C_Saldo = 0
 		
 
         If IsNothing.IsNt(Id_Debito) = False Then
-            Stringa_Somma = "SELECT SUM(ImportoDebito) AS sommafatture FROM ClientiCrediti where iddebito =" & Id_Debito
+            Stringa_Somma = "SELECT SUM(ImportoDebito) AS sommafatture FROM ClientiCrediti where iddebito = (select idDebito from ClientiIncassi where id = " & Id_Debito & ")"
             rrcd0.Open(Stringa_Somma, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If rrcd0.EOF = False Then
                 rrcd0.MoveFirst()
@@ -632,7 +639,7 @@ Friend Class RibaModificaModifica
             rrcd0.Close()
 			
             'TOGLIERE I PAGAMENTI Fattura ATTENZIONE GIUSTO Id_Debito
-            Stringa_Somma = "SELECT sum( ImportoPagamento) AS sommafatture FROM ClientiIncassi where iddebito =" & Id_Debito
+            Stringa_Somma = "SELECT sum( ImportoPagamento) AS sommafatture FROM ClientiIncassi where iddebito = (select idDebito from ClientiIncassi where id = " & Id_Debito & ")"
             rrcd0.Open(Stringa_Somma, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If rrcd0.EOF = False And IsNothing.IsNt(rrcd0.Fields("sommafatture").Value) = False Then
                 rrcd0.MoveFirst()
