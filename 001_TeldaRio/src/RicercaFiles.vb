@@ -15,7 +15,7 @@ Module RicercaFiles
         CD.FileName = "*.mdf"
         CD.FileName = "*.mdf"
 
-        CD.Filter = "C:\Programmi\Microsoft SQL Server\MSsql\Data\*.mdf"
+        CD.InitialDirectory = "C:\Programmi\Microsoft SQL Server\MSsql\Data\"
 
         On Error GoTo ErrorHandler
 
@@ -81,7 +81,10 @@ ErrorHandler:
         On Error GoTo ErrorHandler
 
 
-        CD.ShowDialog()
+        If CD.ShowDialog() <> DialogResult.OK Then
+            LoadTxtControl = False
+            Exit Function
+        End If
 
         ' get the name of the selected file
         Filename = CD.FileName
@@ -112,7 +115,10 @@ ErrorHandler:
 
         On Error GoTo ErrorHandler
 
-        CD.ShowDialog()
+        If CD.ShowDialog() <> DialogResult.OK Then
+            LoadMdbControl = False
+            Exit Function
+        End If
 
         ' get the name of the selected file
         Filename = CD.FileName
@@ -141,12 +147,12 @@ ErrorHandler:
         CD.FileName = Mid(NomeFileOrigine, 1, 1) & ":\coge\cogedati\*.zip"
 
         If TypeName(TB) = "Zip" Then
-            CD.Filter = CD.Filter & "|Acces files|*.zip"
+            CD.Filter = CD.Filter & "|Zip files|*.zip"
             CD.FilterIndex = 2
             CD.DefaultExt = "zip"
         End If
         On Error GoTo ErrorHandler
-        ' As in the other loaders, Filename takes CD.FileName whatever button closes the dialog.
+        ' As in the mdf and doc loaders, Filename takes CD.FileName whatever button closes the dialog.
         CD.ShowDialog()
 
         ' get the name of the selected file
