@@ -560,6 +560,7 @@ Friend Class S_Partita_doppia_aa
         End If
 
         Aggiorna()
+        If Errore = True Then Exit Sub
         
         account.Text = "0,00"
         accountE.Text = "0,00"
@@ -908,11 +909,13 @@ Friend Class S_Partita_doppia_aa
         If Funzioni_datadefinitiva.ControllaDate(CDate(Data.Text)) = False Then
             MsgBox(S_WrongDate, MsgBoxStyle.Critical)
             Data.Focus()
+            Errore = True
             Exit Sub
         End If
         If Funzioni_datadefinitiva.ControllaDate(CDate(Data.Text)) = False Then
             MsgBox(S_WrongDate, MsgBoxStyle.Critical)
             Data_report.Focus()
+            Errore = True
             Exit Sub
         End If
 
@@ -926,9 +929,8 @@ Friend Class S_Partita_doppia_aa
 
         Dim NUMEROTRANSAZIONE As Double
 
-        ' From here any runtime error shows its description and Resume Next carries on with the
-        ' following statement, so a failed field assignment does not stop either row from being
-        ' saved.
+        ' From here any runtime error shows its description and the entry is rolled back, so a
+        ' failed field assignment stops both rows from being saved.
         On Error GoTo Gestione_errore
         ' NUMEROTRANSAZIONE starts at 0 and goes through AggiornaProgressivoPrimaNota before any
         ' row is added; both rows below are stamped with the same value, which is what ties the
@@ -936,6 +938,7 @@ Friend Class S_Partita_doppia_aa
         AggiornaProgressivoPrimaNota(NUMEROTRANSAZIONE)
         ' This recordset is only used to add the two new rows; nothing is read back from it.
         Tbloutput1 = "select * from partitadoppia where idtransazione =0"
+        cn.BeginTrans()
         rrcd4.Open(Tbloutput1, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         '' come prlievo
         rrcd4.AddNew()
@@ -948,7 +951,7 @@ Friend Class S_Partita_doppia_aa
         rrcd4.Fields("dataFattura").Value = DataFattura.Text
         rrcd4.Fields("idconto").Value = C_conto_2
         rrcd4.Fields("idprogetto").Value = Progetto_Collegato(rrcd4.Fields("idconto").Value)
-        rrcd4.Fields("IdConto").Value = Conto_Collegato(rrcd4.Fields("idGruppo").Value)
+        rrcd4.Fields("idGruppo").Value = Conto_Collegato(rrcd4.Fields("idconto").Value)
         rrcd4.Fields("idContatto").Value = C_fornitore_2
         rrcd4.Fields("IdProgettoAdmin").Value = 0
 
@@ -1042,7 +1045,7 @@ Friend Class S_Partita_doppia_aa
         rrcd4.Fields("idconto").Value = C_Conto
         rrcd4.Fields("idContatto").Value = C_Contatto
         rrcd4.Fields("idprogetto").Value = Progetto_Collegato(rrcd4.Fields("idconto").Value)
-        rrcd4.Fields("IdConto").Value = Conto_Collegato(rrcd4.Fields("idGruppo").Value)
+        rrcd4.Fields("idGruppo").Value = Conto_Collegato(rrcd4.Fields("idconto").Value)
 
         rrcd4.Fields("IdProgettoAdmin").Value = 0
 
@@ -1105,6 +1108,7 @@ Friend Class S_Partita_doppia_aa
         rrcd4.Fields("TassoCambio").Value = 1 / F_TassoRendiconto(StringaValuta(rrcd4.Fields("IdValuta").Value), rrcd4.Fields("DataReport").Value, rrcd4.Fields("IdProgetto").Value)
         rrcd4.Update()
         rrcd4.Close()
+        cn.CommitTrans()
 
         ' Payment schedules are refreshed only after both rows are written, using the shared
         ' transaction number and the global site.
@@ -1124,7 +1128,13 @@ Friend Class S_Partita_doppia_aa
         Exit Sub
 Gestione_errore:   ' Intercetta l'errore.
         MsgBox(Err().Description)
-        Resume Next
+        Resume Annulla
+Annulla:
+        On Error Resume Next
+        Errore = True
+        rrcd4.CancelUpdate()
+        rrcd4.Close()
+        cn.RollbackTrans()
     End Sub
 
     '-----------------------------------------------------------------------------------------------------------''
@@ -1183,6 +1193,7 @@ Gestione_errore:   ' Intercetta l'errore.
                     Exit Sub
                 End If
                 rrcd0.Close()
+                NumeroFattura.Focus()
                 With NumeroFattura
                     .SelectionStart = 0
                     .SelectionLength = Len(.Text)
@@ -1238,6 +1249,7 @@ Gestione_errore:   ' Intercetta l'errore.
             Exit Sub
         End If
         sql = "select * from partitadoppia where numerotransazione = " & N_transizione & " and idsede = " & Sede_Passaggio
+        On Error Resume Next
         With rrcd1
             .Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
