@@ -383,6 +383,8 @@ ErrorHandler:
             If Not .EOF Then
                 If Not IsNt(.Fields("Totale").Value) Then
                     TotalePagamento.Text = FormatNumber(.Fields("Totale").Value, 2)
+                Else
+                    TotalePagamento.Text = FormatNumber(0, 2)
                 End If
                 .Close()
             End If
@@ -1022,8 +1024,8 @@ ErrorHandler:
     ''' </summary>
     Private Sub Aggiorna_pn(ByRef Importo As Double, ByRef C_Progetto As Double, ByRef C_Contatto As Double)
         On Error Resume Next
-        rrcd4.AddNew()
         If IsNt(Importo) Then Exit Sub
+        rrcd4.AddNew()
         rrcd4.Fields("idprogetto").Value = 10000001
         rrcd4.Fields("idsedeamm").Value = Id_sedeglobale
         rrcd4.Fields("dataTransazione").Value = Iddata.Text
