@@ -8,6 +8,7 @@ Module ScegliFolder
 
     Public Declare Function SHGetSpecialFolderLocation Lib "shell32.dll" (ByVal hwndOwner As Integer, ByVal nFolder As Integer, ByRef pidl As ITEMIDLIST) As Integer
     Public Declare Function SHBrowseForFolder Lib "shell32.dll" Alias "SHBrowseForFolderA" (ByRef lpBrowseInfo As BROWSEINFO) As Integer
+    Private Declare Sub CoTaskMemFree Lib "ole32.dll" (ByVal pv As Integer)
     'These are the possible flags
     Public Const BIF_RETURNONLYFSDIRS = 1
     Public Const BIF_DONTGOBELOWDOMAIN = 2
@@ -71,8 +72,10 @@ Module ScegliFolder
 			
             ' The path ends at the first null the API writes.
             BrowseFolder = Left(path, InStr(path, Chr(0)) - 1)
+            CoTaskMemFree(pidl)
 		Else
 			BrowseFolder = ""
+			If pidl <> 0 Then CoTaskMemFree(pidl)
 			
 		End If
 		

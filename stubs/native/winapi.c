@@ -1,6 +1,6 @@
 /* Stands in for the Windows DLL entry points the programs call (kernel32 GetComputerNameA/GetLocaleInfoA,
    mpr WNetGetUserA, shell32 SHBrowseForFolderA/SHGetPathFromIDListA/SHFileOperationA/ShellExecuteA,
-   user32 FindWindowA/SendMessageA) and for the "SQL Server" driver's ODBC setup entry ConfigDSN.
+   ole32 CoTaskMemFree, user32 FindWindowA/SendMessageA) and for the "SQL Server" driver's ODBC setup entry ConfigDSN.
    Mono maps the DLL names here with <dllmap> in each program's .exe.config. */
 #define _GNU_SOURCE
 #include <ctype.h>
@@ -83,6 +83,11 @@ int SHGetPathFromIDListA(int pidl, char *path) {
     const char *f = getenv("BROWSE_FOLDER");
     if (pidl != 1 || !f || !*f || !put(path, 260, f)) { if (path) *path = 0; return 0; }
     return 1;
+}
+
+/* ole32: frees the picker's item list; the ids handed out above are not memory, so nothing is freed. */
+void CoTaskMemFree(void *pv) {
+    (void)pv;
 }
 
 /* shell32 SHFileOperationA, laid out as the programs' SHFILEOPSTRUCT is marshalled. */
