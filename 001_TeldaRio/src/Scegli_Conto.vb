@@ -35,10 +35,10 @@ Friend Class Scegli_Conto
         sql = sql & vbCrLf & " Id = " & IdRiga()
         rrcd1.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
-        rrcd1.Fields("idconto").Value = C_Conto
-        ' ADO field names ignore case, so this assignment replaces the one above. The stored
-        ' account is whatever Conto_Collegato returns for the row's idgruppo.
         rrcd1.Fields("IdConto").Value = Conto_Collegato(rrcd1.Fields("idgruppo").Value)
+        ' ADO field names ignore case, so the assignment below replaces the one above. The stored
+        ' account is the one chosen in the list.
+        rrcd1.Fields("idconto").Value = C_Conto
 
         rrcd1.Update()
         rrcd1.Close()
@@ -250,7 +250,7 @@ Friend Class Scegli_Conto
         ' From here any error jumps to Vai, so the detail form still opens. The funder's account
         ' types are used only when the work table is still empty.
         On Error GoTo Vai
-        rrcd1.MoveLast()
+        If Not rrcd1.EOF Then rrcd1.MoveLast()
         If rrcd1.RecordCount > 0 Then
         Else
             TblInput = "Select * from Tipi_di_conto where Tipi_di_conto.IdFinanziatore = "
