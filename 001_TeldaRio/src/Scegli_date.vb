@@ -166,9 +166,6 @@ Friend Class Scegli_date
             ' This is read before the drop, while a view from a previous run may still exist.
             ' RefreshLinks runs below only when this returned False.
             Risultato = TrovaVIEW("Certificazione")
-            On Error Resume Next
-            sql = "drop view Certificazione "
-            EseguiSqlComm(sql)
             On Error GoTo Eccola
             ITA = "Vuoi solo la stampa dei residenti in Italia?"
             ENG = "You want to print only residents in Italy?"
@@ -177,11 +174,16 @@ Friend Class Scegli_date
             FRA = "Vous voulez imprimer seulement les résidents en Italie?"
 
             ' DefaultButton2 makes No, meaning every residence, the default choice. Cancel leaves
-            ' with the old view already dropped.
+            ' before the old view is dropped.
             Dim Responso = MsgBox(S_Ask, MsgBoxStyle.YesNoCancel Or MsgBoxStyle.DefaultButton2)
             If Responso = MsgBoxResult.Cancel Then
+                Cursor = Cursors.Default
                 Exit Sub
             End If
+            On Error Resume Next
+            sql = "drop view Certificazione "
+            EseguiSqlComm(sql)
+            On Error GoTo Eccola
 
             sql = "create view Certificazione as ("
             sql = sql & vbNewLine & " SELECT     "
