@@ -330,7 +330,7 @@ Partial Friend Class PagamentiEmissione2
         TPG10.R10N = Format(rrcd0.Fields("Abi").Value, "00000")
         TPG10.R10O = Format(rrcd0.Fields("Cab").Value, "00000")
         TPG10.R10P = Space(12)
-        TPG10.R10T = CodiceSia
+        TPG10.R10V = CodiceSia
         TPG10.R10U = "0"
         If Not IsNt(CodiceSia) Then
             TPG10.R10U = "4"

@@ -946,7 +946,7 @@ Errore:
 
         TPG10.R10P = Space(12)
 
-        TPG10.R10T = CodiceSia
+        TPG10.R10V = CodiceSia
         TPG10.R10U = "0"
         ' The field is set to "4" when a SIA code is present, otherwise "0".
         If Not IsNt(CodiceSia) Then TPG10.R10U = "4"

@@ -101,7 +101,7 @@ Module ScritturaPagamento
                 Riga += New String(TPG10.R10N)
                 Riga += New String(TPG10.R10O)
                 Riga += New String(TPG10.R10P)
-                Riga += New String(TPG10.R10T)
+                Riga += New String(TPG10.R10V)
                 Riga += New String(TPG10.R10U)
                 Riga += New String(TPG10.R10Q)
                 Riga += New String(TPG10.R10S)
