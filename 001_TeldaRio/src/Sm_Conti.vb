@@ -157,8 +157,8 @@ Friend Class Sm_Conti
         Stringa_sql += " left JOIN gruppicoge ON partitadoppia.idGruppo =   gruppicoge.IDGruppo    "
 
         Stringa_sql += " where "
-        ' Unlike the totals query, the grid filters on transaction number only, not on idsede.
-        Stringa_sql += " partitadoppia.NumeroTransazione=" & N_transizione
+        ' Like the totals query, the grid filters on transaction number and idsede.
+        Stringa_sql += " partitadoppia.NumeroTransazione=" & N_transizione & " and partitadoppia.idsede=" & C_Sede
         Apri_Cs()
 
         ' A new DataTable is built on each call, so earlier rows are not kept.
@@ -198,13 +198,13 @@ Friend Class Sm_Conti
         ' reordering the SELECT changes which header and width each field gets.
         DataGrid1.Columns(0).Visible = False
 
-        DataGrid1.Columns(1).HeaderText = "Conto"
+        DataGrid1.Columns(1).HeaderText = "Budget Item"
         DataGrid1.Columns(1).Width = 90
 
         DataGrid1.Columns(2).HeaderText = "Conto"
         DataGrid1.Columns(2).Width = 200
 
-        DataGrid1.Columns(3).HeaderText = "Budget Item"
+        DataGrid1.Columns(3).HeaderText = "Conto"
         DataGrid1.Columns(3).Width = 200
 
         DataGrid1.Columns(4).HeaderText = "Descrizione"
