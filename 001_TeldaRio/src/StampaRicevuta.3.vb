@@ -456,11 +456,12 @@ Partial Module StampaRicevuta
         rs = Nothing
 Fine:
         Exit Function
-' Shows the error text, then resumes at the statement after the failing one. The result stays ""
-' unless the value was read before the error.
+' Shows the error text, closes the recordset if it is still open, then leaves through Fine. The
+' result stays "" unless the value was read before the error.
 errore_F_Donor:
         MsgBox(Err.Description)
-        Resume Next
+        If rs.State <> ADODB.ObjectStateEnum.adStateClosed Then rs.Close()
+        Resume Fine
 
     End Function
     ''' <summary>
@@ -665,8 +666,8 @@ errore_F_Donor:
         rs = rc
 
         ' This is set after the SQL is built, so errors raised by the Id_Gruppo calls above are
-        ' not caught here. Any error while opening or reading is skipped silently, and the result
-        ' keeps whatever was last assigned, 0 if nothing was.
+        ' not caught here. Any error while opening or reading shows its text and ends the
+        ' function, and the result keeps whatever was last assigned, 0 if nothing was.
         On Error GoTo errore_F_OneriAreaAttività
 
         rs.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
@@ -679,7 +680,9 @@ errore_F_Donor:
         rs = Nothing
         Exit Function
 errore_F_OneriAreaAttività:
-        Resume Next
+        MsgBox(Err.Description)
+        If rs.State <> ADODB.ObjectStateEnum.adStateClosed Then rs.Close()
+        Exit Function
     End Function
 
     Public Function F_TotaleRecupero(Optional ByRef Anno As Integer = Nothing) As Double
@@ -738,7 +741,9 @@ errore_F_OneriAreaAttività:
         rs = Nothing
         Exit Function
 errore_F_TotaleRecupero:
-        Resume Next
+        MsgBox(Err.Description)
+        If rs.State <> ADODB.ObjectStateEnum.adStateClosed Then rs.Close()
+        Exit Function
     End Function
 
 End Module
