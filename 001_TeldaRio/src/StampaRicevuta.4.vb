@@ -416,9 +416,11 @@ errori:
         ' Bs is the same object as rc, so rc must be closed on entry.
         Bs = rc
 
+        If IsNt(NomeContabilità) Then NomeContabilità = "Partitadoppia"
+
         Ssql = "SELECT "
 
-        Ssql = Ssql & " SUM( AvereRendiconto-DareRendiconto) as Totale from partitadoppia M"
+        Ssql = Ssql & " SUM( AvereRendiconto-DareRendiconto) as Totale from " & NomeContabilità & " M"
         Ssql = Ssql & " WHERE  "
         Ssql = Ssql & " (idGruppo=" & Id_GruppoProventiOng() & ")"
         Ssql = Ssql & " and "
@@ -479,9 +481,11 @@ errori:
         ' Bs is the same object as rc, so rc must be closed on entry.
         Bs = rc
 
+        If IsNt(NomeContabilità) Then NomeContabilità = "Partitadoppia"
+
         Ssql = "SELECT "
 
-        Ssql = Ssql & " SUM( AvereRendiconto-DareRendiconto) as Totale from partitadoppia M"
+        Ssql = Ssql & " SUM( AvereRendiconto-DareRendiconto) as Totale from " & NomeContabilità & " M"
         Ssql = Ssql & " WHERE  "
         Ssql = Ssql & " m.idGruppo=" & Id_GruppoProventi() & ""
         Ssql = Ssql & " and "
