@@ -398,11 +398,12 @@ Partial Module StampaRicevuta
         Rs.Close()
         Rs = Nothing
         Exit Function
-' The error is shown and execution continues at the next statement. If the query fails, the
-' function returns 0.
+' The error is shown, the recordset is closed if it was left open, and the error is passed on
+' to the caller.
 Errore:
         MsgBox(Err.Description)
-        Resume Next
+        If Rs.State <> ObjectStateEnum.adStateClosed Then Rs.Close()
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Function
     ''' <summary>
     ''' Budget total for one area over cofinanced rows, meaning cofin is neither 0 nor NULL. Anno is
