@@ -19,7 +19,7 @@ Partial Module StampaRicevuta
            Ssql = "SELECT "
             ' Debit minus credit, so a line with Dare 100 and Avere 30 adds 70. Credit-heavy
             ' accounts give a negative total.
-            Ssql = Ssql & " SUM( DareRendiconto-AvereRendiconto) as Totale from " & NomeContabilità & " "
+            Ssql = Ssql & " SUM( DareRendiconto-AvereRendiconto) as Totale from " & NomeContabilità & " C "
             Ssql = Ssql & " where "
             Ssql = Ssql & " idconto = " & C_Conto
             Ssql = Ssql & " and "
@@ -32,9 +32,9 @@ Partial Module StampaRicevuta
             ' Transactions are excluded as a whole when any of their lines, matched on
             ' NumeroTransazione and IdSede, falls in the transitory group or in the opening or
             ' closing groups. The rest of the same transaction is left out with that line.
-            sql = " and not exists (select numerotransazione from partitadoppia b"
-            sql = sql & vbCrLf & " where b.numerotransazione = partitadoppia.numerotransazione "
-            sql = sql & vbCrLf & " and b.idsede = partitadoppia.idsede "
+            sql = " and not exists (select numerotransazione from " & NomeContabilità & " b"
+            sql = sql & vbCrLf & " where b.numerotransazione = C.numerotransazione "
+            sql = sql & vbCrLf & " and b.idsede = C.idsede "
             ' The transitory group depends on F_UsaCaEconomico, so this total changes when that
             ' setting changes, even if the data stays the same.
             If F_UsaCaEconomico() = True Then
@@ -44,9 +44,9 @@ Partial Module StampaRicevuta
             End If
 
             sql = sql & vbCrLf & ")"
-            sql = sql & vbCrLf & " and not exists (select numerotransazione from partitadoppia b"
-            sql = sql & vbCrLf & " where b.numerotransazione = partitadoppia.numerotransazione "
-            sql = sql & vbCrLf & " and b.idsede = partitadoppia.idsede "
+            sql = sql & vbCrLf & " and not exists (select numerotransazione from " & NomeContabilità & " b"
+            sql = sql & vbCrLf & " where b.numerotransazione = C.numerotransazione "
+            sql = sql & vbCrLf & " and b.idsede = C.idsede "
             sql = sql & vbCrLf & " and ("
             sql = sql & vbCrLf & " b.IdGruppo = " & Id_GruppoApertura()
             sql = sql & vbCrLf & " or b.IdGruppo = " & Id_GruppoChiusuraE()
