@@ -296,7 +296,7 @@ Partial Module StampaRicevuta
             sql = sql + vbcrlf + "  EXISTS"
             sql = sql + vbcrlf + " ("
             sql = sql + vbcrlf + "SELECT  c.idconto FROM  " & NomeContabilità & " AS C "
-            sql = sql + vbcrlf + "inner join conti On " & NomeContabilità & ".idconto = conti.idconto "
+            sql = sql + vbcrlf + "inner join conti On c.idconto = conti.idconto "
             sql = sql + vbcrlf + " where ("
             sql = sql + vbcrlf + " conti.idgruppi like 'C.IV.%'"
             sql = sql + vbcrlf + ")"
