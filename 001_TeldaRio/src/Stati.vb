@@ -175,6 +175,11 @@ Friend Class Stati
 		End With
 		
 		rrcd1.Update()
+		If Err.Number <> 0 Then
+			Errore = True
+			MsgBox(Err.Description)
+			rrcd1.CancelUpdate()
+		End If
 		On Error Resume Next
 		
 		Close_rrcd()
