@@ -47,7 +47,7 @@ Friend Class TraivaCorrispettivi
 	
 	
 	Private Sub CaricaDcTraiva()
-        If IsDBNull(C_traiva) Then C_traiva = F_TraivaCorr()
+        If C_traiva = 0 Then C_traiva = F_TraivaCorr()
 		
 		sql = "SELECT *"
 		sql = sql & vbCrLf & " From IvaTrattamento"
@@ -77,7 +77,7 @@ Friend Class TraivaCorrispettivi
 	End Sub
 	
 	Private Sub DCTraiva_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DCTraiva.Enter
-        If IsDBNull(C_traiva) Then C_traiva = 2
+        If C_traiva = 0 Then C_traiva = 2
 		
 		
         DCTraiva.Text = CaricaValore("IvaTrattamento", "descrizione", "IdNum", C_traiva)
