@@ -265,6 +265,7 @@ Module TreatForms
             Case LCase("anagrafica") : Anagrafica.Visible = True
             Case LCase("Anagrafica_Nato") : Anagrafica_Nato.Visible = True
             Case LCase("anagrafica_unisci") : Anagrafica_unisci.Visible = True
+            Case LCase("Avvia_Bilanci") : Avvia_Bilanci.Visible = True
             Case LCase("Avvio_Anagrafica") : Avvio_Anagrafica.Visible = True
             Case LCase("Avvio_Azienda") : Avvio_Azienda.Visible = True
             Case LCase("Avvio_Cespiti") : Avvio_Cespiti.Visible = True
@@ -379,6 +380,7 @@ Module TreatForms
             Case LCase("preparaEstratticonti") : PreparaEstratticonti.Visible = True
             Case LCase("preparaMastri_Acces") : PreparaMastri_Acces.Visible = True
             Case LCase("project") : Project.Visible = True
+            Case LCase("projectNew") : Project.Visible = True
             Case LCase("RelazioneMissione") : RelazioneMissione.Visible = True
             Case LCase("RibaDistintaModifica") : RibaDistintaModifica.Visible = True
             Case LCase("RibaEmissione") : RibaEmissione.Visible = True
@@ -390,6 +392,7 @@ Module TreatForms
             Case LCase("ric_anagrafica") : Ric_anagrafica.Visible = True
             Case LCase("ric_Cespiti") : Ric_Cespiti.Visible = True
 
+            Case LCase("S_Partita_doppia_aa") : S_Partita_doppia_aa.Visible = True
             Case LCase("S_Partita_doppia_Avere") : S_Partita_doppia_Avere.Visible = True
             Case LCase("S_Partita_doppia_Dare") : S_Partita_doppia_Dare.Visible = True
             Case LCase("S_Partita_doppia_dd") : S_Partita_doppia_dd.Visible = True
@@ -410,9 +413,8 @@ Module TreatForms
             Case LCase("VisualizzaClassEts") : VisualizzaClassEts.Visible = True
 
             ' Names with no case in ViewForm fall back to the start screen and a one-entry
-            ' history. Going back to a recorded name missing here, such as Avvia_Bilanci,
-            ' projectNew or S_Partita_doppia_aa, therefore returns to Avvio_1 and clears the
-            ' history.
+            ' history. Going back to a recorded name missing here therefore returns to Avvio_1
+            ' and clears the history.
             Case Else : I_load = 0 : ReDim L_Form(0) : L_Form(I_load) = "Avvio_1" : Avvio_1.Visible = True
         End Select
 
