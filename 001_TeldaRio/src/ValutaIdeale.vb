@@ -209,7 +209,7 @@ errHandler:
                         sql = sql & vbCrLf & " CambiInfoEuro  "
                     End If
                     sql = sql & vbCrLf & " where "
-                    sql = sql & vbCrLf & " isoValuta like '" & StringaValuta(rrcd2.Fields("IdValuta").Value) & vbCrLf & "' and"
+                    sql = sql & vbCrLf & " isoValuta like '" & StringaValuta(rrcd2.Fields("IdValuta").Value) & "' and"
                     ' The official rate must start exactly on the first of the month to be picked
                     ' up.
                     sql = sql & vbCrLf & " inizio = " & StringaData(DataInizio)
@@ -232,7 +232,7 @@ errHandler:
                 ' Recomputed from the new DataInizio with the same day-0 rule, so each month's
                 ' length is right, including February.
                 DataFine = DateSerial(Year(DataInizio), Month(DataInizio) + 1, 0)
-                Passo_attuale = Passo_attuale + Passi
+                Passo_attuale = Passo_attuale + 1
             End While
             ' After the months are written, the row whose Fine equals this currency's latest Fine
             ' gets a fixed later end date, so the last rate covers dates after the final month.
@@ -250,7 +250,7 @@ errHandler:
                     TblInput = "update  cambi set Fine = "
                     TblInput = TblInput & " CONVERT(DATETIME, '2025-12-31', 102) "
                     TblInput = TblInput & " where "
-                    TblInput = TblInput & " idValuta= " & rrcd2.Fields("id").Value
+                    TblInput = TblInput & " idValuta= " & rrcd2.Fields("IdValuta").Value
                     TblInput = TblInput & " and "
                     TblInput = TblInput & " idprogetto=" & Id_Progetto
                     TblInput = TblInput & " and "
