@@ -68,8 +68,9 @@ Module VerDb
 
 		Exit Function
 L0:
-		' Any failing statement is skipped and execution goes on with the next one.
-		Resume Next
+		' Any failing statement returns an empty string.
+		IndirizzoDbSql = ""
+		If Cn_Db2.State <> ADODB.ObjectStateEnum.adStateClosed Then Cn_Db2.Close()
 	End Function
 	
 	''' <summary>
@@ -102,7 +103,9 @@ L0:
 		
 		Exit Function
 L0:
-		Resume Next
+		VerificaAttachDB = False
+		If RcdSql.State <> ADODB.ObjectStateEnum.adStateClosed Then RcdSql.Close()
+		If Cn_Db.State <> ADODB.ObjectStateEnum.adStateClosed Then Cn_Db.Close()
 	End Function
 	
 	''' <summary>
@@ -122,6 +125,7 @@ L0:
 		
 		Cn_Db.Open(Stringa)
 		
+		Try
 		RcdSql.Open("SELECT * FROM master.dbo.sysdatabases WHERE Filename ='" & Replace(Indirizzo, "'", "''") & "' ", Cn_Db, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 		
 		If Not RcdSql.EOF Then
@@ -132,7 +136,9 @@ L0:
 		
 		RcdSql.Close()
 
+		Finally
 		Cn_Db.Close()
+		End Try
 		
 	End Function
 	
@@ -222,6 +228,7 @@ L0:
 L0: 
 		
 		CreaDbToAttach = False
+		If Cn_Db.State <> ADODB.ObjectStateEnum.adStateClosed Then Cn_Db.Close()
 		Exit Function
 	End Function
 	
@@ -259,7 +266,7 @@ L0:
 		Cn_Db.Execute(VariabiliComuni.sql)
         ' From here on, any error returns False.
         On Error GoTo L0
-        VariabiliComuni.sql = "CREATE DATABASE [" & nomeId & "]  ON (NAME = N'" & nomeSql & "', FILENAME = N'C:\temporaneo.mdf' ,  FILEGROWTH = 10%) LOG ON " & "(NAME = N'" & nomeSql & "', FILENAME = N'" & Replace(ss, "'", "''") & "' , SIZE = 2, FILEGROWTH = 10%)"
+        VariabiliComuni.sql = "CREATE DATABASE [" & nomeId & "]  ON (NAME = N'" & nomeSql & "', FILENAME = N'C:\temporaneo.mdf' ,  FILEGROWTH = 10%) LOG ON " & "(NAME = N'" & nomeSql & "_log', FILENAME = N'" & Replace(ss, "'", "''") & "' , SIZE = 2, FILEGROWTH = 10%)"
 		
 		
 		Cn_Db.Execute(VariabiliComuni.sql)
@@ -271,7 +278,7 @@ L0:
 L0: 
 		
 		AlterDbToAttach = False
-		Cn_Db.Close()
+		If Cn_Db.State <> ADODB.ObjectStateEnum.adStateClosed Then Cn_Db.Close()
 		
 	End Function
 End Module
