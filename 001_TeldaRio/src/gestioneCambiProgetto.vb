@@ -248,6 +248,7 @@ Partial Module GestionecambiProgetto
             sql = sql & vbCrLf & "  TassoCambio = TassoCambio / 1000000"
 
             sql = sql & vbCrLf & " where "
+            sql = sql & vbCrLf & " (ReportLocked =0 or ReportLocked is null) and "
             sql = sql & vbCrLf & " (IdProgetto = " & C_Progetto
             If S_Unione Then
                 sql = sql & Stringa_Unione
@@ -324,7 +325,7 @@ Errore:
             With RcdLettura
                 ' A Tasso of null or 1 counts as unset and is replaced. Any other value is kept,
                 ' while TassoCalcolato is always overwritten.
-                If IsNt(.Fields("Tasso").Value) Or .Fields("Tasso").Value = 1 Then
+                If IsNt(.Fields("Tasso").Value) OrElse .Fields("Tasso").Value = 1 Then
                     .Fields("Tasso").Value = TassoCalcolato
                 End If
                 .Fields("TassoCalcolato").Value = TassoCalcolato
