@@ -578,9 +578,6 @@ Friend Class S_Partita_doppia_Avere
 		If IsDate(Data_report.Text) = False Or Data_report.Text = Today Then
 			Data_report.Text = Data.Text
 		End If
-        ' Runs unconditionally, so every time this box is entered the report date is reset to
-        ' Data, whatever the check above decided.
-        Data_report.Text = Data.Text
 
         With Data_report
 
@@ -657,8 +654,7 @@ Friend Class S_Partita_doppia_Avere
 	
     ''' <summary>
     ''' Prepara_inserimento resets account and contact, but C_progetto_2 is not reset. A project
-    ''' left from an earlier use still passes the project checks even though the combo shows
-    ''' "Seleziona".
+    ''' left from an earlier use is shown in the combo; "Seleziona" appears only when none is set.
     ''' </summary>
     Private Sub S_Partita_doppia_Avere_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         'l'utente può usare le sedi?
@@ -680,9 +676,8 @@ Friend Class S_Partita_doppia_Avere
         DcProgetto.Text = CaricaValore("progetti", "titolobreve", "id", VariabiliLocali.C_progetto_2)
         Data.Text = Today
         Data_report.Text = Today
-        ' Overwrites the title looked up two lines above, so the combo always opens on the
-        ' placeholder.
-        DcProgetto.Text = "Seleziona"
+        ' The placeholder replaces the title looked up above only when no project is set.
+        If IsNothing.IsNt(VariabiliLocali.C_progetto_2) = True Then DcProgetto.Text = "Seleziona"
 
         DCBItem.Text = "Seleziona"
         DataCombo3.Text = "Seleziona"
