@@ -387,6 +387,7 @@ L0:
         sql += vbNewLine & "  ID [int] IDENTITY(1,1) NOT NULL"
         sql += vbNewLine & " , Codice Int  NULL"
         sql += vbNewLine & " , Descrizione nvarchar(100) NULL"
+        sql += vbNewLine & ")"
 
         cn.Execute(sql)
 
