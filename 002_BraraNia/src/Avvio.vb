@@ -160,12 +160,15 @@ ERRORGESTITO:
 		ApriSql.Stringa = ApriSql.Leggi_Server
 
 		cn.Open(ApriSql.ConnServer)
+		Try
 		sql = "EXEC sys.sp_configure N'show advanced options', N'1'  RECONFIGURE WITH OVERRIDE"
 		sql = sql & vbCrLf & " EXEC sys.sp_configure N'min memory per query (KB)', N'" & MemoriaSql & "'"
 		sql = sql & vbCrLf & " RECONFIGURE WITH OVERRIDE "
 		sql = sql & vbCrLf & " EXEC sys.sp_configure N'show advanced options', N'0'  RECONFIGURE WITH OVERRIDE"
 		cn.Execute(sql)
+		Finally
 		cn.Close()
+		End Try
 	End Sub
 
 
