@@ -348,7 +348,7 @@ L1:
 
                         ' This routine points links at the ETS_Odbc DSN with a trusted connection,
                         ' so no user name or password goes into the connect string.
-                        ApriSql.Stringa = "DSN=ETS_Odbc;Description=ETS Database;Trusted_Connection=Yes;APP=Microsoft Office;DATABASE=" & ApriSql.Nome_Db & ""
+                        ApriSql.Stringa = "ODBC;DSN=ETS_Odbc;Description=ETS Database;Trusted_Connection=Yes;APP=Microsoft Office;DATABASE=" & ApriSql.Nome_Db & ""
                         .Properties(5).Value = ApriSql.Stringa
 
                         ApriSql.Stringa = .Properties(5).Value
