@@ -29,6 +29,8 @@ Module CreaCoGeAzienda
         ' must end where another key can be appended.
         ApriSql.Stringa = ApriSql.ConnServer
 
+        If RcdSql.State <> ADODB.ObjectStateEnum.adStateClosed Then RcdSql.Close()
+        If Cn_Db.State <> ADODB.ObjectStateEnum.adStateClosed Then Cn_Db.Close()
         Cn_Db.Open(ApriSql.Stringa)
 
         ' An empty result (EOF) means the server has no database by this name.
@@ -208,6 +210,8 @@ Module CreaCoGeAzienda
 
         ApriSql.Stringa = ApriSql.ConnServerLocale
 
+        If RcdSql.State <> ADODB.ObjectStateEnum.adStateClosed Then RcdSql.Close()
+        If Cn_Db.State <> ADODB.ObjectStateEnum.adStateClosed Then Cn_Db.Close()
         Cn_Db.Open(ApriSql.Stringa)
 
         RcdSql.Open("SELECT * FROM master.dbo.sysdatabases WHERE name = N'" & NomeDBAg & "' ", Cn_Db, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
@@ -303,6 +307,8 @@ Module CreaCoGeAzienda
 
             Cn_Db.Execute(VariabiliComuni.sql)
 
+            Cn_Db.Close()
+
         Else
             RcdSql.Close()
             Cn_Db.Close()
@@ -329,7 +335,7 @@ Module CreaCoGeAzienda
             ' Skips this source field when the rrcd1 field at the same index is named id, in any
             ' case.
             If LCase$(ModuliUniversali.rrcd1.Fields(nr0).Name) = "id" Then Continue For
-            For nr1 = 0 To ModuliUniversali.rrcd0.Fields.Count - 1
+            For nr1 = 0 To ModuliUniversali.rrcd1.Fields.Count - 1
                 If LCase$(ModuliUniversali.rrcd1.Fields(nr1).Name) = LCase$(ModuliUniversali.rrcd0.Fields(nr0).Name) Then
                     With ModuliUniversali.rrcd1.Fields(nr1)
                         .Value = ModuliUniversali.rrcd0.Fields(nr0).Value
