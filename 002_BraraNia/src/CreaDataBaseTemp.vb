@@ -41,6 +41,7 @@ Module CreaDataBaseTemp
         Dim Ptr, i As Double
         Dim Cn As New ADODB.Connection
         IndirizzoDbSqlLocale = ""
+        Stringa = ""
         On Error GoTo L0
 
         Dim RsAna As New ADODB.Recordset
@@ -88,6 +89,7 @@ L0: '----------------------
         Rs.Close()
         If Len(Stringa) < 1 Then
             MsgBox("Errore sql")
+            Cn.Close()
             Exit Function
         End If
         For i = 1 To Len(Stringa)
@@ -118,7 +120,7 @@ L0: '----------------------------------
 
         cn_temp.Open(ConnServerLocale)
 
-        IndirizzoSQl = "C:\coge\FilesETS\sedi"
+        IndirizzoSQl = "C:\coge\FilesETS\sedi\"
         On Error GoTo L0
         ' IF NOT EXISTS makes a rerun keep an existing database and its data.
         EseguiSqlCommTmp("IF not EXISTS (SELECT name FROM master.dbo.sysdatabases WHERE name = N'CoGeDatiTemp') " & _
