@@ -6,6 +6,7 @@ Partial Module CreaTabelle
     ''' without the others.
     ''' </summary>
     Private Sub Contatti()
+        On Error GoTo errCreaTabelle
 
 
         ' Each column line starts with a comma, so only the first column line may lack one, and a
@@ -260,6 +261,7 @@ errCreaTabelle:
     ''' fields.
     ''' </summary>
     Private Sub DatiAzienda()
+        On Error GoTo errCreaTabelle
 
 
         Ssql = "CREATE TABLE  DatiAzienda ("
@@ -452,6 +454,7 @@ errCreaTabelle:
     ''' rows.
     ''' </summary>
     Private Sub ElencoFilesScadenze()
+        On Error GoTo errCreaTabelle
 
         Ssql = "CREATE TABLE  ElencoFilesScadenze ("
         Ssql = Ssql & vbCrLf & " IdTabella int NOT NULL  IDENTITY(1,1) "
