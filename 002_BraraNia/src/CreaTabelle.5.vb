@@ -5,6 +5,7 @@ Partial Module CreaTabelle
     ''' constraint links them, so the link columns are not checked by the database.
     ''' </summary>
     Private Sub Fatturazione()
+        On Error GoTo Errore
         ' Each block starts with "=" rather than "&", which discards the previous statement. The
         ' vbCrLf joins are whitespace to SQL Server and keep the logged text readable.
         Ssql = "CREATE TABLE  fatturaDescrizone ("
@@ -137,6 +138,7 @@ Errore:
     ''' 0.
     ''' </summary>
     Private Sub Flags()
+        On Error GoTo Errore
         Ssql = "CREATE TABLE  FlagFatto ("
         Ssql = Ssql & vbCrLf & " ID int NOT NULL  IDENTITY(1,1) "
         Ssql = Ssql & vbCrLf & " ,Descrizione nvarchar (255)  NULL"
@@ -155,6 +157,7 @@ Errore:
     ''' existing.
     ''' </summary>
     Private Sub Fornitori()
+        On Error GoTo Errore
 
         Ssql = "CREATE TABLE  FornitoriAcquisti ("
         Ssql = Ssql & vbCrLf & " IdDebito int NOT NULL  IDENTITY(1,1) "
