@@ -123,7 +123,7 @@ Errore:
         Ssql = "CREATE TABLE  TipiListino ("
         Ssql &= vbCrLf & " IdNum int NOT NULL  IDENTITY(1,1) "
         Ssql &= vbCrLf & " ,idTipo int NULL"
-        Ssql &= vbCrLf & " ,Descrizione Decimal(18,2) NULL"
+        Ssql &= vbCrLf & " ,Descrizione nvarchar (50)  NULL"
         Ssql &= vbCrLf & " )"
         cn_Synchro.Execute(Ssql)
 
@@ -375,8 +375,6 @@ Errore:
         ' All columns are added in one ALTER statement, so they are added together or not at all.
         Ssql = "ALTER  TABLE  DatiAzienda ADD"
         Ssql &= vbCrLf & " Provincia nvarchar (2) NULL"
-        Ssql &= vbCrLf & " ,PEC nvarchar (50)  NULL"
-        Ssql &= vbCrLf & " ,IdPaese nvarchar (2)  NULL"
         Ssql &= vbCrLf & " ,NumeroREA nvarchar (20)  NULL"
         Ssql &= vbCrLf & " ,Codice_FattEl nvarchar (7)  NULL"
         Ssql &= vbCrLf & " ,CodiceINPS nvarchar (20)  NULL"
@@ -398,7 +396,6 @@ Errore:
         Ssql &= vbCrLf & " ,OrganoGoverno nvarchar (100) NOT NULL Default 'LN'"
         Ssql &= vbCrLf & " ,RappresentanteLegale nvarchar (100) NULL "
         Ssql &= vbCrLf & " ,CFRappresentanteLegale nvarchar(16) NULL "
-        Ssql &= vbCrLf & " )"
         cn_Synchro.Execute(Ssql)
 
     End Sub
