@@ -292,8 +292,8 @@ Inizio:
                 MsgBox(S_InfoFatturaNr() & CStr(Nr_Contatore))
             End If
             rrcd30.Update()
-            rrcd30.Close()
         End If
+        rrcd30.Close()
 
 L1:
         Select Case Err.Number
@@ -356,6 +356,11 @@ Inizio:
 
         rrcd30.Close()
 L1:
+        If Err.Number <> 0 Then
+            If Err.Number <> 3260 And Err.Number <> 3197 And Err.Number <> 3218 Then MsgBox(CStr(Err.Number) & " " & Err.Description & " Modifica Record  " & CStr(Nr_Contatore))
+            If rrcd30.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd30.Close()
+            Resume Inizio
+        End If
         Dim massimo As Double
         massimo = F_MAxPn()
         If IsNt(Nr_Contatore) = True Then GoTo Inizio
