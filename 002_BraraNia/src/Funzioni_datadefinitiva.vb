@@ -23,22 +23,22 @@ Module Funzioni_datadefinitiva
             If C_Reg = "A" Then
                 F_DataIvaUltima = Rs.Fields("UltimaDataAcquisti").Value
 
-                If rrcd0.Fields("UltimaDataAcquisti").Value < Rs.Fields("UltimaDataAcquistir").Value Then F_DataIvaUltima = Rs.Fields("UltimaDataAcquistir").Value
+                If Rs.Fields("UltimaDataAcquisti").Value < Rs.Fields("UltimaDataAcquistir").Value Then F_DataIvaUltima = Rs.Fields("UltimaDataAcquistir").Value
 
             ElseIf C_Reg = "AR" Then
                 F_DataIvaUltima = Rs.Fields("UltimaDataAcquisti").Value
-                If rrcd0.Fields("UltimaDataAcquisti").Value < Rs.Fields("UltimaDataAcquistir").Value Then F_DataIvaUltima = Rs.Fields("UltimaDataAcquistir").Value
+                If Rs.Fields("UltimaDataAcquisti").Value < Rs.Fields("UltimaDataAcquistir").Value Then F_DataIvaUltima = Rs.Fields("UltimaDataAcquistir").Value
 
             ElseIf C_Reg = "C" Then
                 If Not IsNt(Rs.Fields("UltimaDataCorrispettiviV").Value) Then F_DataIvaUltima = Rs.Fields("UltimaDataCorrispettiviV").Value
-                If rrcd0.Fields("UltimaDataCorrispettiviV").Value < Rs.Fields("UltimaDataCorrispettiviR").Value Then _
+                If Rs.Fields("UltimaDataCorrispettiviV").Value < Rs.Fields("UltimaDataCorrispettiviR").Value Then _
                 F_DataIvaUltima = Rs.Fields("UltimaDataCorrispettiviR").Value
             ElseIf C_Reg = "V" Then
                 F_DataIvaUltima = Rs.Fields("UltimaDatavendite").Value
-                If rrcd0.Fields("UltimaDatavendite").Value < Rs.Fields("UltimaDatavenditer").Value Then F_DataIvaUltima = Rs.Fields("UltimaDatavenditer").Value
+                If Rs.Fields("UltimaDatavendite").Value < Rs.Fields("UltimaDatavenditer").Value Then F_DataIvaUltima = Rs.Fields("UltimaDatavenditer").Value
             ElseIf C_Reg = "VR" Or C_Reg = "VD" Then
                 F_DataIvaUltima = Rs.Fields("UltimaDatavendite").Value
-                If rrcd0.Fields("UltimaDatavendite").Value < Rs.Fields("UltimaDatavenditer").Value Then F_DataIvaUltima = Rs.Fields("UltimaDatavenditer").Value
+                If Rs.Fields("UltimaDatavendite").Value < Rs.Fields("UltimaDatavenditer").Value Then F_DataIvaUltima = Rs.Fields("UltimaDatavenditer").Value
             End If
 
         End If
@@ -385,9 +385,11 @@ Module Funzioni_datadefinitiva
     Public Function DataStartElaborazione() As String
         DataStartElaborazione = " CONVERT(DATETIME, '" & Year(LaDataDef) & "-" & Month(LaDataDef) & "-" & DateAndTime.Day(LaDataDef) & "', 102)"
         If IsNt(Id_Progetto) Then Exit Function
-        ' As a side effect this overwrites the global DataDef with the project's locked date, even
-        ' when that is earlier than LaDataDef.
-        DataDef = Replace(LaDataDefProgetto(Id_Progetto), ".", "/")
+        ' As a side effect, when the project has a locked date, this overwrites the global DataDef
+        ' with it, even when that is earlier than LaDataDef.
+        Dim DataProg As Date = LaDataDefProgetto(Id_Progetto)
+        If DataProg = Nothing Then Exit Function
+        DataDef = Replace(DataProg, ".", "/")
         DataStartElaborazione = " CONVERT(DATETIME, '" & Year(DataDef) & "-" & Month(DataDef) & "-" & DateAndTime.Day(DataDef) & "', 102)"
     End Function
     Public Function DataStartElaborazioneCambi() As String
@@ -597,6 +599,7 @@ PrimoA:
         End If
 
         On Error Resume Next
+        rrcd23.Close()
         DataDefinitivaLeggiNC = False
         Exit Function
 PrimoA:
