@@ -278,7 +278,7 @@ Partial Module Funzioni_leggi_conto_fornitori
                 Ssql = Ssql & " donazioniricevute"
                 Ssql = Ssql & " where idautonumber = " & NumeroSql(C_Donazione)
                 rs.Open(Ssql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-                If Not IsNt(rs.Fields("DataDonazione").Value) Then F_DataUltima = rs.Fields("DataDonazione").Value
+                If Not rs.EOF AndAlso Not IsNt(rs.Fields("DataDonazione").Value) Then F_DataUltima = rs.Fields("DataDonazione").Value
             End If
         Else
             rs.Close()
@@ -288,7 +288,7 @@ Partial Module Funzioni_leggi_conto_fornitori
             Ssql = Ssql & " donazioniricevute"
             Ssql = Ssql & " where idautonumber = " & NumeroSql(C_Donazione)
             rs.Open(Ssql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-            If Not IsNt(rs.Fields("DataDonazione").Value) Then F_DataUltima = rs.Fields("DataDonazione").Value
+            If Not rs.EOF AndAlso Not IsNt(rs.Fields("DataDonazione").Value) Then F_DataUltima = rs.Fields("DataDonazione").Value
         End If
         rs.Close()
         rs = Nothing
