@@ -198,8 +198,7 @@ Partial Module Funzioni_leggi_conto_fornitori
 
 
         With rs
-            ' From here on, any error jumps to K, whose Resume Next skips the failing statement. A
-            ' failed query therefore leaves the total at whatever was summed before it.
+            ' From here on, any error jumps to K, which raises it again to the caller.
             On Error GoTo K
             .Open(sqll, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
             If .EOF = False Then
@@ -209,12 +208,18 @@ Partial Module Funzioni_leggi_conto_fornitori
             .Close()
         End With
 
-        ' This pass has no lower bound on the dates. It takes every shipment ending before the
-        ' MinoreStringaData bound of IdFine and prorates it from Iddate.
+        ' This pass takes shipments that began before the range and end inside it, and prorates
+        ' them from Iddate.
         sqll = "select sum(donazione) as donazione, DataInizio, datafine  from donazioniinviate"
         sqll = sqll & " where "
         sqll = sqll & " idDonazione = " & NumeroSql(idRigaDonazione)
         sqll = sqll & "  and"
+        sqll = sqll & " DataInizio < "
+        sqll = sqll & StringaData(Iddate)
+        sqll = sqll & " and"
+        sqll = sqll & " datafine >= "
+        sqll = sqll & StringaData(Iddate)
+        sqll = sqll & " and"
         sqll = sqll & " datafine < "
         sqll = sqll & MinoreStringaData(IdFine)
         sqll = sqll & " group by DataInizio, datafine "
@@ -242,7 +247,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         ' Stops the normal path from running into the error handler below.
         Exit Function
 K:
-        Resume Next
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Function
 
 
@@ -362,10 +367,10 @@ K:
             ' matches. The first matching donor wins.
             Ssql = Ssql & " where ("
             If IsNt(nome) = False Then Ssql = Ssql & " nome like  '" & Replace(Trim(nome), "'", "''") & "'"
-            If IsNt(cognome) = False Then Ssql = Ssql & " and   " & " cognome like  '" & Replace(Trim(cognome), "'", "''") & "'"
+            If IsNt(cognome) = False Then Ssql = Ssql & IIf(IsNt(nome), "", " and   ") & " cognome like  '" & Replace(Trim(cognome), "'", "''") & "'"
             Ssql = Ssql & ") Or ("
             If IsNt(cognome) = False Then Ssql = Ssql & " nome like  '" & Replace(Trim(cognome), "'", "''") & "'"
-            If IsNt(nome) = False Then Ssql = Ssql & " and   " & " cognome like  '" & Replace(Trim(nome), "'", "''") & "'"
+            If IsNt(nome) = False Then Ssql = Ssql & IIf(IsNt(cognome), "", " and   ") & " cognome like  '" & Replace(Trim(nome), "'", "''") & "'"
             Ssql = Ssql & ")"
             .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then F_IdDonatore = ![IdAutonumber]
