@@ -240,7 +240,7 @@ Errore:
         R.Open("SELECT * from conti where idconto  = " & C_Conto, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
         If R.EOF = False Then
-            F_IdMacro = R("Idmastro").Value
+            F_IdMacro = R("IdMacro").Value
         End If
 
         R.Close()
