@@ -211,7 +211,7 @@ errore:
         If Not C_rs.EOF Then
             If Not IsNt(C_rs.Fields("DataReport").Value) Then
 
-                If CDate(C_rs.Fields("DataReport").Value) < DataMinimaProgetto Then
+                If IsNt(DataMinimaProgetto) OrElse CDate(C_rs.Fields("DataReport").Value) < DataMinimaProgetto Then
                     DataMinimaProgetto = C_rs.Fields("DataReport").Value
                 End If
             End If
