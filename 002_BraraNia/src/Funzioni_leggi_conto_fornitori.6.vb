@@ -74,7 +74,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         m_Rs = New ADODB.Recordset
         m_Rs.Open("select * from gruppicoge where idgruppo = " & Val(IdGruppo), cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If Not m_Rs.EOF Then
-            If Not IsNothing.IsNt(m_Rs.Fields("Idmastro").Value) Then
+            If Not IsNothing.IsNt(m_Rs.Fields("IdMacro").Value) Then
                 ' Same rule as ContoEconomico, applied to the group's IdMacro: 1, or 4 and above.
                 If m_Rs.Fields("IdMacro").Value = 1 Or m_Rs.Fields("IdMacro").Value = 4 Or m_Rs.Fields("IdMacro").Value > 4 Then GruppoEconomico = True
             End If
@@ -251,7 +251,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         ' call.
         sqll = "select idstato from elencosedi where idsede = " & Id_sedeGlobale
         m_rs.Open(sqll, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-        If Not m_rs.EOF And Not IsNothing.IsNt(m_rs.Fields("IdStato").Value) Then
+        If Not m_rs.EOF AndAlso Not IsNothing.IsNt(m_rs.Fields("IdStato").Value) Then
             Id_StatoGlobale = m_rs.Fields("IdStato").Value
         End If
         m_rs.Close()
@@ -363,7 +363,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         If IdGruppo > 0 Then      ' 27/02/13
             m_rs.Open("SELECT idmacro From gruppicoge where idgruppo= " & Val(IdGruppo), cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If Not m_rs.EOF Then
-                MacroGruppo = m_rs.Fields("IdMacro").Value
+                If Not IsNothing.IsNt(m_rs.Fields("IdMacro").Value) Then MacroGruppo = m_rs.Fields("IdMacro").Value
             Else
                 ' The recordset is closed here because the function leaves before the final close.
                 m_rs.Close() : Exit Function
