@@ -200,7 +200,6 @@ errLabel:
         rs.Open("SELECT  * From TabellaContiUtiliTransfersHq where id = 11 ", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If Not rs.EOF Then
             rs.MoveFirst()
-            If Not IsNothing.IsNt(rs.Fields("idconto").Value) Then
                 If Not IsNothing.IsNt(rs.Fields("idconto").Value) Then
                     rs.Update()
                     F_ContoCompensazioni = rs.Fields("idconto").Value
@@ -212,12 +211,13 @@ errLabel:
                     If Not rsUsaContoRap.EOF Then
                         rs.Fields("idconto").Value = rsUsaContoRap.Fields("idconto").Value
                         rs.Update()
-                        F_ContoCompensazioni = rs.Fields("idconto").Value
+                        If Not IsNothing.IsNt(rs.Fields("idconto").Value) Then F_ContoCompensazioni = rs.Fields("idconto").Value
                     End If
                     rsUsaContoRap.Close()
                 End If
+            If Not IsNothing.IsNt(rs.Fields("idconto").Value) Then
+                F_ContoCompensazioni = rs.Fields("idconto").Value
             End If
-            F_ContoCompensazioni = rs.Fields("idconto").Value
         End If
         rs.Close()
 
