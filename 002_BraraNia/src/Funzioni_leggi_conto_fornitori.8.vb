@@ -162,8 +162,8 @@ Partial Module Funzioni_leggi_conto_fornitori
         rs.Open("SELECT  IdGruppo as IDConto From TabellaContiUtiliTransfersHq where id = 21 ", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rs.EOF = False Then
 
-            C_Temp = rs("idconto").Value
             If IsNt(rs("idconto").Value) = False Then
+                C_Temp = rs("idconto").Value
                 Id_GruppoIntroiti = Conto_Collegato(C_Temp)
             End If
         End If
@@ -350,7 +350,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         AperturaPatrimoniale = 0
         sqll = " select * from Tabellacontiutili where id = 1"
         rs.Open(sqll, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-        If Not IsNt(rs("idconto").Value) Then
+        If Not rs.EOF Then
             If Not IsNt(rs("idconto").Value) Then
                 AperturaPatrimoniale = rs("idconto").Value
             End If
@@ -544,7 +544,9 @@ Partial Module Funzioni_leggi_conto_fornitori
         rs.Open("SELECT  * From TabellaContiUtili where id = 6 ", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rs.EOF = False Then
             rs.MoveFirst()
-            Id_ContoAperturaMagazzinoIniziale = rs("idconto").Value
+            If IsNt(rs("idconto").Value) = False Then
+                Id_ContoAperturaMagazzinoIniziale = rs("idconto").Value
+            End If
         End If
         rs.Close()
 
