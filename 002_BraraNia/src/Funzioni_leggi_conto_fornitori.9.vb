@@ -156,7 +156,7 @@ Partial Module Funzioni_leggi_conto_fornitori
 
     Sub IdContoLeggiTransf(ByRef CassaLoco As Object, ByRef BancaLoco As Object)
         Dim rs As New ADODB.Recordset
-        Ssql = "select * from TabellaContiUtiliTransfersHq where id >9"
+        Ssql = "select * from TabellaContiUtiliTransfersHq where id >9 order by id"
         rs.Open(Ssql, cn, 1, 2)
         rs.MoveFirst()
         If Not IsNt(rs.Fields("idconto").Value) Then CassaLoco = rs.Fields("idconto").Value
@@ -252,7 +252,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         Dim A_Rec As New ADODB.Recordset
         A_Rec.Open("select idconto from  TipoAnagrafica where idconto = " & C_Conto, cn, 1, 2)
         If A_Rec.EOF = False Then
-            If A_Rec.Fields("idmastro").Value = 4 Then
+            If F_IdMastro(C_Conto) = 4 Then
                 F_ContoDebitoAanagrafica = True
             End If
         End If
