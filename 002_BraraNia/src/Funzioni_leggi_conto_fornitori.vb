@@ -178,6 +178,7 @@ PrimaParte:
         AdoRs2 = New ADODB.Recordset
         With AdoRs2
             .Open("select max(NrRicevuta) as Numero from donazioniincassi where year(datadonazione) = " & NumeroSql(Anno), cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+            If Err.Number <> 0 Then Exit Function
             If .EOF Then
                 F_NumeroRicevuta = (Anno * 1000000) + 1
             Else
