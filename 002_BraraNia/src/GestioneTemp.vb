@@ -13,14 +13,14 @@ ini:
         ' ConnServerLocale must end with a separator, since the clause is appended directly.
         S_C_Temp = S_C_Temp & "DATABase=CoGeDatiTemp"
         On Error GoTo aa
-        ' On failure, aa restarts from ini; this repeats until the temporary database opens.
+        ' On failure, aa leaves the routine with the temporary connection closed.
         cn_temp.Open(S_C_Temp, "", "", -1)
         On Error Resume Next
 
         Exit Sub
 aa:
         On Error GoTo errorie
-        Resume ini
+        Exit Sub
 errorie:
         Resume Next
 
@@ -45,7 +45,7 @@ ini:
         Exit Sub
 aa:
         On Error GoTo errorie
-        Resume ini
+        Exit Sub
 errorie:
         Resume Next
 
