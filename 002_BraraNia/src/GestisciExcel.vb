@@ -116,7 +116,7 @@ Module GestisciExcel
         Dim p As Process
         For Each p In Process.GetProcesses
             sql = p.ProcessName.ToString
-            If sql Like "Excel*" Then p.Kill()
+            If UCase(sql) Like "EXCEL*" Then p.Kill()
         Next
     End Sub
 
@@ -252,10 +252,11 @@ Errore:
         On Error Resume Next
         Err.Clear()
 
-        MyXl = CreateObject("Excel.Sheet")
-        MyXl = MyXl.Worksheets(1)
+        xlBook = CreateObject("Excel.Sheet")
+        xlSheet = xlBook.Worksheets(1)
+        MyXl = xlBook.Application
         MyXl.Application.Visible = True
-        MyXl.Parent.Windows(1).Visible = True
+        xlBook.Windows(1).Visible = True
         Exit Sub
         Resume Next
     End Sub
@@ -476,6 +477,9 @@ errortes:
 
         'set the error handler
         On Error GoTo err_NameCurrentRegion
+        For Each nam In MyXl.ActiveWorkbook.Names
+            If UCase(nam.NameLocal) = UCase(strNewName) Then blnNameExists = True
+        Next nam
         'loop through the names collection of the workbook
 
         For Each nam In MyXl.ActiveWorkbook.Names
@@ -497,7 +501,7 @@ errortes:
                         "Redefine existing range name?") = vbYes Then
                         'if we are here, rename by first deleting the existing range, then create a
                         'new range name on the current region
-                        xlBook.ActiveWorkbook.Names(nam.NameLocal).Delete
+                        MyXl.ActiveWorkbook.Names(nam.NameLocal).Delete()
                         rngCurrent.Name = strNewName
                         NameCurrentRegion = True
                         Exit Function
@@ -524,7 +528,7 @@ errortes:
                 NameCurrentRegion = False
                 Exit Function
             End If
-            xlBook.ActiveWorkbook.Names(strNewName).Delete
+            MyXl.ActiveWorkbook.Names(strNewName).Delete()
 
         End If
 
@@ -683,7 +687,7 @@ err_OpenBook:
 
     ''' <summary>
     ''' SheetsInNewWorkbook is changed only for the Add. The string "False" discards the new
-    ''' workbook and returns Nothing. The original count is restored only on the other branch.
+    ''' workbook and returns Nothing. The original count is restored on both branches.
     ''' </summary>
     Public Function CreateNewWorkbook(Optional ByRef strBookName As String = "", Optional ByRef _
                         intNumSheets As Short = 3) As Microsoft.Office.Interop.Excel.Workbook
@@ -700,11 +704,11 @@ err_OpenBook:
         End If
         'add a new workbook
         wkbNew = MyXl.Workbooks.Add
+        'return the property to its original value
+        MyXl.Application.SheetsInNewWorkbook = intSheets
         If strBookName <> "False" Then
             'return the reference to the newly created workbook
             CreateNewWorkbook = wkbNew
-            'return the property to its original value
-            MyXl.Application.SheetsInNewWorkbook = intSheets
         Else
             wkbNew.Close(False)
             wkbNew = Nothing

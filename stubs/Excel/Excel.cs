@@ -147,6 +147,7 @@ namespace Microsoft.Office.Interop.Excel
         internal Worksheet Sheet(ExcelWorksheet w) { if (!sheets.TryGetValue(w.Name, out var s)) sheets[w.Name] = s = new Worksheet(this, w.Name); return s; }
         internal void Drop(Worksheet s) { sheets.Remove(s.Key); if (Active == s) Active = Sheet(Pkg.Workbook.Worksheets[1]); }
         public string Name { get; }
+        public Application Application => App; public Windows Windows => App.Windows;
         public Sheets Worksheets => new Sheets(this, null);
         public Names Names => new Names(this);
         public void Activate() => App.Book = this;
