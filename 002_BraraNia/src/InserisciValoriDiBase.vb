@@ -176,7 +176,7 @@ Partial Module InserisciValoriDiBase
         CreaTabelle.CaricaDati("Stati", "DescStato, IdNazionaleStato, IsoValuta", " 'Sudafricana Repubblica', 'ZAF','ZAR'")   '(710)
         CreaTabelle.CaricaDati("Stati", "DescStato, IdNazionaleStato, IsoValuta", " 'Sudan', 'SDN','SDG'")   '(736)
         CreaTabelle.CaricaDati("Stati", "DescStato, IdNazionaleStato, IsoValuta", " 'Swaziland', 'SWZ','SZL'")  '(748)
-        CreaTabelle.CaricaDati("Stati", "DescStato, IdNazionaleStato, IsoValuta", " 'Togo', 'TGO','CFA'")  '(768)
+        CreaTabelle.CaricaDati("Stati", "DescStato, IdNazionaleStato, IsoValuta", " 'Togo', 'TGO','XOF'")  '(768)
         CreaTabelle.CaricaDati("Stati", "DescStato, IdNazionaleStato, IsoValuta", " 'Tunisia', 'TUN','TND'")   '(788)
         CreaTabelle.CaricaDati("Stati", "DescStato, IdNazionaleStato, IsoValuta", " 'Uganda', 'UGA','UGX'")  '(800)
         CreaTabelle.CaricaDati("Stati", "DescStato, IdNazionaleStato, IsoValuta", " 'Burkina Faso', 'BFA','XOF'")   '(854)
@@ -196,7 +196,7 @@ Partial Module InserisciValoriDiBase
         CreaTabelle.CaricaDati("Stati", "DescStato, IdNazionaleStato, IsoValuta", " 'Bahamas', 'BHS','BSD'")  '(044)
         CreaTabelle.CaricaDati("Stati", "DescStato, IdNazionaleStato, IsoValuta", " 'Costa Rica', 'CRI','CRC'")   '(188)
         CreaTabelle.CaricaDati("Stati", "DescStato, IdNazionaleStato, IsoValuta", " 'Cuba', 'CUB','CUP'")   '(192)
-        CreaTabelle.CaricaDati("Stati", "DescStato, IdNazionaleStato, IsoValuta", " 'Dominicana Repubblica', 'DOM','XCD'") '(214)
+        CreaTabelle.CaricaDati("Stati", "DescStato, IdNazionaleStato, IsoValuta", " 'Dominicana Repubblica', 'DOM','DOP'") '(214)
         CreaTabelle.CaricaDati("Stati", "DescStato, IdNazionaleStato, IsoValuta", " 'El Salvador', 'SLV','SVC'")  '(222)
         CreaTabelle.CaricaDati("Stati", "DescStato, IdNazionaleStato, IsoValuta", " 'Giamaica', 'JAM','JMD'")   '(388)
         CreaTabelle.CaricaDati("Stati", "DescStato, IdNazionaleStato, IsoValuta", " 'Guadalupa', 'GLP','Euro'")   '(312)
@@ -229,7 +229,7 @@ Partial Module InserisciValoriDiBase
         CreaTabelle.CaricaDati("Stati", "DescStato, IdNazionaleStato, IsoValuta", " 'Colombia', 'COL','COP'")   '(170)
         CreaTabelle.CaricaDati("Stati", "DescStato, IdNazionaleStato, IsoValuta", " 'Ecuador', 'ECU','USD'")   '(218)
         CreaTabelle.CaricaDati("Stati", "DescStato, IdNazionaleStato, IsoValuta", " 'Guyana', 'GUY','GYD'")   '(328)
-        CreaTabelle.CaricaDati("Stati", "DescStato, IdNazionaleStato, IsoValuta", " 'Guiana Francese', 'GIN','Euro'")   '(254)
+        CreaTabelle.CaricaDati("Stati", "DescStato, IdNazionaleStato, IsoValuta", " 'Guiana Francese', 'GUF','Euro'")   '(254)
         CreaTabelle.CaricaDati("Stati", "DescStato, IdNazionaleStato, IsoValuta", " 'Suriname', 'SUR','SRD'")  '(740)
         CreaTabelle.CaricaDati("Stati", "DescStato, IdNazionaleStato, IsoValuta", " 'Malvine (Falkland isole)', 'FLK','NULL'") '(238)
         CreaTabelle.CaricaDati("Stati", "DescStato, IdNazionaleStato, IsoValuta", " 'Paraguay', 'PRY','PYG'")  '(600)
@@ -289,7 +289,7 @@ Partial Module InserisciValoriDiBase
             " WHEN 'DNK' THEN 'DK' WHEN 'DOM' THEN 'DO' WHEN 'DZA' THEN 'DZ' WHEN 'ECU' THEN 'EC' WHEN 'EGY' THEN 'EG' WHEN 'ERI' THEN 'ER' WHEN 'ESH' THEN 'EH' WHEN 'ESP' THEN 'ES'" & _
             " WHEN 'EST' THEN 'EE' WHEN 'ETH' THEN 'ET' WHEN 'FIN' THEN 'FI' WHEN 'FJI' THEN 'FJ' WHEN 'FLK' THEN 'FK' WHEN 'FRA' THEN 'FR' WHEN 'FRO' THEN 'FO' WHEN 'FSM' THEN 'FM'" & _
             " WHEN 'GAB' THEN 'GA' WHEN 'GBR' THEN 'GB' WHEN 'GEO' THEN 'GE' WHEN 'GHA' THEN 'GH' WHEN 'GIB' THEN 'GI' WHEN 'GIN' THEN 'GN' WHEN 'GLP' THEN 'GP' WHEN 'GMB' THEN 'GM'" & _
-            " WHEN 'GNB' THEN 'GW' WHEN 'GNQ' THEN 'GQ' WHEN 'GRC' THEN 'GR' WHEN 'GRD' THEN 'GD' WHEN 'GRL' THEN 'GL' WHEN 'GTM' THEN 'GT' WHEN 'GUM' THEN 'GU' WHEN 'GUY' THEN 'GY'" & _
+            " WHEN 'GNB' THEN 'GW' WHEN 'GNQ' THEN 'GQ' WHEN 'GRC' THEN 'GR' WHEN 'GRD' THEN 'GD' WHEN 'GRL' THEN 'GL' WHEN 'GTM' THEN 'GT' WHEN 'GUF' THEN 'GF' WHEN 'GUM' THEN 'GU' WHEN 'GUY' THEN 'GY'" & _
             " WHEN 'HKG' THEN 'HK' WHEN 'HND' THEN 'HN' WHEN 'HRV' THEN 'HR' WHEN 'HTI' THEN 'HT' WHEN 'HUN' THEN 'HU' WHEN 'IDN' THEN 'ID' WHEN 'IMN' THEN 'IM' WHEN 'IND' THEN 'IN'" & _
             " WHEN 'IRL' THEN 'IE' WHEN 'IRN' THEN 'IR' WHEN 'IRQ' THEN 'IQ' WHEN 'ISL' THEN 'IS' WHEN 'ISR' THEN 'IL' WHEN 'ITA' THEN 'IT' WHEN 'JAM' THEN 'JM' WHEN 'JOR' THEN 'JO'" & _
             " WHEN 'JPN' THEN 'JP' WHEN 'KAZ' THEN 'KZ' WHEN 'KEN' THEN 'KE' WHEN 'KGZ' THEN 'KG' WHEN 'KHM' THEN 'KH' WHEN 'KIR' THEN 'KI' WHEN 'KNA' THEN 'KN' WHEN 'KOR' THEN 'KR'" & _
