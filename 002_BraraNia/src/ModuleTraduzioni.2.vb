@@ -73,13 +73,13 @@ Partial Module ModuleTraduzioni
                 S_ScegliConto = "Select Budget Item!!! "
 
             Case "ES"
-                S_ScegliConto = "Falta el rubro!!! "
+                S_ScegliConto = "Seleccione el rubro!!! "
 
             Case "PO"
-                S_ScegliConto = "Orçamento item está faltando!!! "
+                S_ScegliConto = "Selecione o item do orçamento!!! "
 
             Case "FR"
-                S_ScegliConto = "Poste budgétaire est manquant!!! "
+                S_ScegliConto = "Sélectionnez le poste budgétaire!!! "
 
             Case Else
                 S_ScegliConto = "Scegli il conto!!!  "
@@ -874,13 +874,13 @@ Partial Module ModuleTraduzioni
                 S_InfoCtrlG_EnterAmount = "<Ctrl> + G to enter a diversion to another account "
 
             Case "ES"
-                S_InfoCtrlG_EnterAmount = "<Ctrl> + Enter G para el registro de una transferencia "
+                S_InfoCtrlG_EnterAmount = "<Ctrl> + G para el registro de una transferencia "
 
             Case "PO"
-                S_InfoCtrlG_EnterAmount = "<Ctrl> + Enter G para registo de uma transmissão "
+                S_InfoCtrlG_EnterAmount = "<Ctrl> + G para registo de uma transmissão "
 
             Case "FR"
-                S_InfoCtrlG_EnterAmount = "<Ctrl> + Entrée G pour l'enregistrement d'un transfert "
+                S_InfoCtrlG_EnterAmount = "<Ctrl> + G pour l'enregistrement d'un transfert "
 
             Case Else
                 S_InfoCtrlG_EnterAmount = "<Ctrl> + G per Inserire registrazione di storno   "
