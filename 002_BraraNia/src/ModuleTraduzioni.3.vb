@@ -244,7 +244,7 @@ Partial Module ModuleTraduzioni
             Case "PO"
                 S_Don_Canc_NotAllowed = "O código escolhido não é um doADODB e você quer eliminar o doADODB.  " & vbCrLf & "Operação não permitida !!!! "
             Case "FR"
-                S_Don_Canc_NotAllowed = "Le code choisi est pas un donneur et que vous voulez éliminer les bailleurs de fonds. VbCrLf et Opération non autorisée !!!!  "
+                S_Don_Canc_NotAllowed = "Le code choisi est pas un donneur et que vous voulez éliminer les bailleurs de fonds. " & vbCrLf & "Opération non autorisée !!!!  "
             Case Else
                 S_Don_Canc_NotAllowed = "Il codice scelto non è di un donatore e si vogliono eliminare dei donatori. " & vbCrLf & "Operazione non consentita!!!! "
         End Select
@@ -553,7 +553,7 @@ Partial Module ModuleTraduzioni
             Case "PO"
                 S_SicFinPlanExpRec = "Eles serão cobradas todas as previsões de recuperação custa Ong " & vbCrLf & "assento no arquivo que você está importando " & vbCrLf & "O processamento é feito pelo site de " & vbCrLf & "eo arquivo excel pode conter apenas um sede  " & vbCrLf & " Você tem certeza?  "
             Case "FR"
-                S_SicFinPlanExpRec = "Ils seront facturés toutes les prévisions de reprise coûte Ong " & vbCrLf & "siège dans le fichier que vous importez & vbCrLf & Le traitement est effectué par site & vbCrLf & et le fichier Excel peut contenir qu'un seul siège & vbCrLf & vous êtes sûr?  "
+                S_SicFinPlanExpRec = "Ils seront facturés toutes les prévisions de reprise coûte Ong " & vbCrLf & "siège dans le fichier que vous importez " & vbCrLf & "Le traitement est effectué par site " & vbCrLf & "et le fichier Excel peut contenir qu'un seul siège " & vbCrLf & "vous êtes sûr?  "
             Case Else
                 S_SicFinPlanExpRec = "Saranno ricaricate tutte le previsioni di Recupero Oneri Ong  " & vbCrLf & "della sede contenuta nel file che stai per importare  " & vbCrLf & "L'elaborazione è fatta per sede  " & vbCrLf & "ed il file di excel può contenere una sola sede " & vbCrLf & "SEI  SICURO ? "
         End Select
