@@ -482,7 +482,7 @@ Partial Module ModuleTraduzioni
             Case "ES"
                 S_WarnAccDebitsToNgo = "Inserte Cuenta de Egresos del Proyecto para ONG y nota el valor en los cuadros Sitgen "
             Case "PO"
-                S_WarnAccDebitsToNgo = "Insira Conta para ONGs créditos de projectos e memo o valor nas Tabelas Sitgen "
+                S_WarnAccDebitsToNgo = "Insira Conta para Débitos de Projetos para ONG e memo o valor nas Tabelas Sitgen "
             Case "FR"
                 S_WarnAccDebitsToNgo = "Insérez compte pour les débits de projet pour les ONG et le mémo de la valeur dans les tableaux Sitgen "
             Case Else
@@ -501,7 +501,7 @@ Partial Module ModuleTraduzioni
             Case "PO"
                 S_QInserisciModPag = "Digite condições de pagamento "
             Case "FR"
-                S_QInserisciModPag = "Digite condições de pagamento "
+                S_QInserisciModPag = "Entrez les conditions de paiement "
             Case Else
                 S_QInserisciModPag = "Inserisci le modalità di pagameto "
         End Select
