@@ -133,7 +133,7 @@ Partial Module ModuleTraduzioni
             Case "ES"
                 S_AskSoloDonor = "Debo extraer sólo los donantes?"
             Case "PO"
-                S_AskSoloDonor = "Eu deveria extrair apenas doADODBes?"
+                S_AskSoloDonor = "Eu deveria extrair apenas doadores?"
             Case "FR"
                 S_AskSoloDonor = "Devrais-je extraire uniquement les donateurs?"
             Case Else
@@ -153,7 +153,7 @@ Partial Module ModuleTraduzioni
             Case "FR"
                 S_AskSoloMail = "Devrais-je extraire seulement ceux-ci avec l'adresse e-mail?"
             Case Else
-                S_AskSoloMail = "Vuoi estrarre solo quelli che non hanno la Posta Elettronica?"
+                S_AskSoloMail = "Vuoi estrarre solo quelli che hanno la Posta Elettronica?"
         End Select
         Exit Function
     End Function
@@ -314,11 +314,11 @@ Partial Module ModuleTraduzioni
             Case "EN"
                 S_WrongBalance = "Balance differs from Zero!!! "
             Case "ES"
-                S_WrongBalance = "Fecha incorrecta!!! "
+                S_WrongBalance = "El saldo difiere de cero!!! "
             Case "PO"
-                S_WrongBalance = "Data errada!!! "
+                S_WrongBalance = "O saldo difere de zero!!! "
             Case "FR"
-                S_WrongBalance = "Date incorrecte!!! "
+                S_WrongBalance = "Le solde diffère de zéro!!! "
             Case Else
                 S_WrongBalance = "Manca la quadratura!!! "
         End Select
@@ -381,7 +381,7 @@ Partial Module ModuleTraduzioni
         On Error Resume Next
         Select Case Id_LinguaClient
             Case "EN"
-                S_SicuroCancella = "Are you sure you wont delete? "
+                S_SicuroCancella = "Are you sure you want to delete? "
             Case "ES"
                 S_SicuroCancella = "Seguro que usted no elimina? "
             Case "PO"
@@ -450,7 +450,7 @@ Partial Module ModuleTraduzioni
             Case "ES"
                 S_AskRimpiazzoChange = "Quiere reemplazar los tipos de cambio? "
             Case "PO"
-                S_AskRimpiazzoChange = "Você deseja substituir informações?"
+                S_AskRimpiazzoChange = "Você deseja substituir taxas de câmbio?"
             Case "FR"
                 S_AskRimpiazzoChange = "Voulez-vous remplacer les taux de change? "
             Case Else
@@ -466,7 +466,7 @@ Partial Module ModuleTraduzioni
             Case "ES"
                 S_SicSostituire = "Quiere reemplazar información?"
             Case "PO"
-                S_SicSostituire = "Você deseja substituir taxas de câmbio?"
+                S_SicSostituire = "Você deseja substituir informações?"
             Case "FR"
                 S_SicSostituire = "Voulez-vous remplacer les informations? "
             Case Else
