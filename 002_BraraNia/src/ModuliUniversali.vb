@@ -140,6 +140,7 @@ L0:
         cn_temp.Execute(Stringa)
         Exit Sub
 L0:
+        SalvaInTxtComando(Stringa)
     End Sub
     Public Function LoadBakControl(ByRef CD As OpenFileDialog, ByRef Filename As String) As Boolean
         Dim msg As String, styl As String, hlp As String, cntxt As String, response As String, Mystring As String
@@ -173,7 +174,7 @@ L0:
         styl = 16 + 3
         On Error GoTo L0
 
-        CD.ShowDialog()
+        If CD.ShowDialog() <> DialogResult.OK Then Return False
         Filename = CD.FileName
         Return True
 L0:
@@ -192,7 +193,7 @@ L0:
         styl = 16 + 3
         On Error GoTo L0
 
-        CD.ShowDialog()
+        If CD.ShowDialog() <> DialogResult.OK Then Return False
         Filename = CD.FileName
         Return True
 L0:
@@ -216,7 +217,7 @@ L0:
         End If
         On Error GoTo L0
 
-        CD.ShowDialog()
+        If CD.ShowDialog() <> DialogResult.OK Then Return False
         Filename = CD.FileName
         Return True
 L0:
@@ -240,7 +241,7 @@ L0:
         End If
         On Error GoTo L0
 
-        CD.ShowDialog()
+        If CD.ShowDialog() <> DialogResult.OK Then Return False
         Filename = CD.FileName
         Return True
 L0:
@@ -263,7 +264,7 @@ L0:
         End If
         On Error GoTo L0
 
-        CD.ShowDialog()
+        If CD.ShowDialog() <> DialogResult.OK Then Return False
         Filename = CD.FileName
         Return True
 L0:
@@ -539,20 +540,23 @@ L0:
 
     Public Function Controlla_dati(ByRef Stringa_dato As String) As String
 
-        Stringa_dato = Replace(Stringa_dato, "'", "\'")
+        Stringa_dato = Replace(Stringa_dato, "'", "''")
         Return Stringa_dato
 
     End Function
 #End Region
     Public Sub Cn_rcd1Update(ByRef rrcdz As ADODB.Recordset)
 L0:
-
+        On Error Resume Next
         Err.Clear()
         rrcdz.Update()
         If Err.Number = 0 Then Exit Sub
         If Err.Number = 3260 Then GoTo L0
         If Err.Number = 3197 Then GoTo L0
         If Err.Number = 3218 Then GoTo L0
+        Dim ex As Exception = Err.GetException()
+        On Error GoTo 0
+        Throw ex
     End Sub
     Public Sub Cn_rrcd1Update(ByRef rrcdz As ADODB.Recordset)
 L0:
@@ -683,6 +687,7 @@ L0:
         vData = CampoStringa
         If IsNt(Left(vData, 2)) Then Risultato = False : Exit Sub
         If IsNt(Mid(vData, 3, 2)) Then Risultato = False : Exit Sub
+        If Not IsNumeric(Left(vData, 2)) Or Not IsNumeric(Mid(vData, 3, 2)) Or Not IsNumeric(Right(vData, 2)) Then Risultato = False : Exit Sub
         If EBisestile = True Then
             If Left(vData, 2) > 31 Or Mid(vData, 3, 2) > 12 Then
                 Risultato = False
