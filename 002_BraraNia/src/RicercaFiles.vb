@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Each Load function shows an OpenFileDialog and copies its FileName into Filename. It returns
-''' True unless an error is raised.
+''' True unless an error is raised or, for the Txt, Mdb and zip functions, the dialog is cancelled.
 ''' </summary>
 Module RicercaFiles
 
@@ -20,7 +20,7 @@ Module RicercaFiles
         CD.FileName = "*.mdf"
 
         CD.FileName = "*.mdf"
-        CD.Filter = "C:\Programmi\Microsoft SQL Server\MSsql\Data\*.mdf"
+        CD.InitialDirectory = "C:\Programmi\Microsoft SQL Server\MSsql\Data"
 
         ' Visualizza il common dialog control
         On Error GoTo UserCancels
@@ -97,7 +97,7 @@ UserCancels:
 
         ' Visualizza il common dialog control
         On Error GoTo UserCancels
-        CD.ShowDialog()
+        If CD.ShowDialog() <> DialogResult.OK Then GoTo UserCancels
 
         ' Restituisce il nome del file selezionato
         Filename = CD.FileName
@@ -134,7 +134,7 @@ UserCancels:
 
         ' Visualizza il common dialog control
         On Error GoTo UserCancels
-        CD.ShowDialog()
+        If CD.ShowDialog() <> DialogResult.OK Then GoTo UserCancels
 
         ' Restituisce il nome del file selezionato
         Filename = CD.FileName
@@ -172,7 +172,7 @@ UserCancels:
 
         ' Visualizza il common dialog control
         On Error GoTo UserCancels
-        CD.ShowDialog()
+        If CD.ShowDialog() <> DialogResult.OK Then GoTo UserCancels
 
         ' Restituisce il nome del file selezionato
         Filename = CD.FileName
