@@ -20,7 +20,7 @@ Module ScegliFolder
         Dim szPath As String
         bi.hOwner = 0
         bi.pidlRoot = 0
-        bi.pszDisplayName = ""
+        bi.pszDisplayName = Space(260)
         bi.lpszTitle = ""
         bi.ulFlags = 0
         bi.lpfn = 0
@@ -36,6 +36,7 @@ Module ScegliFolder
         ' null.
         szPath = Space(1024)
         x = SHGetPathFromIDList(pidl, szPath)
+        If pidl <> 0 Then CoTaskMemFree(pidl)
 
         If x Then
             BrowseFolder = Left(szPath, InStr(szPath, vbNullChar) - 1)
@@ -65,6 +66,8 @@ Module ScegliFolder
     Declare Function SHBrowseForFolder Lib "shell32.dll" _
       Alias "SHBrowseForFolderA" (ByRef lpBrowseInfo As BROWSEINFO) _
       As Integer
+
+    Private Declare Sub CoTaskMemFree Lib "ole32.dll" (ByVal pv As Integer)
 
     ''' <summary>
     ''' Field order must match the Win32 BROWSEINFO layout. The Integer handles fit only a 32-bit
