@@ -42,6 +42,7 @@ Module VerDb
         If IsNothing.IsNt(Nome_PWD) = False Then Stringa = Stringa & Nome_PWD
         Stringa = Stringa & ";"
         Cn_Db.Open(Stringa)
+        Stringa = ""
         ' 3 and 2 are the ADO static cursor and pessimistic lock values. The keyset cursor used
         ' elsewhere is 1.
         RcdSql.Open("SELECT * FROM master.dbo.sysdatabases order by dbid asc", Cn_Db, 3, 2)
@@ -71,6 +72,7 @@ OpenNext_Error:
     ''' True only when sysdatabases holds a database with exactly this name.
     ''' </summary>
     Function VerificaAttachDB(ByRef nome As String, ByRef Indirizzo As String, ByRef NomeFile As String) As Boolean
+        Dim Errore As Boolean = False
         On Error GoTo NoControllo
         Stringa = "Driver=SQL Server;Server=" & Nome_Server & ";UID="
         If IsNothing.IsNt(Nome_UID) = False Then Stringa = Stringa & Nome_UID
@@ -88,8 +90,10 @@ OpenNext_Error:
         End If
         RcdSql.Close()
         Cn_Db.Close()
+        If Errore Then VerificaAttachDB = False
         Exit Function
 NoControllo:
+        Errore = True
         Resume Next
     End Function
     ''' <summary>
@@ -160,7 +164,7 @@ NoControllo:
         If Dir(Stringa) <> "" Then
             Kill(Stringa)
         End If
-        sql = "CREATE DATABASE [" & NomeSql(nome) & "]  ON (NAME = N'" & TestoSql(nome) & "', FILENAME = N'C:\temporaneo_data.mdf' ,  FILEGROWTH = 10%) "
+        sql = "CREATE DATABASE [" & NomeSql(nome) & "]  ON (NAME = N'" & TestoSql(nome) & "', FILENAME = N'C:\temporaneo_data.mdf' ,  FILEGROWTH = 10%) LOG ON (NAME = N'" & TestoSql(nome) & "_log', FILENAME = N'" & TestoSql(Stringa) & "' , FILEGROWTH = 10%)"
         Cn_Db.Execute(sql)
         ' From here on, failures are ignored, so an option that cannot be set does not change the
         ' True result.
@@ -208,6 +212,7 @@ NoControllo:
         CreaDbToAttach = True
         Exit Function
 ErroreApriSql:
+        If Cn_Db.State <> ADODB.ObjectStateEnum.adStateClosed Then Cn_Db.Close()
         Exit Function
     End Function
     ''' <summary>
@@ -239,7 +244,7 @@ ErroreApriSql:
         sql = "drop DATABASE [" & NomeSql(nome) & "]  "
         Cn_Db.Execute(sql)
         On Error GoTo erroreApriSql
-        sql = "CREATE DATABASE [" & NomeSql(nome) & "]  ON (NAME = N'" & TestoSql(nome) & "', FILENAME = N'C:\temporaneo.mdf' ,  FILEGROWTH = 10%) LOG ON (NAME = N'" & TestoSql(nome) & "', FILENAME = N'" & TestoSql(Lk) & "' , SIZE = 2, FILEGROWTH = 10%)"
+        sql = "CREATE DATABASE [" & NomeSql(nome) & "]  ON (NAME = N'" & TestoSql(nome) & "', FILENAME = N'C:\temporaneo.mdf' ,  FILEGROWTH = 10%) LOG ON (NAME = N'" & TestoSql(nome) & "_log', FILENAME = N'" & TestoSql(Lk) & "' , SIZE = 2, FILEGROWTH = 10%)"
         Cn_Db.Execute(sql)
         Cn_Db.Close()
         AlterDbToAttach = True
