@@ -154,8 +154,7 @@ Module funzioni_base
         Next
         NumberToConvert = N
         Numero = NumberToConvert
-        ' NumOfZero holds the digit count. From 1000000 up it stays 0, so all Len fill characters
-        ' are prefixed.
+        ' NumOfZero holds the digit count.
         If Numero < 10 Then
             NumOfZero = 1
         ElseIf Numero < 100 Then
@@ -168,12 +167,14 @@ Module funzioni_base
             NumOfZero = 5
         ElseIf Numero < 1000000 Then
             NumOfZero = 6
+        Else
+            NumOfZero = CStr(Numero).Length
         End If
         ' The following statement takes the substring of
         ' StrZero from 1 to (required_len-intlen)
         ' and appends NumberToConvert to it. This
         ' will prefix the required number of 0.
-        If NumOfZero > Len Then NumOfZero = Len - 1
+        If NumOfZero > Len Then NumOfZero = Len
         StrZero = Left$(StrZero, Len - NumOfZero) & NumberToConvert
         FormatIntZero = StrZero
 
@@ -329,6 +330,7 @@ ErrTable:
         Exit Function
 
 ErrTable:
+        If CnTmp.State = ADODB.ObjectStateEnum.adStateOpen Then CnTmp.Close()
         TrovaTempVIEW = False
         Exit Function
     End Function
@@ -374,6 +376,7 @@ ErrTable:
         Exit Function
 
 ErrTable:
+        If CnTmp.State = ADODB.ObjectStateEnum.adStateOpen Then CnTmp.Close()
         TrovaTabellaEsterna = False
         Exit Function
     End Function
@@ -399,6 +402,7 @@ ErrTable:
         Exit Function
 
 ErrTable:
+        If CnTmp.State = ADODB.ObjectStateEnum.adStateOpen Then CnTmp.Close()
         TrovaTabellaSqlTemp = False
         Exit Function
 
@@ -427,6 +431,7 @@ ErrTable:
         Exit Function
 
 ErrTable:
+        If CnTmp.State = ADODB.ObjectStateEnum.adStateOpen Then CnTmp.Close()
         TrovaTabellaArchivio = False
         Exit Function
     End Function
