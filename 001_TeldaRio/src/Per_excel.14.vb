@@ -30,10 +30,12 @@ L0:     ApriSql.Stringa = Err.Number
                 If iTries < 25 Then
                     On Error Resume Next
                     xlBook = MyXl.Workbooks.Open(txtFile)
+                    On Error GoTo L0
                     Resume
                 End If
                 On Error Resume Next
                 MsgBox("File locked ???")
+                CloseExcel()
                 xlBook = Nothing
                 MyXl = Nothing
                 Exit Sub
@@ -41,6 +43,7 @@ L0:     ApriSql.Stringa = Err.Number
 
             Case 361
         End Select
+        Resume L1
 L1:
         On Error GoTo L2
 
