@@ -31,10 +31,12 @@ errGetExcel:
                 If iTries < 25 Then
                     On Error Resume Next
                     xlBook = MyXl.Workbooks.Open(txtFile)
+                    On Error GoTo errGetExcel
                     Resume
                 Else
                     On Error Resume Next
                     MsgBox("File locked ???")
+                    CloseExcel()
                     xlBook = Nothing
                     MyXl = Nothing
                     Exit Sub
@@ -43,6 +45,7 @@ errGetExcel:
                 Resume Prosegui
             Case Else
                 On Error Resume Next
+                CloseExcel()
                 xlBook = Nothing
                 MyXl = Nothing
                 Exit Sub
