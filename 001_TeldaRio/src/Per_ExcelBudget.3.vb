@@ -37,6 +37,7 @@ Partial Module Per_ExcelBudget
 
         Do Until rrcd30.EOF
             rrcd30.MoveNext()
+            If rrcd30.EOF Then Exit Sub
 
 
             ' The scan restarts past the deepest dot already found, so later records add only
