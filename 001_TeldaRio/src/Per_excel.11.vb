@@ -5,7 +5,9 @@ Partial Module Per_excel
     ''' below the totals of the smaller group before it.
     ''' </summary>
     Private Sub PiedeAllegatoBilancio(ByRef DataInizio As Date, ByRef DataFine As Date)
+        Dim RigaFineMastro As Long
 
+        RigaFineMastro = Riga
         If Not IsNt(MemoryConto) Then
             Riga = Riga + 1
             ' The sum ends at Riga - 1, the row just above the total; with RigaInizioConto = 5 and
@@ -46,15 +48,15 @@ Partial Module Per_excel
                     .ColorIndex = 36
                 End With
             Next
-            ApriSql.Stringa = "=sum(C" & RigaInizioMastro & ":C" & Riga - 1 & ")"
+            ApriSql.Stringa = "=sum(C" & RigaInizioMastro & ":C" & RigaFineMastro & ")"
 
             MyXl.Application.Cells(Riga, 3).Value = ApriSql.Stringa
-            ApriSql.Stringa = "=sum(D" & RigaInizioMastro & ":D" & Riga - 1 & ")"
+            ApriSql.Stringa = "=sum(D" & RigaInizioMastro & ":D" & RigaFineMastro & ")"
             MyXl.Application.Cells(Riga, 4).Value = ApriSql.Stringa
-            ApriSql.Stringa = "=sum(E" & RigaInizioMastro & ":E" & Riga - 1 & ")"
+            ApriSql.Stringa = "=sum(E" & RigaInizioMastro & ":E" & RigaFineMastro & ")"
 
             MyXl.Application.Cells(Riga, 5).Value = ApriSql.Stringa
-            ApriSql.Stringa = "=sum(F" & RigaInizioMastro & ":F" & Riga - 1 & ")"
+            ApriSql.Stringa = "=sum(F" & RigaInizioMastro & ":F" & RigaFineMastro & ")"
 
             MyXl.Application.Cells(Riga, 6).Value = ApriSql.Stringa
             MyXl.Application.Cells(Riga, 2).Value = "Totale  " & memoryMastro
