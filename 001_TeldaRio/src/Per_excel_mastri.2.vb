@@ -364,6 +364,7 @@ fine:
 errore:
       ' Resume clears the pending error before leaving, so the caller never sees it.
       If (rrecset.State And ADODB.ObjectStateEnum.adStateOpen) <> 0 Then rrecset.Close()
+      If (rrcd0.State And ADODB.ObjectStateEnum.adStateOpen) <> 0 Then rrcd0.Close()
       Resume fine
 
    End Sub
