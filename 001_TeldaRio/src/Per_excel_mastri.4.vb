@@ -571,7 +571,7 @@ Partial Module Per_excel_mastri
         ' query below takes only such lines, so a carry-forward line with a contact is not counted
         ' in both sections.
         sql = sql & vbCrLf & " not ("
-        sql = sql & vbCrLf & " " & NomeContabilità & ".Idcontatto>0"
+        sql = sql & vbCrLf & " ISNULL(" & NomeContabilità & ".Idcontatto, 0)>0"
         sql = sql & vbCrLf & " )"
         sql = sql & vbCrLf & " and (NOT EXISTS"
         sql = sql & vbCrLf & " (SELECT  * FROM   " & NomeContabilità & " AS B "
@@ -993,9 +993,9 @@ Partial Module Per_excel_mastri
 
         TblInput = TblInput & " INNER JOIN valute "
         TblInput = TblInput & " ON valute.Id= " & NomeContabilità & ".IDValuta"
-        TblInput = TblInput & " WHERE"
+        TblInput = TblInput & " WHERE (1=1)"
         If Not IsNt(DataInizio) And Not IsNt(DataFine) Then
-            TblInput = TblInput & "  ("
+            TblInput = TblInput & " And ("
             TblInput = TblInput & " ("
             TblInput = TblInput & " " & NomeContabilità & ".datatransazione between "
             DataComodo = DataInizio
@@ -1073,9 +1073,9 @@ Partial Module Per_excel_mastri
         TblInput = TblInput & " left join contatti on contatti.idcontatto =  " & NomeContabilità & ".idcontatto"
         TblInput = TblInput & " INNER JOIN valute "
         TblInput = TblInput & " ON valute.Id= " & NomeContabilità & ".IDValuta"
-        TblInput = TblInput & " WHERE  "
+        TblInput = TblInput & " WHERE (1=1) "
         If Not IsNt(DataInizio) And Not IsNt(DataFine) Then
-            TblInput = TblInput & "  ("
+            TblInput = TblInput & " And ("
             TblInput = TblInput & " ("
             TblInput = TblInput & " " & NomeContabilità & ".datatransazione < " & StringaData(DataInizio)
             TblInput = TblInput & " )"
@@ -1121,9 +1121,9 @@ Partial Module Per_excel_mastri
         TblInput = TblInput & NomeContabilità & ".idsede"
         TblInput = TblInput & " ORDER BY"
 
-        ' Supplier rows are ordered by project descending, then budget item, then company name,
+        ' Supplier rows are ordered by project descending, then company name, then budget item,
         ' which is the order the company break depends on. Currency comes last.
-        TblInput = TblInput & " conti.idprogetto desc, Conti.ContoReport,contatti.nomesocietà,"
+        TblInput = TblInput & " conti.idprogetto desc, contatti.nomesocietà,Conti.ContoReport,"
         TblInput = TblInput & " " & NomeContabilità & ".DataReport,"
         TblInput = TblInput & " " & NomeContabilità & ".NumeroTransazione,"
         TblInput = TblInput & " " & NomeContabilità & ".idsede,"
