@@ -746,11 +746,10 @@ Partial Module Per_excel_mastri
         TblInput = TblInput & NomeContabilità & ".idsede"
 
 
-        ' Rows are sorted by budget item before supplier, so a supplier used under several budget
-        ' items can produce more than one group.
+        ' Rows are sorted by supplier before budget item, so each supplier makes one group.
         TblInput = TblInput & " ORDER BY"
         TblInput = TblInput &
-        " conti.idprogetto desc, Conti.ContoReport,contatti.nomesocietà,"
+        " conti.idprogetto desc, contatti.nomesocietà,Conti.ContoReport,"
         TblInput = TblInput & " " & NomeContabilità & ".DataReport,"
         TblInput = TblInput & " " & NomeContabilità & ".NumeroTransazione,"
         TblInput = TblInput & " " & NomeContabilità & ".idsede,"
