@@ -460,7 +460,7 @@ Partial Module Per_excel_mastri
         TblInput = TblInput & " And"
         TblInput = TblInput & " ((" & " " & NomeContabilità & ".IdProgetto)=" & Id_Progetto & " )"
         TblInput = TblInput & " And"
-        TblInput = TblInput & " not (" & " " & NomeContabilità & ".Idcontatto>0" & " )"
+        TblInput = TblInput & " not (" & " ISNULL(" & NomeContabilità & ".Idcontatto, 0)>0" & " )"
         ' If any line of a transaction (same NumeroTransazione and idsede) belongs to the opening
         ' group or either closing group, every line of that transaction is dropped, not only the
         ' lines in those groups.
