@@ -958,7 +958,7 @@ Partial Module Per_excel_mastri
         TblInput = TblInput & " b.IdGruppo = " & Id_GruppoChiusuraP()
         TblInput = TblInput & " )))"
         TblInput = TblInput & " ORDER BY"
-        TblInput = TblInput & " conti.idprogetto desc, Conti.ContoReport,contatti.nomesocietà,"
+        TblInput = TblInput & " conti.idprogetto desc, contatti.nomesocietà,Conti.ContoReport,"
         TblInput = TblInput & " " & NomeContabilità & ".DataReport,"
         TblInput = TblInput & " " & NomeContabilità & ".NumeroTransazione,"
         TblInput = TblInput & " " & NomeContabilità & ".idsede,"
