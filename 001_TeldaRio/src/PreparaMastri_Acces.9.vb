@@ -139,7 +139,7 @@ Partial Class PreparaMastri_Acces
 
                 ExportRsetInXls("A5", sql)
                 Dim TotalCollo As Integer() = {12, 13, 14, 15, 16}
-                Stringa = "A4:AA" & (N_RigheRset + 5)
+                Stringa = "A4:AA" & (N_RigheRset + 4)
                 MyXl.Application.Visible = True
 
                 MyXl.Application.Cells(2, 1).select()
