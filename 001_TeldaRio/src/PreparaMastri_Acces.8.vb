@@ -481,7 +481,7 @@ FineMastriDC:
         verofalso = False
         sql = F_StrSaldiDebXls(DataComodo, DateStart, DateEnd, C_TipoAnagrafe)
         ExportRsetInXls("A5", sql)
-        Stringa = "A4:M" & N_RigheRset + 8
+        Stringa = "A4:M" & N_RigheRset + 4
         MyXl.Visible = True
         MyXl.Application.Cells(2, 1).select()
 
@@ -533,7 +533,7 @@ FineMastriDC:
             sql = sql & vbCrLf & ",  NumeroTransazione"
             ExportRsetInXls("A5", sql)
             Dim SubTotaliJ() As Integer = {12, 13, 14, 15, 16}
-            Stringa = "A4:AH" & N_RigheRset + 5
+            Stringa = "A4:AH" & N_RigheRset + 4
             MyXl.Visible = True
             MyXl.Application.Cells(2, 1).select()
 
@@ -592,7 +592,7 @@ FineMastriDC:
                 ExportRsetInXls("A5", sql)
 
                 Dim SubTotaliJ() As Integer = {12, 13, 14, 15, 16}
-                Stringa = "A4:AA" & N_RigheRset + 5
+                Stringa = "A4:AA" & N_RigheRset + 4
                 MyXl.Visible = True
                 MyXl.Application.Cells(2, 1).select()
 
