@@ -81,6 +81,7 @@ Partial Public Class RelazioneMissione
         sql = sql & vbCrLf & "  partitadoppia.IDGruppi"
         sql = sql & vbCrLf & " , GC.BudgetItem"
         rrcd2.Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+        If rrcd2.State = ObjectStateEnum.adStateClosed Then Exit Sub
 
         ' MoveLast runs first so that RecordCount covers every row. The extra row is for the
         ' headings. When the query returns nothing, NR keeps its default of 0.
@@ -339,8 +340,8 @@ ERR1:
 
             Dim Debit As String
             Do While Not rrcd2.EOF
-                cont = rrcd2.Fields("Conto").Value
-                budg = rrcd2.Fields("Dettagli").Value
+                cont = If(IsDBNull(rrcd2.Fields("Conto").Value), "", CStr(rrcd2.Fields("Conto").Value))
+                budg = If(IsDBNull(rrcd2.Fields("Dettagli").Value), "", CStr(rrcd2.Fields("Dettagli").Value))
                 If Not IsDBNull(rrcd2.Fields("Apertura").Value) Then
                     mast = FormatNumber(rrcd2.Fields("Apertura").Value, 2)
                 Else
