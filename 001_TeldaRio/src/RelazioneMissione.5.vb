@@ -8,7 +8,7 @@ Partial Public Class RelazioneMissione
     Private Sub WDDatiTipo5()
         Dim Righe As Integer
 
-' Every error shows its message. Unless the outer recordset is closed, execution resumes at the
+' Every error shows its message. Unless the outer recordset is closed or the detail query fails to open, execution resumes at the
 ' statement after the one that failed, so a single failure can produce several messages before the routine ends.
 On Error GoTo Err_
 
@@ -123,6 +123,7 @@ On Error GoTo Err_
             
             ' Moving to the last record fills RecordCount. The extra row is for the heading.
             rrcd2.Open(sql, cn, 1, 2)
+            If rrcd2.State = 0 Then rrcd3.Close() : Exit Sub
             Righe = 1
             If Not rrcd2.EOF Then
                 rrcd2.MoveLast()
