@@ -458,6 +458,7 @@ errorHandler:
         Exit Sub
 errorHandler:
         MsgBox(Err.Description)
+        If rrcd2.State = ADODB.ObjectStateEnum.adStateClosed Then Exit Sub
         Resume Next
     End Sub
 End Class
