@@ -29,6 +29,7 @@ Partial Public Class RelazioneMissione
         ' Cursor type 1 is a keyset cursor. It supports the MoveLast and RecordCount used below to
         ' size the table before filling it.
         rrcd3.Open(sql, cn, 1, 2)
+        If rrcd3.State = 0 Then Exit Sub
 
 
         WdAddSpazio()
@@ -64,6 +65,7 @@ Partial Public Class RelazioneMissione
 
 
             rrcd2.Open(sql, cn, 1, 2)
+            If rrcd2.State = 0 Then rrcd3.Close() : Exit Sub
 
 
             Dim CC As Integer
@@ -177,8 +179,8 @@ Partial Public Class RelazioneMissione
         WdAddSpazio()
 
         Exit Sub
-' Resume Next shows the message and carries on with the next statement. A failing query or cell
-' write therefore does not stop the rest of the section.
+' Resume Next shows the message and carries on with the next statement. A failing cell write
+' therefore does not stop the rest of the section; a query that fails to open ends it.
 Errore:
         MsgBox(Err.Description)
         Resume Next
@@ -245,6 +247,7 @@ Errore:
 
 
         rrcd3.Open(sql, cn, 1, 2)
+        If rrcd3.State = 0 Then Exit Sub
 
         WdAddSpazio()
         WdAddText("Natura delle erogazioni liberali ricevute")
@@ -257,6 +260,7 @@ Errore:
             sql = SqlErogazioni("IdAreaBil =" & CLng(rrcd3.Fields("IdAreaBil").Value))
 
             rrcd2.Open(sql, cn, 1, 2)
+            If rrcd2.State = 0 Then rrcd3.Close() : Exit Sub
 
             Dim CC As Integer
             CC = 0
