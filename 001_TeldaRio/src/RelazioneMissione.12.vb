@@ -103,6 +103,7 @@ Partial Public Class RelazioneMissione
         ' Cursor type 1 (keyset) lets the recordset move backward, which MoveLast, RecordCount and
         ' MoveFirst below rely on.
         rrcd2.Open(sql, cn, 1, 2)
+        If rrcd2.State = 0 Then Exit Sub
 
         Dim ripetizioni As Integer
 
@@ -216,7 +217,7 @@ Partial Public Class RelazioneMissione
 
         Exit Sub
 ' Any error shows its message and execution resumes at the next statement, so the table is still
-' built and the recordset is still closed.
+' built and the recordset is still closed. A query that fails to open ends the section.
 Errore:
         MsgBox(Err.Description)
         Resume Next
@@ -306,6 +307,7 @@ Errore:
         ' description text.
         sql &= vbCrLf & " order by IdTipo"
         rrcd1.Open(sql, cn, 1, 2)
+        If rrcd1.State = 0 Then Exit Sub
 
         GestisciWord.WDVaiAllaFine()
 
