@@ -480,9 +480,9 @@ Errore:
         End If
 
         ' sql is rebuilt from its first assignment, so its earlier content is discarded.
-        sql = " and not exists (select numerotransazione from partitadoppia b"
-        sql = sql & vbCrLf & " where b.numerotransazione = partitadoppia.numerotransazione "
-        sql = sql & vbCrLf & " and b.idsede = partitadoppia.idsede "
+        sql = " and not exists (select numerotransazione from " & NomeContabilità & " b"
+        sql = sql & vbCrLf & " where b.numerotransazione = " & NomeContabilità & ".numerotransazione "
+        sql = sql & vbCrLf & " and b.idsede = " & NomeContabilità & ".idsede "
         ' Which transitory group to exclude depends on F_UsaCaEconomico: the economic one when it
         ' returns True, the other one otherwise.
         If F_UsaCaEconomico() = True Then
@@ -493,9 +493,9 @@ Errore:
 
         sql = sql & vbCrLf & ")"
 
-        sql = sql & vbCrLf & " and not exists (select numerotransazione from partitadoppia b"
-        sql = sql & vbCrLf & " where b.numerotransazione = partitadoppia.numerotransazione "
-        sql = sql & vbCrLf & " and b.idsede = partitadoppia.idsede "
+        sql = sql & vbCrLf & " and not exists (select numerotransazione from " & NomeContabilità & " b"
+        sql = sql & vbCrLf & " where b.numerotransazione = " & NomeContabilità & ".numerotransazione "
+        sql = sql & vbCrLf & " and b.idsede = " & NomeContabilità & ".idsede "
         sql = sql & vbCrLf & " and ("
         sql = sql & vbCrLf & " b.IdGruppo = " & Id_GruppoApertura
         sql = sql & vbCrLf & " or b.IdGruppo = " & Id_GruppoChiusuraE
