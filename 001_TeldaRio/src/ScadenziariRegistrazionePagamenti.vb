@@ -618,6 +618,8 @@ ErrorHandler:
             If Not .EOF Then
                 If Not IsNt(.Fields("Totale").Value) Then
                     TotalePagamento.Text = FormatNumber(.Fields("Totale").Value, 2)
+                Else
+                    TotalePagamento.Text = FormatNumber(0, 2)
                 End If
                 .Close()
             End If
