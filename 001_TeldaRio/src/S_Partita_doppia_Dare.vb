@@ -527,9 +527,6 @@ err_dataentry:
         End With
         If IsDate(Data.Text) = False Then MsgBox(S_WrongDate, MsgBoxStyle.Critical) : Data.Focus()
         If IsDate(Data_report.Text) = False Or Data_report.Text = Today Then Data_report.Text = Data.Text
-        ' Each time the field is entered, it is reset to the booking date, so a different report
-        ' date has to be typed after entering.
-        Data_report.Text = Data.Text
         With Data_report
             .Select(0, Len(.Text))
         End With
@@ -648,9 +645,10 @@ compensi1:
 
         Data.Text = Today
         Data_report.Text = Today
-        ' "Seleziona" is only placeholder text. The ids behind it are reset by
-        ' Prepara_inserimento.
+        ' "Seleziona" is only placeholder text. The account and contact ids behind it are reset
+        ' by Prepara_inserimento; a project still set is shown.
         DcProgetto.Text = "Seleziona"
+        If IsNt(C_progetto_2) = False Then DcProgetto.Text = CaricaValore("progetti", "titolobreve", "id", C_progetto_2)
         DCBItem.Text = "Seleziona"
         DataCombo3.Text = "Seleziona"
 
