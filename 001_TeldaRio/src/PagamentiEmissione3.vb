@@ -364,7 +364,6 @@ Partial Friend Class PagamentiEmissione3
 
         rrcd4!idconto = Id_banca
 
-        rrcd4!IdConto = Conto_Collegato(rrcd4!idGruppo)
         rrcd4!numerotransazione = iii
         rrcd4!IdSede = Id_sedeglobale
         rrcd4!DValuta = 0
@@ -429,7 +428,6 @@ Partial Friend Class PagamentiEmissione3
         rrcd4!idconto = tappa
 
 
-        rrcd4!IdConto = Conto_Collegato(rrcd4!idGruppo)
         ' The report date is replaced with the installment's due date, after it was first set to
         ' today.
         rrcd4!DataReport = rrcd1!DataScadenza
