@@ -297,7 +297,6 @@ prossimo:
         rrcd4.Fields("europrelievi").Value = rrcd1.Fields("ImportoPagamento").Value
         rrcd4.Fields("idContatto").Value = rrcd1.Fields("idFornitore").Value
         rrcd4.Fields("idconto").Value = IdCodiceConto
-        rrcd4.Fields("IdConto").Value = Conto_Collegato(rrcd4.Fields("idGruppo").Value)
         rrcd4.Fields("DataReport").Value = rrcd1.Fields("DataScadenza").Value
         rrcd4.Fields("numerotransazione").Value = iii
         rrcd4.Fields("IdSede").Value = Id_sedeglobale
