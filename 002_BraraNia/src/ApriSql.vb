@@ -206,8 +206,8 @@ Errore:
             If Not rs.EOF Then
                 C_sede_Sql = rs.Fields("id").Value
             Else
+                rs.Close()
                 sql = "Select * from link_programma "
-                sql = sql & " where  "
                 sql = sql & " ORDER By Id"
                 rs.Open(sql, cn_Aziende, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 If Not rs.EOF Then
@@ -412,7 +412,7 @@ Errore:
             Carattere = Mid(Stringa, Inizio + 5, 1)
         Else
             Stringa = ConnServer
-            ' Fallback for the "ID utente=" key written by F_NomeIndirizzoMdf. Offset 11 is the
+            ' Fallback for an "ID utente=" key. Offset 11 is the
             ' length of ";ID utente=".
             Inizio = InStr(1, ConnServer, ";ID utente=")
             If Inizio = 0 OrElse Mid(Stringa, Inizio + 11, 1) = ";" Then
@@ -525,7 +525,7 @@ Errore:
             ' Builds its own connection from Nome_Server, Nome_UID and Nome_PWD rather than
             ' ConnServer, so those fields must already be set, as Apri_Sede does.
             Sql5 = "Driver=SQL Server;Server=" & Nome_Server & ";"
-            Sql5 = Sql5 & "ID utente=" & Nome_UID & ";"
+            Sql5 = Sql5 & "UID=" & Nome_UID & ";"
             Sql5 = Sql5 & "Password=" & Nome_PWD & ";"
             sql = "SELECT * FROM master.dbo.sysdatabases "
             sql = sql & " where"
