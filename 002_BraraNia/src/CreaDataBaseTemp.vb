@@ -16,7 +16,7 @@ Module CreaDataBaseTemp
 
         With Rs
             Ssql = "Driver=SQL Server;Server=" & Nome_Server & ";"
-            Ssql = Ssql & "ID utente=" & Nome_UID & ";"
+            Ssql = Ssql & "UID=" & Nome_UID & ";"
             Ssql = Ssql & "Password=" & Nome_PWD & ";"
             sql = "SELECT * FROM master.dbo.sysdatabases "
             sql = sql & vbCrLf & " where "
@@ -54,6 +54,7 @@ Module CreaDataBaseTemp
         If Len(Stringa) < 1 Then
             MsgBox("Errore sql")
             IndirizzoDbSqlLocale = ""
+            Cn.Close()
             Exit Function
         End If
         ' Ptr ends at the last backslash. With no backslash it stays 0 and Mid returns "".
