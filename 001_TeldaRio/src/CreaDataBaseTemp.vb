@@ -19,7 +19,7 @@ Module CreaDataBaseTemp
 
 
         Stringa = "Driver=SQL Server;Server=" & Nome_Server & ";"
-        Stringa = Stringa & "ID utente=" & Nome_UID & ";"
+        Stringa = Stringa & "UID=" & Nome_UID & ";"
         Stringa = Stringa & "Password=" & Nome_PWD & ";"
 
 
