@@ -542,7 +542,7 @@ L0:
         ' Builds its own ODBC string from Nome_Server, Nome_UID and Nome_PWD instead of using
         ' ConnServer, so Apri_Sede must have filled those values first.
         sqlServ = "Driver=SQL Server;Server=" & Nome_Server & ";"
-        sqlServ = sqlServ & "ID utente=" & Nome_UID & ";"
+        sqlServ = sqlServ & "UID=" & Nome_UID & ";"
         sqlServ = sqlServ & "Password=" & Nome_PWD & ";"
 
         With rSql
