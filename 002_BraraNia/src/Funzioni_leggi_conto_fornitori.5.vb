@@ -134,7 +134,7 @@ Partial Module Funzioni_leggi_conto_fornitori
                 ' The result is the earlier of the first transaction date and the first report
                 ' date. A first transaction in March and a first report date in January give
                 ' January.
-                If CDate(C_rs.Fields("DataReport").Value) < CDate(C_rs.Fields("DataRegistrazione").Value) Then
+                If IsNt(C_rs.Fields("DataRegistrazione").Value) OrElse CDate(C_rs.Fields("DataReport").Value) < CDate(C_rs.Fields("DataRegistrazione").Value) Then
                     DataMinProgetto = C_rs.Fields("DataReport").Value
                 End If
             End If
@@ -155,7 +155,7 @@ Partial Module Funzioni_leggi_conto_fornitori
                 DataMinProgetto = C_rs.Fields("DataRegistrazione").Value
             End If
             If Not IsNt(C_rs.Fields("DataReport").Value) Then
-                If CDate(C_rs.Fields("DataReport").Value) < CDate(C_rs.Fields("DataRegistrazione").Value) Then
+                If IsNt(C_rs.Fields("DataRegistrazione").Value) OrElse CDate(C_rs.Fields("DataReport").Value) < CDate(C_rs.Fields("DataRegistrazione").Value) Then
                     DataMinProgetto = C_rs.Fields("DataReport").Value
                 End If
             End If
@@ -319,7 +319,7 @@ errore:
                 DataMinima = C_rs.Fields("DataRegistrazione").Value
             End If
             If Not IsNt(C_rs.Fields("DataReport").Value) Then
-                If C_rs.Fields("DataReport").Value < C_rs.Fields("DataRegistrazione").Value Then
+                If IsNt(C_rs.Fields("DataRegistrazione").Value) OrElse C_rs.Fields("DataReport").Value < C_rs.Fields("DataRegistrazione").Value Then
                     DataMinima = C_rs.Fields("DataReport").Value
                 End If
             End If
@@ -364,7 +364,7 @@ errore:
                 DataMinimaConto = C_rs.Fields("DataRegistrazione").Value
             End If
             If Not IsNt(C_rs.Fields("DataReport").Value) Then
-                If C_rs.Fields("DataReport").Value < C_rs.Fields("DataRegistrazione").Value Then
+                If IsNt(C_rs.Fields("DataRegistrazione").Value) OrElse C_rs.Fields("DataReport").Value < C_rs.Fields("DataRegistrazione").Value Then
                     DataMinimaConto = C_rs.Fields("DataReport").Value
                 End If
             End If
@@ -401,7 +401,7 @@ errore:
                     DataMinimaGruppo = C_rs.Fields("DataRegistrazione").Value
                 End If
                 If Not IsNt(C_rs.Fields("DataReport").Value) Then
-                    If CDate(C_rs.Fields("DataReport").Value) < CDate(C_rs.Fields("DataRegistrazione").Value) Then
+                    If IsNt(C_rs.Fields("DataRegistrazione").Value) OrElse CDate(C_rs.Fields("DataReport").Value) < CDate(C_rs.Fields("DataRegistrazione").Value) Then
                         DataMinimaGruppo = C_rs.Fields("DataReport").Value
                     End If
                 End If
@@ -432,7 +432,7 @@ errore:
                     DataMinimaGruppo = C_rs.Fields("DataRegistrazione").Value
                 End If
                 If Not IsNt(C_rs.Fields("DataReport").Value) Then
-                    If CDate(C_rs.Fields("DataReport").Value) < CDate(C_rs.Fields("DataRegistrazione").Value) Then
+                    If IsNt(C_rs.Fields("DataRegistrazione").Value) OrElse CDate(C_rs.Fields("DataReport").Value) < CDate(C_rs.Fields("DataRegistrazione").Value) Then
                         DataMinimaGruppo = C_rs.Fields("DataReport").Value
                     End If
                 End If
