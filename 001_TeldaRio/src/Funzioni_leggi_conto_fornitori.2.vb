@@ -222,7 +222,7 @@ Partial Module Funzioni_leggi_conto_fornitori
                     Ssql = Ssql & " donazioniricevute"
                     Ssql = Ssql & " where IdNum = " & C_Donazione
                     .Open(Ssql, cn, 1, 2)
-                    If IsNt(.Fields("DataDonazione").Value) = False Then
+                    If .EOF = False AndAlso IsNt(.Fields("DataDonazione").Value) = False Then
                         F_DataUltima = .Fields("DataDonazione").Value
                     End If
                 End If
@@ -234,7 +234,7 @@ Partial Module Funzioni_leggi_conto_fornitori
                 Ssql = Ssql & " donazioniricevute"
                 Ssql = Ssql & " where IdNum = " & C_Donazione
                 .Open(Ssql, cn, 1, 2)
-                If IsNt(.Fields("DataDonazione").Value) = False Then
+                If .EOF = False AndAlso IsNt(.Fields("DataDonazione").Value) = False Then
                     F_DataUltima = .Fields("DataDonazione").Value
                 End If
             End If
