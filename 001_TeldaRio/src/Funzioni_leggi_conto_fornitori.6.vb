@@ -370,7 +370,7 @@ Partial Module Funzioni_leggi_conto_fornitori
                 rs.Close()
                 Exit Function
             End If
-            MacroGruppo = rs("IdMacro").Value
+            If Not IsNothing.IsNt(rs("IdMacro").Value) Then MacroGruppo = rs("IdMacro").Value
         End If
         rs.Close()
 
@@ -420,7 +420,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         rs.Open(Ssql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
         If Not rs.EOF Then
-            F_IdMacro = rs("idMacro").Value
+            If Not IsNothing.IsNt(rs("idMacro").Value) Then F_IdMacro = rs("idMacro").Value
         End If
 
         rs.Close()
