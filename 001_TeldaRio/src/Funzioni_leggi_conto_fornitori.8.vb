@@ -543,10 +543,9 @@ Partial Module Funzioni_leggi_conto_fornitori
     Public Sub IdGruppoLeggiTransf(ByRef CassaLoco, ByRef BancaLoco)
         Dim rss As New ADODB.Recordset
 
-        ' Every row with id above 9 qualifies. The first row returned goes to CassaLoco and the
-        ' second to BancaLoco. The query has no ORDER BY, so which row lands in which argument
-        ' follows the order the provider returns.
-        Ssql = "select * from TabellaContiUtiliTransfersHq where id >9"
+        ' Every row with id above 9 qualifies. The first row by id goes to CassaLoco and the
+        ' second to BancaLoco.
+        Ssql = "select * from TabellaContiUtiliTransfersHq where id >9 order by id"
         rss.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
         rss.MoveFirst()
         If IsNt(rss.Fields("IdGruppo").Value) = False Then
