@@ -92,9 +92,9 @@ Partial Module Funzioni_leggi_conto_fornitori
         On Error Resume Next
         If IsNt(C_Conto) = True Then Exit Function
         Dim rs As New ADODB.Recordset
-        rs.Open("select IdGruppo, IdMacro from  TipoAnagrafica where IdGruppo = " & CStr(C_Conto), cn, 1, 2)
+        rs.Open("select IdGruppo from  TipoAnagrafica where IdGruppo = " & CStr(C_Conto), cn, 1, 2)
         If rs.EOF = False Then
-            If rs.Fields("IdMacro").Value = 4 Then 'debiti
+            If F_IdMacro(C_Conto) = 4 Then 'debiti
                 F_GruppoDebitoAanagrafica = True
             End If
         End If
