@@ -53,7 +53,7 @@ Module ScegliFolder
 		
 		bi.hOwner = 0
 		bi.pidlRoot = 0
-		bi.pszDisplayName = ""
+		bi.pszDisplayName = Space(260)
 		bi.lpszTitle = ""
 		bi.ulFlags = 0
 		bi.lpfn = 0
