@@ -1,9 +1,5 @@
 Module RicercaFiles
 
-    ''' <summary>
-    ''' The ShowDialog result is not checked. True means only that no error occurred, not that a
-    ''' file was chosen.
-    ''' </summary>
     Public Function LoadMdfControl(ByRef CD As OpenFileDialog, ByRef Filename As String) As Boolean
         On Error Resume Next
         Dim nf As Short
@@ -21,7 +17,10 @@ Module RicercaFiles
 
 
         ' open a file selection dialogue box
-        CD.ShowDialog()
+        If CD.ShowDialog() <> DialogResult.OK Then
+            LoadMdfControl = False
+            Exit Function
+        End If
 
         ' get the name of the selected file
         Filename = CD.FileName
@@ -152,8 +151,10 @@ ErrorHandler:
             CD.DefaultExt = "zip"
         End If
         On Error GoTo ErrorHandler
-        ' As in the mdf and doc loaders, Filename takes CD.FileName whatever button closes the dialog.
-        CD.ShowDialog()
+        If CD.ShowDialog() <> DialogResult.OK Then
+            LoadzipControl = False
+            Exit Function
+        End If
 
         ' get the name of the selected file
         Filename = CD.FileName
