@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Each Load function shows an OpenFileDialog and copies its FileName into Filename. It returns
-''' True unless an error is raised or, for the Txt, Mdb and zip functions, the dialog is cancelled.
+''' True unless an error is raised or, for all but the doc function, the dialog is cancelled.
 ''' </summary>
 Module RicercaFiles
 
@@ -24,10 +24,7 @@ Module RicercaFiles
 
         ' Visualizza il common dialog control
         On Error GoTo UserCancels
-        ' ShowDialog reports Cancel through its return value, which is not read here. A cancelled
-        ' dialog still reaches the True return, with Filename set to CD.FileName as assigned
-        ' above.
-        CD.ShowDialog()
+        If CD.ShowDialog() <> DialogResult.OK Then GoTo UserCancels
 
         ' Restituisce il nome del file selezionato
         Filename = CD.FileName
@@ -37,7 +34,7 @@ Module RicercaFiles
         Exit Function
 
 
-' Reached only by an error raised while this handler is active. Filename is then left unchanged.
+' Reached by an error or by a cancelled dialog. Filename is then left unchanged.
 UserCancels:
         LoadMdfControl = False
         Exit Function
@@ -165,7 +162,7 @@ UserCancels:
         CD.FileName = Mid(NomeFileOrigine, 1, 1) & ":\coge\cogedati\*.zip"
 
         If TypeName(TB) = "Zip" Then
-            CD.Filter = (CD.Filter & "|Acces files|*.zip")
+            CD.Filter = (CD.Filter & "|Zip files|*.zip")
             CD.FilterIndex = 2
             CD.DefaultExt = "zip"
         End If
