@@ -195,7 +195,7 @@ L0:
 		ss = IndirizzoDbSql() & nome & ".ldf"
 		If Dir(ss) <> "" Then Kill(ss)
 		
-		VariabiliComuni.sql = "CREATE DATABASE [" & nomeId & "]  ON (NAME = N'" & nomeSql & "', FILENAME = N'C:\temporaneo_data.mdf' ,  FILEGROWTH = 10%) "
+		VariabiliComuni.sql = "CREATE DATABASE [" & nomeId & "]  ON (NAME = N'" & nomeSql & "', FILENAME = N'C:\temporaneo_data.mdf' ,  FILEGROWTH = 10%) LOG ON (NAME = N'" & nomeSql & "_log', FILENAME = N'" & Replace(ss, "'", "''") & "' , FILEGROWTH = 10%)"
 		Cn_Db.Execute(VariabiliComuni.sql)
 		
 		
