@@ -109,6 +109,7 @@ NoControllo:
         Stringa = Stringa & ";"
 
         Cn_Db.Open(Stringa)
+        Try
         RcdSql.Open("SELECT * FROM master.dbo.sysdatabases WHERE Filename ='" & TestoSql(Indirizzo) & "' ", Cn_Db, 1, 2)
         If RcdSql.EOF = False Then
             VerificaFileDB = True
@@ -116,7 +117,9 @@ NoControllo:
             VerificaFileDB = False
         End If
         RcdSql.Close()
+        Finally
         Cn_Db.Close()
+        End Try
 
     End Function
     ''' <summary>
@@ -251,7 +254,7 @@ ErroreApriSql:
         Exit Function
 erroreApriSql:
         AlterDbToAttach = False
-        Cn_Db.Close()
+        If Cn_Db.State <> ADODB.ObjectStateEnum.adStateClosed Then Cn_Db.Close()
         Exit Function
     End Function
 
