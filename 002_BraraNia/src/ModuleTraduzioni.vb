@@ -383,9 +383,9 @@ Partial Module ModuleTraduzioni
             Case "EN"
                 S_SicuroCancella = "Are you sure you want to delete? "
             Case "ES"
-                S_SicuroCancella = "Seguro que usted no elimina? "
+                S_SicuroCancella = "Seguro que quiere eliminar? "
             Case "PO"
-                S_SicuroCancella = "Tem certeza de que não vai apagar? "
+                S_SicuroCancella = "Tem certeza de que deseja apagar? "
             Case "FR"
                 S_SicuroCancella = "Etes-vous sûr de supprimer? "
             Case Else
