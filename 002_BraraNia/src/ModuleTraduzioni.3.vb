@@ -242,7 +242,7 @@ Partial Module ModuleTraduzioni
             Case "ES"
                 S_Don_Canc_NotAllowed = "El código elegido no es un donante y quiere eliminar los donantes.  " & vbCrLf & "Operación no permitida !!!! "
             Case "PO"
-                S_Don_Canc_NotAllowed = "O código escolhido não é um doADODB e você quer eliminar o doADODB.  " & vbCrLf & "Operação não permitida !!!! "
+                S_Don_Canc_NotAllowed = "O código escolhido não é um doador e você quer eliminar o doador.  " & vbCrLf & "Operação não permitida !!!! "
             Case "FR"
                 S_Don_Canc_NotAllowed = "Le code choisi est pas un donneur et que vous voulez éliminer les bailleurs de fonds. " & vbCrLf & "Opération non autorisée !!!!  "
             Case Else
@@ -474,9 +474,9 @@ Partial Module ModuleTraduzioni
             Case "EN"
                 S_SelDonor = "Please choose donor "
             Case "ES"
-                S_SelDonor = "Seleccione el DADODB "
+                S_SelDonor = "Seleccione el Donante "
             Case "PO"
-                S_SelDonor = "Selecione o DoADODB "
+                S_SelDonor = "Selecione o Doador "
             Case "FR"
                 S_SelDonor = "Sélectionnez le Donateur "
             Case Else
