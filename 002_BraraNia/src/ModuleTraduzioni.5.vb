@@ -343,7 +343,7 @@ Partial Module ModuleTraduzioni
             Case "ES"
                 S_WarnErrReportSpent = "Cantidades incorrectas, el total reportado que los donantes es mayor que pasado !!!! "
             Case "PO"
-                S_WarnErrReportSpent = "Valores incorretos, o total relatado para doADODBes é maior do que gastou !!!! "
+                S_WarnErrReportSpent = "Valores incorretos, o total relatado para doadores é maior do que gastou !!!! "
             Case "FR"
                 S_WarnErrReportSpent = "Montants incorrects, le total déclaré pour les donateurs est supérieure passé !!!! "
             Case Else
