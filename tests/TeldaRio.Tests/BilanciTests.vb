@@ -349,6 +349,13 @@ Public Class BilanciTests
                          End Sub)
         Esegui(Vendita)
         Dim r As RelazioneMissione = Schermo.Aperta(Of RelazioneMissione)()
+        ' A year mistyped with a letter: one message, and no section is copied into it.
+        Dim sezioni As Integer = CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM BilancioRelazioneDiMissioneAnni"))
+        Assert.Single(Schermo.Completa(Sub()
+                                           r.AnnoB.Text = "2O26"
+                                           Schermo.Tasto(r.AnnoB, ChrW(13))
+                                       End Sub))
+        Assert.Equal(sezioni, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM BilancioRelazioneDiMissioneAnni")))
         Schermo.Completa(Sub()
                              r.AnnoB.Text = "2026"
                              Schermo.Tasto(r.AnnoB, ChrW(13))

@@ -392,11 +392,17 @@ Public Class ContabilitaTests
     Public Sub FromTheMovementsViewAnEntryIsShownPrintedOpenedAndDeleted()
         Dim n As Integer
         Dim f As MovimentiFiltri_Pd = Movimenti("90", n)
+        ' A line of another site under the same number, there only while the entry's detail loads, stays out of it
+        ' (in one step on the UI thread, as the movements grid reloads when its form is activated).
         Schermo.Completa(Sub()
                              f.DataGrid1.CurrentCell = f.DataGrid1.Rows(0).Cells("Description")
+                             Programma.Valore(Db, "INSERT INTO partitadoppia (NumeroTransazione, Description, IdSede, IdProgetto, IdConto, IdGruppo, IdValuta, DataTransazione, Definito, SezIva, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi) " &
+                                 "VALUES (" & n & ", N'Altra sede', 2, 101, 0, 50001, 1001, '" & Year(Today) & "-03-15', 0, 0, 5, 0, 5, 0)")
                              f.Command4.PerformClick()
+                             Programma.Valore(Db, "DELETE FROM partitadoppia WHERE Description = N'Altra sede'")
                          End Sub)
         Dim s As Sm_Conti = Schermo.Aperta(Of Sm_Conti)()
+        Assert.Equal(2, Schermo.Leggi(Function() s.DataGrid1.Rows.Count))
         Assert.Equal(90D, Schermo.Leggi(Function() CDec(s.Eurodare.Text)))
         Assert.Equal(90D, Schermo.Leggi(Function() CDec(s.Euroavere.Text)))
         Schermo.Completa(Sub() s.Command1.PerformClick())

@@ -454,10 +454,11 @@ Public Class ScadenziarioTests
         ' The closing record (EF): one payment, the same total in cents.
         Assert.Contains("0000001000000000000000000000000234947", testo)
         Assert.Contains("170000001IT60X0306901600000012345678", testo)
-        ' Every record is 120 characters; the header carries the bank's ABI in 5 digits, record 30 the payment's number and the supplier's name at their places.
+        ' Every record is 120 characters; the header carries the bank's ABI in 5 digits, record 10 the company's SIA code at 92-96, record 30 the payment's number and the supplier's name at their places.
         Dim righe As String() = IO.File.ReadAllLines(file)
         Assert.All(righe, Sub(r) Assert.Equal(120, r.Length))
         Assert.StartsWith(" PCA1B2C05034", righe(0))
+        Assert.Equal("A1B2C", righe.First(Function(r) r.StartsWith(" 10")).Substring(91, 5))
         Assert.Contains(righe, Function(r) r.StartsWith(" 300000001" & "Fornitore Prova".PadRight(30)))
         Assert.Equal(1, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM FornitoriEmettiPagamenti WHERE IdFornitore = 900001 AND DataValuta = '20261216'")))
         ' The batch printed: the report's view holds it.

@@ -196,6 +196,8 @@ Public Class StartTests
         Const Db2 As String = "CogeETSProvaLogin2"
         Azienda.Crea("ProvaLogin2")
         Programma.Valore(Db2, "UPDATE contatorepd SET Contatore = NULL INSERT INTO conti (IdGruppo) VALUES (1) IF OBJECT_ID('ElencoTabelle') IS NOT NULL DROP TABLE ElencoTabelle")
+        ' A company from before the organisation's mail address: its other added columns are there already.
+        Programma.Valore(Db2, "ALTER TABLE DatiAzienda DROP COLUMN PEC")
         Dim p As Process = Avvia()
         Try
             Dim menu As String = Finestra("Npw ", 60)
@@ -204,6 +206,7 @@ Public Class StartTests
             Assert.Equal(0, CInt(Programma.Valore(Db2, "SELECT COUNT(*) FROM conti WHERE idConto IS NULL")))
             Assert.Equal(1, CInt(Programma.Valore(Db2, "SELECT COUNT(*) FROM ElencoTabelle WHERE TABLE_NAME = 'partitadoppia'")))
             Assert.Equal(1, CInt(Programma.Valore(Db2, "SELECT COUNT(*) FROM datiGenerali WHERE Descrizione = 'Gestione Note di Debito'")))
+            Assert.Equal(1, CInt(Programma.Valore(Db2, "SELECT COUNT(*) FROM sys.columns WHERE object_id = OBJECT_ID('DatiAzienda') AND name = 'PEC'")))
             ' The exit button Command8 (581, 431, 146 x 58 in Avvio_1's layout), then Yes in the
             ' message box (titled with the program's name) that asks whether to close Excel and Word.
             Xdotool("mousemove --window " & menu & " 654 460 click 1")
