@@ -364,6 +364,23 @@ ChiudiForm:
         End With
 
     End Sub
+    ''' <summary>
+    ''' Saves the ledger line added to rrcd11 in two steps: idNum is only readable after the first
+    ''' Update, so IdTransazione is built from it and saved with a second. It puts idNum in front of
+    ''' the last three digits and Id_sedeglobale in those digits, e.g. idNum 4521 with site 7 gives
+    ''' 4521007. A failed save is cancelled and gives False, for both the debit and the credit line.
+    ''' </summary>
+    Private Function SalvaRiga() As Boolean
+        On Error Resume Next
+        rrcd11.Update()
+        If Err.Number = 0 Then
+            rrcd11.Fields("IdTransazione").Value = (rrcd11.Fields("idNum").Value * 1000) + Id_sedeglobale
+            rrcd11.Update()
+        End If
+        If Err.Number = 0 Then Return True
+        rrcd11.CancelUpdate()
+        Return False
+    End Function
     Private Sub Spese()
         Dim VeroFalsoPlus As Boolean
         Dim Registrato As Boolean
@@ -542,22 +559,7 @@ ChiudiForm:
                             rrcd11.Fields("importoprelievi").Value = rrcd11.Fields("europrelievi").Value
                         End If
 
-                        Err.Clear()
-                        rrcd11.Update()
-
-                        If Err.Number = 0 Then
-                            ' idNum is only readable after the Update above, so IdTransazione is built
-                            ' from it and saved with a second Update. It puts idNum in front of the
-                            ' last three digits and Id_sedeglobale in those digits, e.g. idNum 4521
-                            ' with site 7 gives 4521007.
-                            rrcd11.Fields("IdTransazione").Value = (rrcd11.Fields("idNum").Value * 1000) + Id_sedeglobale
-
-                            rrcd11.Update()
-                        End If
-                        If Err.Number <> 0 Then
-                            Registrato = False
-                            rrcd11.CancelUpdate()
-                        End If
+                        If Not SalvaRiga() Then Registrato = False
 
                     End If
                 End If
@@ -653,21 +655,7 @@ ChiudiForm:
                             rrcd11.Fields("importoprelievi").Value = rrcd11.Fields("europrelievi").Value
                         End If
 
-                        Err.Clear()
-                        rrcd11.Update()
-
-                        If Err.Number = 0 Then
-                            ' Same two-step save as the debit line: idNum becomes readable after the
-                            ' first Update, and IdTransazione = idNum * 1000 + Id_sedeglobale is
-                            ' written by the second.
-                            rrcd11.Fields("IdTransazione").Value = (rrcd11.Fields("idNum").Value * 1000) + Id_sedeglobale
-
-                            rrcd11.Update()
-                        End If
-                        If Err.Number <> 0 Then
-                            Registrato = False
-                            rrcd11.CancelUpdate()
-                        End If
+                        If Not SalvaRiga() Then Registrato = False
 
 
                     End If

@@ -244,12 +244,16 @@ Partial Class Find_error
 
 Ripristina:
         Dim errore As Exception = Err.GetException()
+        RilasciaDopoErrore()
+        Throw errore
+
+    End Sub
+    ''' <summary>After a failed query of Estrai or Estrai10: the command and the connection are released and the form is usable again.</summary>
+    Private Sub RilasciaDopoErrore()
         If Command01 IsNot Nothing Then Command01.Dispose()
         If cs IsNot Nothing Then cs.Close()
         Enabled = True
         Cursor = Cursors.Default
-        Throw errore
-
     End Sub
     ''' <summary>
     ''' Same checks as Estrai, with closing entries excluded by their description and a check for
@@ -478,10 +482,7 @@ Ripristina:
 
 Ripristina:
         Dim errore As Exception = Err.GetException()
-        If Command01 IsNot Nothing Then Command01.Dispose()
-        If cs IsNot Nothing Then cs.Close()
-        Enabled = True
-        Cursor = Cursors.Default
+        RilasciaDopoErrore()
         Throw errore
     End Sub
     ''' <summary>
