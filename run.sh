@@ -5,15 +5,15 @@
 set -euo pipefail
 root="$(cd "$(dirname "$0")" && pwd)"
 case "${1:-}" in
-  TeldaRio) exe="$root/001_TeldaRio/src/bin/Debug/net48/TeldaRio.exe" ;;
-  BraraNia) exe="$root/002_BraraNia/src/bin/Debug/net48/BraraNia.exe" ;;
+  TeldaRio) exe="$root/src/TeldaRio/bin/Debug/net48/TeldaRio.exe" ;;
+  BraraNia) exe="$root/src/BraraNia/bin/Debug/net48/BraraNia.exe" ;;
   *) echo "usage: $0 TeldaRio|BraraNia" >&2; exit 2 ;;
 esac
 bash "$root/stubs/services.sh"
 source "$root/stubs/env.sh"
 cd "$root/work"
 mkdir -p C:/coge/FilesETS C:/coge/Sedi C:/coge/Backup C:/coge/cogedati C:/Temp output
-cp -u "$root"/001_TeldaRio/src/FilesETS/* C:/coge/FilesETS/   # the report templates
+cp -u "$root"/src/TeldaRio/FilesETS/* C:/coge/FilesETS/   # the report templates
 [ -s C:/coge/FilesETS/NomeServer.txt ] || echo localhost > C:/coge/FilesETS/NomeServer.txt
 if [ -z "${DISPLAY:-}" ]; then
   export DISPLAY=:99

@@ -20,10 +20,10 @@ bash stubs/native/build.sh
 bash stubs/native/odbc.sh >/dev/null
 bash stubs/services.sh
 source stubs/env.sh
-dotnet build 002_BraraNia/src/BraraNia.vbproj -nologo -v q
-dotnet build 001_TeldaRio/src/TeldaRio.vbproj -nologo -v q
+dotnet build src/BraraNia/BraraNia.vbproj -nologo -v q
+dotnet build src/TeldaRio/TeldaRio.vbproj -nologo -v q
 mkdir -p work/C:/coge/FilesETS work/C:/coge/cogedati work/output
-cp -u 001_TeldaRio/src/FilesETS/* work/C:/coge/FilesETS/   # the report templates
+cp -u src/TeldaRio/FilesETS/* work/C:/coge/FilesETS/   # the report templates
 # each test class in a test host of its own, on a display of its own with a window manager
 # (forms get activated as on a desktop), in the test host's own application domain (Mono's unload
 # of a second domain that held forms can spin or crash after the last test)
