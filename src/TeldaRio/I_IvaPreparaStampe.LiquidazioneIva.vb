@@ -98,7 +98,7 @@ Partial Friend Class I_IvaPreparaStampe
 
         rrcd2.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
-        TblInput = " select * from Ivamensile where iddata = '" & VB.Format(CDate(Mese_Adesso), "yyyyMMdd") & "'"
+        TblInput = " select * from Ivamensile where iddata = '" & VB.Format(Mese_Adesso, "yyyyMMdd") & "'"
 
 		rrcd1.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
@@ -209,7 +209,7 @@ Partial Friend Class I_IvaPreparaStampe
 
         rrcd2.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
-        TblInput = " select * from Ivamensile where iddata = '" & VB.Format(CDate(Mese_Adesso), "yyyyMMdd") & "'"
+        TblInput = " select * from Ivamensile where iddata = '" & VB.Format(Mese_Adesso, "yyyyMMdd") & "'"
 
         rrcd1.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
