@@ -35,19 +35,19 @@ Partial Module CalcolaScadenze
         If IsNt(IDPagamento) Then
             '============TROVO IL TIPO DI PAGAMENTO DELLA FAT ACQ
             sqlT = "select * from Contatti where idcontatto = " & CLng(idFornitore)
-            rcArrotondamenti.Open(sqlT, cn, 1, 2)
+            rcArrotondamenti.Open(sqlT, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             IDPagamento = rcArrotondamenti.Fields("IDPagamento").Value
             rcArrotondamenti.Close()
         End If
         'Trovo la tipologia di sottoconto per il debito fornitore
         sqlR = "select * from CondizioniPagamento where idpagamento = " & CLng(IDPagamento)
         ' rrcd7 stays open through the loop and is closed only at errore1.
-        rrcd7.Open(sqlR, cn, 1, 1)
+        rrcd7.Open(sqlR, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
         'Condizione si modifica 14/12/2011
         If rrcd7.EOF() Then
             rrcd7.Close()
             sqlR = "select * from CondizioniPagamento order by idpagamento"
-            rrcd7.Open(sqlR, cn, 1, 1)
+            rrcd7.Open(sqlR, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
             'Passaggio vecchio cliente
         Else
             'Passaggio standard
@@ -64,7 +64,7 @@ Partial Module CalcolaScadenze
         '==================GESTIONE DECORRENZA
         If Not IsNt(rrcd7.Fields("IDDecorrenza").Value) Then
             sqlR = "select * from CondizioniPagamentoDecorrenza where iddecorrenza = " & CLng(rrcd7.Fields("IDDecorrenza").Value)
-            rcArrotondamenti.Open(sqlR, cn, 1, 1)
+            rcArrotondamenti.Open(sqlR, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
             If Not rcArrotondamenti.EOF Then
                 Giorno = rcArrotondamenti.Fields("GiornoScadenza").Value
                 Giorno1 = rcArrotondamenti.Fields("GiornoScadenza1").Value
@@ -359,7 +359,7 @@ Partial Module CalcolaScadenze
             ' rows yet Rate and NrRate keep their earlier values.
             sqlS = "select max(RataNr) as rataNr, max(RataNr) as NrRate from " & sqlStringaScritture
             sqlS = sqlS & " where iddebito =  " & CLng(idDebito)
-            rScadenzaResidua.Open(sqlS, cn, 1, 1)
+            rScadenzaResidua.Open(sqlS, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
             If Not rScadenzaResidua.EOF Then
                 If Not IsNt(rScadenzaResidua.Fields("RataNr").Value) Then
                     Rate = rScadenzaResidua.Fields("RataNr").Value + 1
@@ -377,7 +377,7 @@ Partial Module CalcolaScadenze
             ' duplicate when this runs again for the same invoice.
             sqlS = sqlS & " where iddebito =  " & CLng(idDebito) & " and RataNr = " & MeseScadenzaNew
             On Error GoTo errore4
-            rScadenzaResidua.Open(sqlS, cn, 1, 2)
+            rScadenzaResidua.Open(sqlS, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If rScadenzaResidua.EOF Then
                 rScadenzaResidua.AddNew()
             End If
