@@ -199,11 +199,11 @@ Partial Module CalcolaScadenze
         Dim rs As Recordset = rrcd0
         ' Cursor type 1 and lock type 2 are the ADODB keyset cursor and pessimistic lock. The
         ' recordset must be updatable because rows are edited through it.
-        rs.Open(sql, cn, 1, 2)
+        rs.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         ' The instalments added are written through a second recordset, so the walk above reads
         ' only the rows that were there to split.
         Dim rsRate As New Recordset
-        rsRate.Open("Select * from fornitoripagamenti where 1 = 0", cn, 1, 2)
+        rsRate.Open("Select * from fornitoripagamenti where 1 = 0", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         While Not rs.EOF
             C_Contatto = rs.Fields("idFornitore").Value
             Dim DataPagamentoIniziale As Date = rs.Fields("IdData").Value
@@ -335,7 +335,7 @@ Partial Module CalcolaScadenze
         sql = sql & vbCrLf & " ORDER BY IdFornitore, DataPagato"
 
         Dim rs2 As Recordset = rrcd0
-        rs2.Open(sql, cn, 1, 2)
+        rs2.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         While Not rs2.EOF
 
@@ -354,7 +354,7 @@ Partial Module CalcolaScadenze
             ' Open instalments are consumed earliest due date first.
             sql = sql & vbCrLf & " ORDER BY IdFornitore, DataPagamento, IdData"
 
-            rrcd1.Open(sql, cn, 1, 2)
+            rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             While Not rrcd1.EOF
                 Dim Differenza As Double = rrcd1.Fields("ImportoPagamento").Value - rrcd1.Fields("ImportoPagato").Value
                 Select Case Differenza
