@@ -19,18 +19,18 @@ Partial Module CalcolaScadenze
         Dim DataScadenza As DateTime
         tblinput1 = "select * from CondizioniPagamento where idpagamento = " & IDPagamento
         ' When the payment id has no match, the first condition ordered by id is used.
-        rrcd7.Open(tblinput1, cn, 1, 1)
+        rrcd7.Open(tblinput1, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
         If rrcd7.EOF Then
             rrcd7.Close()
             tblinput1 = "select * from CondizioniPagamento order by idpagamento"
-            rrcd7.Open(tblinput1, cn, 1, 1)
+            rrcd7.Open(tblinput1, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
         End If
         Dim rrof As New ADODB.Recordset
         ' The allowed days and excluded months are module-level fields; without an IDDecorrenza
         ' they are cleared.
         If Not IsNt(rrcd7.Fields("IDDecorrenza").Value) Then
             TblInput2 = "select * from CondizioniPagamentoDecorrenza where iddecorrenza = " & rrcd7.Fields("IDDecorrenza").Value
-            rrof.Open(TblInput2, cn, 1, 1)
+            rrof.Open(TblInput2, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
             If rrof.EOF = False Then
                 Giorno = rrof.Fields("GiornoScadenza").Value
                 Giorno1 = rrof.Fields("GiornoScadenza1").Value
