@@ -17,7 +17,7 @@ Partial Module CalcolaScadenze
         sqlS = " select * from CondizioniPagamento where  IdTipoRimessa= " & id_TipoInsoluta()
         rs = New ADODB.Recordset
         ' Cursor 1 is keyset and lock 2 is pessimistic, which AddNew and Update need here.
-        rs.Open(sqlS, cn, 1, 2)
+        rs.Open(sqlS, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rs.EOF Then
             rs.AddNew()
             rs!idTipoRimessa = id_TipoInsoluta()
@@ -53,7 +53,7 @@ Partial Module CalcolaScadenze
         Dim rs As ADODB.Recordset
         sqlS = " select * from CondizioniPagamento where Scadenza1 = 30 and Scadenza2 = 0 and IdTipoRimessa= " & id_TipoRiba()
         rs = New ADODB.Recordset
-        rs.Open(sqlS, cn, 1, 2)
+        rs.Open(sqlS, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rs.EOF Then
             rs.AddNew()
             rs!idTipoRimessa = id_TipoRiba()
@@ -94,7 +94,7 @@ Partial Module CalcolaScadenze
         Dim rs As ADODB.Recordset
         sqlS = " select idtiporimessa, Descrizione from CondizioniPagamentoTipoIncasso where  Descrizione= 'Insolute'"
         rs = New ADODB.Recordset
-        rs.Open(sqlS, cn, 1, 2)
+        rs.Open(sqlS, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rs.EOF Then
             rs.AddNew()
             rs!Descrizione = "Insolute"
@@ -115,7 +115,7 @@ Partial Module CalcolaScadenze
         sqlS = " select idtiporimessa from CondizioniPagamento where  IDPagamento= " & C_Pagamento
         rs = New ADODB.Recordset
         ' Lock 1 is read-only. This function only reads the type.
-        rs.Open(sqlS, cn, 1, 1)
+        rs.Open(sqlS, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
         ' No condition row for the given id means not Ri.Ba.
         If rs.EOF Then
             Riba = False
@@ -136,7 +136,7 @@ Partial Module CalcolaScadenze
 
         sqlS = " select idtiporimessa from CondizioniPagamento where  IDPagamento= " & C_Pagamento
         rs = New ADODB.Recordset
-        rs.Open(sqlS, cn, 1, 2)
+        rs.Open(sqlS, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rs.EOF Then
             Cash = False
         Else
@@ -285,7 +285,7 @@ ERR_F_Cliente:
     Public Sub Memorizza_scadenza(ByRef Fisso As Boolean)
         On Error GoTo errMemorizza_scadenza
         TblInput = "SELECT *   From  " & NomeTabella & " where idTransazione = " & rcTemp!idTransazione
-        rrcdScadenza.Open(TblInput, cn, 1, 2)
+        rrcdScadenza.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         With rrcdScadenza
             If rrcdScadenza.EOF Then
@@ -383,7 +383,7 @@ errMemorizza_scadenza:
         sql = sql & vbCrLf & " and not datapresentazione is null"
         rs = New ADODB.Recordset
         With rs
-            .Open(sql, cn, 1, 2)
+            .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If Not .EOF Then
                 If Not IsNt(!Pagato) Then
                     ImportoRibaEmesse = !Pagato
@@ -411,7 +411,7 @@ errMemorizza_scadenza:
         sql = sql & vbCrLf & " ) And (ClientiIncassi.ImportoPagato > 0) And (Not (ClientiIncassi.Riba = 1))"
         rs = New ADODB.Recordset
         With rs
-            .Open(sql, cn, 1, 2)
+            .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If Not .EOF Then
                 If Not IsNt(!Pagato) Then
                     ImportoCreditiIncassati = !Pagato
@@ -439,7 +439,7 @@ errMemorizza_scadenza:
         sql = sql & vbCrLf & " and not datapresentazione is null"
         rs = New ADODB.Recordset
         With rs
-            .Open(sql, cn, 1, 2)
+            .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If Not .EOF Then
                 If Not IsNt(!Pagato) Then
                     NumeroRibaEmesse = !Pagato
@@ -466,7 +466,7 @@ errMemorizza_scadenza:
         sql = sql & vbCrLf & " AND (ClientiIncassi.ImportoPagato > 0)  AND not (ClientiIncassi.Riba = 1) "
         rs = New ADODB.Recordset
         With rs
-            .Open(sql, cn, 1, 2)
+            .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If Not .EOF Then
                 If Not IsNt(!Pagato) Then
                     NumeroRateClientiIncassate = !Pagato
@@ -492,7 +492,7 @@ errMemorizza_scadenza:
         sql = sql & vbCrLf & " AND ( ImportoPagamento > 0)  "
 
         With rs
-            .Open(sql, cn, 1, 2)
+            .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If Not .EOF Then
                 If Not IsNt(!Pagato) Then
                     NumeroRateFornitoriPagate = !Pagato
