@@ -33,7 +33,7 @@ Module CalcolaScadenze
         sql = sql & vbCrLf & " WHERE    "
         sql = sql & vbCrLf & " iddebito =" & IdDebito
         With rs
-            .Open(sql, cn, 1, 2)
+            .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If Not .EOF Then
                 If IsNt(.Fields("pagato").Value) = False Then ImportiRateFattura = .Fields("pagato").Value
             End If
@@ -79,7 +79,7 @@ Module CalcolaScadenze
         With rs
 
 
-            .Open(sql, cn, 1, 2)
+            .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
             If .EOF Then
                 .Close()
@@ -132,7 +132,7 @@ Module CalcolaScadenze
         With rs
 
 
-            .Open(sql, cn, 1, 2)
+            .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
             If .EOF Then
                 .Close()
@@ -156,7 +156,7 @@ Module CalcolaScadenze
                 sql = sql & vbCrLf & " AND not(ImportoPagamento = 0 or ImportoPagamento is null)  "
 
                 With rs
-                    .Open(sql, cn, 1, 2)
+                    .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                     If .EOF = False Then
                         If IsNt(.Fields("pagato").Value) = False Then ImportoDebitiPagati = .Fields("pagato").Value
                     End If
@@ -188,7 +188,7 @@ Module CalcolaScadenze
         sql = sql & vbCrLf & " fornitoripagamenti.idfornitore =" & VariabiliComuni.Id_Cliente
         rs1 = New ADODB.Recordset
         With rs1
-            .Open(sql, cn, 1, 2)
+            .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 If IsNt(.Fields("pagato").Value) = False Then SaldoScadFornitori = .Fields("pagato").Value
             End If
@@ -203,7 +203,7 @@ Module CalcolaScadenze
         ' The same Recordset object is reused; it was closed above, so it can be opened again.
         rs2 = rs1
         With rs2
-            .Open(sql, cn, 1, 2)
+            .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 If IsNt(.Fields("pagato").Value) = False Then SaldoScadFornitori = SaldoScadFornitori + .Fields("pagato").Value
             End If
@@ -233,7 +233,7 @@ Module CalcolaScadenze
 
         rs1 = New ADODB.Recordset
         With rs1
-            .Open(sql, cn, 1, 2)
+            .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 If IsNt(.Fields("pagato").Value) = False Then SaldoScadClienti = .Fields("pagato").Value
             End If
@@ -249,7 +249,7 @@ Module CalcolaScadenze
         sql = sql & vbCrLf & " idfornitore =" & Id_Cliente
         rs2 = rs1
         With rs2
-            .Open(sql, cn, 1, 2)
+            .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 If IsNt(.Fields("pagato").Value) = False Then SaldoScadClienti = SaldoScadClienti + .Fields("pagato").Value
             End If
@@ -285,7 +285,7 @@ Module CalcolaScadenze
         sqlS = sqlS & " iddata, "
         sqlS = sqlS & " datapagato"
 
-        rrcd1.Open(sqlS, cn, 1, 2)
+        rrcd1.Open(sqlS, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         ' From here a failing statement closes the recordsets and the error goes back to the caller.
         On Error GoTo ErroreScorpora
@@ -308,7 +308,7 @@ Module CalcolaScadenze
                     sqlS = sqlS & " and idtransazione = " & Rcdz.Fields("idtransazione").Value
 
 
-                    rsappoggio.Open(sqlS, cn, 1, 2)
+                    rsappoggio.Open(sqlS, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                     rsappoggio.AddNew()
                     rsappoggio.Fields("idDebito").Value = .Fields("idDebito").Value
                     rsappoggio.Fields("idFornitore").Value = Rcdz.Fields("idContatto").Value
@@ -411,7 +411,7 @@ ErroreScorpora:
 
         On Error GoTo OCCHIO
         With rd
-            .Open(sqlS, cn, 1, 2)
+            .Open(sqlS, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             Do While .EOF = False
 
                 On Error GoTo OCCHIO
@@ -452,7 +452,7 @@ ErroreScorpora:
                 ' Opened by table name with keyset cursor (1) and pessimistic lock (2) so AddNew
                 ' can append.
                 RigaNonScritta = False
-                rrcd7.Open(TabRate, cn, 1, 2)
+                rrcd7.Open(TabRate, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 rrcd7.AddNew()
                 rrcd7.Fields("DataPagato").Value = rcTemp.Fields("dataTransazione").Value
                 rrcd7.Fields("idtransazione").Value = rcTemp.Fields("idtransazione").Value
@@ -473,7 +473,7 @@ vaiPrecord:
         ' The leftover goes in with IdRata and idDebito 0, marking it unassigned.
         If ProgressivoPagato < ImportoDebito Then
             With rd1
-                .Open(TabRate, cn, 1, 2)
+                .Open(TabRate, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 .AddNew()
                 .Fields("DataPagato").Value = rcTemp.Fields("dataTransazione").Value
                 .Fields("idtransazione").Value = rcTemp.Fields("idtransazione").Value
