@@ -37,7 +37,7 @@ Partial Friend Class CespitiInserimento
         With rrcd1
             ' ADODB cursor type 1 is keyset and lock type 2 is pessimistic. With no matching row,
             ' EOF is true and every header cell keeps its template value.
-            .Open("select * from cespiti where idcespite = " & Id_Cespite, cn, 1, 2)
+            .Open("select * from cespiti where idcespite = " & Id_Cespite, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 GestisciExcel.MyXl.Application.Cells(2, 2).Value = .Fields("idcespite").Value
                 GestisciExcel.MyXl.Application.Cells(2, 6).Value = Today
