@@ -8,7 +8,7 @@ Partial Friend Class CespitiInserimento
 		If IsNothing.IsNt(Id_Cespite) Then
 			' A new asset ID is the site number × 100000 + 1 for the first asset of a site, else
 			' that site's highest ID + 1. For example, site 3 starts at 300001.
-			rrcd2.Open("select max(idcespite) as Mas from cespiti where idsede = " & Id_sedeglobale, cn, 1, 2)
+			rrcd2.Open("select max(idcespite) as Mas from cespiti where idsede = " & Id_sedeglobale, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 			If rrcd2.EOF Then
 				a = Id_sedeglobale * 100000 + 1
 			Else
@@ -25,7 +25,7 @@ Partial Friend Class CespitiInserimento
 		' An existing asset is updated in place; AddNew is called only when no row matches
 		' Id_Cespite.
 		With rrcd1
-			.Open("select * from cespiti where idcespite = " & Id_Cespite, cn, 1, 2)
+			.Open("select * from cespiti where idcespite = " & Id_Cespite, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 			If .EOF Then
 				.AddNew()
 			End If
