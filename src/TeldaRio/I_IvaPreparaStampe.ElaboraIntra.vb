@@ -91,7 +91,7 @@ Partial Friend Class I_IvaPreparaStampe
         TblInput = TblInput & "  AND (Not (partitadoppiaIntra.SezIva) Is Null) AND ((partitadoppiaIntra.TraIva)>1))"
         TblInput = TblInput & " GROUP BY  IvaTrattamento.Sigla, partitadoppiaIntra.SezIva,  partitadoppiaIntra.TipoIva,  partitadoppiaIntra.TraIva,  partitadoppiaIntra.Aliquota,  partitadoppiaIntra.QuotaDeduzione,  IvaTrattamento.Sigla,  IvaTipoTrattamento.Sigla,  IvaTipoTrattamento.Tipo,  IvaTipoTrattamento.Descrizione,  IvaTipoTrattamento.DetrazioneIva"
         TblInput = TblInput & " order BY partitadoppiaIntra.TraIva"
-        rrcd0.Open(TblInput, cn, 1, 2)
+        rrcd0.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Do Until rrcd0.EOF
             ' Default key is treatment sigla plus rate, for example "IVA_22". The branches below
             ' remap the VAT treatments: PD becomes "P_22", ND becomes "F_22" without a deduction
@@ -129,7 +129,7 @@ Partial Friend Class I_IvaPreparaStampe
             ' The parameter size is at least 1 because an empty sigla would give a zero size.
             cmdLiquidazione.Parameters.Append(cmdLiquidazione.CreateParameter("Sigla", ADODB.DataTypeEnum.adVarChar, ADODB.ParameterDirectionEnum.adParamInput, Math.Max(1, Len(Sigla)), Sigla))
             ' Cursor 1 and lock 2 give an updatable recordset, which AddNew and Update need.
-            rrcd1.Open(cmdLiquidazione, , 1, 2)
+            rrcd1.Open(cmdLiquidazione, , ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If rrcd1.EOF Then
                 rrcd1.AddNew()
                 ' The handler is armed only from the first insert on, and stays armed for the rest
