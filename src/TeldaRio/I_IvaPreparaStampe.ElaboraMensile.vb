@@ -48,7 +48,7 @@ Partial Friend Class I_IvaPreparaStampe
 
 
         TblInput = "select Liquidazione from ivasezionale where id = 1 "
-        rrcd0.Open(TblInput, cn, 2, 1)
+        rrcd0.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockReadOnly)
         If Not rrcd0.EOF Then
             If rrcd0.Fields("Liquidazione").Value = 1 Then
                 ' Day 0 gives the last day of the month before. For Mese 3 this is the last day of
@@ -95,9 +95,9 @@ Partial Friend Class I_IvaPreparaStampe
         On Error GoTo Err_autorizzazioneAnnoSucc
         ' riporto credito precedente 
         TblInput = " select * from IvaMensile where iddata = " & StringaData(Mese_Prima)
-        rrcd0.Open(TblInput, cn, 1, 2)
+        rrcd0.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         TblInput = " select * from LiquidazioneIva "
-        rrcd1.Open(TblInput, cn, 1, 2)
+        rrcd1.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Do While Not rrcd0.EOF
 
             ' Only a positive credit balance is carried. A zero or debit balance adds no "AP" row.
@@ -234,7 +234,7 @@ prossimomese:
 
         TblInput = TblInput & " order BY partitadoppia.TraIva"
 
-        rrcd0.Open(TblInput, cn, 1, 2)
+        rrcd0.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         Do While Not rrcd0.EOF
             ' Int drops the decimals of the rate. For example, Sigla "XX" at rate 22 becomes
@@ -275,7 +275,7 @@ prossimomese:
 
             End If
 
-            rrcd1.Open(TblInput, cn, 1, 2)
+            rrcd1.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
             If rrcd1.EOF Then
                 rrcd1.AddNew()
