@@ -61,7 +61,7 @@ Friend Class Movimenti_DifferenzaCambi
 		
 		
         On Error GoTo errLeggiDati
-        rrcd0.Open(sql, cn, 1, 2)
+        rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         ' When no rows match, the sums come back NULL; the formatting error is skipped and each
         ' box keeps its earlier text.
         On Error Resume Next
