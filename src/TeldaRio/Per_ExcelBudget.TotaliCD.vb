@@ -192,7 +192,7 @@ Partial Module Per_ExcelBudget
         TblInput2 &= " and idprogetto = " & Id_Progetto
         TblInput2 &= " order by idchiave "
 
-        rrcd2.Open(TblInput2, cn, 1, 4)
+        rrcd2.Open(TblInput2, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockBatchOptimistic)
 
 
         For N = 1 To rrcd30.Fields.Count
