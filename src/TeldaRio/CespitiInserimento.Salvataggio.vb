@@ -72,8 +72,8 @@ Partial Friend Class CespitiInserimento
 		Exit Sub
 		
 L0: MsgBox(Err.Description)
-		If rrcd1.State <> 0 Then
-			If rrcd1.EditMode <> 0 Then rrcd1.CancelUpdate()
+		If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+			If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
 			rrcd1.Close()
 		End If
 	End Sub
