@@ -248,7 +248,7 @@ Friend Class Correzione_contabilità
 		TblInput = TblInput & " GROUP BY partitadoppia.Spunta "
 		TblInput = TblInput & " having ( spunta = -1 or spunta=1)"
 
-		rrcd0.Open(TblInput, cn, CursorTypeEnum.adOpenKeyset, 2)
+		rrcd0.Open(TblInput, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
 		If rrcd0.EOF = False Then
 			MsgBox(S_WarnRcdSpuntatoNoDel)
@@ -305,7 +305,7 @@ ErrorHandler:
 
 		' The default is 0 when contatorepd has no row or a null counter.
 		Text1.Text = 0
-		rrcd1.Open("Select contatore from contatorepd", cn, CursorTypeEnum.adOpenKeyset, 2)
+		rrcd1.Open("Select contatore from contatorepd", cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 		If rrcd1.EOF = False Then
 			If IsNt(rrcd1.Fields("Contatore").Value) = False Then
 				Text1.Text = rrcd1.Fields("Contatore").Value
