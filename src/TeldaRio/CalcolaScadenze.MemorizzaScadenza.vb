@@ -16,7 +16,7 @@ Partial Module CalcolaScadenze
         Dim rs As ADODB.Recordset
         sqlS = " select * from CondizioniPagamento where  IdTipoRimessa= " & id_TipoInsoluta()
         rs = New ADODB.Recordset
-        ' Cursor 1 is keyset and lock 2 is pessimistic, which AddNew and Update need here.
+        ' The keyset cursor and pessimistic lock are what AddNew and Update need here.
         rs.Open(sqlS, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rs.EOF Then
             rs.AddNew()
@@ -114,7 +114,7 @@ Partial Module CalcolaScadenze
 
         sqlS = " select idtiporimessa from CondizioniPagamento where  IDPagamento= " & C_Pagamento
         rs = New ADODB.Recordset
-        ' Lock 1 is read-only. This function only reads the type.
+        ' The lock is read-only. This function only reads the type.
         rs.Open(sqlS, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
         ' No condition row for the given id means not Ri.Ba.
         If rs.EOF Then
