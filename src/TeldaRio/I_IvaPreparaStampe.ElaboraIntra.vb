@@ -128,7 +128,7 @@ Partial Friend Class I_IvaPreparaStampe
             cmdLiquidazione.CommandText = TblInput
             ' The parameter size is at least 1 because an empty sigla would give a zero size.
             cmdLiquidazione.Parameters.Append(cmdLiquidazione.CreateParameter("Sigla", ADODB.DataTypeEnum.adVarChar, ADODB.ParameterDirectionEnum.adParamInput, Math.Max(1, Len(Sigla)), Sigla))
-            ' Cursor 1 and lock 2 give an updatable recordset, which AddNew and Update need.
+            ' The keyset cursor and pessimistic lock give an updatable recordset, which AddNew and Update need.
             rrcd1.Open(cmdLiquidazione, , ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If rrcd1.EOF Then
                 rrcd1.AddNew()
