@@ -189,9 +189,9 @@ Partial Module Per_excel_mastri
         RRCD.Close()
         Exit Sub
 ErrHandler:
-        If rrcd0.State <> 0 Then rrcd0.Close()
-        If rrcd2.State <> 0 Then rrcd2.Close()
-        If rrcd3.State <> 0 Then rrcd3.Close()
+        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        If rrcd2.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd2.Close()
+        If rrcd3.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd3.Close()
         Err.Raise(Err.Number, Err.Source, Err.Description)
     End Sub
 End Module
