@@ -380,12 +380,12 @@ Partial Module Per_excel_mastri
             GestisciExcel.MyXl.Application.Cells(rcdTot, i).Font.Size = 14
         Next i
 
-        If rcd.State <> 0 Then rcd.Close()
+        If rcd.State <> ADODB.ObjectStateEnum.adStateClosed Then rcd.Close()
         Exit Sub
 Errore:
         MsgBox(Err.Description)
-        If rcd.State <> 0 Then rcd.Close()
-        If rrcd0.State <> 0 Then rrcd0.Close()
+        If rcd.State <> ADODB.ObjectStateEnum.adStateClosed Then rcd.Close()
+        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
         Exit Sub
     End Sub
 
