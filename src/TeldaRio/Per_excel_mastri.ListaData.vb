@@ -284,8 +284,8 @@ Partial Module Per_excel_mastri
         w.Close()
         Exit Sub
 L0:
-        If rrcd0.State <> 0 Then rrcd0.Close()
-        If rrcd5.State <> 0 Then rrcd5.Close()
+        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        If rrcd5.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd5.Close()
         Err.Raise(Err.Number, Err.Source, Err.Description)
     End Sub
 
