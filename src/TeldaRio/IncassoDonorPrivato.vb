@@ -601,7 +601,7 @@ ERR1:
         End With
     End Sub
     Private Sub Grossbirr_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles grossbirr.KeyPress
-        Dim venezia As String
+        Dim ImportoConVirgola As String
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
         If KeyAscii = 13 Or KeyAscii = 9 Then
             If IsNumeric(grossbirr.Text) = True Then
@@ -609,11 +609,11 @@ ERR1:
                 If CDbl(grossbirr.Text) = 0 Then
                     grossbirr.Focus()
                 Else
-                    venezia = grossbirr.Text
+                    ImportoConVirgola = grossbirr.Text
                     ' ControllaVirgola works on a copy, and the formatted result is written back
                     ' with two decimals.
-                    ControllaVirgola(venezia)
-                    grossbirr.Text = FormatNumber(venezia, 2)
+                    ControllaVirgola(ImportoConVirgola)
+                    grossbirr.Text = FormatNumber(ImportoConVirgola, 2)
                     NetTransferred.Focus()
                 End If
             Else
@@ -767,13 +767,13 @@ EventExitSub:
 
     End Function
     Private Sub NetTransferred_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles NetTransferred.KeyPress
-        Dim venezia As String
+        Dim ImportoConVirgola As String
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
         If KeyAscii = 13 Or KeyAscii = 9 Then
             If IsNumeric(NetTransferred.Text) Then
-                venezia = NetTransferred.Text
-                ControllaVirgola(venezia)
-                NetTransferred.Text = FormatNumber(venezia, 2)
+                ImportoConVirgola = NetTransferred.Text
+                ControllaVirgola(ImportoConVirgola)
+                NetTransferred.Text = FormatNumber(ImportoConVirgola, 2)
                 ' Command1 starts disabled and this is the only place that enables it. Saving is
                 ' possible only after Enter or Tab in this field with a numeric value.
                 Command1.Enabled = True
