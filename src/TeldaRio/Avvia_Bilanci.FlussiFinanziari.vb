@@ -152,7 +152,7 @@ Partial Friend Class Avvia_Bilanci
         Dim Euro As String
         Dim DataInizio1 As String
         Dim Datafine1 As String
-        Dim Cg27 As Boolean
+        Dim Tutte As Boolean
         Dim ContiPatrimoniali As Boolean
         Dim Anno1 As Boolean
         Dim AnnoPrec As Boolean
@@ -162,13 +162,13 @@ Partial Friend Class Avvia_Bilanci
         Datafine1 = DataFine.Text
         ' Only Checked (1) counts here; the report buttons use CBool, which is also True for
         ' Indeterminate (2).
-        Cg27 = (Check3.CheckState = 1)
+        Tutte = (Check3.CheckState = 1)
         Anno1 = False
         AnnoPrec = False
         ControllaAree = False
 
         ' ContiPatrimoniali is never assigned, so it is passed as False.
-        CaricaValoriBilanci(Euro, DataInizio1, Datafine1, ContiPatrimoniali, Cg27, AnnoPrec, C_Progetto, True)
+        CaricaValoriBilanci(Euro, DataInizio1, Datafine1, ContiPatrimoniali, Tutte, AnnoPrec, C_Progetto, True)
 
         ' Runs before the padding below, so Mastro carries the unpadded IdGruppiR, e.g. "A.1 ...",
         ' not "A.01 ...".
@@ -310,7 +310,7 @@ Errori:
         Dim Euro As String
         Dim DataInizio1 As String
         Dim Datafine1 As String
-        Dim Cg27 As Boolean
+        Dim Tutte As Boolean
         Dim ContiPatrimoniali As Boolean
         Dim Anno1 As Boolean
         Dim AnnoPrec As Boolean
@@ -319,12 +319,12 @@ Errori:
 
         DataInizio1 = DataInizio.Text
         Datafine1 = DataFine.Text
-        Cg27 = CBool(Check3.CheckState)
+        Tutte = CBool(Check3.CheckState)
         Anno1 = False
         AnnoPrec = False
         ControllaAree = False
 
-        CaricaValoriBilanci(Euro, DataInizio1, Datafine1, ContiPatrimoniali, Cg27, AnnoPrec, C_Progetto, True)
+        CaricaValoriBilanci(Euro, DataInizio1, Datafine1, ContiPatrimoniali, Tutte, AnnoPrec, C_Progetto, True)
 
         ' Keeps every section except IdQuadro 3 to 6 for the BilancioGarmevexSP report.
         sql = "Delete StampaBilLocale Where"
@@ -369,7 +369,7 @@ Errori:
         Dim Euro As String
         Dim DataInizio1 As String
         Dim Datafine1 As String
-        Dim Cg27 As Boolean
+        Dim Tutte As Boolean
         Dim ContiPatrimoniali As Boolean
         Dim Anno1 As Boolean
         Dim AnnoPrec As Boolean
@@ -378,11 +378,11 @@ Errori:
 
         DataInizio1 = DataInizio.Text
         Datafine1 = DataFine.Text
-        Cg27 = CBool(Check3.CheckState)
+        Tutte = CBool(Check3.CheckState)
         Anno1 = False
         AnnoPrec = False
         ControllaAree = False
-        CaricaValoriBilanci(Euro, DataInizio1, Datafine1, ContiPatrimoniali, Cg27, AnnoPrec, C_Progetto, True)
+        CaricaValoriBilanci(Euro, DataInizio1, Datafine1, ContiPatrimoniali, Tutte, AnnoPrec, C_Progetto, True)
         ' The reverse of the other report: only IdQuadro 3 to 6 remain.
         sql = "Delete StampaBilLocale Where"
         sql = sql & vbCrLf & vbTab & "NOT IdQuadro between 3 and 6 "
