@@ -89,7 +89,7 @@ ErroreEsportazione:
     ''' False, only unticked movements are listed, with no opening row.
     ''' </summary>
     Private Function RSet_Conciliazione(ByVal SiNo As Boolean, ByVal DateStart As Date, ByVal DateEnd As Date, ByVal DataCo As Date) As String
-        Dim DerigeaData As Date
+        Dim DataPartenza As Date
 
         RSet_Conciliazione = ""
         sql = ""
@@ -98,14 +98,14 @@ ErroreEsportazione:
         Else
             ' The opening balance is summed from the financial-year date DataCo. If the range
             ' starts before that date, the sum starts from 1 January of the start year instead.
-            DerigeaData = DataCo
+            DataPartenza = DataCo
             ' base di partenza per la riconcialiazione
-            If DateStart < DerigeaData Then
-                DerigeaData = DateSerial(Year(DateStart), 1, 1)
+            If DateStart < DataPartenza Then
+                DataPartenza = DateSerial(Year(DateStart), 1, 1)
             End If
             ' When the sum would start on DateStart itself, there is nothing to carry forward. The
             ' opening row and its UNION are skipped, so the query is only the movements SELECT.
-            If DerigeaData = DateStart Then GoTo PassaggioA
+            If DataPartenza = DateStart Then GoTo PassaggioA
             ' This row must keep the same eight columns, in the same order and types, as the
             ' movements SELECT below, or the UNION fails. Spunta is forced to 0, so the opening
             ' row always counts as unticked.
@@ -126,7 +126,7 @@ ErroreEsportazione:
             sql &= vbCrLf & "  and  "
             ' This sums all movements of the group up to the start of the range into a single row
             ' per currency, which becomes the carried-forward balance.
-            sql &= vbCrLf & " (P.DataTransazione Between " & StringaData(DerigeaData) & " And " & MaggioreStringaData(DateStart) & ")"
+            sql &= vbCrLf & " (P.DataTransazione Between " & StringaData(DataPartenza) & " And " & MaggioreStringaData(DateStart) & ")"
 
             If Not IsNt(C_Valuta) Then sql &= vbCrLf & "  and  (idValuta =" & C_Valuta & ")"
 
