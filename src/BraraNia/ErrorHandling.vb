@@ -11,9 +11,8 @@ Module ErrorHandling
         sql = sql & vbCrLf & " from FornitoriImpegniContatore"
         sql = sql & vbCrLf & " where Anno =" & [Year](data)
         rs = New ADODB.Recordset
-        ' Cursor type 1 and lock type 2 open a keyset cursor with pessimistic locking, holding the
-        ' row from the edit until Update.
-        rs.Open(sql, cn, 1, 2)
+        ' The pessimistic lock holds the row from the edit until Update.
+        rs.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rs.EOF = True Then
             rs.AddNew()
             rs.Fields("Anno").Value = [Year](data)
@@ -36,7 +35,7 @@ Module ErrorHandling
         sql = sql & vbCrLf & " from ClientiImpegniContatore"
         sql = sql & vbCrLf & " where Anno =" & [Year](data)
         rs = New ADODB.Recordset
-        rs.Open(sql, cn, 1, 2)
+        rs.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rs.EOF = True Then
             rs.AddNew()
             rs.Fields("Anno").Value = [Year](data)
@@ -90,7 +89,7 @@ Module ErrorHandling
 Inizio:
         Err.Clear()
         ' rrcd30 must be closed here; every retry path closes it before jumping back.
-        rrcd30.Open("select * from contatorepd", cn, 1, 2)
+        rrcd30.Open("select * from contatorepd", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rrcd30.EOF = True Then
             rrcd30.AddNew()
 
@@ -160,7 +159,7 @@ L2:
 
         Dim rrdett As New ADODB.Recordset
 
-        rrdett.Open("Select max(numerotransazione) as massimo from partitadoppia where idsede = " & Id_sedeGlobale, cn, 1, 2)
+        rrdett.Open("Select max(numerotransazione) as massimo from partitadoppia where idsede = " & Id_sedeGlobale, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rrdett.EOF = False Then
             If IsNt(rrdett.Fields("Massimo").Value) = False Then F_MAxPn = rrdett.Fields("Massimo").Value
         End If
@@ -177,7 +176,7 @@ L2:
         On Error GoTo L2
 Inizio:
         Err.Clear()
-        rrcd30.Open("select * from contatorepd", cn, 1, 2)
+        rrcd30.Open("select * from contatorepd", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rrcd30.EOF = True Then
             rrcd30.AddNew()
 
@@ -241,7 +240,7 @@ Inizio:
 
         Err.Clear()
         TblInput = " select * from ivasezionale where id = " & Sezionale_Iva
-        rrcd30.Open(TblInput, cn, 1, 2)
+        rrcd30.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         ' An unknown Sezionale_Iva leaves Nr_Contatore unchanged and shows nothing; an
         ' unrecognised tipoiva still calls Update with no field changed.
@@ -326,7 +325,7 @@ L1:
         On Error GoTo L1
 Inizio:
         Err.Clear()
-        rrcd30.Open("select * from contatorepd", cn, 1, 2)
+        rrcd30.Open("select * from contatorepd", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         If rrcd30.EOF = True Then
             rrcd30.AddNew()
@@ -387,7 +386,7 @@ L1:
             ' used.
             Stringa = CStr([Year](DataDef) + 1)
 
-            rrcd30.Open("select * from contatoreND where anno = " & Stringa & " order by ID", cn, 1, 2)
+            rrcd30.Open("select * from contatoreND where anno = " & Stringa & " order by ID", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If rrcd30.EOF = False Then
                 LeggiDataNotaDebito = rrcd30.Fields("iddate").Value
             Else
@@ -403,7 +402,7 @@ L1:
             LeggiDataNotaDebito = DateSerial([Year](Today), [Month](Today), DateAndTime.Day(Today))
         End If
         Err.Clear()
-        rrcd30.Open("select * from contatoreND where anno =" & Year(DataNota), cn, 1, 2)
+        rrcd30.Open("select * from contatoreND where anno =" & Year(DataNota), cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rrcd30.EOF = True Then
             rrcd30.AddNew()
             rrcd30.Fields("Anno").Value = Year(DataNota)
@@ -430,7 +429,7 @@ L1:
         ControllaDataNotaDebito = False
 Inizio:
         Err.Clear()
-        rrcd30.Open("select * from contatoreND where anno =" & Year(DataNota), cn, 1, 2)
+        rrcd30.Open("select * from contatoreND where anno =" & Year(DataNota), cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         ' A year with no row gets one with Contatore 0, so the first note of that year is numbered
         ' 1.
         If rrcd30.EOF = True Then
@@ -487,7 +486,7 @@ L1:
         On Error GoTo L1
 Inizio:
         Err.Clear()
-        rrcd30.Open("select * from contatoreND where anno =" & Year(DataNota), cn, 1, 2)
+        rrcd30.Open("select * from contatoreND where anno =" & Year(DataNota), cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rrcd30.EOF = True Then
             rrcd30.AddNew()
 
