@@ -103,7 +103,7 @@ Partial Friend Class Avvia_Bilanci
 			iAvereAreaBil = 0
 			idareabil = i
 			
-			rrcd1.Open(sql, cn, 1, 2)
+			rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 			Do While Not rrcd1.EOF
 				idQuadro = rrcd1.Fields("idquadro").Value
 				idareabil = i
@@ -159,7 +159,7 @@ Partial Friend Class Avvia_Bilanci
 		For i = 0 To 5
 			' A single row with a NULL idd is enough to send the whole area to the debit loader.
 			sql = "select * from BilancioSezioniContra where  IdAreaBil =" & i & " and idd is NULL"
-			rrcd1.Open(sql, cn, 1, 2)
+			rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If Not rrcd1.EOF Then
                 rrcd1.Close()
 
