@@ -88,7 +88,7 @@ Partial Class Avvia_Bilanci
 
             ImportoC = 0
             ImportoD = 0
-            rrcd1.Open(sql, cn, 1, 2)
+            rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
             While Not rrcd1.EOF
                 memIdQuadro = CInt(rrcd1.Fields("idquadro").Value)
@@ -151,7 +151,7 @@ Partial Class Avvia_Bilanci
         For i = 0 To 5
             sql = "select * from BilancioSezioniContra where " & " IdAreaBil =" & i & " and idd is NULL"
 
-            rrcd1.Open(sql, cn, 1, 2)
+            rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If Not rrcd1.EOF Then
                 rrcd1.Close()
                 CaricaDareBSC(i)
