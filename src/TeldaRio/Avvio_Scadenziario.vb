@@ -233,7 +233,7 @@ ErrGestione:
         Dim Fine As Date
         Dim AnnoStipendi As Short
         TblInput = "SELECT iddate From  contatorepd"
-        rrcd0.Open(TblInput, cn, 1, 2)
+        rrcd0.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         rrcd0.MoveFirst()
         ' Inizio is the day after the counter date, and only its year is used below.
         Inizio = DateSerial(Year(rrcd0.Fields("iddate").Value), Month(rrcd0.Fields("iddate").Value), DateAndTime.Day(rrcd0.Fields("iddate").Value) + 1)
@@ -251,7 +251,7 @@ ErrGestione:
 
 
         With rrcd0
-            .Open(TblInput, cn, 1, 2)
+            .Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             .MoveFirst()
             'INPS
             .MoveNext()
@@ -291,7 +291,7 @@ ErrGestione:
             ' Each rate is worked out as a percent of the deposits on payslips dated in the year
             ' after contatorepd's year. For example, INPS 13000 on deposits of 100000 gives 13.
             TblInput = "SELECT     YEAR(bustetesta.DataBusta) AS ANNO, " & " SUM(bustetesta.InpsDatore) AS INPS, " & "          SUM(bustetesta.InailDatore) AS INAIL, SUM(bustetesta.IrpefLorda) AS IRPEF, " & "          SUM(bustedettaglio.eurodepositi) As stipendi " & " FROM         bustetesta INNER JOIN " & "          bustedettaglio ON bustetesta.IdBustaPaga = bustedettaglio.IdBusta INNER JOIN " & "         contatorepd ON YEAR(bustetesta.DataBusta) = YEAR(contatorepd.IdDate) + 1 " & " GROUP BY YEAR(bustetesta.DataBusta), YEAR(contatorepd.IdDate)"
-            rrcd0.Open(TblInput, cn, 1, 2)
+            rrcd0.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If Not rrcd0.EOF Then
                 rrcd0.MoveFirst()
                 If (IsNt(TassoINPS)) Then
@@ -317,9 +317,9 @@ ErrGestione:
         TblInput = "Select * from personale where anno = " & AnnoStipendi & " or anno > " & AnnoStipendi
         ' This takes staff for the salary year and any later year, so contracts entered ahead are
         ' also scheduled.
-        rrcd0.Open(TblInput, cn, 1, 2)
-        rrcd1.Open("Fornitoridebiti", cn, 1, 2)
-        rrcd2.Open("altridebiti", cn, 1, 2)
+        rrcd0.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        rrcd1.Open("Fornitoridebiti", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        rrcd2.Open("altridebiti", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         If Not rrcd0.EOF Then
             ' MoveLast is done so RecordCount counts every row, then MoveFirst goes back to start
@@ -444,7 +444,7 @@ ErrGestione:
         ' This removes supplier debts of contacts with idtipoanagrafica above 2 that are not staff
         ' for AnnoStipendi or a later year.
         sql = "select fornitoridebiti.*,contatti.idtipoanagrafica from fornitoridebiti  inner join contatti on fornitoridebiti.idfornitore = contatti.idcontatto  where not exists " & " (select * from personale where  personale.anno >= " & AnnoStipendi & " and fornitoridebiti.idFornitore = personale.idcontatto  ) and  contatti.idtipoanagrafica > 2"
-        rrcd0.Open(sql, cn, 1, 2)
+        rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         While Not rrcd0.EOF
             ' Payments are deleted before their debt because they are found through iddebito.
             Call ModuliUniversali.EseguiSqlComm("delete from fornitoripagamenti where iddebito = " & rrcd0.Fields("idDebito").Value)
