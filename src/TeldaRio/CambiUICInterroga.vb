@@ -315,7 +315,7 @@ FineQuery:
 
             TblInput += " order by "
             TblInput += " isoValuta,inizio"
-            rrcd0.Open(TblInput, cn, 1, 2)
+            rrcd0.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             ' Only a period that starts exactly on the entered date fills Fine and Tasso.
             ' Otherwise Fine stays empty and Tasso keeps the zero set on entering Inizio.
             If Not rrcd0.EOF() Then
