@@ -268,8 +268,7 @@ Partial Friend Class CambiaIsoValuta
         ' RR and rrcd1 are the same recordset object. Aggiorna_Lgg reads the current row through
         ' rrcd1, so it always sees the row RR is positioned on.
         Dim RR As ADODB.Recordset = rrcd1
-        ' Opened with cursor type 1 and lock type 2 (ADO adOpenKeyset, adLockPessimistic).
-        RR.Open(sql, cn, 1, 2)
+        RR.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 		If Not RR.EOF Then
 			ProgressBar1.Visible = True
 			PP = 0
@@ -321,7 +320,7 @@ DimeErrore:
 		Fine = Np
 		' One recordset on the whole Partitadoppia table is used to add all four rows for this
 		' balance.
-		rs.Open("Partitadoppia", cn, 1, 2)
+		rs.Open("Partitadoppia", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 		rs.AddNew()
 		rs.Fields("idContatto").Value = rrcd1.Fields("idContatto").Value
         rs.Fields("idconto").Value = rrcd1.Fields("idconto").Value
@@ -653,7 +652,7 @@ DimeErrore:
 		sql = sql & vbCrLf & " città"
 		sql = sql & vbCrLf & " ORDER BY "
 		sql = sql & vbCrLf & " città"
-		rrcd0.Open(sql, cn, 1, 1)
+		rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
 		Dim colonne(2) As String
 		Dim lvi0 As New ListViewItem
 		ListView1.View = View.Details
@@ -701,7 +700,7 @@ Errore:
         sql = sql & vbCrLf & " città"
         sql = sql & vbCrLf & " ORDER BY "
         sql = sql & vbCrLf & " città"
-		rrcd0.Open(sql, cn, 1, 1)
+		rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
 		Dim colonne(2) As String
 		Dim lvi0 As New ListViewItem
 		ListView1.View = View.Details
