@@ -63,9 +63,9 @@ Partial Friend Class Find_error
         ' appear in the WHERE clause.
         cmd.Parameters.Append(cmd.CreateParameter("numerotransazione", DataTypeEnum.adVarWChar, ParameterDirectionEnum.adParamInput, 50, CStr(N_transizione)))
         cmd.Parameters.Append(cmd.CreateParameter("idsede", DataTypeEnum.adVarWChar, ParameterDirectionEnum.adParamInput, 50, CStr(Sede_Passaggio)))
-        ' Cursor type 1 and lock type 2 are adOpenKeyset and adLockPessimistic, which give an
-        ' updatable cursor for the per-row writes below.
-        rs.Open(cmd, , 1, 2)
+        ' A keyset cursor with a pessimistic lock is updatable, as the per-row writes below
+        ' need.
+        rs.Open(cmd, , ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Try
         While rs.EOF = False
             'calcolo importo totale
