@@ -112,7 +112,7 @@ Partial Friend Class Find_error
         ' Reads the first two rows with id below 3 into mastro1 and Mastro2, in the order the
         ' recordset returns them. If no row comes back, both stay 0.
         TblInput = "Select * from TabellaContiUtiliTransfersHq where id <3"
-        rrcd0.Open(TblInput, cn, 1, 2)
+        rrcd0.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rrcd0.EOF = False Then
             mastro1 = rrcd0.Fields("IdGruppo").Value
             rrcd0.MoveNext()
