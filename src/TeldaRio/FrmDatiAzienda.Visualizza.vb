@@ -4,9 +4,9 @@ Partial Class FrmDatiAzienda
   Inherits System.Windows.Forms.Form
   Private Sub Visualizza()
     With rrcd1
-      ' Opens with ADODB keyset cursor (1) and pessimistic lock (2). Only the first row by ID is
+      ' Opens with an ADODB keyset cursor and a pessimistic lock. Only the first row by ID is
       ' shown on the form.
-      .Open("select * from DatiAzienda Order by ID", cn, 1, 2)
+      .Open("select * from DatiAzienda Order by ID", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
       ' When the table is empty, the recordset is closed and every control keeps whatever it
       ' already held.
       If .EOF Then
