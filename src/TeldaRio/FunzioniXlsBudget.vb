@@ -314,9 +314,8 @@ errore:
         A_id(0) = 0
 
         With rrcd1
-            ' Cursor type 1 and lock type 2 are the ADODB keyset cursor and pessimistic lock. The
-            ' same mode opens CP and Curr, where AddNew and Update need an updatable cursor.
-            .Open(sql, cn, 1, 2)
+            ' The same mode opens CP and Curr, where AddNew and Update need an updatable cursor.
+            .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             Do While Not .EOF
                 i = i + 1
                 ReDim Preserve A_dc(i)
@@ -344,7 +343,7 @@ errore:
         sql = "Select * from"
         sql += vbCrLf & "  " & "Journal" & NomePc & "CP "
         With rrcd1
-            .Open(sql, cn, 1, 2)
+            .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             ' CP and Curr each hold a single row. The fill procedures read its Col i fields as the
             ' account and currency of column i.
             .AddNew()
@@ -359,7 +358,7 @@ errore:
         sql = "Select * from"
         sql += vbCrLf & "  " & "Journal" & NomePc & "Curr "
         With rrcd1
-            .Open(sql, cn, 1, 2)
+            .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             .AddNew()
             For i = 1 To Quanti
                 .Fields(i).Value = A_id(i)
@@ -439,7 +438,7 @@ L0:
         A_id(0) = 0
 
         With rrcd1
-            .Open(sql, cn, 1, 2)
+            .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             Do While Not .EOF
                 i = i + 1
                 ReDim Preserve A_dc(i)
@@ -518,7 +517,7 @@ L0:
         sql = "Select * from"
         sql += vbCrLf & "  " & "Journal" & NomePc & "CP "
         With rrcd1
-            .Open(sql, cn, 1, 2)
+            .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             .AddNew()
             For i = 1 To Quanti
                 .Fields(i).Value = A_dc(i)
@@ -529,7 +528,7 @@ L0:
         sql = "Select * from"
         sql += vbCrLf & "  " & "Journal" & NomePc & "Curr "
         With rrcd1
-            .Open(sql, cn, 1, 2)
+            .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             .AddNew()
             For i = 1 To Quanti
                 .Fields(i).Value = A_id(i)
@@ -847,12 +846,12 @@ L0:
         cn.Execute(sql)
         With rrcd1
             sql = "  SELECT * FROM Journal" & NomePc & "CP"
-            .Open(sql, cn, 1, 2)
+            .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         End With
 
         With rrcd2
             sql = "  SELECT * FROM   Journal" & NomePc & "Curr "
-            .Open(sql, cn, 1, 2)
+            .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         End With
         ' rrcd1 and rrcd2 sit on the single row of CP and Curr. Imp and Imp2 are the account and
         ' currency for column i.
@@ -988,11 +987,11 @@ L0:
         cn.Execute(sql)
         With rrcd1
             sql = "  SELECT * FROM Journal" & NomePc & "CP"
-            .Open(sql, cn, 1, 2)
+            .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         End With
         With rrcd2
             sql = "  SELECT * FROM   Journal" & NomePc & "Curr "
-            .Open(sql, cn, 1, 2)
+            .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         End With
         For i = 1 To NC
             Imp = 0
@@ -1399,7 +1398,7 @@ L0:
         GetExcel(NomeFolderTemp & "\ListProject.xlsx")
         MyXl.Application.Visible = True
         With rrcd1
-            .Open(sql, cn, 1, 2)
+            .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If Not .EOF Then
                 For i = 0 To .Fields.Count - 1
                     Col = i + 1
