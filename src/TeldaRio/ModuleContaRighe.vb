@@ -283,8 +283,7 @@ On Error Resume Next
             Ssql = Ssql & " group by idConto"
 
 
-            ' 1 and 2 are the ADO values adOpenKeyset and adLockPessimistic.
-            .Open(Ssql, cn, 1, 2)
+            .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 If IsNt(.Fields("con").Value) = False Then F_CountidContoValute = (.Fields("con").Value)
             End If
@@ -325,7 +324,7 @@ On Error Resume Next
             End If
             Ssql = Ssql & " group by idConto"
 
-            .Open(Ssql, cn, 1, 2)
+            .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 If IsNt(.Fields("con").Value) = False Then Ris = (.Fields("con").Value)
             End If
@@ -363,7 +362,7 @@ On Error Resume Next
             End If
             Ssql = Ssql & " group by idConto"
 
-            .Open(Ssql, cn, 1, 2)
+            .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 If IsNt(.Fields("con").Value) = False Then Ris = (.Fields("con").Value)
             End If
@@ -397,7 +396,7 @@ On Error Resume Next
             End If
             Ssql = Ssql & " group by idConto"
 
-            .Open(Ssql, cn, 1, 2)
+            .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 If IsNt(.Fields("con").Value) = False Then Ris = (.Fields("con").Value)
             End If
@@ -450,7 +449,7 @@ On Error Resume Next
             Ssql = Ssql & " Order by  Con"
 
 
-            .Open(Ssql, cn, 1, 2)
+            .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 If IsNt(.Fields("con").Value) = False Then Ris = (.Fields("con").Value)
             End If
@@ -498,7 +497,7 @@ On Error Resume Next
             Ssql = Ssql & " Order by  Con"
 
 
-            .Open(Ssql, cn, 1, 2)
+            .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 If IsNt(.Fields("con").Value) = False Then Ris = (.Fields("con").Value)
             End If
@@ -542,7 +541,7 @@ On Error Resume Next
             Ssql = Ssql & " Order by  Con"
 
 
-            .Open(Ssql, cn, 1, 2)
+            .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 If IsNt(.Fields("con").Value) = False Then Ris = (.Fields("con").Value)
             End If
@@ -585,7 +584,7 @@ On Error Resume Next
             Ssql = Ssql & " Order by  Con"
 
 
-            .Open(Ssql, cn, 1, 2)
+            .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 If IsNt(.Fields("con").Value) = False Then Ris = (.Fields("con").Value)
             End If
@@ -634,7 +633,7 @@ On Error Resume Next
 
             If IsNt(C_Contatto) = False Then Ssql = Ssql & " group by idcontatto"
 
-            .Open(Ssql, cn, 1, 2)
+            .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 If IsNt(.Fields("con").Value) = False Then F_CountidContattoValute = (.Fields("con").Value)
             End If
@@ -675,7 +674,7 @@ On Error Resume Next
             End If
             If IsNt(C_Contatto) = False Then Ssql = Ssql & " group by idcontatto"
 
-            .Open(Ssql, cn, 1, 2)
+            .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 If IsNt(.Fields("con").Value) = False Then Ris = (.Fields("con").Value)
             End If
@@ -716,7 +715,7 @@ On Error Resume Next
             End If
             If IsNt(C_Contatto) = False Then Ssql = Ssql & " group by idcontatto"
 
-            .Open(Ssql, cn, 1, 2)
+            .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 If IsNt(.Fields("con").Value) = False Then Ris = (.Fields("con").Value)
             End If
@@ -753,7 +752,7 @@ On Error Resume Next
             End If
             If IsNt(C_Contatto) = False Then Ssql = Ssql & " group by idcontatto"
 
-            .Open(Ssql, cn, 1, 2)
+            .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 If IsNt(.Fields("con").Value) = False Then Ris = (.Fields("con").Value)
             End If
@@ -802,7 +801,7 @@ On Error Resume Next
             Ssql = Ssql & " Order by  Con"
 
 
-            .Open(Ssql, cn, 1, 2)
+            .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 If IsNt(.Fields("con").Value) = False Then Ris = (.Fields("con").Value)
             End If
@@ -856,7 +855,7 @@ On Error Resume Next
             Ssql = Ssql & " Order by  Con"
 
 
-            .Open(Ssql, cn, 1, 2)
+            .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 If IsNt(.Fields("con").Value) = False Then Ris = (.Fields("con").Value)
             End If
@@ -905,7 +904,7 @@ On Error Resume Next
             Ssql = Ssql & " Order by  Con"
 
 
-            .Open(Ssql, cn, 1, 2)
+            .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 If IsNt(.Fields("con").Value) = False Then Ris = (.Fields("con").Value)
             End If
@@ -950,7 +949,7 @@ On Error Resume Next
             Ssql = Ssql & " Order by  Con"
 
 
-            .Open(Ssql, cn, 1, 2)
+            .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 If IsNt(.Fields("con").Value) = False Then Ris = (.Fields("con").Value)
             End If
