@@ -129,8 +129,7 @@ Partial Friend Class MovimentiFiltri_Pd
                 TblInput = TblInput & " where numerotransazione = " & C_numerotransazione
                 TblInput = TblInput & " and idsede = " & C_idSede
 
-                ' 1 and 2 are the ADO values for a keyset cursor and pessimistic locking.
-                rrcd0.Open(TblInput, cn, 1, 2)
+                rrcd0.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 If Not rrcd0.EOF Then
                     If Not IsNothing.IsNt(rrcd0.Fields("SezIva").Value) Then
                         C_Sez = rrcd0.Fields("SezIva").Value
@@ -224,7 +223,7 @@ Partial Friend Class MovimentiFiltri_Pd
                 With rrcd1
                     ' The table name ends with NomePc, so each machine has its own copy. Only the
                     ' first record's date is changed.
-                    .Open("Templgg" & NomePc, cn, 1, 2)
+                    .Open("Templgg" & NomePc, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                     If Not .EOF Then
                         .Fields("Datatransazione").Value = DataTransazione
                     End If
@@ -275,7 +274,7 @@ Partial Friend Class MovimentiFiltri_Pd
                 DataTransazione = DateSerial(Year(DataEsercizio), Month(DataEsercizio), 2)
 
                 With rrcd1
-                    .Open("Templgg" & NomePc, cn, 1, 2)
+                    .Open("Templgg" & NomePc, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                     If Not .EOF Then
                         .Fields("Datatransazione").Value = DataTransazione
                     End If
