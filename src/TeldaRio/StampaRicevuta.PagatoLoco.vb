@@ -54,9 +54,8 @@ Partial Module StampaRicevuta
             sql = sql & vbCrLf & "   ))"
 
             Ssql = Ssql & sql
-            ' Cursor type 1 and lock type 1 are the ADO keyset cursor and read-only lock. The
-            ' shared recordset is closed again below so that the next call can reopen it.
-            .Open(Ssql, cn, 1, 1)
+            ' The shared recordset is closed again below so that the next call can reopen it.
+            .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
             If .EOF = False Then
                 ' SUM returns NULL when no row matches. R is assigned only when the field passes
                 ' IsNt, and otherwise the result stays 0.
@@ -90,7 +89,7 @@ Partial Module StampaRicevuta
                 Ssql = Ssql & "  and anno = " & Anno
             End If
 
-            .Open(Ssql, cn, 1, 1)
+            .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
             If .EOF = False Then
                 If IsNt(.Fields("Totale").Value) = False Then R = .Fields("Totale").Value
             End If
@@ -138,7 +137,7 @@ Partial Module StampaRicevuta
 
             On Error GoTo Errore
 Errore:
-            .Open(Ssql, cn, 1, 1)
+            .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
             If .EOF = False Then
                 If IsNt(.Fields("Totale").Value) = False Then R = .Fields("Totale").Value
             End If
@@ -221,7 +220,7 @@ Errore:
 
             On Error GoTo Errore
 Errore:
-            .Open(sql, cn, 1, 1)
+            .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
             If .EOF = False Then
                 If IsNt(.Fields("Totale").Value) = False Then R = .Fields("Totale").Value
             End If
@@ -273,7 +272,7 @@ Errore:
 
             On Error GoTo Errore
 Errore:
-            .Open(Ssql, cn, 1, 1)
+            .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
             If .EOF = False Then
                 If IsNt(.Fields("Totale").Value) = False Then R = .Fields("Totale").Value
             End If
@@ -340,7 +339,7 @@ Errore:
             F_PagatoSede = 0
 Inizio:
             On Error GoTo Errore
-            .Open(sql, cn, 1, 1)
+            .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
             If .EOF = False Then
                 ' ADO looks up field names without regard to case, so the alias pagatoloco is
                 ' found as PagatoLoco.
@@ -384,7 +383,7 @@ Errore:
             On Error Resume Next
             On Error GoTo Errore
 Errore:
-            .Open(Ssql, cn, 1, 1)
+            .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
             If .EOF = False Then
                 If IsNt(.Fields("Totale").Value) = False Then R = .Fields("Totale").Value
             End If
@@ -444,7 +443,7 @@ Errore:
 
             On Error GoTo Errore
 Errore:
-            .Open(Ssql, cn, 1, 1)
+            .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
             If .EOF = False Then
                 If IsNt(.Fields("Totale").Value) = False Then R = .Fields("Totale").Value
             End If
