@@ -50,8 +50,7 @@ Partial Module StampaRicevuta
         Ssql = Ssql & " or"
         Ssql = Ssql & " Z.IdGruppo = " & Id_GruppoApertura() & ""
         Ssql = Ssql & " ))) "
-        ' CursorType 1 and LockType 1 are adOpenKeyset and adLockReadOnly. The query is only read.
-        myrec.Open(Ssql, cn, 1, 1)
+        myrec.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
         If Not myrec.EOF Then
             If Not IsNt(myrec.Fields!Totale.Value) Then
                 F_CreditiAnno = myrec.Fields!Totale.Value
@@ -94,7 +93,7 @@ Partial Module StampaRicevuta
         Ssql = Ssql & " or"
         Ssql = Ssql & " Z.IdGruppo = " & Id_GruppoApertura() & ""
         Ssql = Ssql & " ))) "
-        myrec.Open(Ssql, cn, 1, 1)
+        myrec.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
         If Not myrec.EOF Then
             If Not IsNt(myrec.Fields!Totale.Value) Then
                 F_OneriAnno = myrec.Fields!Totale.Value
@@ -139,7 +138,7 @@ Partial Module StampaRicevuta
         Ssql = Ssql & " or"
         Ssql = Ssql & " Z.IdGruppo = " & Id_GruppoApertura() & ""
         Ssql = Ssql & " ))) "
-        myrec.Open(Ssql, cn, 1, 1)
+        myrec.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
         If Not myrec.EOF Then
             If Not IsNt(myrec.Fields!Totale.Value) Then
                 F_SpesoSinoAnno = myrec.Fields!Totale.Value
@@ -183,7 +182,7 @@ Partial Module StampaRicevuta
         Ssql = Ssql & " or"
         Ssql = Ssql & " Z.IdGruppo = " & Id_GruppoApertura() & ""
         Ssql = Ssql & " ))) "
-        myrec.Open(Ssql, cn, 1, 1)
+        myrec.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
 
         If Not myrec.EOF Then
             If Not IsNt(myrec.Fields!Totale.Value) Then
@@ -228,7 +227,7 @@ Partial Module StampaRicevuta
         Ssql = Ssql & " or"
         Ssql = Ssql & " Z.IdGruppo = " & Id_GruppoApertura() & ""
         Ssql = Ssql & " ))) "
-        myrec.Open(Ssql, cn, 1, 1)
+        myrec.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
 
         If Not myrec.EOF Then
             If Not IsNt(myrec.Fields!Totale.Value) Then
@@ -273,7 +272,7 @@ Partial Module StampaRicevuta
         Ssql = Ssql & " or"
         Ssql = Ssql & " Z.IdGruppo = " & Id_GruppoApertura() & ""
         Ssql = Ssql & " ))) "
-        myrec.Open(Ssql, cn, 1, 1)
+        myrec.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
 
         If Not myrec.EOF Then
             If Not IsNt(myrec.Fields!Totale.Value) Then
@@ -322,7 +321,7 @@ Partial Module StampaRicevuta
         Ssql = Ssql & " or"
         Ssql = Ssql & " Z.IdGruppo = " & Id_GruppoApertura() & ""
         Ssql = Ssql & " ))) "
-        myrec.Open(Ssql, cn, 1, 1)
+        myrec.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
 
         If Not myrec.EOF Then
             If Not IsNt(myrec.Fields!Totale.Value) Then
@@ -378,7 +377,7 @@ Partial Module StampaRicevuta
         Ssql = Ssql & " or"
         Ssql = Ssql & " Z.IdGruppo = " & Id_GruppoApertura() & ""
         Ssql = Ssql & " ))) "
-        myrec.Open(Ssql, cn, 1, 1)
+        myrec.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
 
         If Not myrec.EOF Then
             If Not IsNt(myrec.Fields!Totale.Value) Then
@@ -424,7 +423,7 @@ Partial Module StampaRicevuta
         Ssql = Ssql & " or"
         Ssql = Ssql & " Z.IdGruppo = " & Id_GruppoApertura() & ""
         Ssql = Ssql & " ))) "
-        myrec.Open(Ssql, cn, 1, 1)
+        myrec.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
 
         If Not myrec.EOF Then
             If Not IsNt(myrec.Fields!Totale.Value) Then
@@ -470,7 +469,7 @@ Partial Module StampaRicevuta
         Ssql = Ssql & " or"
         Ssql = Ssql & " Z.IdGruppo = " & Id_GruppoApertura() & ""
         Ssql = Ssql & " ))) "
-        myrec.Open(Ssql, cn, 1, 1)
+        myrec.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
 
         If Not myrec.EOF Then
             If Not IsNt(myrec.Fields!Totale.Value) Then
