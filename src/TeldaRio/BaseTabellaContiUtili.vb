@@ -48,8 +48,8 @@ Friend Class BaseTabellaContiUtili
         Id_Tipo = 0
         ' Picks the row by its Id under a pessimistic lock. Assigning a group always resets
         ' IdConto to 0.
-        If rrcd1.State <> 0 Then
-            If rrcd1.EditMode <> 0 Then rrcd1.CancelUpdate()
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
             rrcd1.Close()
         End If
         rrcd1.Open("Select * from TabellaContiUtili  where Id = " & C_Autonumber, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic, -1)
