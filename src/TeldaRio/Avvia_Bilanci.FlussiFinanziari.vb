@@ -162,7 +162,7 @@ Partial Friend Class Avvia_Bilanci
         Datafine1 = DataFine.Text
         ' Only Checked (1) counts here; the report buttons use CBool, which is also True for
         ' Indeterminate (2).
-        Tutte = (Check3.CheckState = 1)
+        Tutte = (Check3.CheckState = System.Windows.Forms.CheckState.Checked)
         Anno1 = False
         AnnoPrec = False
         ControllaAree = False
