@@ -196,8 +196,7 @@ Errore:
         On Error GoTo Errore
         Dim rstAdo As ADODB.Recordset
         rstAdo = New ADODB.Recordset
-        ' Cursor type 1 is a keyset cursor and lock type 2 is pessimistic locking in ADODB.
-        rstAdo.Open(TestoQuery, cn, 1, 2)
+        rstAdo.Open(TestoQuery, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         If Not rstAdo.EOF Then
             ' MoveLast fills RecordCount. MoveFirst then returns to the first row, because
