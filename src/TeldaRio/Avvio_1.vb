@@ -235,7 +235,7 @@ Friend Class Avvio_1
 
         On Error Resume Next
 
-        rrcd0.Open("select max(datatransazione) as Datareport from partitadoppia", cn, 1, 2)
+        rrcd0.Open("select max(datatransazione) as Datareport from partitadoppia", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         ' MAX returns one row with a null value on an empty table. In that case Stringa keeps the
         ' F_DataEsercizio value.
@@ -244,7 +244,7 @@ Friend Class Avvio_1
         rrcd0.Close()
 
         With rrcd1
-            .Open("Conti", cn, 1, 2)
+            .Open("Conti", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             .Close()
         End With
 
@@ -252,7 +252,7 @@ Friend Class Avvio_1
 
         ' Row id 8 holds the debit-note switch. If it is missing, it is created with Contatore 0,
         ' so NoteDiDebito starts False. Any nonzero Contatore gives True.
-        rrcd11.Open("select * from datiGenerali where id = 8", cn, 1, 2)
+        rrcd11.Open("select * from datiGenerali where id = 8", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         If rrcd11.EOF Then
 
