@@ -49,9 +49,9 @@ Friend Class CespitiAmmRegistra
     ''' </summary>
     Private Sub Registra_PN()
 
-        ' Opened only to add rows. Keyset cursor (1) with pessimistic locking (2).
+        ' Opened only to add rows.
         sql = "select * from PartitaDoppia where idtransazione =0"
-        rrcd4.Open(sql, cn, 1, 2)
+        rrcd4.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         ' iii becomes numerotransazione on both journal rows and in Salvataggio, which links them.
         ' Inizio keeps the first number of the run and Fine the last.
@@ -522,7 +522,7 @@ Friend Class CespitiAmmRegistra
         ' rr refers to the same recordset object as rrcd1. It must be closed here because
         ' Ridimensiona opens rrcd1 again for the totals.
         rr = rrcd1
-        rr.Open("select * from cespitiammortamenti where idcespite = 0", cn, 1, 2)
+        rr.Open("select * from cespitiammortamenti where idcespite = 0", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         rr.AddNew()
         rr.Fields("idcespite").Value = DataGrid1.Rows(C_rig).Cells("idcespite").Value
         rr.Fields("numerotransazione").Value = iii
@@ -908,7 +908,7 @@ Friend Class CespitiAmmRegistra
         sql &= vbCrLf & "     sum(QuotaRAmmEuroAnno) as expr8 "
         sql &= vbCrLf & " FROM      TempCespiti" & NomePc & " T"
         With rrcd1
-            .Open(sql, cn, 1, 2)
+            .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 Totale0.Text = FormatNumber(.Fields(0).Value, 2)
                 Totale1.Text = FormatNumber(.Fields(1).Value, 2)
