@@ -59,7 +59,7 @@ Friend Class FattureAnticipo1
         sql = sql & vbCrLf & " or idContoBancaAc = " & Id_GruppoBanca
         ' The bank is matched on any of its four account columns, and only the first matching row
         ' is read.
-        rrcd0.Open(sql, cn, 1, 2)
+        rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         ' From here on errors are skipped, so a missing bank row or field leaves CodAbi, CodCab
         ' and ccorrente as they were.
         On Error Resume Next
@@ -76,11 +76,11 @@ Friend Class FattureAnticipo1
         ccorrente = Replace(ccorrente, " ", "0")
         rrcd0.Close()
         sql = "select * from datiazienda"
-        rrcd20.Open(sql, cn, 1, 2)
+        rrcd20.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         CodiceSia = rrcd20.Fields("CodiceSia").Value
         rrcd20.Close()
         sql = "select * from tabellariba where id = 5"
-        rrcd0.Open(sql, cn, 1, 2)
+        rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         ' The batch counter row is created at 0 on first use.
         If rrcd0.EOF Then
             rrcd0.AddNew()
@@ -140,7 +140,7 @@ Friend Class FattureAnticipo1
         sql += vbCrLf & " order by "
         sql += vbCrLf & " DataFattura,  "
         sql += vbCrLf & " idfornitore  "
-        rrcd1.Open(sql, cn, 1, 2)
+        rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         ' With nothing to emit, the item counter in row 6 is left unchanged.
         If rrcd1.EOF Then
             MsgBox(S_Info_NoInvoices)
@@ -148,7 +148,7 @@ Friend Class FattureAnticipo1
             Exit Sub
         End If
         sql = "select * from tabellariba where  id = 6"
-        rrcd0.Open(sql, cn, 1, 2)
+        rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         ' The item counter row is created at 0 on first use.
         If rrcd0.EOF Then
             rrcd0.AddNew()
@@ -161,7 +161,7 @@ Friend Class FattureAnticipo1
         NumeroRibaInizio = NumeroRiba + 1
         rrcd0.Close()
         'ciclo di ricerca emissione per pagamento
-        rrcd2.Open("ClientiFattureAnticipate", cn, 1, 2)
+        rrcd2.Open("ClientiFattureAnticipate", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         Do While Not rrcd1.EOF
             ' Zero and negative amounts get no item number, no batch row and no share of the
@@ -213,7 +213,7 @@ prossimo:
         ' Close_rrcd runs before rrcd0 is reopened, so no recordset from the loop stays open.
         Close_rrcd()
         sql = "select * from tabellariba where  id = 6"
-        rrcd0.Open(sql, cn, 1, 2)
+        rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
 
         ' The last number used is written back, so the next batch continues from it. If every
@@ -231,7 +231,7 @@ prossimo:
 
         On Error Resume Next
         Dim SqlRcd4 As String = "Select * from PartitaDoppia"
-        rrcd4.Open(SqlRcd4, cn, 1, 2)
+        rrcd4.Open(SqlRcd4, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         rrcd4.AddNew()
         rrcd4.Fields("dataTransazione").Value = Today
         rrcd4.Fields("DataReport").Value = Today
@@ -285,11 +285,11 @@ prossimo:
         sql = sql & vbCrLf & " ON contatti.IdTipoAnagrafica = tipoanagrafica.IdTipoAnagrafica"
         sql = sql & vbCrLf
         sql = sql & " where idcontatto = " & rrcd1.Fields("idFornitore").Value
-        rrcd21.Open(sql, cn, 1, 2)
+        rrcd21.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         IdCodiceConto = rrcd21.Fields("idconto").Value
         rrcd21.Close()
 
-        rrcd4.Open(SqlRcd4, cn, 1, 2)
+        rrcd4.Open(SqlRcd4, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         rrcd4.AddNew()
         rrcd4.Fields("dataTransazione").Value = Today
         rrcd4.Fields("Description").Value = "Emessa Ri.Ba. Scad " & rrcd1.Fields("DataScadenza").Value
@@ -327,7 +327,7 @@ prossimo:
         ' Totals only invoices that are marked and not yet presented, which matches what Emissione
         ' would take.
         sql += vbCrLf & " Where ClientiAnticipoFatture.DataPresentazione Is Null and ClientiAnticipoFatture.Emetti = 1"
-        rrcd0.Open(sql, cn, 1, 2)
+        rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Dim Totale As Decimal
         Totale = 0
         ' When no row is marked, the sum is null. The error is skipped and the total stays 0.
