@@ -43,9 +43,8 @@ Partial Class FrmFornitoriDebiti
             'SALDO SCADENZIARIO
 
             Sql2 = "SELECT SUM(ImportoDebito) AS sommafatture" & " FROM Fornitoridebiti where idfornitore =" & Id_Fornitore & " and DataRegistrazione > " & StringaData(F_DataBilancio)
-            ' 3 and 2 are adOpenStatic and adLockPessimistic. The per-invoice queries below use 1,
-            ' adLockReadOnly.
-            rrcd0.Open(Sql2, cn, 3, 2)
+            ' The per-invoice queries below open read-only.
+            rrcd0.Open(Sql2, cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockPessimistic)
             C_Saldo = 0
             ' SUM always returns one row, and that row is NULL when nothing matches, so C_Saldo
             ' then stays 0.
@@ -58,7 +57,7 @@ Partial Class FrmFornitoriDebiti
 
 
             Sql2 = "SELECT SUM(FornitoriRatePagamenti.importopagato) AS sommafatture" & " FROM   FornitoriPagamenti INNER JOIN " & " FornitoriRatePagamenti ON FornitoriPagamenti.IdDebito = FornitoriRatePagamenti.IdDebito " & " WHERE  FornitoriPagamenti.IdFornitore =" & Id_Fornitore & " and FornitoriPagamenti.datapagamento > " & StringaData(LaDataDef)
-            rrcd0.Open(Sql2, cn, 3, 2)
+            rrcd0.Open(Sql2, cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockPessimistic)
             If Not rrcd0.EOF Then
                 rrcd0.MoveFirst()
                 ' No reset before this line: the paid instalments are subtracted from the invoice
@@ -74,7 +73,7 @@ Partial Class FrmFornitoriDebiti
         Differenza.Text = FormatNumber(Saldo.Text + 0 - (SaldoScadenziario.Text + 0), 2)
         If Not IsNt(Id_Fornitore) Then
             Sql2 = "SELECT SUM(europrelievi) AS sommafatture" & " FROM partitadoppia where idcontatto =" & Id_Fornitore & " and datatransazione > " & StringaData(F_DataBilancio)
-            rrcd0.Open(Sql2, cn, 3, 2)
+            rrcd0.Open(Sql2, cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockPessimistic)
             ' Reset here because C_Saldo still holds the scadenziario balance.
             C_Saldo = 0
             If Not rrcd0.EOF Then
@@ -85,7 +84,7 @@ Partial Class FrmFornitoriDebiti
             rrcd0.Close()
 
             Sql2 = "SELECT SUM(ImportoDebito) AS sommafatture" & " FROM FornitoriDebiti where idfornitore =" & Id_Fornitore & " and DataRegistrazione > " & StringaData(F_DataBilancio)
-            rrcd0.Open(Sql2, cn, 3, 2)
+            rrcd0.Open(Sql2, cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockPessimistic)
             C_Saldo = 0
             If Not rrcd0.EOF Then
                 rrcd0.MoveFirst()
@@ -96,7 +95,7 @@ Partial Class FrmFornitoriDebiti
             TotScadenze.Text = FormatNumber(C_Saldo, 2)
 
             Sql2 = "SELECT SUM(importopagamento) AS sommafatture" & " FROM Fornitoripagamenti where idfornitore =" & Id_Fornitore & " and Datapagamento > " & StringaData(F_DataBilancio)
-            rrcd0.Open(Sql2, cn, 3, 2)
+            rrcd0.Open(Sql2, cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockPessimistic)
             C_Saldo = 0
             If Not rrcd0.EOF Then
                 rrcd0.MoveFirst()
@@ -117,7 +116,7 @@ Partial Class FrmFornitoriDebiti
             ' A separate recordset is used, so these queries do not depend on rrcd0.
             Dim rs As New ADODB.Recordset
             Sql2 = "SELECT  SUM(Importopagamento) AS sommafatture" & " FROM Fornitoripagamenti where iddebito =" & C_Debito
-            rs.Open(Sql2, cn, 3, 1)
+            rs.Open(Sql2, cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
             If Not rs.EOF Then
                 rs.MoveFirst()
                 If Not IsNt(rs!sommafatture) Then C_Saldo = rs!sommafatture
@@ -125,7 +124,7 @@ Partial Class FrmFornitoriDebiti
             rs.Close()
 
             Sql2 = "SELECT  SUM(importopagato) AS sommafatture" & " FROM Fornitoriratepagamenti where iddebito =" & C_Debito
-            rs.Open(Sql2, cn, 3, 1)
+            rs.Open(Sql2, cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
             If Not rs.EOF Then
                 rs.MoveFirst()
                 ' Open balance of the invoice is its scheduled payments minus its paid
@@ -136,14 +135,14 @@ Partial Class FrmFornitoriDebiti
             SaldoFattura.Text = FormatNumber(C_Saldo, 2)
 
             Sql2 = "SELECT sum( ImportoDebito) AS sommafatture" & " FROM Fornitoridebiti  where iddebito =" & C_Debito
-            rs.Open(Sql2, cn, 3, 1)
+            rs.Open(Sql2, cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
             If Not rs.EOF Then
                 If Not IsNt(rs!sommafatture) Then TotaleFattura.Text = FormatNumber(rs!sommafatture.Value, 2)
             End If
             rs.Close()
 
             Sql2 = "SELECT sum( Importopagamento) AS sommafatture" & " FROM Fornitoripagamenti  where iddebito =" & C_Debito
-            rs.Open(Sql2, cn, 3, 1)
+            rs.Open(Sql2, cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
             If Not rs.EOF Then
                 If Not IsNt(rs!sommafatture) Then
                     ImpScadenze.Text = FormatNumber(rs!sommafatture.Value, 2)
