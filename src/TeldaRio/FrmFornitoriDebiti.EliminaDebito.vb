@@ -12,16 +12,15 @@ Partial Friend Class FrmFornitoriDebiti
 	Private Sub Command3_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command3.Click
 		If IsNothing.IsNt(C_Debito) Then Exit Sub
 		If MsgBox(S_Sicuro, MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.Yes Then
-			' rs is the shared rrcd0 object, so each query closes it before the next Open; 1 and 2
-			' are adOpenKeyset and adLockPessimistic.
+			' rs is the shared rrcd0 object, so each query closes it before the next Open.
 			Dim rs As ADODB.Recordset = rrcd0
 			
 			' Each linked transaction is copied into scadenziariochiuso before anything is
 			' deleted, because the idtransazione values are read from the rows that are about to
 			' be removed.
 			sql = "select * from fornitoridebiti where iddebito = " & C_Debito
-			rs.Open(sql, cn, 1, 2)
-			rrcd1.Open("scadenziariochiuso", cn, 1, 2)
+			rs.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+			rrcd1.Open("scadenziariochiuso", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 			' The debt row may already be gone, so the archive row is written only when it is
 			' found.
 			If rs.EOF = False Then
@@ -35,8 +34,8 @@ Partial Friend Class FrmFornitoriDebiti
 			rs.Close()
 			
 			sql = "select * from fornitoripagamenti where iddebito = " & C_Debito
-			rs.Open(sql, cn, 1, 2)
-			rrcd1.Open("scadenziariochiuso", cn, 1, 2)
+			rs.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+			rrcd1.Open("scadenziariochiuso", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 			Do While rs.EOF = False
 				rrcd1.AddNew()
 				rrcd1.Fields("numerotransazione").Value = CaricaValore("Partitadoppia", "NumeroTransazione", "idtransazione", rs.Fields("idtransazione").Value)
@@ -49,8 +48,8 @@ Partial Friend Class FrmFornitoriDebiti
 			rs.Close()
 			
 			sql = "select * from fornitoriratepagamenti where iddebito = " & C_Debito
-			rs.Open(sql, cn, 1, 2)
-			rrcd1.Open("scadenziariochiuso", cn, 1, 2)
+			rs.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+			rrcd1.Open("scadenziariochiuso", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 			Do While rs.EOF = False
 				rrcd1.AddNew()
 				rrcd1.Fields("numerotransazione").Value = CaricaValore("Partitadoppia", "NumeroTransazione", "idtransazione", rs.Fields("idtransazione").Value)
