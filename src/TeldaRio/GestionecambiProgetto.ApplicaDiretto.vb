@@ -175,7 +175,7 @@ Partial Module GestionecambiProgetto
         TblOutput = TblOutput & " ORDER BY "
         TblOutput = TblOutput & " NumeroTransazione,"
         TblOutput = TblOutput & " idsede"
-        rrcd10.Open(TblOutput, cn, 1, 2)
+        rrcd10.Open(TblOutput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         ' Progress counters restart for the balancing phase.
         Passi = 0
@@ -214,7 +214,7 @@ Partial Module GestionecambiProgetto
                 sql = sql & vbCrLf & " and eurodepositi > 0 and not eurodepositi is null "
                 sql = sql & vbCrLf & " order by eurodepositi "
 
-                rrcd13.Open(sql, cn, 1, 2)
+                rrcd13.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 ' A transaction with no qualifying row is left unbalanced.
                 If rrcd13.EOF = False Then
                     rrcd13.MoveFirst()
@@ -232,7 +232,7 @@ Partial Module GestionecambiProgetto
                 sql = sql & vbCrLf & " and europrelievi <> 0 and not europrelievi is null"
                 sql = sql & vbCrLf & " order by europrelievi "
 
-                rrcd13.Open(sql, cn, 1, 2)
+                rrcd13.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 If rrcd13.EOF = False Then
                     rrcd13.MoveFirst()
                     rrcd13!europrelievi = rrcd13!europrelievi + Differenza
@@ -302,7 +302,7 @@ chiusura_file:
         sql = sql & vbCrLf & " ORDER BY "
         sql = sql & vbCrLf & " NumeroTransazione,"
         sql = sql & vbCrLf & " idsede"
-        rrcd10.Open(sql, cn, 1, 2)
+        rrcd10.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         P = 0
         PP = 0
@@ -346,7 +346,7 @@ chiusura_file:
                 sql = sql & vbCrLf & " and eurodepositi > 0 and not eurodepositi is null "
                 sql = sql & vbCrLf & " order by eurodepositi desc"
 
-                rrcd13.Open(sql, cn, 1, 2)
+                rrcd13.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 If rrcd13.EOF = False Then
                     rrcd13.MoveFirst()
                     rrcd13!eurodepositi = rrcd13!eurodepositi + Differenza * -1
@@ -361,7 +361,7 @@ chiusura_file:
                 sql = sql & vbCrLf & " and europrelievi <> 0 and not europrelievi is null"
                 sql = sql & vbCrLf & " order by europrelievi desc "
 
-                rrcd13.Open(sql, cn, 1, 2)
+                rrcd13.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 If rrcd13.EOF = False Then
                     rrcd13.MoveFirst()
                     rrcd13!europrelievi = rrcd13!europrelievi + Differenza
