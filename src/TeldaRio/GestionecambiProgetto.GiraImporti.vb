@@ -192,7 +192,7 @@ errore:
         On Error GoTo ERRore
         rrcd10 = New ADODB.Recordset
         On Error GoTo ERRore
-        rrcd10.Open(sql, cn, 1, 1)
+        rrcd10.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
         If rrcd10.State = 0 Then Exit Sub
 
         P = 0
@@ -313,7 +313,7 @@ ERRore:
         sql = sql & vbCrLf & " and   day(CambiInfoEuro.Inizio) = 1 "
         sql = sql & vbCrLf & " GROUP BY  valute.Descrizione, valute.Id"
 
-        rrcd20.Open(sql, cn, 1, 2)
+        rrcd20.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         P = 0
         PP# = 0
@@ -348,7 +348,7 @@ ERRore:
             sql = sql & vbCrLf & ") "
 
 
-            rrcd3.Open(sql, cn, 1, 2)
+            rrcd3.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
             ' An existing row for the project, currency and span is overwritten; otherwise a new
             ' one is added.
