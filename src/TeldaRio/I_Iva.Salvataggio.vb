@@ -14,9 +14,8 @@ Partial Class I_Iva
         Dim prii As Double
 
 
-        ' Cursor type 1 is keyset and lock type 2 is pessimistic. Sums over an empty table come
-        ' back as Null and are shown as 0,00.
-        rs_saldo.Open("SELECT Sum(importoDepositi) AS SommaDiDepositi, Sum(importoPrelievi) AS SommaDiPrelievi,Sum(euroDepositi) AS SommaDieuroDepositi, Sum(euroPrelievi) AS SommaDieuroPrelievi FROM templgg" & NomePc, cn, 1, 2)
+        ' Sums over an empty table come back as Null and are shown as 0,00.
+        rs_saldo.Open("SELECT Sum(importoDepositi) AS SommaDiDepositi, Sum(importoPrelievi) AS SommaDiPrelievi,Sum(euroDepositi) AS SommaDieuroDepositi, Sum(euroPrelievi) AS SommaDieuroPrelievi FROM templgg" & NomePc, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         # Disable Warning BC42016 ' COnversione non implicita da 'String' a 'Double'.
         EuroAvere.Text = "0,00"
 
@@ -229,11 +228,11 @@ Partial Class I_Iva
         ' N_riga is opened and edited in place.
         If IsNt(N_riga) = True Then
             TblInput = "Select * from templgg" & NomePc
-            rrcd1.Open(TblInput, cn, 1, 2)
+            rrcd1.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             rrcd1.AddNew()
         Else
             TblInput = "Select * from templgg" & NomePc & " where idnum=" & N_riga
-            rrcd1.Open(TblInput, cn, 1, 2)
+            rrcd1.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             rrcd1.MoveFirst()
         End If
         If IsDBNull(C_Progetto) Then C_Progetto = 0
