@@ -25,7 +25,7 @@ Partial Friend Class I_Iva
     ''' </summary>
     Private Sub CaricaDataReg()
         TblInput = " select UltimaDataAcquisti,UltimaDataAcquistir, UltimaDatavendite, UltimaDatavenditer from ivasezionale where id = " & Sezionale_Iva
-        rrcd0.Open(TblInput, cn, 1, 2)
+        rrcd0.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rrcd0.EOF = False Then
             If Tipoiva = "A" Or Tipoiva = "AR" Then
                 If rrcd0.Fields("UltimaDataAcquisti").Value > rrcd0.Fields("UltimaDataAcquistir").Value Then
