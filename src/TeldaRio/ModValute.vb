@@ -6,7 +6,7 @@ Module ModValute
         With rrcd1
 
             ' Keyset cursor with pessimistic locking, so each row can be updated in place.
-            .Open("valute", cn, 1, 2)
+            .Open("valute", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
             Do Until .EOF
                 ' Pulizia valute
@@ -67,7 +67,7 @@ Module ModValute
         rs2 = New Recordset
         Try
         With rs
-            .Open("inforeuro" & NomePc, cn, 1, 2)
+            .Open("inforeuro" & NomePc, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             Do While Not .EOF
                 sql = "select "
                 sql &= vbCrLf & " * from stati"
@@ -76,7 +76,7 @@ Module ModValute
                 ' literal; the match is a substring search.
                 sql &= vbCrLf & " descstato like '%" & Replace(.Fields("col001").Value & "", "'", "''") & "%'"
                 With rs2
-                    .Open(sql, cn, 1, 2)
+                    .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                     If Not .EOF Then
                         Stringa = .Fields("DescStato").Value
                         .Fields("IsoValuta").Value = Trim(.Fields("IsoValuta").Value)
