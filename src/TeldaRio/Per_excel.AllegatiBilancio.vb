@@ -49,7 +49,7 @@ Partial Module Per_excel
         On Error GoTo fine
         MyXl.Application.Visible = True
         sql = "select * from datiazienda"
-        rrcd0.Open(sql, cn, 1, 2)
+        rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         ' With no company record, rows 1 to 5 stay blank.
         If Not rrcd0.EOF Then
             MyXl.Application.Cells(1, 1).Value = rrcd0.Fields("nome").Value
@@ -69,7 +69,7 @@ Partial Module Per_excel
 
         ' Rows 1 to 5 hold the company details, so sections start after row 6.
         Riga = 6
-        rrcd1.Open(sql, cn, 1, 2)
+        rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         ' An empty result writes no section, no autofit and no footer.
         If Not rrcd1.EOF Then
             MastroPrecedente = ""
