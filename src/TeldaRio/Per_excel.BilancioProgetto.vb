@@ -62,10 +62,10 @@ Partial Module Per_excel
         rsconti = New ADODB.Recordset
         With rsconti
             .ActiveConnection = cn
-            ' A client-side cursor (3) makes RecordCount hold the real row count instead of -1.
-            .CursorType = 1
-            .LockType = 2
-            .CursorLocation = 3
+            ' A client-side cursor makes RecordCount hold the real row count instead of -1.
+            .CursorType = ADODB.CursorTypeEnum.adOpenKeyset
+            .LockType = ADODB.LockTypeEnum.adLockPessimistic
+            .CursorLocation = ADODB.CursorLocationEnum.adUseClient
         End With
         TblInput = "SELECT "
         TblInput = TblInput & " tmpbilancio.IdChiave, "
@@ -186,7 +186,7 @@ Partial Module Per_excel
         TblInput = TblInput & " GruppiCoGe.Dettagli "
 
 
-        rrcd1.Open(TblInput, cn, 1, 2)
+        rrcd1.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         ' With no entries in the range, the sub jumps to Fine, which runs Close_rrcd and SalvaXls
         ' on the empty report.
         If rrcd1.EOF() = True Then
