@@ -26,7 +26,7 @@ Partial Module Per_excel
         Dim Titolo_Progetto As String = ""
         'apertura archivio dati per lettura parametri
 
-        rs.Open("Select * from progetti where id = " & CDbl(C_Progetto), cn, 1, 2)
+        rs.Open("Select * from progetti where id = " & CDbl(C_Progetto), cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         ' When no project matches, the recordset is closed and the routine ends without loading
         ' or saving the workbook.
         If rs.EOF = True Then
@@ -133,7 +133,7 @@ Partial Module Per_excel
             On Error Resume Next
             .Close()
             On Error GoTo Errore
-            .Open(TblInput, cn, 1, 2)
+            .Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             ' An empty budget result skips the row loop and leaves the sheet with headers only.
             If .EOF = True Then
                 GoTo riprova
@@ -203,7 +203,7 @@ riprova:
 
         ' This recordset is reopened with the currency ids after the paste, when the Input sheet
         ' loop walks it for transfer totals, so it is closed only there.
-        rs.Open(TblInput, cn, 1, 2)
+        rs.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         MyXl.Visible = True
 
 
@@ -216,7 +216,7 @@ riprova:
         CmdValute.ActiveConnection = cn
         CmdValute.CommandText = "SELECT min(valuteloco.id) AS id FROM valuteloco where (valuteloco.IdSede = ?) or (valuteloco.id = 1001) GROUP BY valuteloco.Descrizione order by valuteloco.Descrizione"
         CmdValute.Parameters.Append(CmdValute.CreateParameter("IdSede", DataTypeEnum.adDouble, ParameterDirectionEnum.adParamInput, 8, IDSede))
-        rs.Open(CmdValute, , 1, 2)
+        rs.Open(CmdValute, , ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
 
         X = 6
@@ -274,7 +274,7 @@ riprova:
                     TblInput = TblInput & " idprogetto = " & C_Progetto
 
 
-                    rrcd1.Open(TblInput, cn, 1, 2)
+                    rrcd1.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                     If rrcd1.EOF = False Then
 
 
