@@ -9,8 +9,8 @@ Partial Module Per_excel
         verofalso = True
 
         rrcd1.ActiveConnection = cn
-        rrcd1.CursorType = 1
-        rrcd1.LockType = 2
+        rrcd1.CursorType = ADODB.CursorTypeEnum.adOpenKeyset
+        rrcd1.LockType = ADODB.LockTypeEnum.adLockPessimistic
 
         On Error GoTo Errrr
         iTries = 0
@@ -59,7 +59,7 @@ Prosegui:
         ' The staging table is emptied first, so it only ever holds rows from the latest import.
         EseguiSqlComm("Delete  From ContabilitaProgettoXLS")
         NumIntestazioni = 1
-        rrcd1.Open("ContabilitaProgettoXls", cn, 1, 2)
+        rrcd1.Open("ContabilitaProgettoXls", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         ' Data starts at sheet row 5. The blank-row counter is never reset, so the scan stops
         ' after 501 blank rows in total, not 501 consecutive ones.
