@@ -779,16 +779,15 @@ L0:
                 sql += vbCrLf & "            IdQuadro =  " & Quadro
                 sql += vbCrLf & " ORDER BY IdGruppiR, BudgetItem"
                 With rrcd0
-                    ' ADO cursor type 1 and lock type 2 are adOpenKeyset and adLockPessimistic.
-                    ' These let the rows be changed in place with Update.
-                    .Open(sql, cn, 1, 2)
+                    ' The keyset cursor and pessimistic lock let the rows be changed in place with Update.
+                    .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                     sql = "Select * "
                     sql += vbCrLf & " FROM BilancioSezioniContra"
                     sql += vbCrLf & " WHERE"
                     sql += vbCrLf & "            IdAreaBil =  " & I
                     ' Existing rows are walked in credit-side order, IdGruppiRa then BudgetItema.
                     sql += vbCrLf & " ORDER BY IdGruppiRa, BudgetItema"
-                    rrcd3.Open(sql, cn, 1, 2)
+                    rrcd3.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                     ' This branch adds no rows. The k-th quadro-4 row, in IdGruppiR, BudgetItem
                     ' order, lands on the k-th existing row, in IdGruppiRa, BudgetItema order,
                     ' with no check that the codes match. There must be at least as many existing
@@ -832,7 +831,7 @@ L0:
                 sql += vbCrLf & "      IdQuadro =  " & Quadro
                 sql += vbCrLf & " ORDER BY IdGruppiR, BudgetItem"
                 With rrcd0
-                    .Open(sql, cn, 1, 2)
+                    .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                     While Not .EOF
                         ' Pairing by code. The debit line is placed on a row of the same area
                         ' whose credit-side IdGruppiA equals this IdGruppi. Quotes in the code are
@@ -849,7 +848,7 @@ L0:
                         ' overwriting the first. When several rows qualify, the first one returned
                         ' is used.
                         sql += vbCrLf & "      IdGruppiD  IS null"
-                        rrcd3.Open(sql, cn, 1, 2)
+                        rrcd3.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                         ' When no free row has that credit code, a debit-only row is added. It
                         ' gets Ordine 5 and the header fields copied from the source row.
                         If rrcd3.EOF Then
@@ -921,13 +920,13 @@ L0:
                 sql += vbCrLf & "            IdQuadro =  " & Quadro
                 sql += vbCrLf & " ORDER BY IdGruppiR, BudgetItem"
                 With rrcd0
-                    .Open(sql, cn, 1, 2)
+                    .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                     sql = "Select * "
                     sql += vbCrLf & " FROM BilancioSezioniContra"
                     sql += vbCrLf & " WHERE"
                     sql += vbCrLf & "       IdAreaBil =  " & I
                     sql += vbCrLf & " ORDER BY IdGruppiRa, BudgetItema"
-                    rrcd3.Open(sql, cn, 1, 2)
+                    rrcd3.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                     ' As in CaricaDareBSC, the k-th quadro-6 row goes onto the k-th existing row,
                     ' matched by position only. No row is added, so enough rows for area 0 must
                     ' already exist.
@@ -970,7 +969,7 @@ L0:
                 sql += vbCrLf & "      IdQuadro =  " & Quadro
                 sql += vbCrLf & " ORDER BY IdGruppiR, BudgetItem"
                 With rrcd0
-                    .Open(sql, cn, 1, 2)
+                    .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                     While Not .EOF
                         sql = "Select * "
                         sql += vbCrLf & " FROM BilancioSezioniContra"
@@ -985,7 +984,7 @@ L0:
                         sql += vbCrLf & "      IdGruppiA  IS null"
 
 
-                        rrcd3.Open(sql, cn, 1, 2)
+                        rrcd3.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                         If rrcd3.EOF Then
                             rrcd3.AddNew()
                             rrcd3.Fields("IsoValuta").Value = .Fields("IsoValuta").Value
