@@ -248,11 +248,10 @@ Module ScritturaPagamento
 
             Dim rs As ADODB.Recordset = New ADODB.Recordset
             With rs
-                ' The id is joined straight into the SQL text. In ADO, cursor type 1 is
-                ' adOpenKeyset and lock type 2 is adLockPessimistic. Select * fetches the whole
+                ' The id is joined straight into the SQL text. Select * fetches the whole
                 ' contact row just to read one column. Each of these lookups runs its own query,
                 ' so reading Abi, Cab, ccorrente and IBAN takes four round trips.
-                .Open("Select * from contatti where idcontatto = " & Id_banca, cn, 1, 2)
+                .Open("Select * from contatti where idcontatto = " & Id_banca, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
                 If .EOF = False Then
                     If IsNt(.Fields("Abi").Value) = False Then
@@ -280,7 +279,7 @@ Module ScritturaPagamento
 
             Dim rs As ADODB.Recordset = New ADODB.Recordset
             With rs
-                .Open("Select * from contatti where idcontatto = " & Id_banca, cn, 1, 2)
+                .Open("Select * from contatti where idcontatto = " & Id_banca, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
                 If .EOF = False Then
                     If IsNt(.Fields("Cab").Value) = False Then
@@ -313,7 +312,7 @@ Module ScritturaPagamento
 
             Dim rs As ADODB.Recordset = New ADODB.Recordset
             With rs
-                .Open("Select * from contatti where idcontatto = " & Id_banca, cn, 1, 2)
+                .Open("Select * from contatti where idcontatto = " & Id_banca, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
                 If .EOF = False Then
                     If IsNt(.Fields("ccorrente").Value) = False Then
@@ -344,7 +343,7 @@ Module ScritturaPagamento
 
             Dim rs As ADODB.Recordset = New ADODB.Recordset
             With rs
-                .Open("Select * from contatti where idcontatto = " & Id_banca, cn, 1, 2)
+                .Open("Select * from contatti where idcontatto = " & Id_banca, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
                 If .EOF = False Then
                     If IsNt(.Fields("IBAN").Value) = False Then
@@ -378,7 +377,7 @@ Module ScritturaPagamento
 
             Dim rs As ADODB.Recordset = New ADODB.Recordset
             With rs
-                .Open("Select * from contatti where idcontatto = " & C_Contatto, cn, 1, 2)
+                .Open("Select * from contatti where idcontatto = " & C_Contatto, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
                 If .EOF = False Then
                     If IsNt(.Fields("Abi").Value) = False Then
@@ -410,7 +409,7 @@ Module ScritturaPagamento
 
             Dim rs As ADODB.Recordset = New ADODB.Recordset
             With rs
-                .Open("Select * from contatti where idcontatto = " & C_Contatto, cn, 1, 2)
+                .Open("Select * from contatti where idcontatto = " & C_Contatto, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
                 If .EOF = False Then
                     If IsNt(.Fields("Cab").Value) = False Then
@@ -441,7 +440,7 @@ Module ScritturaPagamento
 
             Dim rs As ADODB.Recordset = New ADODB.Recordset
             With rs
-                .Open("Select * from contatti where idcontatto = " & C_Contatto, cn, 1, 2)
+                .Open("Select * from contatti where idcontatto = " & C_Contatto, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
                 If .EOF = False Then
                     If IsNt(.Fields("ccorrente").Value) = False Then
@@ -470,7 +469,7 @@ Module ScritturaPagamento
 
             Dim rs As ADODB.Recordset = New ADODB.Recordset
             With rs
-                .Open("Select * from contatti where idcontatto = " & C_Contatto, cn, 1, 2)
+                .Open("Select * from contatti where idcontatto = " & C_Contatto, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
                 If .EOF = False Then
                     If IsNt(.Fields("IBAN").Value) = False Then
