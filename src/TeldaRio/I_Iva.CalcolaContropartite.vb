@@ -97,7 +97,7 @@ Partial Friend Class I_Iva
                 If DataDefinitivaLeggi(CDate(Data.Text)) = True Then
 
                 Else
-                    MsgBox(S_WrongDate, 16)
+                    MsgBox(S_WrongDate, MsgBoxStyle.Critical)
                     Data.Focus()
                     GoTo fine
 
@@ -199,7 +199,7 @@ fine:
             Val_Data = DataFattura.Text
             Formatta_data(Val_Data, Valida)
             If Valida = False Then
-                MsgBox(S_WrongData, 16)
+                MsgBox(S_WrongData, MsgBoxStyle.Critical)
                 Exit Sub
             Else
                 DataFattura.Text = Val_Data
@@ -207,7 +207,7 @@ fine:
             ' The invoice date must be on or before the registration date.
             If IsDate(Data.Text) AndAlso CDate(Data.Text) >= CDate(DataFattura.Text) Then
             Else
-                MsgBox(S_WrongData, 16)
+                MsgBox(S_WrongData, MsgBoxStyle.Critical)
                 Exit Sub
             End If
             NumeroFattura.Focus()
