@@ -193,7 +193,7 @@ errore:
         rrcd10 = New ADODB.Recordset
         On Error GoTo ERRore
         rrcd10.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
-        If rrcd10.State = 0 Then Exit Sub
+        If rrcd10.State = ADODB.ObjectStateEnum.adStateClosed Then Exit Sub
 
         P = 0
         PP# = 0
