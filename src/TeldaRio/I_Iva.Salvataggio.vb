@@ -366,7 +366,7 @@ Errore_e:
         Resume Errore_fine
 Errore_fine:
         On Error Resume Next
-        If rrcd1.State <> 0 Then
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
             rrcd1.CancelUpdate()
             rrcd1.Close()
         End If
