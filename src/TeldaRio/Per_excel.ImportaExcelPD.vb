@@ -160,7 +160,7 @@ OutNorec:
 ' closed.
 Chiudi:
 
-        If rrcd1.State <> 0 Then rrcd1.Close()
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd1.Close()
         MyXl.Application.Visible = False
         CloseExcel()
         On Error Resume Next
