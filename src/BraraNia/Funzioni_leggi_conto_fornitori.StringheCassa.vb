@@ -93,24 +93,24 @@ Partial Module Funzioni_leggi_conto_fornitori
         ' second the bank group.
         Ssql = "select * from TabellaContiUtiliTransfersHq where id > 9 order by id"
         Rs = New ADODB.Recordset
-        Rs.Open(Ssql, cn, 1, 2)
+        Rs.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Rs.MoveFirst()
         If Not IsNt(Rs.Fields("IdGruppo").Value) Then IdCassa = Rs.Fields("IdGruppo").Value
         Rs.MoveNext()
         If Not IsNt(Rs.Fields("IdGruppo").Value) Then IdBanca = Rs.Fields("IdGruppo").Value
         Rs.Close()
         Ssql = "select * from TabellaContiUtiliTransfersHq where id =2 "
-        Rs.Open(Ssql, cn, 1, 2)
+        Rs.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Rs.MoveFirst()
         If Not IsNt(Rs.Fields("IdGruppo").Value) Then idTransf = Rs.Fields("IdGruppo").Value
         Rs.Close()
         Ssql = "select * from TabellaContiUtiliTransfersHq where id =1 "
-        Rs.Open(Ssql, cn, 1, 2)
+        Rs.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Rs.MoveFirst()
         If Not IsNt(Rs.Fields("IdGruppo").Value) Then idtrasf1 = Rs.Fields("IdGruppo").Value
         Rs.Close()
         Ssql = "select * from TabellaContiUtiliTransfersHq where id =21 "
-        Rs.Open(Ssql, cn, 1, 2)
+        Rs.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Rs.MoveFirst()
         If Not IsNt(Rs.Fields("IdGruppo").Value) Then IdDonor = Rs.Fields("IdGruppo").Value
         Rs.Close()
@@ -119,7 +119,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         IdTerzi1 = 0
         IdTerzi = F_ContoTransfers()
         Ssql = "select * from TabellaContiUtiliTransfersHq where id =15 "
-        Rs.Open(Ssql, cn, 1, 2)
+        Rs.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Rs.MoveFirst()
         If Not IsNt(Rs.Fields("idconto").Value) Then IdTerzi1 = Rs.Fields("idconto").Value
         Rs.Close()
@@ -129,7 +129,7 @@ Partial Module Funzioni_leggi_conto_fornitori
     Function IdGruppoLeggiRecupero() As Integer
         Ssql = "select * from TabellaContiUtiliTransfersHq where id =20"
         Dim Rs As New ADODB.Recordset
-        Rs.Open(Ssql, cn, 1, 2)
+        Rs.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Rs.MoveFirst()
         ' The result is 0 (the Integer default) when IdGruppo fails the IsNt check.
         If Not IsNt(Rs.Fields("IdGruppo").Value) Then IdGruppoLeggiRecupero = Rs.Fields("IdGruppo").Value
@@ -139,7 +139,7 @@ Partial Module Funzioni_leggi_conto_fornitori
     Function IdContoLeggiRecupero() As Integer
         Ssql = "select * from TabellaContiUtiliTransfersHq where id =20"
         Dim Rs As New ADODB.Recordset
-        Rs.Open(Ssql, cn, 1, 2)
+        Rs.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Rs.MoveFirst()
         If Not IsNt(Rs.Fields("idconto").Value) Then IdContoLeggiRecupero = Rs.Fields("idconto").Value
         Rs.Close()
@@ -148,7 +148,7 @@ Partial Module Funzioni_leggi_conto_fornitori
     Function IdContoTransfers() As Integer
         Dim Rst As New ADODB.Recordset
         Ssql = "select * from TabellaContiUtiliTransfersHq where id =2"
-        Rst.Open(Ssql, cn, 1, 2)
+        Rst.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Rst.MoveFirst()
         If Not IsNt(Rst.Fields("idconto").Value) Then IdContoTransfers = Rst.Fields("idconto").Value
         Rst.Close()
@@ -157,7 +157,7 @@ Partial Module Funzioni_leggi_conto_fornitori
     Sub IdContoLeggiTransf(ByRef CassaLoco As Object, ByRef BancaLoco As Object)
         Dim rs As New ADODB.Recordset
         Ssql = "select * from TabellaContiUtiliTransfersHq where id >9 order by id"
-        rs.Open(Ssql, cn, 1, 2)
+        rs.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         rs.MoveFirst()
         If Not IsNt(rs.Fields("idconto").Value) Then CassaLoco = rs.Fields("idconto").Value
         rs.MoveNext()
@@ -197,7 +197,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         Stringa = "SELECT  IDConto From TabellaContiUtili "
         Stringa = Stringa & " where id = "
         Stringa = Stringa & " 31 "
-        rs.Open(Stringa, cn, 2, 2)
+        rs.Open(Stringa, cn, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockPessimistic)
         If Not rs.EOF Then
             rs.MoveFirst()
             If Not IsNt(rs.Fields("idconto").Value) Then
@@ -214,7 +214,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         With rs
             ' Quotes are doubled, but % and _ in the name still act as LIKE wildcards. An unknown
             ' name returns False.
-            .Open("select * from flagfatto where Descrizione like '" & Replace(CStr(Stringa), "'", "''") & "'", cn, 1, 2)
+            .Open("select * from flagfatto where Descrizione like '" & Replace(CStr(Stringa), "'", "''") & "'", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF Then
                 .Close()
                 Exit Function
@@ -234,7 +234,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         Dim rs As ADODB.Recordset
         rs = New ADODB.Recordset
         With rs
-            .Open("select * from flagfatto where Descrizione like '" & Replace(CStr(Stringa), "'", "''") & "'", cn, 1, 2)
+            .Open("select * from flagfatto where Descrizione like '" & Replace(CStr(Stringa), "'", "''") & "'", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF Then
                 .AddNew()
                 .Fields("descrizione").Value = Stringa
@@ -250,7 +250,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         On Error Resume Next
         If IsNt(C_Conto) = True Then Exit Function
         Dim A_Rec As New ADODB.Recordset
-        A_Rec.Open("select idconto from  TipoAnagrafica where idconto = " & C_Conto, cn, 1, 2)
+        A_Rec.Open("select idconto from  TipoAnagrafica where idconto = " & C_Conto, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If A_Rec.EOF = False Then
             If F_IdMastro(C_Conto) = 4 Then
                 F_ContoDebitoAanagrafica = True
@@ -300,7 +300,7 @@ Partial Module Funzioni_leggi_conto_fornitori
             ' The prefix is matched with LIKE on the cn_temp connection, so only badges that start
             ' with this type-and-office prefix are counted. When none exist, MAX gives one row
             ' with NULL, which becomes "00000", so the first badge ends in 00001.
-            .Open("select max(badge) as Massimo from contatti where badge like '" & Replace(Stip, "'", "''") & "%' order by massimo desc", cn_temp, 1, 2)
+            .Open("select max(badge) as Massimo from contatti where badge like '" & Replace(Stip, "'", "''") & "%' order by massimo desc", cn_temp, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             Dim EEE As String = ""
             If Not .EOF Then
                 If Not IsDBNull(.Fields("Massimo").Value) Then
@@ -351,7 +351,7 @@ Errore_Salvataggio:
         F_BadgeOk = False
         SS = "Select * FROM ContatoreBadge"
         SS = SS & " WHERE Base like '" & Replace(C_Temcs, "'", "''") & "'"
-        rrcd3.Open(SS, cn, 1, 2)
+        rrcd3.Open(SS, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         ' The shared recordset rrcd3 is closed on both paths before returning, so the next Open on
         ' it does not find it already open.
         If rrcd3.EOF Then
@@ -385,7 +385,7 @@ Errore_Salvataggio:
         SS = SS & " WHERE Base = '" & Replace(C_Temcs, "'", "''") & "'"
 
         On Error GoTo Errore_Salvataggio
-        rrcd3.Open(SS, cn, 1, 2)
+        rrcd3.Open(SS, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rrcd3.EOF Then
             rrcd3.AddNew()
         End If
