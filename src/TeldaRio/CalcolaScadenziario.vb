@@ -14,7 +14,7 @@ Module CalcolaScadenziario
         'visualizzare gli incassi e pagamenti per periodicit dei clienti e dei fornitori in base ai parametri del cliente e del fornitore
         rrcd5 = New ADODB.Recordset
         TblInput = "ElencoFilesScadenze"
-        rrcd5.Open(TblInput, cn, 1, 2)
+        rrcd5.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         'rispristina il valore false nella tabella elenco scadenze se  true x poter far  ricambiare
         While rrcd5.EOF = False
             ' Every flag is cleared first because tables still flagged fatto are skipped by the
@@ -34,7 +34,7 @@ Module CalcolaScadenziario
 
         'apri tabella elenco scadenze
         rrcd5 = New ADODB.Recordset
-        rrcd5.Open("ElencoFilesScadenze", cn, 1, 2)
+        rrcd5.Open("ElencoFilesScadenze", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
 
         ' Until the Resume Next set inside the loop, any error jumps to error_. That skips the
@@ -63,7 +63,7 @@ Module CalcolaScadenziario
 
                 'apre il file specifico da aggiornare
                 sql = "scadenzemensili"
-                rrcd0.Open(TblInput, cn, 1, 2)
+                rrcd0.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
                 'ciclo ulteriore per la tabella con i pagamenti incassi
 
@@ -147,7 +147,7 @@ Module CalcolaScadenziario
                         ' One ScadenzeMensili row per mese and anno. Both are numbers from Month
                         ' and Year, so they are concatenated without quotes.
                         sql = "select * from scadenzemensili where mese = " & mese & " and anno = " & anno
-                        rrcd1.Open(sql, cn, 1, 2)
+                        rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                         ' The first movement of a month creates its row and zeroes each total.
                         ' Later additions and the availability sum then start from 0 rather than
                         ' Null.
@@ -304,7 +304,7 @@ error_:
         ' Reached both after the last table and from any error raised before the loop's Resume
         ' Next. tot adds FidoCassa and the four saldo columns over all Banca rows.
         TblInput = "Banca"
-        rrcd0.Open(TblInput, cn, 1, 2)
+        rrcd0.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         tot = 0
         ' From here until err1 is set, errors are skipped. A missing or empty Banca table or an
         ' already closed recordset therefore does not stop the availability pass.
@@ -326,7 +326,7 @@ error_:
 datigenerali:
         ' trova il primo movimento di cassa
         TblInput = "DatiGenerali"
-        rrcd0.Open(TblInput, cn, 1, 2)
+        rrcd0.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         rrcd0.MoveFirst()
         DataInizio = rrcd0.Fields("DataCons").Value
         mese = Month(DataInizio)
@@ -351,7 +351,7 @@ datigenerali:
         ' The chain depends on ORDER BY Anno, mese. Each row's DispIniziale is the DispFinale of
         ' the row read just before it, so any other order carries balances into the wrong months.
         ' Months with no movements have no row and are simply passed over.
-        rrcd1.Open(sql, cn, 1, 2)
+        rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         ' The first remaining month opens with the bank total.
         Dim parziale As Decimal ' Double
         parziale = tot
@@ -387,7 +387,7 @@ err1:
     Public Sub Calcola_crediti()
         Dim idpagamento As Short = 11
         TblInput = "ElencoFilesscadenze"
-        rrcd0.Open(TblInput, cn, 1, 2)
+        rrcd0.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         rrcd0.MoveFirst()
         While rrcd0.EOF = False
             ' Jumping out leaves the cursor on the matching row, so the update below flags that
@@ -409,10 +409,10 @@ NoCambia:
         TblInput = "ClientiIncassi"
 
         TblInput2 = "CondizioniPagamento"
-        rrcd0.Open(TblInput, cn, 1, 2)
-        rrcd1.Open(tblinput1, cn, 1, 2)
-        rrcd2.Open(TblInput2, cn, 1, 2)
-        rrcd3.Open(TblInput3, cn, 1, 2)
+        rrcd0.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        rrcd1.Open(tblinput1, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        rrcd2.Open(TblInput2, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        rrcd3.Open(TblInput3, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         Dim rrc0_recordcount As Short = 0
         Dim rrc1_recordcount As Short = 0
@@ -553,7 +553,7 @@ NextFile2:
     Public Sub Calcola_Budget_Incassi()
         Dim idpagamento As Short = 12
         TblInput = "ElencoFilesscadenze"
-        rrcd0.Open(TblInput, cn, 1, 2)
+        rrcd0.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         rrcd0.MoveFirst()
         While rrcd0.EOF = False
             If rrcd0.Fields("IdTabella").Value = idpagamento Then GoTo cambia
@@ -573,10 +573,10 @@ NoCambia:
         TblInput = "BudgetVenditeIncassi"
 
         TblInput2 = "CondizioniPagamento"
-        rrcd0.Open(TblInput, cn, 1, 2)
-        rrcd1.Open(tblinput1, cn, 1, 2)
-        rrcd2.Open(TblInput2, cn, 1, 2)
-        rrcd3.Open(TblInput3, cn, 1, 2)
+        rrcd0.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        rrcd1.Open(tblinput1, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        rrcd2.Open(TblInput2, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        rrcd3.Open(TblInput3, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         Dim rrc0_recordcount As Short = 0
         Dim rrc1_recordcount As Short = 0
@@ -705,7 +705,7 @@ saltatutto:
         ' Calcola_scadenze_mese reads this ImportoPagamento, so its F24 totals reflect the last
         ' run of this method.
         tblinput1 = "F24Pagamenti"
-        rrcd0.Open(tblinput1, cn, 1, 2)
+        rrcd0.Open(tblinput1, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         ' With Resume Next a failing addition or subtraction is skipped, and the total keeps the
         ' value from the step before.
