@@ -23,7 +23,7 @@ Partial Module EmissioneFattura
         sql = sql & vbNewLine & " NotaIntestazione"
         sql = sql & vbNewLine & " where "
         sql = sql & vbNewLine & " NotaIntestazione.IdNota = " & NumeroNota
-        rrcd2.Open(sql, cn, 1, 2)
+        rrcd2.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
 
         sql = "Select "
@@ -32,7 +32,7 @@ Partial Module EmissioneFattura
         sql = sql & vbNewLine & " NotaDescrizone"
         sql = sql & vbNewLine & " where "
         sql = sql & vbNewLine & " IdNota = " & NumeroNota
-        rrcd3.Open(sql, cn, 1, 2)
+        rrcd3.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
 
         sql = "Select "
@@ -51,10 +51,10 @@ Partial Module EmissioneFattura
 
 
         ApriTabT()
-        rrcd0.Open(sql, cn, 1, 2)
+        rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
 
-        rrcd1.Open("Fattura" & NomePc, cn_temp, 1, 2)
+        rrcd1.Open("Fattura" & NomePc, cn_temp, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         ' An aggregate without GROUP BY returns one row, so this loop normally adds a single
         ' record.
@@ -155,9 +155,9 @@ Partial Module EmissioneFattura
         ' The header recordset is released here so that rrcd2 can be reused for the schedule
         ' table.
         rrcd2.Close()
-        rrcd0.Open(sql, cn, 1, 2)
+        rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
-        rrcd2.Open("ScadenzeFattura" & NomePc, cn_temp, 1, 2)
+        rrcd2.Open("ScadenzeFattura" & NomePc, cn_temp, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         Stringa = ""
         Do While rrcd0.EOF = False
