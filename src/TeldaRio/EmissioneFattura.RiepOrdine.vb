@@ -15,7 +15,7 @@ Partial Module EmissioneFattura
         ' This permanently rewrites OrdineDettaglio, on every row and not only those in the range,
         ' so "--" never reaches the copied descriptions.
         sql = "select descrizione from OrdineDettaglio where descrizione like '%--%'"
-        rrcd0.Open(sql, cn, 1, 2, -1)
+        rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic, ADODB.CommandTypeEnum.adCmdUnspecified)
         Do While Not rrcd0.EOF
             rrcd0.Fields("descrizione").Value = Replace(rrcd0.Fields("descrizione").Value, "--", " ")
             rrcd0.Update()
@@ -77,10 +77,10 @@ Partial Module EmissioneFattura
 
         ApriTabT()
 
-        rrcd0.Open(sql, cn, 1, 2, -1)
+        rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic, ADODB.CommandTypeEnum.adCmdUnspecified)
 
         ' The work table name is made per machine from NomePc and lives on cn_temp, not on cn.
-        rrcd1.Open("Ordine" & NomePc, cn_temp, 1, 2, -1)
+        rrcd1.Open("Ordine" & NomePc, cn_temp, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic, ADODB.CommandTypeEnum.adCmdUnspecified)
         Do While Not rrcd0.EOF
             With rrcd1
                 .AddNew()
@@ -214,7 +214,7 @@ Partial Module EmissioneFattura
         sql = sql & vbCrLf & " and " & StringaData(DataFine)
         sql = sql & vbCrLf & " group by"
         sql = sql & vbCrLf & " ordinePiede.Descrizione"
-        rrcd0.Open(sql, cn, 1, 2, -1)
+        rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic, ADODB.CommandTypeEnum.adCmdUnspecified)
 
         Do While Not rrcd0.EOF
             Dim Impo As Decimal
