@@ -209,7 +209,7 @@ DataFalse:
         ' The global balance is all ClientiCrediti debits minus all collected instalments, e.g.
         ' 10,000.00 less 3,500.00 shows 6,500.00. It ignores every filter and the cutoff. It is
         ' computed only here, so Command9 and filter changes do not refresh it.
-        rrcd0.Open((TblInput2), cn, 1, 2, -1)
+        rrcd0.Open((TblInput2), cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic, ADODB.CommandTypeEnum.adCmdUnspecified)
         On Error Resume Next
         If Not rrcd0.EOF Then
             rrcd0.MoveFirst()
@@ -219,7 +219,7 @@ DataFalse:
         End If
         rrcd0.Close()
         TblInput2 = "SELECT sum( ImportoPagato) AS sommafatture FROM ClientiRateIncassi"
-        rrcd0.Open((TblInput2), cn, 1, 2, -1)
+        rrcd0.Open((TblInput2), cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic, ADODB.CommandTypeEnum.adCmdUnspecified)
         If Not rrcd0.EOF Then
             rrcd0.MoveFirst()
             C_Saldo = C_Saldo - rrcd0.Fields("sommafatture").Value
