@@ -27,7 +27,7 @@ Module GestioneDifferenzecambi
         ' Any failing statement shows its message, saves the SQL text and resumes at the next
         ' statement, so one failed UPDATE does not stop the other year and currency groups.
         On Error GoTo L1
-        rrcd30.Open(sql, cn, 1, 2)
+        rrcd30.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Passo_attuale = 0
         If rrcd30.EOF Then
             MsgBox(S_NoRcd())
@@ -114,7 +114,7 @@ L1:
         If Not IsNothing.IsNt(Id_Progetto) Then sql = sql & vbCrLf & " and IdProgetto=" & Id_Progetto
         ' Cursor type 1 is keyset and lock type 2 is pessimistic. This makes RecordCount usable
         ' and lets each row be updated in place.
-        rrcd30.Open(sql, cn, 1, 2)
+        rrcd30.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Passo_attuale = 0
         If rrcd30.EOF Then
             MsgBox(S_NoRcd())
@@ -184,7 +184,7 @@ L1:
         If Not IsNothing.IsNt(Id_Progetto) Then sql = sql & vbCrLf & " and IdProgetto=" & Id_Progetto
         ' Cursor type 1 is keyset and lock type 2 is pessimistic, so RecordCount is usable and
         ' rows can be updated in place.
-        rrcd30.Open(sql, cn, 1, 2)
+        rrcd30.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Passo_attuale = 0
         If rrcd30.EOF Then
             MsgBox(S_NoRcd())
