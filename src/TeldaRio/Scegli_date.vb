@@ -584,7 +584,7 @@ Friend Class Scegli_date
             'Apro il recordset Principale
             On Error GoTo Eccola
             ' Cursor type 1 and lock type 2 are ADO's keyset cursor and pessimistic lock.
-            rrcd0.Open(sql, cn, 1, 2)
+            rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             ' With no rows the bar stays hidden, P is not recomputed and the loop below does not
             ' run, so the report opens on an empty table.
             If rrcd0.EOF = False Then
@@ -600,7 +600,7 @@ Friend Class Scegli_date
             End If
             ' The temp table is opened on cn_temp, not cn. The keyset cursor with pessimistic lock
             ' lets AddNew and Update write each row.
-            rrcd1.Open("CertificatiEstrazioneF24" & NomePc, cn_temp, 1, 2)
+            rrcd1.Open("CertificatiEstrazioneF24" & NomePc, cn_temp, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             Do While rrcd0.EOF = False
                 With rrcd1
                     .AddNew()
@@ -784,7 +784,7 @@ Eccola:
         ' The end date defaults to the latest transaction date. The aggregate always returns one
         ' row, and on an empty table its value is Null, so the box stays blank. Errors in this
         ' method are ignored.
-        rrcd0.Open("select max(datatransazione) as Datareport from partitadoppia", cn, 1, 2)
+        rrcd0.Open("select max(datatransazione) as Datareport from partitadoppia", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If IsNothing.IsNt(rrcd0.Fields("DataReport").Value) = False And rrcd0.EOF = False Then
             Me.Datafine.Text = CDate(rrcd0.Fields("DataReport").Value)
         End If
