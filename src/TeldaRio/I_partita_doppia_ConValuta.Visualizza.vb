@@ -56,10 +56,10 @@ Partial Class I_partita_doppia_ConValuta
 
     Private Sub Data_Leave(sender As Object, e As EventArgs) Handles Data.Leave
         ' Falls back to the current year when the field is empty or not a valid date.
-        Dim motosl As Integer = DateAndTime.Year(Today)
+        Dim Anno As Integer = DateAndTime.Year(Today)
         If Not IsNt(Data.Text) Then
             If IsDate(Data.Text) Then
-                motosl = DateAndTime.Year(Data.Text)
+                Anno = DateAndTime.Year(Data.Text)
             End If
         End If
         sql = "SELECT ID,TitoloBreve"
@@ -67,10 +67,10 @@ Partial Class I_partita_doppia_ConValuta
         ' A project is listed when it started in or before the year and its extension runs into or
         ' past it (or it has no extension date). For 2024, a project started in 2022 and extended to
         ' 2025 matches.
-        sql = sql & " WHERE   ((YEAR(IdDateStart) <  " & motosl & " ) OR " & _
-            "   (YEAR(IdDateStart) =  " & motosl & " )) AND " & _
-            "    ((YEAR(IdDateProroga) >  " & motosl & " ) OR " & _
-            "  (YEAR(IdDateProroga) =  " & motosl & " ) OR (IdDateProroga IS NULL)) "
+        sql = sql & " WHERE   ((YEAR(IdDateStart) <  " & Anno & " ) OR " & _
+            "   (YEAR(IdDateStart) =  " & Anno & " )) AND " & _
+            "    ((YEAR(IdDateProroga) >  " & Anno & " ) OR " & _
+            "  (YEAR(IdDateProroga) =  " & Anno & " ) OR (IdDateProroga IS NULL)) "
 
         sql &= " ORDER BY Titolobreve"
         CaricaCB(DcProgetto, sql, "TitoloBreve", "id")
