@@ -316,25 +316,25 @@ Partial Class CespitiCorrezione
     ''' </summary>
     Private Sub Inizio_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Inizio.KeyPress
         Dim mykey As Short = Asc(e.KeyChar)
-        Dim ik05 As String
-        Dim rc05 As Boolean
+        Dim Val_Data As String
+        Dim valida As Boolean
         If mykey = 13 Or mykey = 9 Then
-            ik05 = Inizio.Text
-            Call Formatta_data(ik05, rc05)
-            If (Not rc05) And (Not IsNothing.IsNt(ik05)) Then
+            Val_Data = Inizio.Text
+            Call Formatta_data(Val_Data, valida)
+            If (Not valida) And (Not IsNothing.IsNt(Val_Data)) Then
                 With Inizio
                     .Select(0, Len(.Text))
                 End With
                 Exit Sub
             End If
-            If rc05 Then
+            If valida Then
                 ' CDate throws if DataAcquisto does not hold a date, so the purchase date must be
                 ' filled before the start date is confirmed.
-                If CDate(ik05) < CDate(DataAcquisto.Text) Then
+                If CDate(Val_Data) < CDate(DataAcquisto.Text) Then
                     MsgBox(S_EnterDate)
                     Exit Sub
                 End If
-                Inizio.Text = ik05
+                Inizio.Text = Val_Data
                 ' The year of the new start date changes which depreciation accounts are listed,
                 ' so the list is reloaded before focus moves on.
                 Call CaricaDcBItemAmmortamento()
