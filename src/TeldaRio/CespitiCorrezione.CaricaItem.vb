@@ -388,17 +388,17 @@ Partial Class CespitiCorrezione
         ' An empty QuotaAmmAcc counts as zero; once the first three boxes are filled, every
         ' filled box must hold text that CDbl can convert, or CDbl throws.
         Dim Quota2 As Double = If(IsNothing.IsNt(QuotaAmmAcc.Text), 0, CDbl(QuotaAmmAcc.Text))
-        Dim Conversion As Double
-        Conversion = (Importo1 * Quota1) / 100
+        Dim Ammortamento As Double
+        Ammortamento = (Importo1 * Quota1) / 100
         If Not IsNothing.IsNt(Quota2) Then
 
-            Conversion = Conversion + ((Importo1 * Quota2) / 100)
+            Ammortamento = Ammortamento + ((Importo1 * Quota2) / 100)
 
         End If
 
         ' Math.Round with two digits rounds a midpoint to the even neighbour, so 12.345 becomes
         ' 12.34.
-        F_CalcolaAmm = Math.Round(Conversion, 2)
+        F_CalcolaAmm = Math.Round(Ammortamento, 2)
 
     End Function
     ''' <summary>
@@ -420,12 +420,12 @@ Partial Class CespitiCorrezione
         Dim Euro1 As Double = CDbl(Euro.Text)
         Dim Quota1 As Double = CDbl(QuotaAmm.Text)
         Dim Quota2 As Double = If(IsNothing.IsNt(QuotaAmmAcc.Text), 0, CDbl(QuotaAmmAcc.Text))
-        Dim Conversion As Double
-        Conversion = (Euro1 * Quota1) / 100
+        Dim Ammortamento As Double
+        Ammortamento = (Euro1 * Quota1) / 100
         If Not IsNothing.IsNt(Quota2) Then
-            Conversion = Conversion + ((Euro1 * Quota2) / 100)
+            Ammortamento = Ammortamento + ((Euro1 * Quota2) / 100)
         End If
-        F_CalcolaAmmE = Math.Round(Conversion, 2)
+        F_CalcolaAmmE = Math.Round(Ammortamento, 2)
     End Function
     Private Sub ImportoAmm_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ImportoAmm.KeyUp
         ' F9 without Shift fills the field; e.Shift is a Boolean, so comparing it with 0 tests for
