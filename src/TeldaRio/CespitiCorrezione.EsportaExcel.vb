@@ -174,7 +174,7 @@ Partial Class CespitiCorrezione
         Exit Sub
 ErroreEsporta:
         MsgBox("Esportazione in Excel non riuscita: " & Err.Description, MsgBoxStyle.Exclamation)
-        If rrcd1.State <> 0 Then rrcd1.Close()
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd1.Close()
 
     End Sub
 
