@@ -208,7 +208,7 @@ Partial Class PreparaMastri_Acces
         Exit Sub
 L0:
         MsgBox(Err.Description)
-        If rrcd3.State <> 0 Then rrcd3.Close()
+        If rrcd3.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd3.Close()
 
         Exit Sub
     End Sub
