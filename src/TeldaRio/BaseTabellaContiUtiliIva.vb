@@ -41,8 +41,8 @@ Friend Class BaseTabellaContiUtiliIva
 
         ' Cursor type 1 (keyset) and lock type 2 (pessimistic) give an updatable recordset, which
         ' the Fields assignments and Update below need.
-        If rrcd1.State <> 0 Then
-            If rrcd1.EditMode <> 0 Then rrcd1.CancelUpdate()
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
             rrcd1.Close()
         End If
         rrcd1.Open("Select * from IvaTabellaContiUtili  where Id = " & C_Autonumber, cn, 1, 2)
