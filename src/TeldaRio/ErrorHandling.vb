@@ -493,7 +493,7 @@ L0:     On Error GoTo L1
         End If
         Nr_Contatore = rrcd30.Fields("Contatore").Value
         rrcd30.Close()
-L1:     If rrcd30.State <> 0 Then rrcd30.Close()
+L1:     If rrcd30.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd30.Close()
         Dim maxpn As Double
         maxpn = F_MAxPn()
 
