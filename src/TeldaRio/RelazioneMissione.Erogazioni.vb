@@ -29,7 +29,7 @@ Partial Public Class RelazioneMissione
         ' Cursor type 1 is a keyset cursor. It supports the MoveLast and RecordCount used below to
         ' size the table before filling it.
         rrcd3.Open(sql, cn, 1, 2)
-        If rrcd3.State = 0 Then Exit Sub
+        If rrcd3.State = ADODB.ObjectStateEnum.adStateClosed Then Exit Sub
 
 
         WdAddSpazio()
@@ -65,7 +65,7 @@ Partial Public Class RelazioneMissione
 
 
             rrcd2.Open(sql, cn, 1, 2)
-            If rrcd2.State = 0 Then rrcd3.Close() : Exit Sub
+            If rrcd2.State = ADODB.ObjectStateEnum.adStateClosed Then rrcd3.Close() : Exit Sub
 
 
             Dim CC As Integer
@@ -247,7 +247,7 @@ Errore:
 
 
         rrcd3.Open(sql, cn, 1, 2)
-        If rrcd3.State = 0 Then Exit Sub
+        If rrcd3.State = ADODB.ObjectStateEnum.adStateClosed Then Exit Sub
 
         WdAddSpazio()
         WdAddText("Natura delle erogazioni liberali ricevute")
@@ -260,7 +260,7 @@ Errore:
             sql = SqlErogazioni("IdAreaBil =" & CLng(rrcd3.Fields("IdAreaBil").Value))
 
             rrcd2.Open(sql, cn, 1, 2)
-            If rrcd2.State = 0 Then rrcd3.Close() : Exit Sub
+            If rrcd2.State = ADODB.ObjectStateEnum.adStateClosed Then rrcd3.Close() : Exit Sub
 
             Dim CC As Integer
             CC = 0
