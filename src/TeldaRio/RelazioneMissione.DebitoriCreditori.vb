@@ -103,7 +103,7 @@ Partial Public Class RelazioneMissione
         ' Cursor type 1 (keyset) lets the recordset move backward, which MoveLast, RecordCount and
         ' MoveFirst below rely on.
         rrcd2.Open(sql, cn, 1, 2)
-        If rrcd2.State = 0 Then Exit Sub
+        If rrcd2.State = ADODB.ObjectStateEnum.adStateClosed Then Exit Sub
 
         Dim ripetizioni As Integer
 
@@ -307,7 +307,7 @@ Errore:
         ' description text.
         sql &= vbCrLf & " order by IdTipo"
         rrcd1.Open(sql, cn, 1, 2)
-        If rrcd1.State = 0 Then Exit Sub
+        If rrcd1.State = ADODB.ObjectStateEnum.adStateClosed Then Exit Sub
 
         GestisciWord.WDVaiAllaFine()
 
