@@ -285,7 +285,7 @@ Partial Public Class RelazioneMissione
 L1:
         MsgBox(Err.Description)
         Errore = True
-        If rrcd1.State <> 0 Then
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
             rrcd1.CancelUpdate()
             rrcd1.Close()
         End If
