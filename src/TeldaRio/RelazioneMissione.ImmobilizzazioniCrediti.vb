@@ -123,7 +123,7 @@ On Error GoTo Err_
             
             ' Moving to the last record fills RecordCount. The extra row is for the heading.
             rrcd2.Open(sql, cn, 1, 2)
-            If rrcd2.State = 0 Then rrcd3.Close() : Exit Sub
+            If rrcd2.State = ADODB.ObjectStateEnum.adStateClosed Then rrcd3.Close() : Exit Sub
             Righe = 1
             If Not rrcd2.EOF Then
                 rrcd2.MoveLast()
@@ -222,7 +222,7 @@ On Error GoTo Err_
         Exit Sub
 Err_:
         MsgBox(Err.Description)
-        If rrcd3.State = 0 Then Exit Sub
+        If rrcd3.State = ADODB.ObjectStateEnum.adStateClosed Then Exit Sub
         Resume Next
 
     End Sub
