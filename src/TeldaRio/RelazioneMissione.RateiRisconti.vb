@@ -146,7 +146,7 @@ Partial Public Class RelazioneMissione
 
                 Riga = Riga + 1
 
-                While rrcd2 IsNot Nothing AndAlso (rrcd2.State And 1) = 1 AndAlso rrcd2.EOF() = False
+                While rrcd2 IsNot Nothing AndAlso (rrcd2.State And ADODB.ObjectStateEnum.adStateOpen) = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd2.EOF() = False
 
                     Dettagli = rrcd2.Fields("Dettagli").Value
 
