@@ -138,7 +138,7 @@ Partial Public Class RelazioneMissione
                 Dim LConto As String
                 Dim deta As String
                 Dim descr As String
-                Dim mokb As String
+                Dim apertura As String
                 Dim depo As String
                 Dim pre As String
 
@@ -161,9 +161,9 @@ Partial Public Class RelazioneMissione
                     ' A null sum means no matching lines and is shown as zero. FormatNumber uses
                     ' the regional separators, so 1234.5 becomes "1,234.50" or "1.234,50".
                     If Not IsDBNull(rrcd2("Apertura").Value) Then
-                        mokb = FormatNumber(rrcd2("Apertura").Value, 2)
+                        apertura = FormatNumber(rrcd2("Apertura").Value, 2)
                     Else
-                        mokb = FormatNumber(0, 2)
+                        apertura = FormatNumber(0, 2)
                     End If
 
                     If Not IsDBNull(rrcd2("Incrementi").Value) Then
@@ -183,7 +183,7 @@ Partial Public Class RelazioneMissione
                     .Cell(i, 1).Range.Text = LConto
                     .Cell(i, 2).Range.Text = deta
                     .Cell(i, 3).Range.Text = descr
-                    .Cell(i, 4).Range.Text = mokb
+                    .Cell(i, 4).Range.Text = apertura
                     .Cell(i, 5).Range.Text = pre
                     .Cell(i, 6).Range.Text = depo
 
