@@ -195,18 +195,18 @@ Friend Class BaseTabellaContiUtiliIva
 
 
         Apri_Cs()
-        Dim dts2997 As New DataTable
+        Dim dts As New DataTable
         Dim dtsBS As BindingSource
 
         Command = cs.CreateCommand
         Command.CommandText = sql
         StringaExportDataGrid2 = Command.CommandText
-        dts2997.Clear()
-        dts2997.Load(Command.ExecuteReader)
+        dts.Clear()
+        dts.Load(Command.ExecuteReader)
         Command.Dispose()
         DataGrid2.InitializeLifetimeService()
 
-        dtsBS = New BindingSource(dts2997, Nothing)
+        dtsBS = New BindingSource(dts, Nothing)
         DataGrid2.ReadOnly = False
         DataGrid2.DataSource = dtsBS
 
