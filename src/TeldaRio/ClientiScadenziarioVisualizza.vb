@@ -216,12 +216,12 @@ L0:
 
 	Private Sub EsportaInExcel()
 		Dim NomeForm As String
-		Dim Tlk As String
+		Dim NomeFile As String
 
 		If DataGrid1 Is Nothing Then Exit Sub
 
-		Tlk = NomeFolderTemp & "\ExpForm.xlsx"
-		GetExcel(Tlk)
+		NomeFile = NomeFolderTemp & "\ExpForm.xlsx"
+		GetExcel(NomeFile)
 
 		MyXl.Application.Visible = True
 		FocusSheet("ExpForm")
