@@ -151,9 +151,9 @@ Partial Friend Class M_Iva
 		If Asc(e.KeyChar) <> 13 Then Exit Sub
 		Val_Data = DataFattura.Text
 		Formatta_data(Val_Data, Valida)
-		If Not Valida Then MsgBox(S_WrongData, 16) : Exit Sub
+		If Not Valida Then MsgBox(S_WrongData, MsgBoxStyle.Critical) : Exit Sub
 		DataFattura.Text = Val_Data
-		If CDate(Data.Text) < CDate(DataFattura.Text) Then MsgBox(S_WrongData, 16) : Exit Sub
+		If CDate(Data.Text) < CDate(DataFattura.Text) Then MsgBox(S_WrongData, MsgBoxStyle.Critical) : Exit Sub
 		NumeroFattura.Focus()
 	End Sub
 
