@@ -1,7 +1,7 @@
 Imports System.IO
 Imports Xunit
 
-''' <summary>The two jobs of BraraNia's form Avvio: the server check (B-01) and "Crea DataBase".</summary>
+''' <summary>The two jobs of BraraNia's form Avvio: the server check and "Crea DataBase".</summary>
 Public Class SetupTests
 
     Private Shared Function FormAvvio() As Avvio

@@ -499,7 +499,7 @@ Public Class ContabilitaTests
         Schermo.Completa(Sub() f.Command4.PerformClick())
     End Sub
 
-    ''' <summary>T-B01g: the entry form's "Saldo Conto" of a picked group leaves out the lines of the closed year (to contatorepd's IdDate).</summary>
+    ''' <summary>The entry form's "Saldo Conto" of a picked group leaves out the lines of the closed year (to contatorepd's IdDate).</summary>
     <Fact>
     Public Sub TheEntryFormsBalanceOfAGroupLeavesOutTheClosedYear()
         Dim m As Avvio_contabilita = Contabilita()

@@ -58,7 +58,7 @@ Public Class IvaTests
         Return numero
     End Function
 
-    ''' <summary>The lines without a code the balances view joins or totals on (T-B22): such a line drops out of its balances and totals.</summary>
+    ''' <summary>The lines without a code the balances view joins or totals on: such a line drops out of its balances and totals.</summary>
     Private Const SenzaCodici As String = " AND (IdModulo IS NULL OR IdQuadro IS NULL OR IdMacro IS NULL OR IdAreaBil IS NULL OR IdGruppi IS NULL)"
 
     <Fact>
@@ -82,7 +82,7 @@ Public Class IvaTests
         Return CInt(Programma.Valore(db, "SELECT IdNum FROM IvaTrattamento WHERE Sigla = N'P_22'"))
     End Function
 
-    ''' <summary>T-B48's purchase: at a partly deductible code, the deductible half of the VAT goes to the purchase VAT account and the rest to the line's cost account, with no message but the invoice's number.</summary>
+    ''' <summary>At a partly deductible code, the deductible half of the VAT goes to the purchase VAT account and the rest to the line's cost account, with no message but the invoice's number.</summary>
     <Fact>
     Public Sub APartlyDeductiblePurchasePostsTheRestOfItsVatOnTheCost()
         Dim messaggi As List(Of String) = Nothing
@@ -94,7 +94,7 @@ Public Class IvaTests
         Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*)" & righe & SenzaCodici)))
     End Sub
 
-    ''' <summary>T-B43: the invoice is found in I_iva_Modifica; in M_Iva its cost line's amount (T-B43l) and the supplier's invoice number are changed, and the save writes the entry back with its new VAT line.</summary>
+    ''' <summary>The invoice is found in I_iva_Modifica; in M_Iva its cost line's amount and the supplier's invoice number are changed, and the save writes the entry back with its new VAT line.</summary>
     <Fact>
     Public Sub AnInvoiceIsCorrectedAndItsLinesWrittenBack()
         Dim iva As Avvio_Iva = MenuIva()
@@ -147,7 +147,7 @@ Public Class IvaTests
         End Using
     End Function
 
-    ''' <summary>T-B53: the purchase register of the year is printed: StampaIva lists the invoice, and the Access report is asked for.</summary>
+    ''' <summary>The purchase register of the year is printed: StampaIva lists the invoice, and the Access report is asked for.</summary>
     <Fact>
     Public Sub TheYearVatRegisterListsTheInvoice()
         Dim iva As Avvio_Iva = MenuIva()
@@ -198,7 +198,7 @@ Public Class IvaTests
         Assert.Equal(0D, CDec(Programma.Valore(Db, "SELECT SUM(ABS(AImponibileValuta - AImponibileEuro) + ABS(VImponibileValuta - VImponibileEuro)) FROM liquidazioneiva")))
     End Sub
 
-    ''' <summary>T-B49: the provisional periodic settlement of January is computed into liquidazioneiva and its Access report asked for.</summary>
+    ''' <summary>The provisional periodic settlement of January is computed into liquidazioneiva and its Access report asked for.</summary>
     <Fact>
     Public Sub ThePeriodicSettlementHoldsTheInvoiceVat()
         Dim p As I_IvaPreparaStampe = Liquidazioni()
@@ -209,7 +209,7 @@ Public Class IvaTests
         Schermo.Esegui(Sub() p.Close())
     End Sub
 
-    ''' <summary>T-B50: the provisional annual settlement of 2026 (ElaboraAnnuale, then ElaboraIntraAnnuale).</summary>
+    ''' <summary>The provisional annual settlement of 2026 (ElaboraAnnuale, then ElaboraIntraAnnuale).</summary>
     <Fact>
     Public Sub TheAnnualSettlementHoldsTheInvoiceVat()
         Dim p As I_IvaPreparaStampe = Liquidazioni()
@@ -220,7 +220,7 @@ Public Class IvaTests
         Schermo.Esegui(Sub() p.Close())
     End Sub
 
-    ''' <summary>T-B47: the default VAT treatment of cash takings is stored when chosen in TraivaCorrispettivi.</summary>
+    ''' <summary>The default VAT treatment of cash takings is stored when chosen in TraivaCorrispettivi.</summary>
     <Fact>
     Public Sub TheTakingsDefaultTreatmentIsStored()
         Dim iva As Avvio_Iva = MenuIva()
@@ -279,7 +279,7 @@ Public Class IvaTests
         Return messaggi
     End Function
 
-    ''' <summary>T-B45: the takings are split into cash 122, revenue 100 and the takings' VAT 22 (IvaTabellaContiUtili row 4), with a takings number.</summary>
+    ''' <summary>The takings are split into cash 122, revenue 100 and the takings' VAT 22 (IvaTabellaContiUtili row 4), with a takings number.</summary>
     <Fact>
     Public Sub TakingsArePostedWithTheirVat()
         ContiDel2026()
@@ -292,7 +292,7 @@ Public Class IvaTests
         Assert.Equal(22D, CDec(Programma.Valore(Db, "SELECT EuroPrelievi" & righe & " AND TraIva = 99 AND IdGruppo = 118001")))
     End Sub
 
-    ''' <summary>T-B44 and T-B46: takings whose VAT line was damaged are listed by the error search; a double-click opens them in I_IvaCorrispettiviCor, whose save rewrites them balanced, on their own date.</summary>
+    ''' <summary>Takings whose VAT line was damaged are listed by the error search; a double-click opens them in I_IvaCorrispettiviCor, whose save rewrites them balanced, on their own date.</summary>
     <Fact>
     Public Sub UnbalancedTakingsAreFoundAndRewritten()
         ContiDel2026()
@@ -332,7 +332,7 @@ Public Class IvaTests
         Assert.Equal(New Date(2026, 3, 26), CDate(Programma.Valore(Db, "SELECT UltimaDataCorrispettiviV FROM ivasezionale WHERE id = 1")))
     End Sub
 
-    ''' <summary>T-B48: a new treatment code (type Imponibile, 5%) is saved when its description is left; a sigla that doesn't start with its type's prefix is refused with the code's message and rebuilt.</summary>
+    ''' <summary>A new treatment code (type Imponibile, 5%) is saved when its description is left; a sigla that doesn't start with its type's prefix is refused with the code's message and rebuilt.</summary>
     <Fact>
     Public Sub ATreatmentCodeIsSavedOnlyWithItsTypePrefix()
         Dim iva As Avvio_Iva = MenuIva()
@@ -381,7 +381,7 @@ Public Class IvaTests
     Private Const Definitivo As String = "ProvaIvaDef"
     Private Const DbDef As String = "CogeETSProvaIvaDef"
 
-    ''' <summary>T-B51: the final periodic settlement of January 2026 stores the month's VAT balance in Ivamensile, moves the registers' last dates to 1 February and asks for its report.</summary>
+    ''' <summary>The final periodic settlement of January 2026 stores the month's VAT balance in Ivamensile, moves the registers' last dates to 1 February and asks for its report.</summary>
     <Fact>
     Public Sub TheFinalPeriodicSettlementStoresTheMonthAndMovesTheRegisters()
         Dim p As I_IvaPreparaStampe = Liquidazioni(Definitivo)
@@ -395,7 +395,7 @@ Public Class IvaTests
         Schermo.Esegui(Sub() p.Close())
     End Sub
 
-    ''' <summary>T-B52: the final annual settlement of 2026, run in the window of January's final periodic one, stores the year's balance at 31 December and moves the settlement date there.</summary>
+    ''' <summary>The final annual settlement of 2026, run in the window of January's final periodic one, stores the year's balance at 31 December and moves the settlement date there.</summary>
     <Fact>
     Public Sub TheFinalAnnualSettlementStoresTheYear()
         Dim p As I_IvaPreparaStampe = Liquidazioni(Definitivo)
@@ -412,7 +412,7 @@ Public Class IvaTests
         Schermo.Esegui(Sub() p.Close())
     End Sub
 
-    ''' <summary>T-B54: the purchase register of the month after the last final print, printed in final: the invoice of that month is in the final register (stampaIvaOr<PC>) with its VAT, and the register's last printed date, number and page move on.</summary>
+    ''' <summary>The purchase register of the month after the last final print, printed in final: the invoice of that month is in the final register (stampaIvaOr<PC>) with its VAT, and the register's last printed date, number and page move on.</summary>
     <Fact>
     Public Sub TheFinalMonthRegisterMovesTheRegisterOn()
         Dim iva As Avvio_Iva = MenuIva(Definitivo)
@@ -458,7 +458,7 @@ Public Class IvaTests
         Schermo.Esegui(Sub() r.Close())
     End Sub
 
-    ''' <summary>T-B42, sales: an invoice to a customer of 1,000 + 22% on the project's revenue account gets a sales number, its VAT on the sales VAT account (IvaTabellaContiUtili row 2).</summary>
+    ''' <summary>Sales: an invoice to a customer of 1,000 + 22% on the project's revenue account gets a sales number, its VAT on the sales VAT account (IvaTabellaContiUtili row 2).</summary>
     <Fact>
     Public Sub ASalesInvoiceIsPostedWithItsVat()
         ContiDel2026()
