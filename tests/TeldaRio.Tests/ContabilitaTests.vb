@@ -275,8 +275,8 @@ Public Class ContabilitaTests
         Next
         Assert.DoesNotContain(7001, Numeri(f.DataGrid10))
         Assert.True(IO.File.Exists(Salva(Sub() f.Command8.PerformClick(), "Find_error")))
-        Dim m2 As List(Of String) = Schermo.Completa(Sub() f.Button2.PerformClick())
-        Assert.Equal("Fatto!!!", m2.Single())
+        Dim messaggi As List(Of String) = Schermo.Completa(Sub() f.Button2.PerformClick())
+        Assert.Equal("Fatto!!!", messaggi.Single())
         Assert.Equal(2, CInt(Programma.Valore(Db, "SELECT IDMacro FROM partitadoppia WHERE NumeroTransazione = 7004 AND IdGruppo = 103001")))
         Assert.Equal(5, CInt(Programma.Valore(Db, "SELECT IDMacro FROM partitadoppia WHERE NumeroTransazione = 7003 AND IdConto = 902601")))
         Schermo.Completa(Sub() f.Command4.PerformClick())
@@ -311,8 +311,8 @@ Public Class ContabilitaTests
         ApriFile(Sub() m.Button1.PerformClick(), file)
         Dim f As ContabilizzaXlsPn = Schermo.Aperta(Of ContabilizzaXlsPn)()
         Assert.Equal(2, Schermo.Leggi(Function() f.DataGrid2.Rows.Count))
-        Dim t As List(Of String) = Schermo.Completa(Sub() f.Command1.PerformClick(), DialogResult.Yes)
-        Assert.StartsWith("Registrazioni tra in Nr.", t.Last())
+        Dim messaggi As List(Of String) = Schermo.Completa(Sub() f.Command1.PerformClick(), DialogResult.Yes)
+        Assert.StartsWith("Registrazioni tra in Nr.", messaggi.Last())
         Assert.Equal(25D, CDec(Programma.Valore(Db, "SELECT SUM(EuroDepositi) FROM partitadoppia WHERE Description = N'Import prova' AND IdGruppo = 50001")))
         Assert.Equal(25D, CDec(Programma.Valore(Db, "SELECT SUM(EuroPrelievi) FROM partitadoppia WHERE Description = N'Import prova' AND IdGruppo = 51001")))
         Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM partitadoppia WHERE Description = N'Import prova' AND (IdSedeCompetenza IS NULL OR IdSedeCompetenza <> IDSede)")))
@@ -326,8 +326,8 @@ Public Class ContabilitaTests
         Dim m As Avvio_contabilita = Contabilita()
         Threading.Tasks.Task.Run(Sub()
                                      For k = 1 To 600
-                                         Dim i As Form = Schermo.Aperte().FirstOrDefault(Function(x) x.Visible AndAlso x.Text = "Anno da elaborare")
-                                         If i IsNot Nothing Then i.DialogResult = DialogResult.OK : Return
+                                         Dim domanda As Form = Schermo.Aperte().FirstOrDefault(Function(x) x.Visible AndAlso x.Text = "Anno da elaborare")
+                                         If domanda IsNot Nothing Then domanda.DialogResult = DialogResult.OK : Return
                                          Threading.Thread.Sleep(100)
                                      Next
                                  End Sub)
