@@ -522,13 +522,13 @@ namespace Microsoft.Office.Interop.Excel
             var w = r.S.W; int r1 = r.R1, c1 = r.C1, r2 = r.R2, c2 = r.C2;
             switch (i)
             {
-                case 7: yield return w.Cells[r1, c1, r2, c1].Style.Border.Left; break;
-                case 10: yield return w.Cells[r1, c2, r2, c2].Style.Border.Right; break;
-                case 8: yield return w.Cells[r1, c1, r1, c2].Style.Border.Top; break;
-                case 9: yield return w.Cells[r2, c1, r2, c2].Style.Border.Bottom; break;
-                case 11: if (c2 > c1) { yield return w.Cells[r1, c1, r2, c2 - 1].Style.Border.Right; yield return w.Cells[r1, c1 + 1, r2, c2].Style.Border.Left; } break;
-                case 12: if (r2 > r1) { yield return w.Cells[r1, c1, r2 - 1, c2].Style.Border.Bottom; yield return w.Cells[r1 + 1, c1, r2, c2].Style.Border.Top; } break;
-                case 5: case 6: yield return w.Cells[r1, c1, r2, c2].Style.Border.Diagonal; break;
+                case (int)XlBordersIndex.xlEdgeLeft: yield return w.Cells[r1, c1, r2, c1].Style.Border.Left; break;
+                case (int)XlBordersIndex.xlEdgeRight: yield return w.Cells[r1, c2, r2, c2].Style.Border.Right; break;
+                case (int)XlBordersIndex.xlEdgeTop: yield return w.Cells[r1, c1, r1, c2].Style.Border.Top; break;
+                case (int)XlBordersIndex.xlEdgeBottom: yield return w.Cells[r2, c1, r2, c2].Style.Border.Bottom; break;
+                case (int)XlBordersIndex.xlInsideVertical: if (c2 > c1) { yield return w.Cells[r1, c1, r2, c2 - 1].Style.Border.Right; yield return w.Cells[r1, c1 + 1, r2, c2].Style.Border.Left; } break;
+                case (int)XlBordersIndex.xlInsideHorizontal: if (r2 > r1) { yield return w.Cells[r1, c1, r2 - 1, c2].Style.Border.Bottom; yield return w.Cells[r1 + 1, c1, r2, c2].Style.Border.Top; } break;
+                case (int)XlBordersIndex.xlDiagonalDown: case (int)XlBordersIndex.xlDiagonalUp: yield return w.Cells[r1, c1, r2, c2].Style.Border.Diagonal; break;
                 default: throw new COMException("Border index " + i);
             }
         }
@@ -537,10 +537,10 @@ namespace Microsoft.Office.Interop.Excel
             var s = line == -4142 ? ExcelBorderStyle.None : line == -4115 ? (weight == -4138 ? ExcelBorderStyle.MediumDashed : ExcelBorderStyle.Dashed)
                 : line == -4118 ? ExcelBorderStyle.Dotted : line == -4119 ? ExcelBorderStyle.Double
                 : weight == 1 ? ExcelBorderStyle.Hair : weight == -4138 ? ExcelBorderStyle.Medium : weight == 4 ? ExcelBorderStyle.Thick : ExcelBorderStyle.Thin;
-            if (i == 5 || i == 6)
+            if (i == (int)XlBordersIndex.xlDiagonalDown || i == (int)XlBordersIndex.xlDiagonalUp)
             {
                 var b = r.X.Style.Border; if (s != ExcelBorderStyle.None) b.Diagonal.Style = s;
-                if (i == 5) b.DiagonalDown = s != ExcelBorderStyle.None; else b.DiagonalUp = s != ExcelBorderStyle.None;
+                if (i == (int)XlBordersIndex.xlDiagonalDown) b.DiagonalDown = s != ExcelBorderStyle.None; else b.DiagonalUp = s != ExcelBorderStyle.None;
             }
             else foreach (var b in Items()) b.Style = s;
         }
