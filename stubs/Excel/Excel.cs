@@ -484,14 +484,14 @@ namespace Microsoft.Office.Interop.Excel
         void Solid() { if (F0.PatternType == ExcelFillStyle.None) { F.PatternType = ExcelFillStyle.Solid; F.BackgroundColor.SetColor(System.Drawing.Color.White); } }
         public object ColorIndex
         {
-            get => F0.PatternType == ExcelFillStyle.None ? -4142 : F0.BackgroundColor.Indexed - 7;
+            get => F0.PatternType == ExcelFillStyle.None ? (int)Constants.xlNone : F0.BackgroundColor.Indexed - 7;
             set { int v = Xl.I(value); if (v < 0) F.PatternType = ExcelFillStyle.None; else { Solid(); F.BackgroundColor.Indexed = v + 7; } }
         }
         public object Color { get => Font.Bgr(F0.BackgroundColor.Rgb); set { Solid(); Font.Rgb(F.BackgroundColor, value); } }
         public object Pattern
         {
-            get => F0.PatternType == ExcelFillStyle.None ? -4142 : F0.PatternType == ExcelFillStyle.Gray125 ? 17 : 1;
-            set { int v = Xl.I(value); if (v == -4142) F.PatternType = ExcelFillStyle.None; else { Solid(); if (v == 17) F.PatternType = ExcelFillStyle.Gray125; } }
+            get => F0.PatternType == ExcelFillStyle.None ? (int)Constants.xlNone : F0.PatternType == ExcelFillStyle.Gray125 ? (int)Constants.xlGray16 : (int)Constants.xlSolid;
+            set { int v = Xl.I(value); if (v == (int)Constants.xlNone) F.PatternType = ExcelFillStyle.None; else { Solid(); if (v == (int)Constants.xlGray16) F.PatternType = ExcelFillStyle.Gray125; } }
         }
         public object PatternColorIndex { get => F0.PatternColor.Indexed - 7; set { if (Xl.I(value) > 0) F.PatternColor.Indexed = Xl.I(value) + 7; } }
         public object TintAndShade { get => (double)F0.BackgroundColor.Tint; set => Tint(F0.BackgroundColor, F.BackgroundColor, value); }
