@@ -238,7 +238,7 @@ namespace Microsoft.Office.Interop.Word
             int at = Start; d.Insert(at, Text, f); Start = End = at + Text.Length; typing = f;
         }
         public void TypeParagraph() => TypeText("\r");
-        public void InsertBreak(object Type = null) => TypeText(Wd.I(Type, 7) == 6 ? "\v" : "\f");
+        public void InsertBreak(object Type = null) => TypeText(Wd.I(Type, (int)WdBreakType.wdPageBreak) == 6 ? "\v" : "\f");
         public int HomeKey(object Unit = null, object Extend = null) => To(Wd.I(Unit, Wd.Line) == Wd.Story ? 0 : d.ParaStart(Start));
         public int EndKey(object Unit = null, object Extend = null) => To(Wd.I(Unit, Wd.Line) == Wd.Story ? d.T.Length - 1 : d.ParaEnd(End));
         // A line here is a paragraph: the insertion point goes to the same column of the next or previous one.
