@@ -17,7 +17,7 @@ namespace ADODB
             get => connection;
             set
             {
-                if (own != null && own.State == 1) own.Close();   // the command's own connection, from a string
+                if (own != null && own.State == (int)ObjectStateEnum.adStateOpen) own.Close();   // the command's own connection, from a string
                 own = null;
                 if (value is string s) { var c = new Connection(); c.Open(s); connection = own = c; } else connection = value;
             }

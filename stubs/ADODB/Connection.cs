@@ -27,7 +27,7 @@ namespace ADODB
         internal SqlConnection Sql;
         public string ConnectionString { get; set; } = "";
         public CursorLocationEnum CursorLocation { get; set; } = CursorLocationEnum.adUseServer;
-        public int State => Sql is null ? 0 : 1;
+        public int State => Sql is null ? (int)ObjectStateEnum.adStateClosed : (int)ObjectStateEnum.adStateOpen;
 
         public void Open(string ConnectionString = "", string UserID = "", string Password = "", int Options = -1)
         {

@@ -39,13 +39,13 @@ namespace ADODB
         public CursorTypeEnum CursorType { get; set; } = CursorTypeEnum.adOpenForwardOnly;
         public LockTypeEnum LockType { get; set; } = LockTypeEnum.adLockReadOnly;
         public CursorLocationEnum CursorLocation { get; set; } = CursorLocationEnum.adUseServer;
-        public int State => table is null ? 0 : 1;
+        public int State => table is null ? (int)ObjectStateEnum.adStateClosed : (int)ObjectStateEnum.adStateOpen;
         public object ActiveConnection { get => conn; set => let_ActiveConnection(value); }
 
         Connection own;   // opened from a connection string: the recordset's own, closed with it
         public void let_ActiveConnection(object pvar)
         {
-            if (own != null && own.State == 1) own.Close();
+            if (own != null && own.State == (int)ObjectStateEnum.adStateOpen) own.Close();
             own = null;
             if (pvar is string s) { var c = new Connection(); c.Open(s); conn = own = c; }
             else conn = pvar as Connection;
@@ -71,7 +71,7 @@ namespace ADODB
             }
             else text = source as string ?? throw Ado.Err(3001, "Arguments are of the wrong type, are out of acceptable range, or are in conflict with one another.");
             if (conn is null) throw Ado.Err(3709, "The connection cannot be used to perform this operation. It is either closed or invalid in this context.");
-            if (conn == own && own.State == 0) own.Open();   // reopened from the same string after Close
+            if (conn == own && own.State == (int)ObjectStateEnum.adStateClosed) own.Open();   // reopened from the same string after Close
             text = text.Trim();
             baseTable = null; hidden = 0; primaryKey = null;
             if (Options == (int)CommandTypeEnum.adCmdStoredProc) text = "EXEC " + text;
@@ -189,7 +189,7 @@ namespace ADODB
         {
             Live();
             table = null; view = null; edit = 0; changed.Clear(); baseColumns = null; keys = null; identity = null;
-            if (own != null && own.State == 1) own.Close();
+            if (own != null && own.State == (int)ObjectStateEnum.adStateOpen) own.Close();
         }
 
         internal int FieldCount { get { Live(); return visible; } }
