@@ -374,7 +374,7 @@ Errore_fine:
 
     ''' <summary>
     ''' This gives the row in rrcd1 the codes that the balances join and total on: the entry's lines
-    ''' (Salvataggio) and its VAT rows (I_Iva.3, M_Iva.3). Progetto gives the balance area for quadro 3 and 5.
+    ''' (Salvataggio) and its VAT rows (I_Iva.CaricaIva, M_Iva.CaricaIva). Progetto gives the balance area for quadro 3 and 5.
     ''' </summary>
     Friend Shared Sub CodiciRiga(ByVal Progetto As Double)
         ' idModulo and idQuadro are looked up from IdGruppo, so IdGruppo must be assigned before
