@@ -45,7 +45,7 @@ Module VerDb
         Stringa = ""
         ' 3 and 2 are the ADO static cursor and pessimistic lock values. The keyset cursor used
         ' elsewhere is 1.
-        RcdSql.Open("SELECT * FROM master.dbo.sysdatabases order by dbid asc", Cn_Db, 3, 2)
+        RcdSql.Open("SELECT * FROM master.dbo.sysdatabases order by dbid asc", Cn_Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockPessimistic)
         If RcdSql.EOF = False Then
             Stringa = RcdSql.Fields("Filename").Value
         End If
@@ -82,7 +82,7 @@ OpenNext_Error:
         Cn_Db.Open(Stringa)
         ' TestoSql doubles apostrophes so the name can sit inside the N'...' literal.
         sql = "SELECT * FROM master.dbo.sysdatabases WHERE name = N'" & TestoSql(nome) & "' "
-        RcdSql.Open(sql, Cn_Db, 1, 2)
+        RcdSql.Open(sql, Cn_Db, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If RcdSql.EOF = False Then
             VerificaAttachDB = True
         Else
@@ -110,7 +110,7 @@ NoControllo:
 
         Cn_Db.Open(Stringa)
         Try
-        RcdSql.Open("SELECT * FROM master.dbo.sysdatabases WHERE Filename ='" & TestoSql(Indirizzo) & "' ", Cn_Db, 1, 2)
+        RcdSql.Open("SELECT * FROM master.dbo.sysdatabases WHERE Filename ='" & TestoSql(Indirizzo) & "' ", Cn_Db, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If RcdSql.EOF = False Then
             VerificaFileDB = True
         Else
@@ -136,7 +136,7 @@ NoControllo:
         Stringa = Stringa & ";"
 
         On Error Resume Next
-        RcdSql.Open("SELECT * FROM master.dbo.sysdatabases WHERE name = N'" & TestoSql(nome) & "' ", Stringa, 1, 2)
+        RcdSql.Open("SELECT * FROM master.dbo.sysdatabases WHERE name = N'" & TestoSql(nome) & "' ", Stringa, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If RcdSql.EOF = False Then
             ss = RcdSql.Fields("Filename").Value
         End If
