@@ -57,7 +57,7 @@ Partial Friend Class Anagrafica
 
         C_Sede = Id_sedeglobale
         Dim rsC As New ADODB.Recordset
-        rsC.Open("Select * from stati where idstato=" & C_Stato, cn, 1, 2)
+        rsC.Open("Select * from stati where idstato=" & C_Stato, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rsC.EOF Then
 
             DataCombo2.Text = ""
@@ -142,9 +142,9 @@ Partial Friend Class Anagrafica
         ' An empty Id_Fornitore means a new company is inserted. Otherwise the existing row with
         ' that idContatto is updated.
         If IsNt(Id_Fornitore) Then
-            ' IdNum = 0 is only there to open the contatti table for AddNew. Cursor 1 is keyset
-            ' and lock 2 is pessimistic, so the new row can be written and read back.
-            rrcd1.Open("Select * from contatti where IdNum =0", cn, 1, 2)
+            ' IdNum = 0 is only there to open the contatti table for AddNew. The keyset cursor and
+            ' the pessimistic lock let the new row be written and read back.
+            rrcd1.Open("Select * from contatti where IdNum =0", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             rrcd1.AddNew()
             On Error Resume Next
             rrcd1.Fields("idcontatto").Value = Id_NuovoContatto()
@@ -257,7 +257,7 @@ Partial Friend Class Anagrafica
             ' Update switches back so a failed save is reported. ErrRecord resumes at the next
             ' statement, so Close still runs.
             On Error GoTo ErrRecord
-            rrcd1.Open("Select * from contatti Where idContatto = " & Id_Fornitore, cn, 1, 2)
+            rrcd1.Open("Select * from contatti Where idContatto = " & Id_Fornitore, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If rrcd1.EOF = False Then
                 On Error Resume Next
                 rrcd1.Fields("nomesocietà").Value = Mid(Nomesocietà.Text, 1, 50)
@@ -346,11 +346,11 @@ ErrRecord:
         If IsNt(Nome.Text) Then Nome.Focus() : Exit Sub
         If IsNt(C_idfunzione) Then
             TblInput = "select * from contattidaelenco"
-            rrcd1.Open(TblInput, cn, 1, 2)
+            rrcd1.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             rrcd1.AddNew()
         Else
             TblInput = "select * from contattidaelenco where idfunzione =" & C_idfunzione
-            rrcd1.Open(TblInput, cn, 1, 2)
+            rrcd1.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             rrcd1.MoveFirst()
         End If
         On Error GoTo ErrContatto
