@@ -7,8 +7,7 @@ Partial Friend Class Anagrafica
 
     Private Sub Visualizza()
         Dim rs As New ADODB.Recordset
-        ' Cursor type 1 and lock type 2 are adOpenKeyset and adLockPessimistic.
-        rs.Open("SELECT * from contatti where idcontatto=" & Id_Fornitore, cn, 1, 2)
+        rs.Open("SELECT * from contatti where idcontatto=" & Id_Fornitore, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If IsNt(rs.Fields("IdGruppo").Value) = False Then
             C_IdGruppo = rs.Fields("IdGruppo").Value
             If IsNt(C_IdGruppo) = False Then
@@ -57,7 +56,7 @@ Partial Friend Class Anagrafica
             ' yellow when it does, light cyan when it does not or the type is missing.
             If IsNt(Id_Fornitore) = False Then
                 TblInput = "select * from partitadoppia where idcontatto = " & Id_Fornitore
-                rrcd1.Open(TblInput, cn, 1, 2)
+                rrcd1.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 If rrcd1.EOF = False Then
                     DataTipoAnagr.BackColor = System.Drawing.ColorTranslator.FromOle(&HC0FFFF)
                 Else
@@ -298,7 +297,7 @@ Errore:
         If IsNt(C_idfunzione) Then Exit Sub
         sql = "Select * from contattidaelenco where idfunzione=" & C_idfunzione
 
-        rrcd1.Open(sql, cn, 1, 2)
+        rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         C_idfunzione = rrcd1.Fields("IdFunzione").Value
         ' Under Resume Next, a null field fails on assignment to Text and is skipped, so that box
@@ -366,7 +365,7 @@ Errore:
         CmdPiva.ActiveConnection = cn
         CmdPiva.CommandText = sql
         CmdPiva.Parameters.Append(CmdPiva.CreateParameter("Partitaiva", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, 255, P_iva.Text))
-        rrcd0.Open(CmdPiva, , 1, 2)
+        rrcd0.Open(CmdPiva, , ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rrcd0.EOF = True Then
             Close_rrcd()
             Exit Sub
