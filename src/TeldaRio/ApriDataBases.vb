@@ -173,12 +173,12 @@ L0:
             sql = sql & " where  "
             Stringa = NomePc
             sql = sql & " nometerminale = '" & Replace(Stringa, "'", "''") & "'"
-            rs.Open(sql, cn_Aziende, 1, 2)
+            rs.Open(sql, cn_Aziende, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             ' This PC has no saved company, so the lowest id in link_programma is used; if that
             ' table is empty the program ends.
             If rs.EOF Then
                 rs.Close()
-                rs.Open("Select * from link_programma  order by id", cn_Aziende, 1, 2)
+                rs.Open("Select * from link_programma  order by id", cn_Aziende, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 If Not rs.EOF Then
                     C_Sede = rs.Fields("id").Value
                 Else
@@ -194,14 +194,14 @@ L0:
             sql = "Select * from link_programma "
             sql = sql & " where  "
             sql = sql & " id = " & C_Sede
-            rs.Open(sql, cn_Aziende, 1, 2)
+            rs.Open(sql, cn_Aziende, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If Not rs.EOF Then
                 C_sede_Sql = rs.Fields("id").Value
             Else
                 rs.Close()
                 sql = "Select * from link_programma "
                 sql = sql & " ORDER By Id"
-                rs.Open(sql, cn_Aziende, 1, 2)
+                rs.Open(sql, cn_Aziende, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 If Not rs.EOF Then
                     C_sede_Sql = rs.Fields("id").Value
                 Else
@@ -213,14 +213,14 @@ L0:
             sql = "Select * from link_programma "
             sql = sql & " where  "
             sql = sql & " id = " & C_Sede
-            rs.Open(sql, cn_Aziende, 1, 2)
+            rs.Open(sql, cn_Aziende, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If Not rs.EOF Then
                 C_sede_Sql = rs.Fields("id").Value
             Else
                 rs.Close()
                 sql = "Select * from link_programma "
                 sql = sql & " ORDER By Id"
-                rs.Open(sql, cn_Aziende, 1, 2)
+                rs.Open(sql, cn_Aziende, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 If Not rs.EOF Then
                     C_sede_Sql = rs.Fields("id").Value
                 Else
@@ -265,7 +265,7 @@ L0:
         sql = sql & " where  "
         Stringa = NomePc
         sql = sql & " Nometerminale = '" & Replace(Stringa, "'", "''") & "'"
-        rrcd1.Open(sql, cn_Aziende, 1, 2)
+        rrcd1.Open(sql, cn_Aziende, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         With rrcd1
             If .EOF Then
                 .AddNew()
@@ -296,7 +296,7 @@ L0:
         sql = sql & " where  "
         sql = sql & " id = " & C_Sede
 
-        rrcd1.Open(sql, cn_Aziende, 1, 2)
+        rrcd1.Open(sql, cn_Aziende, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         ' Both DBname and NomeAzienda are required; without them the program terminates at End.
         If Not (IsNothing.IsNt(rrcd1.Fields("DBname").Value)) And Not (IsNothing.IsNt(rrcd1.Fields("NomeAzienda").Value)) Then
             'Nome del Dtabase
@@ -362,7 +362,7 @@ L0:
         ' link_programma id, or 0 when either lookup finds nothing. It also closes and reopens the
         ' shared cn_Aziende.
         cnServ.Open(ConnServer)
-        rSql.Open("SELECT * FROM master.dbo.sysdatabases where name like 'cogedati%'", cnServ, 1, 2)
+        rSql.Open("SELECT * FROM master.dbo.sysdatabases where name like 'cogedati%'", cnServ, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If Not rSql.EOF Then db = rSql.Fields("name").Value
         rSql.Close()
         cnServ.Close()
@@ -373,7 +373,7 @@ L0:
         rSql1 = New ADODB.Recordset
 
         With rSql
-            .Open("Select * from link_programma where  dbname='" & Replace(db, "'", "''") & "'", cn_Aziende, 1, 1)
+            .Open("Select * from link_programma where  dbname='" & Replace(db, "'", "''") & "'", cn_Aziende, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
             MinDb = 0
             If Not .EOF Then
                 MinDb = .Fields("id").Value
@@ -391,7 +391,7 @@ L0:
         cnServ = New ADODB.Connection
         ' No error handler here, so a failed connection is raised to the caller.
         cnServ.Open(ConnServer)
-        rSql.Open("SELECT name FROM master.dbo.sysdatabases WHERE name = N'" & Replace(Nome_Db, "'", "''") & "'", cnServ, 1, 2)
+        rSql.Open("SELECT name FROM master.dbo.sysdatabases WHERE name = N'" & Replace(Nome_Db, "'", "''") & "'", cnServ, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If Not rSql.EOF Then Controlla_Esiste = True
         rSql.Close()
         cnServ.Close()
@@ -474,7 +474,7 @@ L0:
 
         With Rcs
 
-            .Open(sql, cn_Aziende, 1, 2)
+            .Open(sql, cn_Aziende, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If Not .EOF Then
                 ' Id_DataBase is only assigned when a value exists, so a value left from an
                 ' earlier call survives an empty "Ultimo".
@@ -488,7 +488,7 @@ L0:
             sql = "Select * from link_programma "
             sql = sql & vbCrLf & " order by dbname  "
             With Rcs
-                .Open(sql, cn_Aziende, 1, 2)
+                .Open(sql, cn_Aziende, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 If Not .EOF Then
                     If Not (IsNothing.IsNt(.Fields("id").Value)) Then Id_DataBase = .Fields("id").Value
                 End If
@@ -550,7 +550,7 @@ L0:
             sql = sql & " where"
             sql = sql & " name = '" & Replace(Nome_Db, "'", "''") & "'"
             db.Open(sqlServ)
-            .Open(sql, db, 1, 2)
+            .Open(sql, db, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If Not .EOF Then
                 Stringa = .Fields("Filename").Value
                 UltimaBarra = 1
