@@ -39,13 +39,13 @@ Friend Class BaseTabellaContiUtiliIva
 
         Id_Tipo = 0
 
-        ' Cursor type 1 (keyset) and lock type 2 (pessimistic) give an updatable recordset, which
+        ' The keyset cursor and the pessimistic lock give an updatable recordset, which
         ' the Fields assignments and Update below need.
         If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then
             If rrcd1.EditMode <> ADODB.EditModeEnum.adEditNone Then rrcd1.CancelUpdate()
             rrcd1.Close()
         End If
-        rrcd1.Open("Select * from IvaTabellaContiUtili  where Id = " & C_Autonumber, cn, 1, 2)
+        rrcd1.Open("Select * from IvaTabellaContiUtili  where Id = " & C_Autonumber, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
 
         ' The chosen account is stored in IdGruppo, and IdConto is always reset to 0.
