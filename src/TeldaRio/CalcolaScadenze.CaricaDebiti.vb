@@ -197,8 +197,7 @@ Partial Module CalcolaScadenze
         End If
 
         Dim rs As Recordset = rrcd0
-        ' Cursor type 1 and lock type 2 are the ADODB keyset cursor and pessimistic lock. The
-        ' recordset must be updatable because rows are edited through it.
+        ' The recordset must be updatable because rows are edited through it.
         rs.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         ' The instalments added are written through a second recordset, so the walk above reads
         ' only the rows that were there to split.
