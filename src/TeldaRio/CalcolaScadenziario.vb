@@ -40,7 +40,7 @@ Module CalcolaScadenziario
         ' Until the Resume Next set inside the loop, any error jumps to error_. That skips the
         ' remaining tables and goes straight to the bank totals and the availability pass.
         On Error GoTo error_
-        ' MoveLast comes before RecordCount so the keyset cursor (type 1, lock type 2) reports the
+        ' MoveLast comes before RecordCount so the keyset cursor reports the
         ' full row count.
         rrcd5.MoveLast()
         iRecordCount = rrcd5.RecordCount
