@@ -23,7 +23,7 @@ Module CambiManuali
 
         rcd = New Recordset
         With rcd
-            .Open("select * from partitadoppia where numerotransazione = " & N_transizione & " and idsede = " & Sede_Passaggio, cn, 1, 2)
+            .Open("select * from partitadoppia where numerotransazione = " & N_transizione & " and idsede = " & Sede_Passaggio, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 If IsNt(.Fields("TassoCambio").Value) = False Then
                     F_Tasso = CDec(.Fields("TassoCambio").Value)
