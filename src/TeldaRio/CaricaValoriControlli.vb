@@ -634,7 +634,7 @@ errore:
 
         With Strs
             On Error GoTo errore
-            .Open(SSql, cn, 1, 2)
+            .Open(SSql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
             If .EOF = False Then
                 If IsNt(.Fields(0).Value) = False Then
@@ -703,7 +703,7 @@ errore:
 
         With Strs
             On Error GoTo errore
-            .Open(SSql, CnDbT, 1, 2)
+            .Open(SSql, CnDbT, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
             If .EOF = False Then
                 If IsNt(.Fields(0).Value) = False Then
@@ -740,7 +740,7 @@ errore:
 
         With Strs
             On Error GoTo errore
-            .Open(SSql, cn, 1, 2)
+            .Open(SSql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
             If .EOF = False Then
                 If IsNt(.Fields(0).Value) = False Then
@@ -778,7 +778,7 @@ errore:
 
         With Strs
             On Error GoTo errore
-            .Open(SSql, cn, 1, 2)
+            .Open(SSql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
             If .EOF = False Then
                 If IsNt(.Fields(0).Value) = False Then
@@ -814,7 +814,7 @@ errore:
 
         With Strs
             On Error GoTo errore
-            .Open(SSql, cn, 1, 2)
+            .Open(SSql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
             If .EOF = False Then
                 If IsNt(.Fields(0).Value) = False Then
@@ -849,7 +849,7 @@ errore:
 
         With Strs
             On Error GoTo errore
-            .Open(SSql, cn, 1, 2)
+            .Open(SSql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
             If .EOF = False Then
                 If IsNt(.Fields(0).Value) = False Then
