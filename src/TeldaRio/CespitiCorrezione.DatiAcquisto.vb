@@ -221,7 +221,7 @@ Partial Friend Class CespitiCorrezione
         If IsNt(Importo.Text) = False And C_Valuta > 1001 Then
             C = Importo.Text
         End If
-        rrcd30.Open(sql, cn, 1, 2)
+        rrcd30.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         ' From here on, runtime errors in this function are skipped and execution moves to the
         ' next statement. A failing field read leaves C_Tasso at 0.
