@@ -42,9 +42,8 @@ Partial Class CespitiCorrezione
         ' saved.
         On Error GoTo ErroreEsporta
         With rrcd1
-            ' Cursor type 1 and lock type 2 are the ADODB keyset cursor and pessimistic lock; the
-            ' record is only read here.
-            .Open("select * from cespiti where idcespite = " & Id_Cespite, cn, 1, 2)
+            ' The record is only read here.
+            .Open("select * from cespiti where idcespite = " & Id_Cespite, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             ' With no matching asset the header block stays empty, but the depreciation list below
             ' still runs and the workbook is still saved.
             If Not .EOF Then
