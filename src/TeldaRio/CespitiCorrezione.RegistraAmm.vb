@@ -188,8 +188,7 @@ ErrRegistra:
             N_transizione = -1
         End If
         With rrcd1
-            ' 1 and 2 are adOpenKeyset and adLockPessimistic.
-            .Open("Select * from cespitiammortamenti where IdNum = " & N_riga, cn, 1, 2)
+            .Open("Select * from cespitiammortamenti where IdNum = " & N_riga, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF Then
                 .AddNew()
             End If
