@@ -35,7 +35,7 @@ Partial Friend Class CespitiInserimento
         ' the record set is closed if still open, and the workbook is not saved.
         On Error GoTo ErroreEsporta
         With rrcd1
-            ' ADODB cursor type 1 is keyset and lock type 2 is pessimistic. With no matching row,
+            ' With no matching row,
             ' EOF is true and every header cell keeps its template value.
             .Open("select * from cespiti where idcespite = " & Id_Cespite, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
