@@ -33,7 +33,7 @@ Partial Friend Class Correggi_DistintaRiba
 
         End If
         sql = "select * from datiazienda"
-        rrcd20.Open(sql, cn, 1, 2)
+        rrcd20.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         ' Reads the tax code from the first row of datiazienda. The table is opened and closed
         ' again for every receipt.
@@ -103,7 +103,7 @@ Partial Friend Class Correggi_DistintaRiba
         sql = sql & vbCrLf & " order by "
         sql = sql & vbCrLf & " numeroriba"
 
-        rrcd1.Open(sql, cn, 1, 2)
+        rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         If rrcd1.EOF Then
             MsgBox(S_NoRcd)
@@ -133,7 +133,7 @@ Partial Friend Class Correggi_DistintaRiba
                 sql = "select * from contatti where idcontatto = " & rrcd1.Fields("idFornitore").Value
                 ' Opened for each receipt and closed after CaricaTI70, so it is free before the
                 ' next Open.
-                rrcd0.Open(sql, cn, 1, 2)
+                rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 ' Incremented before the records are built, so the first written receipt is number
                 ' 1. Skipped receipts leave no gap.
                 NumeroRibaDistinta = NumeroRibaDistinta + 1
