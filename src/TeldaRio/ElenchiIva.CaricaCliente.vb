@@ -26,8 +26,7 @@ Partial Module ElenchiIva
         Ssql = Ssql & " and idcontatto = " & C_Contatto
 
 
-        ' Cursor type 1 is adOpenKeyset and lock type 2 is adLockPessimistic.
-        rcdB.Open(Ssql, cn, 1, 2)
+        rcdB.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
 
         ' With no row for the year, the same labels are written and every amount is "0".
@@ -94,7 +93,7 @@ Partial Module ElenchiIva
         Ssql = "select * from ElencoClientiIvaAnno where not annofattura = " & Anno
         Ssql = Ssql & " and idcontatto = " & C_Contatto
 
-        rcdB.Open(Ssql, cn, 1, 2)
+        rcdB.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
 
         ' The labels RC101 to RC131 are written on both paths. With no such row, every amount
