@@ -30,15 +30,14 @@ Partial Module ElenchiIva
         ' Grouping yields one total per rate, in ascending rate order, which decides which rate
         ' lands on the existing row.
         Ssql = Ssql & " group By Aliquota order by Aliquota"
-        ' 1 and 2 are adOpenKeyset and adLockPessimistic.
-        rs.Open(Ssql, cn, 1, 2)
+        rs.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         ' With no totals the print table is left untouched.
         If Not rs.EOF Then
             rrcd1.Close()
             ' The table name is suffixed with NomePc, so each machine has its own temporary table.
             ' Reopening positions on the lowest id for this Progressivo.
-            rrcd1.Open("Select * from StampaIvaOr" & NomePc & " where progressivo = " & Progressivo & " Order by id", cn_temp, 1, 2)
+            rrcd1.Open("Select * from StampaIvaOr" & NomePc & " where progressivo = " & Progressivo & " Order by id", cn_temp, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
             ' The first rate overwrites that existing row instead of adding one; ArtEs receives
             ' the rate value.
@@ -82,11 +81,11 @@ Partial Module ElenchiIva
         Ssql = Ssql & " and tipoiva = '" & Replace(tipoiva, "'", "''") & "'"
         Ssql = Ssql & " and numerotransazione = " & Val(numerotransazione)
         Ssql = Ssql & " group By Aliquota order by Aliquota"
-        rs.Open(Ssql, cn, 1, 2)
+        rs.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         If Not rs.EOF Then
             rrcd1.Close()
-            rrcd1.Open("Select * From StampaIvaOr" & NomePc & " where progressivo = " & Progressivo & " Order by id", cn_temp, 1, 2)
+            rrcd1.Open("Select * From StampaIvaOr" & NomePc & " where progressivo = " & Progressivo & " Order by id", cn_temp, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
             rrcd1!Escluso = rs!ImponibileEuro
             rrcd1!ArtFC = rs!Aliquota
@@ -125,11 +124,11 @@ Partial Module ElenchiIva
         Ssql = Ssql & " and tipoiva = '" & Replace(tipoiva, "'", "''") & "'"
         Ssql = Ssql & " and numerotransazione = " & Val(numerotransazione)
         Ssql = Ssql & " group By Aliquota order by Aliquota"
-        rs.Open(Ssql, cn, 1, 2)
+        rs.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         If Not rs.EOF Then
             rrcd1.Close()
-            rrcd1.Open("Select * From StampaIvaOr" & NomePc & " where progressivo = " & Progressivo & " Order by id", cn_temp, 1, 2)
+            rrcd1.Open("Select * From StampaIvaOr" & NomePc & " where progressivo = " & Progressivo & " Order by id", cn_temp, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
             rrcd1!Escluso = rs!ImponibileEuro
             rrcd1!ArtFC = rs!Aliquota
@@ -168,11 +167,11 @@ Partial Module ElenchiIva
         Ssql = Ssql & " and tipoiva = '" & Replace(tipoiva, "'", "''") & "'"
         Ssql = Ssql & " and numerotransazione = " & Val(numerotransazione)
         Ssql = Ssql & " group By Aliquota order by Aliquota"
-        rs.Open(Ssql, cn, 1, 2)
+        rs.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         If Not rs.EOF Then
             rrcd1.Close()
-            rrcd1.Open("Select * From StampaIvaOr" & NomePc & " where progressivo = " & Progressivo & " Order by id", cn_temp, 1, 2)
+            rrcd1.Open("Select * From StampaIvaOr" & NomePc & " where progressivo = " & Progressivo & " Order by id", cn_temp, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
             ' An existing row keeps its own rate: when the stored Aliquota differs from the first
             ' total's rate, a new row is started. Otherwise the first total overwrites the
@@ -223,11 +222,11 @@ Partial Module ElenchiIva
         Ssql = Ssql & " and tipoiva = '" & Replace(tipoiva, "'", "''") & "'"
         Ssql = Ssql & " and numerotransazione = " & Val(numerotransazione)
         Ssql = Ssql & " group By Aliquota order by Aliquota"
-        rs.Open(Ssql, cn, 1, 2)
+        rs.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         If Not rs.EOF Then
             rrcd1.Close()
-            rrcd1.Open("Select * From StampaIvaOr" & NomePc & " where progressivo = " & Progressivo & " Order by id", cn_temp, 1, 2)
+            rrcd1.Open("Select * From StampaIvaOr" & NomePc & " where progressivo = " & Progressivo & " Order by id", cn_temp, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If Not IsNothing.IsNt(rrcd1!Aliquota) Then
                 If Not rrcd1!Aliquota = rs!Aliquota Then
 
@@ -274,11 +273,11 @@ Partial Module ElenchiIva
         Ssql = Ssql & " and tipoiva = '" & Replace(tipoiva, "'", "''") & "'"
         Ssql = Ssql & " and numerotransazione = " & Val(numerotransazione)
         Ssql = Ssql & " group By Aliquota order by Aliquota"
-        rs.Open(Ssql, cn, 1, 2)
+        rs.Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         If Not rs.EOF Then
             rrcd1.Close()
-            rrcd1.Open("Select * From StampaIvaOr" & NomePc & " where progressivo = " & Progressivo & " Order by id", cn_temp, 1, 2)
+            rrcd1.Open("Select * From StampaIvaOr" & NomePc & " where progressivo = " & Progressivo & " Order by id", cn_temp, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
             If Not IsNothing.IsNt(rrcd1!Aliquota) Then
                 If Not rrcd1!Aliquota = rs!Aliquota Then
