@@ -17,9 +17,9 @@ Module ErrorHandling
 
         Dim rs As New ADODB.Recordset
         With rs
-            ' Cursor type 1 is keyset and lock type 2 is pessimistic, so the counter row is locked
+            ' The pessimistic lock keeps the counter row locked
             ' while it is read, incremented and written back.
-            .Open(sql, cn, 1, 2)
+            .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF Then
                 ' The first call in a year creates the row at 0, so the first number handed out is
                 ' 1.
@@ -50,7 +50,7 @@ Module ErrorHandling
 
         Dim rs As New ADODB.Recordset
         With rs
-            .Open(sql, cn, 1, 2)
+            .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF Then
                 .AddNew()
                 .Fields("Anno").Value = Year(data)
@@ -167,7 +167,7 @@ L0:     On Error GoTo L2
 
         Err.Clear()
 
-        rrcd30.Open("select * from contatorepd", cn, 1, 2)
+        rrcd30.Open("select * from contatorepd", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rrcd30.EOF Then
             rrcd30.AddNew()
             With rrcd30
@@ -252,7 +252,7 @@ L2:     Select Case Err.Number
 
         Dim rs As New ADODB.Recordset
         With rs
-            .Open("Select max(numerotransazione) as massimo from partitadoppia", cn, 1, 2)
+            .Open("Select max(numerotransazione) as massimo from partitadoppia", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
 
             If Not .EOF Then
@@ -273,7 +273,7 @@ L0:     On Error GoTo L2
 
         Err.Clear()
 
-        rrcd30.Open("select * from contatorepd", cn, 1, 2)
+        rrcd30.Open("select * from contatorepd", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rrcd30.EOF Then
             rrcd30.AddNew()
             With rrcd30
@@ -364,7 +364,7 @@ L0:     On Error GoTo L1
         Err.Clear()
         TblInput = " select * from ivasezionale where id = " & Sezionale_Iva
 
-        rrcd30.Open(TblInput, cn, 1, 2)
+        rrcd30.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If Not rrcd30.EOF Then
 
             rrcd30.MoveFirst()
@@ -465,7 +465,7 @@ L0:     On Error GoTo L1
 
         Err.Clear()
 
-        rrcd30.Open("select * from contatorepd", cn, 1, 2)
+        rrcd30.Open("select * from contatorepd", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rrcd30.EOF Then
             rrcd30.AddNew()
             With rrcd30
@@ -531,7 +531,7 @@ L1:     If rrcd30.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd30.Close
         ' 31 Dec becomes 1 Jan of the next year.
         If ControllaDate(DataNota) = False Then
             Stringa = Year(LaDataDef) + 1
-            rrcd30.Open("select * from contatoreND where anno = " & Stringa & " order by ID", cn, 1, 2)
+            rrcd30.Open("select * from contatoreND where anno = " & Stringa & " order by ID", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If Not rrcd30.EOF Then
                 LeggiDataNotaDebito = rrcd30.Fields("iddate").Value
             Else
@@ -545,7 +545,7 @@ L1:     If rrcd30.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd30.Close
 
         Err.Clear()
 
-        rrcd30.Open("select * from contatoreND where anno =" & Year(DataNota), cn, 1, 2)
+        rrcd30.Open("select * from contatoreND where anno =" & Year(DataNota), cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         ' A new year row has no iddate, so the date is not moved.
         If rrcd30.EOF Then
             rrcd30.AddNew()
@@ -577,7 +577,7 @@ L0:     On Error GoTo L1
 
         Err.Clear()
 
-        rrcd30.Open("select * from contatoreND where anno =" & Year(DataNota), cn, 1, 2)
+        rrcd30.Open("select * from contatoreND where anno =" & Year(DataNota), cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rrcd30.EOF Then
             rrcd30.AddNew()
 
@@ -632,7 +632,7 @@ L0:     On Error GoTo L1
 
         Err.Clear()
 
-        rrcd30.Open("select * from contatoreND where anno =" & Year(DataNota), cn, 1, 2)
+        rrcd30.Open("select * from contatoreND where anno =" & Year(DataNota), cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rrcd30.EOF Then
             rrcd30.AddNew()
 
