@@ -67,7 +67,7 @@ Partial Friend Class FrmClientiCrediti
         ' written only on insert; an edited row keeps its stored values for these.
         If IsNt(Id_Pagamento) Then
             sql = " select * from ClientiIncassi"
-            rrcd1.Open(sql, cn, 1, 2)
+            rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             rrcd1.AddNew()
 
             On Error Resume Next
@@ -77,7 +77,7 @@ Partial Friend Class FrmClientiCrediti
             rrcd1.Fields("iddata").Value = DataEmissione.Text
         Else
             sql = " select * from ClientiIncassi where id = " & Id_Pagamento
-            rrcd1.Open(sql, cn, 1, 2)
+            rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             rrcd1.MoveFirst()
         End If
 
@@ -129,7 +129,7 @@ Partial Friend Class FrmClientiCrediti
         If Not IsNt(Id_Debito) Then
             sql = sql & vbCrLf & " where iddebito = " & Id_Debito
         End If
-        rrcd1.Open(sql, cn, 1, 2)
+        rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         ' Three outcomes. Add a new invoice. Skip to Chiusura when there is no invoice, number or
         ' selection. Otherwise leave the first row returned as it is, or skip if the filtered query
@@ -175,7 +175,7 @@ Letta:
         ' ===== Aggiorna il numero delle rate,
         ' ===== contando le rate presenti nella tabella ClientiIncassi
         sql = " select count(rataNr) as NumeroRate from ClientiIncassi where idDebito = " & Id_Debito
-        rrcd0.Open(sql, cn, 1, 2)
+        rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         rrcd0.MoveFirst()
         NrRate.Text = rrcd0.Fields("NumeroRate").Value
 
@@ -970,7 +970,7 @@ errori:
         If Not IsNt(Id_Fornitore) Then
             Saldo.Text = FormatNumber(Speso_budget(Id_Fornitore, 0, 0, 0, 0), 2)
             sql2 = "SELECT SUM(ImportoDebito) AS sommafatture FROM ClientiCrediti where idfornitore =" & Id_Fornitore
-            rrcd0.Open(sql2, cn, 1, 2)
+            rrcd0.Open(sql2, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If rrcd0.EOF = False Then
                 rrcd0.MoveFirst()
 
@@ -985,7 +985,7 @@ errori:
             rrcd0.Close()
 
             sql2 = "SELECT sum( ImportoPagamento) AS sommafatture FROM ClientiIncassi where idfornitore =" & Id_Fornitore
-            rrcd0.Open(sql2, cn, 1, 2)
+            rrcd0.Open(sql2, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If rrcd0.EOF = False Then
 
                 rrcd0.MoveFirst()
@@ -1003,7 +1003,7 @@ errori:
         ' skipped, and SaldoFattura shows the customer-wide C_Saldo computed above.
         If Not IsNt(Id_Debito) Then
             sql2 = "SELECT SUM(ImportoDebito) AS sommafatture FROM ClientiCrediti where iddebito =" & Id_Debito
-            rrcd0.Open(sql2, cn, 1, 2)
+            rrcd0.Open(sql2, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If rrcd0.EOF = False Then
                 rrcd0.MoveFirst()
 
@@ -1018,7 +1018,7 @@ errori:
             rrcd0.Close()
 
             sql2 = "SELECT sum( ImportoPagamento) AS sommafatture FROM ClientiIncassi where iddebito =" & Id_Debito
-            rrcd0.Open(sql2, cn, 1, 2)
+            rrcd0.Open(sql2, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If rrcd0.EOF = False And Not IsNt(rrcd0.Fields("sommafatture").Value) Then
 
                 rrcd0.MoveFirst()
