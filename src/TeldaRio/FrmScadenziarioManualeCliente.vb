@@ -43,9 +43,9 @@ Friend Class FrmScadenziarioManualeCliente
         sql3 = sql3 & " From " & NomeTabella
         sql3 = sql3 & " Where idtransazione = " & Id_Transizione
         sql3 = sql3 & " group by idtransazione"
-        ' ADO cursor type 1 is keyset and lock type 2 is pessimistic. The recordset is shared and
+        ' The recordset is shared and
         ' must be closed before the next call opens it again.
-        rrcd23.Open(sql3, cn, 1, 2)
+        rrcd23.Open(sql3, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         TotaleRegistrato.Text = FormatNumber(0, 2)
         Totale_Pagamento = 0
         ResiduoPagato.Text = FormatNumber(Totale_Pagamento, 2)
@@ -107,7 +107,7 @@ Friend Class FrmScadenziarioManualeCliente
         ' button deletes.
         If IsNt(C_Pagamento) = True Then
             sql = " select * from " & NomeTabella
-            rrcd1.Open(sql, cn, 1, 2)
+            rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             rrcd1.AddNew()
             On Error Resume Next
             rrcd1.Fields("idFornitore").Value = Id_Cliente
@@ -133,7 +133,7 @@ Friend Class FrmScadenziarioManualeCliente
         Else
             '//  Aggiorno il record di pagamento
             sql = " select * from " & NomeTabella & " where " & " id" & " = " & C_Pagamento
-            rrcd1.Open(sql, cn, 1, 2)
+            rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
             ' First case: the entered amount equals the instalment and the row is not yet linked
             ' to this transaction. The row is marked as paid without any split.
@@ -206,7 +206,7 @@ Friend Class FrmScadenziarioManualeCliente
             sql = sql & vbCrLf & " from " & NomeTabella
             sql = sql & vbCrLf & " GROUP BY IdDebito"
             sql = sql & vbCrLf & " Having (((idDebito) =  " & C_Debito & "))"
-            rrcd0.Open(sql, cn, 1, 2)
+            rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             ' The query is grouped by IdDebito and filtered to one debt, so its single row holds
             ' the count.
             rrcd0.MoveFirst()
@@ -452,8 +452,7 @@ Friend Class FrmScadenziarioManualeCliente
         sql = "SELECT " & " * from partitadoppia"
         sql = sql & vbCrLf & " where idtransazione = " & Id_Transizione
 
-        ' ADO cursor type 2 is dynamic and lock type 2 is pessimistic.
-        rcTemp.Open(sql, cn, 2, 2)
+        rcTemp.Open(sql, cn, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockPessimistic)
         If rcTemp.EOF = False Then
             Do While rcTemp.EOF = False
                 ' Every pass assigns the full payment total, not a per-row amount, to
@@ -509,7 +508,7 @@ Friend Class FrmScadenziarioManualeCliente
         Dim rs As New ADODB.Recordset
 
         With rs
-            .Open("select * from partitadoppia where idtransazione= " & Id_Transizione, cn, 1, 2)
+            .Open("select * from partitadoppia where idtransazione= " & Id_Transizione, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If rs.EOF = False Then
                 DataEmissione.Text = rs.Fields("dataTransazione").Value
                 ' The payment total is deposits minus withdrawals of the transaction. 1200,00 in
