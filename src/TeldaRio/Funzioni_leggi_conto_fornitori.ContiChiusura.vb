@@ -35,7 +35,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         strsql = strsql & " where id = "
         strsql = strsql & " 31 "
 
-        rs.Open(strsql, cn, 2, 2)
+        rs.Open(strsql, cn, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockPessimistic)
         If rs.EOF = False Then
             rs.MoveFirst()
             If IsNt(rs.Fields("IdGruppo").Value) = False Then
@@ -56,7 +56,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         Dim strsql As String
         With rs
             strsql = "select * from flagfatto where Descrizione like '" & Replace(Stringa, "'", "''") & "'"
-            .Open(strsql, cn, 1, 2)
+            .Open(strsql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = True Then
                 .Close()
                 Exit Function
@@ -75,7 +75,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         Dim strsql As String
         With rs
             strsql = "select * from flagfatto where Descrizione like '" & Replace(Stringa, "'", "''") & "'"
-            .Open(strsql, cn, 1, 2)
+            .Open(strsql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF Then
                 .AddNew()
                 .Fields("descrizione").Value = Stringa
@@ -92,7 +92,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         On Error Resume Next
         If IsNt(C_Conto) = True Then Exit Function
         Dim rs As New ADODB.Recordset
-        rs.Open("select IdGruppo from  TipoAnagrafica where IdGruppo = " & CStr(C_Conto), cn, 1, 2)
+        rs.Open("select IdGruppo from  TipoAnagrafica where IdGruppo = " & CStr(C_Conto), cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rs.EOF = False Then
             If F_IdMacro(C_Conto) = 4 Then 'debiti
                 F_GruppoDebitoAanagrafica = True
@@ -117,7 +117,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         TipoBad = TipoBad & Format(c_sede, "00")
 
         With rs_badge
-            .Open("select max(badge) as Massimo from contatti where badge like '" & Replace(TipoBad, "'", "''") & "%'", cn, 1, 2)
+            .Open("select max(badge) as Massimo from contatti where badge like '" & Replace(TipoBad, "'", "''") & "%'", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 Dim Nr As Integer = 0
                 If IsNt(.Fields("Massimo").Value) = False Then
@@ -148,7 +148,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         strsql = strsql & vbCrLf & " and C.idprogetto = " & CStr(C_Prog)
         strsql = strsql & vbCrLf & " and C.anno = " & CStr(Anno)
 
-        rs.Open(strsql, cn, 1, 2)
+        rs.Open(strsql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rs.EOF = False Then
             If IsNt(rs.Fields("IdConto").Value) = False Then
                 Id_ContoChiusuraAAE = rs.Fields("IdConto").Value
@@ -163,7 +163,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         Id_GruppoChiusuraAAP = 0
         Dim rs As New ADODB.Recordset
 
-        rs.Open("SELECT  * From TabellaContiUtili where id = 13 ", cn, 1, 2)
+        rs.Open("SELECT  * From TabellaContiUtili where id = 13 ", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rs.EOF = False Then
             If IsNt(rs.Fields("IdGruppo").Value) = False Then
                 Id_GruppoChiusuraAAP = rs.Fields("IdGruppo").Value
@@ -187,7 +187,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         strsql = strsql & vbCrLf & " and C.idprogetto = " & CStr(C_Prog)
         strsql = strsql & vbCrLf & " and C.anno = " & CStr(Anno)
 
-        rs.Open(strsql, cn, 1, 2)
+        rs.Open(strsql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rs.EOF = False Then
             If IsNt(rs.Fields("IdConto").Value) = False Then
                 Id_ContoChiusuraACE = rs.Fields("IdConto").Value
@@ -202,7 +202,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         Id_GruppoChiusuraACP = 0
         Dim rs As New ADODB.Recordset
 
-        rs.Open("SELECT  * From TabellaContiUtili where id = 12 ", cn, 1, 2)
+        rs.Open("SELECT  * From TabellaContiUtili where id = 12 ", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rs.EOF = False Then
             If IsNt(rs.Fields("IdGruppo").Value) = False Then
                 Id_GruppoChiusuraACP = rs.Fields("IdGruppo").Value
@@ -226,7 +226,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         strsql = strsql & vbCrLf & " and C.idprogetto = " & CStr(C_Prog)
         strsql = strsql & vbCrLf & " and C.anno = " & CStr(Anno)
 
-        rs.Open(strsql, cn, 1, 2)
+        rs.Open(strsql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rs.EOF = False Then
             If IsNt(rs.Fields("IdConto").Value) = False Then
                 Id_ContoChiusuraAEE = rs.Fields("IdConto").Value
@@ -241,7 +241,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         Id_GruppoChiusuraAEP = 0
         Dim rs As New ADODB.Recordset
 
-        rs.Open("SELECT  * From TabellaContiUtili where id = 4 ", cn, 1, 2)
+        rs.Open("SELECT  * From TabellaContiUtili where id = 4 ", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rs.EOF = False Then
             If IsNt(rs.Fields("IdGruppo").Value) = False Then
                 Id_GruppoChiusuraAEP = rs.Fields("IdGruppo").Value
@@ -265,7 +265,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         strsql = strsql & vbCrLf & " and C.idprogetto = " & CStr(C_Prog)
         strsql = strsql & vbCrLf & " and C.anno = " & CStr(Anno)
 
-        rs.Open(strsql, cn, 1, 2)
+        rs.Open(strsql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rs.EOF = False Then
             If IsNt(rs.Fields("IdConto").Value) = False Then
                 Id_ContoChiusuraAFRE = rs.Fields("IdConto").Value
@@ -280,7 +280,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         Id_GruppoChiusuraAFRP = 0
         Dim rs As New ADODB.Recordset
 
-        rs.Open("SELECT  * From TabellaContiUtili where id = 14 ", cn, 1, 2)
+        rs.Open("SELECT  * From TabellaContiUtili where id = 14 ", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rs.EOF = False Then
             If IsNt(rs.Fields("IdGruppo").Value) = False Then
                 Id_GruppoChiusuraAFRP = rs.Fields("IdGruppo").Value
@@ -304,7 +304,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         strsql = strsql & vbCrLf & " and C.idprogetto = " & CStr(C_Prog)
         strsql = strsql & vbCrLf & " and C.anno = " & CStr(Anno)
 
-        rs.Open(strsql, cn, 1, 2)
+        rs.Open(strsql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rs.EOF = False Then
             If IsNt(rs.Fields("IdConto").Value) = False Then
                 Id_ContoChiusuraASE = rs.Fields("IdConto").Value
@@ -319,7 +319,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         Id_GruppoChiusuraASP = 0
         Dim rs As New ADODB.Recordset
 
-        rs.Open("SELECT  * From TabellaContiUtili where id = 15 ", cn, 1, 2)
+        rs.Open("SELECT  * From TabellaContiUtili where id = 15 ", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rs.EOF = False Then
             If IsNt(rs.Fields("IdGruppo").Value) = False Then
                 Id_GruppoChiusuraASP = rs.Fields("IdGruppo").Value
