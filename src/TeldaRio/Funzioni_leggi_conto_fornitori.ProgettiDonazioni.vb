@@ -13,7 +13,7 @@ Partial Module Funzioni_leggi_conto_fornitori
 
         Dim rs As New Recordset
         With rs
-            .Open("select idCorrispondente from donazioniaperte where idcorrispondente > 0 and idprogetto = " & C_Progetto & " group by idcorrispondente", cn, 1, 2)
+            .Open("select idCorrispondente from donazioniaperte where idcorrispondente > 0 and idprogetto = " & C_Progetto & " group by idcorrispondente", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 If IsNt(.Fields("IdCorrispondente").Value) = False Then
                     F_idCorrispondente = .Fields("IdCorrispondente").Value
@@ -30,7 +30,7 @@ Partial Module Funzioni_leggi_conto_fornitori
 
         Dim rs As New Recordset
         With rs
-            .Open("select IdGruppo from donazioniaperte where IdGruppo > 0 and idprogetto = " & C_Progetto & " group by IdGruppo", cn, 1, 2)
+            .Open("select IdGruppo from donazioniaperte where IdGruppo > 0 and idprogetto = " & C_Progetto & " group by IdGruppo", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 If IsNt(.Fields("IdGruppo").Value) = False Then
                     F_idProventiSad = .Fields("IdGruppo").Value
@@ -47,7 +47,7 @@ Partial Module Funzioni_leggi_conto_fornitori
 
         Dim rs As New Recordset
         With rs
-            .Open("select IdGruppoSad from donazioniaperte where IdGruppoSad > 0 and idprogetto = " & C_Progetto & " group by IdGruppoSad", cn, 1, 2)
+            .Open("select IdGruppoSad from donazioniaperte where IdGruppoSad > 0 and idprogetto = " & C_Progetto & " group by IdGruppoSad", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 If IsNt(.Fields("IdGrupposad").Value) = False Then
                     F_idOneriSad = .Fields("IdGrupposad").Value
@@ -68,7 +68,7 @@ Partial Module Funzioni_leggi_conto_fornitori
             S_sql = "select max(Quotaong) as importo from donazioniaperte "
             S_sql = S_sql & " inner join donazionidettagli on donazioniaperte.IdNum = donazionidettagli.iddonazione"
             S_sql = S_sql & " where donazioniaperte.idprogetto = " & C_Progetto
-            .Open(S_sql, cn, 1, 2)
+            .Open(S_sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 If IsNt(.Fields("importo").Value) = False Then
                     F_maxQuotaOngSad = .Fields("importo").Value
@@ -89,7 +89,7 @@ Partial Module Funzioni_leggi_conto_fornitori
             S_sql = "select max(QuotaControparte) as importo from donazioniaperte "
             S_sql = S_sql & " inner join donazionidettagli on donazioniaperte.IdNum = donazionidettagli.iddonazione"
             S_sql = S_sql & " where donazioniaperte.idprogetto = " & C_Progetto
-            .Open(S_sql, cn, 1, 2)
+            .Open(S_sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 If IsNt(.Fields("importo").Value) = False Then
                     F_maxQuotaPartnerSad = .Fields("importo").Value
@@ -110,7 +110,7 @@ Partial Module Funzioni_leggi_conto_fornitori
             S_sql = "select max(Importo) as importo from donazioniaperte "
             S_sql = S_sql & " inner join donazionidettagli on donazioniaperte.IdNum = donazionidettagli.iddonazione"
             S_sql = S_sql & " where donazioniaperte.idprogetto = " & C_Progetto
-            .Open(S_sql, cn, 1, 2)
+            .Open(S_sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 If IsNt(.Fields("importo").Value) = False Then
                     F_MaxImportoSad = .Fields("importo").Value
@@ -145,7 +145,7 @@ Partial Module Funzioni_leggi_conto_fornitori
 
         Dim rs As New Recordset
         With rs
-            .Open("select IdGruppoPartner from donazioniaperte where IdGruppoPartner > 0 and idprogetto = " & C_Progetto & " group by IdGruppoPartner", cn, 1, 2)
+            .Open("select IdGruppoPartner from donazioniaperte where IdGruppoPartner > 0 and idprogetto = " & C_Progetto & " group by IdGruppoPartner", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 If IsNt(.Fields("IdGruppopartner").Value) = False Then
                     F_idOneriPartner = .Fields("IdGruppopartner").Value
@@ -167,7 +167,7 @@ Partial Module Funzioni_leggi_conto_fornitori
             Ssql = Ssql & " donazioniaperte inner join donazionidettagli on "
             Ssql = Ssql & " donazioniaperte.IdNum = donazionidettagli.iddonazione"
             Ssql = Ssql & " where donazioniaperte.idprogetto = " & C_Donazione & " order by idcontroparte desc"
-            .Open(Ssql, cn, 1, 2)
+            .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 If IsNt(.Fields("idcontroparte").Value) = False Then
                     F_idPartner = .Fields("idcontroparte").Value
@@ -189,7 +189,7 @@ Partial Module Funzioni_leggi_conto_fornitori
             Ssql = Ssql & " donazionidettagli"
             Ssql = Ssql & " where iddonazione = " & F_Donazione(C_Donazione)
             Ssql = Ssql & " order by QuotaControparte desc"
-            .Open(Ssql, cn, 1, 2)
+            .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 If IsNt(.Fields("quotacontroparte").Value) = False Then
                     F_QuotaControparteDonazione = .Fields("quotacontroparte").Value
@@ -210,7 +210,7 @@ Partial Module Funzioni_leggi_conto_fornitori
             Ssql = Ssql & " from "
             Ssql = Ssql & " donazioniincassi"
             Ssql = Ssql & " where iddonazionericevuta = " & C_Donazione
-            .Open(Ssql, cn, 1, 2)
+            .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 If IsNt(.Fields("DataFine").Value) = False Then
                     F_DataUltima = .Fields("DataFine").Value
@@ -221,7 +221,7 @@ Partial Module Funzioni_leggi_conto_fornitori
                     Ssql = Ssql & " from "
                     Ssql = Ssql & " donazioniricevute"
                     Ssql = Ssql & " where IdNum = " & C_Donazione
-                    .Open(Ssql, cn, 1, 2)
+                    .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                     If .EOF = False AndAlso IsNt(.Fields("DataDonazione").Value) = False Then
                         F_DataUltima = .Fields("DataDonazione").Value
                     End If
@@ -233,7 +233,7 @@ Partial Module Funzioni_leggi_conto_fornitori
                 Ssql = Ssql & " from "
                 Ssql = Ssql & " donazioniricevute"
                 Ssql = Ssql & " where IdNum = " & C_Donazione
-                .Open(Ssql, cn, 1, 2)
+                .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 If .EOF = False AndAlso IsNt(.Fields("DataDonazione").Value) = False Then
                     F_DataUltima = .Fields("DataDonazione").Value
                 End If
@@ -256,7 +256,7 @@ Partial Module Funzioni_leggi_conto_fornitori
             S_sql = S_sql & " donazionidettagli"
             S_sql = S_sql & " where iddonazione = " & F_Donazione(C_Donazione)
             S_sql = S_sql & " order by QuotaOng desc"
-            .Open(S_sql, cn, 1, 2)
+            .Open(S_sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 If IsNt(.Fields("QuotaOng").Value) = False Then
                     F_QuotaOngDonazione = .Fields("QuotaOng").Value
@@ -277,7 +277,7 @@ Partial Module Funzioni_leggi_conto_fornitori
             Ssql = Ssql & " from "
             Ssql = Ssql & " donazioniricevute "
             Ssql = Ssql & " where donazioniricevute.IdNum = " & C_Donazione
-            .Open(Ssql, cn, 1, 2)
+            .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 F_Donazione = .Fields("idDonazione").Value
             End If
@@ -296,7 +296,7 @@ Partial Module Funzioni_leggi_conto_fornitori
             Ssql = Ssql & " from "
             Ssql = Ssql & " donazioniaperte "
             Ssql = Ssql & " where idprogetto = " & C_Progetto
-            .Open(Ssql, cn, 1, 2)
+            .Open(Ssql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 F_IdDonazioneFromProject = .Fields("IdNum").Value
             End If
@@ -310,7 +310,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         End If
         Dim rs As New Recordset
         With rs
-            .Open("select * from donazioniricevute where IdNum = " & C_Donazione, cn, 1, 2)
+            .Open("select * from donazioniricevute where IdNum = " & C_Donazione, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 F_ImportoDonazioneRic = .Fields("Donazione").Value
             End If
@@ -324,7 +324,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         End If
         Dim rs As New Recordset
         With rs
-            .Open("select * from donazionidettagli where iddonazione = " & C_Donazione, cn, 1, 2)
+            .Open("select * from donazionidettagli where iddonazione = " & C_Donazione, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 F_ImportoDonazione = .Fields("importo").Value
             End If
@@ -339,7 +339,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         End If
         Dim rs As New Recordset
         With rs
-            .Open("select * from donazioniaperte where IdNum = " & C_Donazione, cn, 1, 2)
+            .Open("select * from donazioniaperte where IdNum = " & C_Donazione, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 F_GruppoProventiSAD = .Fields("IdGruppo").Value
             End If
@@ -353,7 +353,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         End If
         Dim rs As New Recordset
         With rs
-            .Open("select * from areabilprogetti where idprogetto = " & C_Progetto, cn, 1, 2)
+            .Open("select * from areabilprogetti where idprogetto = " & C_Progetto, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 F_IdAreaBil = .Fields("IdAreaBil").Value
             End If
@@ -425,7 +425,7 @@ Partial Module Funzioni_leggi_conto_fornitori
 
         sqll = "select * from donazioniaperte where IdNum = " & id
         With rsRegComp
-            .Open(sqll, cn, 1, 2)
+            .Open(sqll, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 F_IdBeneficiario = .Fields("IdBeneficiario").Value
             End If
@@ -442,7 +442,7 @@ Partial Module Funzioni_leggi_conto_fornitori
         Dim rsS As New Recordset
 
         With rsS
-            .Open("select * from elencosedi where idstato = " & Id_Stato, cn, 1, 2)
+            .Open("select * from elencosedi where idstato = " & Id_Stato, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             Do Until .EOF = True
                 NumArrS = i
                 ReDim Preserve ArraySediStati(i)
