@@ -112,7 +112,7 @@ L1:
         sql = sql & vbCrLf & " and  " & StringaData(DataFine)
         sql = sql & vbCrLf & " and not idValuta = 1001"
         If Not IsNothing.IsNt(Id_Progetto) Then sql = sql & vbCrLf & " and IdProgetto=" & Id_Progetto
-        ' Cursor type 1 is keyset and lock type 2 is pessimistic. This makes RecordCount usable
+        ' The keyset cursor and the pessimistic lock make RecordCount usable
         ' and lets each row be updated in place.
         rrcd30.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Passo_attuale = 0
@@ -182,8 +182,8 @@ L1:
         sql = sql & vbCrLf & " and  " & StringaData(DataFine)
         sql = sql & vbCrLf & " and not idValuta = 1001"
         If Not IsNothing.IsNt(Id_Progetto) Then sql = sql & vbCrLf & " and IdProgetto=" & Id_Progetto
-        ' Cursor type 1 is keyset and lock type 2 is pessimistic, so RecordCount is usable and
-        ' rows can be updated in place.
+        ' The keyset cursor and the pessimistic lock make RecordCount usable and let
+        ' rows be updated in place.
         rrcd30.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Passo_attuale = 0
         If rrcd30.EOF Then
