@@ -796,7 +796,7 @@ Friend Class I_IvaCorrispettivi
         sql = " select * from ivasezionale where id = " & Sezionale_Iva
         ' rrcd0 is shared with CaricaDataReg. It is closed below before another Open can use it.
         U_data = rrcd0
-        U_data.Open(sql, cn, 1, 2)
+        U_data.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If Not U_data.EOF Then
             U_data.Fields("UltimaDataCorrispettiviV").Value = DataCorrispettivo.Text
         End If
@@ -832,8 +832,7 @@ Friend Class I_IvaCorrispettivi
         Close_rrcd()
         cn.BeginTrans()
         ' This recordset is opened only to append with AddNew; the rows it selects are not read.
-        ' The arguments 1 and 2 are adOpenKeyset and adLockPessimistic.
-        rrcd1.Open("select * from partitadoppia where idtransazione =0", cn, 1, 2)
+        rrcd1.Open("select * from partitadoppia where idtransazione =0", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         rrcd1.AddNew()
 
         With rrcd1
@@ -1168,7 +1167,7 @@ ErroreRegistra:
     ''' </summary>
     Private Sub CaricaDataReg()
         TblInput = " select UltimaDataCorrispettiviV,UltimaDataCorrispettiviR from ivasezionale where id = " & Sezionale_Iva
-        rrcd0.Open(TblInput, cn, 1, 2)
+        rrcd0.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If Not rrcd0.EOF Then
             DataCorrispettivo.Text = rrcd0.Fields("UltimaDataCorrispettiviV").Value
             C_DataDef = DataCorrispettivo.Text
