@@ -419,7 +419,7 @@ uscita:
         sql = sql & vbCrLf & " and P.idsede = " & Sede_Passaggio
         sql = sql & vbCrLf & " and P.idmacro=1"
         sql = sql & vbCrLf & " and not P.idgruppo =" & F_TraivaCorr()
-        rrcd1.Open(sql, cn, 1, 2)
+        rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If Not rrcd1.EOF Then
             C_Conto = rrcd1.Fields("idgruppo").Value
             Descrizione.Text = Trim(rrcd1.Fields("Description").Value)
@@ -442,7 +442,7 @@ uscita:
         sql = sql & vbCrLf & " P.numerotransazione = " & N_transizione
         sql = sql & vbCrLf & " and P.idsede = " & Sede_Passaggio
         sql = sql & vbCrLf & " and P.idconto <> 0"
-        rrcd1.Open(sql, cn, 1, 2)
+        rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If Not rrcd1.EOF Then
             C_traiva = rrcd1.Fields("TraIva").Value
         End If
@@ -454,7 +454,7 @@ uscita:
         sql = sql & vbCrLf & " where "
         sql = sql & vbCrLf & " P.numerotransazione = " & N_transizione
         sql = sql & vbCrLf & " and P.idsede = " & Sede_Passaggio
-        rrcd1.Open(sql, cn, 1, 2)
+        rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If Not rrcd1.EOF Then
             C_ContoR = rrcd1.Fields("idconto").Value
             C_Progetto = rrcd1.Fields("IdProgetto").Value
@@ -740,7 +740,7 @@ uscita:
         cn.BeginTrans()
         cn.Execute("delete from partitadoppia where Numerotransazione  =" & N_transizione & " and idsede = " & Sede_Passaggio)
         ' This recordset serves only as an updatable target for AddNew. No row it returns is read.
-        rrcd1.Open("select * from partitadoppia where idtransazione =0", cn, 1, 2)
+        rrcd1.Open("select * from partitadoppia where idtransazione =0", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         rrcd1.AddNew()
 
         With rrcd1
