@@ -26,7 +26,7 @@ Friend Class I_Iva_sezionali
         If MsgBox("Sei sicuro?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             ' The first row by id supplies the dates and settlement period for the saved row. With
             ' an empty table nothing is written here.
-            rrcd1.Open("select * from IvaSezionale order by id", cn, 1, 2)
+            rrcd1.Open("select * from IvaSezionale order by id", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If rrcd1.EOF Then
                 Close_rrcd()
                 Exit Sub
@@ -43,7 +43,7 @@ Friend Class I_Iva_sezionali
             rrcd1.Close()
 
 
-            rrcd1.Open("select * from IvaSezionale where idautonumber = " & Id_Sezionale, cn, 1, 2)
+            rrcd1.Open("select * from IvaSezionale where idautonumber = " & Id_Sezionale, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If rrcd1.EOF Then
                 rrcd1.AddNew() ' Crea nuovo record
             End If
@@ -124,7 +124,7 @@ Friend Class I_Iva_sezionali
             Exit Sub
         End If
         TblInput = " select * from ivasezionale where idautonumber = " & Id_Sezionale
-        rrcd0.Open(TblInput, cn, 1, 2)
+        rrcd0.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rrcd0.EOF = False Then
             rrcd0.MoveFirst()
 
@@ -156,7 +156,7 @@ Friend Class I_Iva_sezionali
             Exit Sub
         End If
         TblInput = " select * from ivasezionale where idautonumber = " & Id_Sezionale
-        rrcd0.Open(TblInput, cn, 1, 2)
+        rrcd0.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rrcd0.EOF = False Then
             rrcd0.MoveFirst()
 
@@ -189,7 +189,7 @@ Friend Class I_Iva_sezionali
         End If
         'Partite con sezionale
         TblInput = "Select * from partitadoppia where sezIva = " & Id_Sezionale
-        rrcd1.Open(TblInput, cn, 1, 2)
+        rrcd1.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rrcd1.EOF = False Then
             MsgBox("Il sezionale è stato usato, non è possibile cancellarlo")
         Else
@@ -227,7 +227,7 @@ Friend Class I_Iva_sezionali
             Exit Sub
         End If
         TblInput = " select * from ivasezionale "
-        rrcd0.Open(TblInput, cn, 1, 2)
+        rrcd0.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         ' Errors are skipped field by field, so a row whose date cannot be read still gets its
         ' amounts and counters reset.
@@ -357,7 +357,7 @@ Friend Class I_Iva_sezionali
             If IsNt(AreaAttività) Then Exit Sub
             If IsNt(Descrizione) Then Exit Sub
             If Not IsNt(NSezionale) Then
-                rrcd1.Open("select * from ivasezionale where Id=" & Val(NSezionale.Text), cn, 1, 2)
+                rrcd1.Open("select * from ivasezionale where Id=" & Val(NSezionale.Text), cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 If rrcd1.EOF Then rrcd1.AddNew() ' Crea nuovo record
 
                 With rrcd1
