@@ -170,7 +170,7 @@ Friend Class I_Nota
         sql = sql & " FROM         "
         sql = sql & " " & nome & " "
         With r
-            .Open(sql, cn, 1, 2)
+            .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
             Do While Not r.EOF
                 If Not IsNt(r.Fields("Importo").Value) Then
@@ -330,7 +330,7 @@ L0:
             sql = sql & vbCrLf & " contatore "
             sql = sql & vbCrLf & " From "
             sql = sql & vbCrLf & " contatorepd"
-            .Open(sql, cn, 1, 2)
+            .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             NumeroPrimaNota.Text = .Fields("Contatore").Value + 1
             .Close()
         End With
@@ -345,7 +345,7 @@ ErroreNota:
             sql = sql & vbCrLf & " From "
             sql = sql & vbCrLf & " contatorend"
             sql = sql & vbCrLf & " where anno =" & Year(CDate(Data.Text))
-            .Open(sql, cn, 1, 2)
+            .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             ' The per-year note counter is incremented and saved immediately through the
             ' recordset. When the year has no row, a new row starts at 1.
             If Not .EOF Then
@@ -482,7 +482,7 @@ ErrorePrimaNota:
 
         If IsNt(Data.Text) = False Then
             sql = " select * from contatorend where anno = " & Year(CDate(Data.Text))
-            rrcd0.Open(sql, cn, 1, 2)
+            rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             With rrcd0
                 ' There is one contatorend row per year, created with its description when
                 ' missing. iddate and Data_definitiva are then set from the entered date.
@@ -509,7 +509,7 @@ ErrorePrimaNota:
         ' Any failing step jumps to err_, which shows the error, sets Errore and stops the save.
         Errore = False
         On Error GoTo err_
-        rrcd1.Open("select * from partitadoppia where  idtransazione =0", cn, 1, 2)
+        rrcd1.Open("select * from partitadoppia where  idtransazione =0", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         rrcd1.AddNew()
 
@@ -719,7 +719,7 @@ err_:
     End Sub
     Private Sub Aggiorna_Archivi()
         On Error GoTo errore
-        rrcd1.Open("NotaIntestazione", cn, 1, 2)
+        rrcd1.Open("NotaIntestazione", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         With rrcd1
 
 
@@ -767,7 +767,7 @@ err_:
 
 
         ' The idNota = 0 filter only provides an updatable recordset for AddNew.
-        rrcd1.Open("select * from NotaDescrizone where idNota = 0 ", cn, 1, 2)
+        rrcd1.Open("select * from NotaDescrizone where idNota = 0 ", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         With rrcd1
             .AddNew()
             .Fields("idnota").Value = C_IdNota
@@ -780,7 +780,7 @@ err_:
         ' handler, which shows the message and resumes, so Update still runs.
         On Error Resume Next
 
-        rrcd1.Open("select * from Notadettaglio where idNota = 0 ", cn, 1, 2)
+        rrcd1.Open("select * from Notadettaglio where idNota = 0 ", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         With rrcd1
             .AddNew()
             On Error GoTo errore
@@ -859,9 +859,8 @@ Errore:
         ' set to 0. Otherwise the row with IdNum = N_riga is edited.
         If IsNt(N_riga) = True Then
             sql = "select * from " & NomeTemp
-            ' Lock type 3 is adLockOptimistic; the other opens use 2, adLockPessimistic. Cursor
-            ' type 1 is adOpenKeyset.
-            rrcd1.Open(sql, cn, 1, 3)
+            ' This open locks optimistically; the other opens lock pessimistically.
+            rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
 
             rrcd1.AddNew()
             rrcd1.Fields("IdNotaDettaglio").Value = 0
@@ -869,7 +868,7 @@ Errore:
 
         Else
             sql = "select * from " & NomeTemp & " where IdNum=" & N_riga
-            rrcd1.Open(sql, cn, 1, 3)
+            rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
             rrcd1.MoveFirst()
 
         End If
@@ -944,7 +943,7 @@ Errore:
 
 
         sql = "Select * from contatti where idcontatto = " & C_Contatto
-        rrcd0.Open(sql, cn, 2, 2)
+        rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockPessimistic)
         Dim r31 As New ADODB.Recordset
         If Not rrcd0.EOF Then
             ' Errors are skipped from here to the end of the procedure, so a null field leaves the
@@ -964,7 +963,7 @@ Errore:
                     C_statoSpedizione = 1
                     C_statoAmministrazione = 1
                 End If
-                r31.Open("Select * from stati where idstato=" & C_Stato, cn, 1, 2)
+                r31.Open("Select * from stati where idstato=" & C_Stato, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 If Not r31.EOF Then
                     If Not IsNt(r31.Fields(1).Value) Then
                         DataCombo1.Text = r31.Fields("DescStato").Value
@@ -990,7 +989,7 @@ Errore:
         If IsNt(C_statoAmministrazione) Then
             C_statoAmministrazione = 1
         End If
-        r31.Open("Select * from stati where idstato=" & C_Stato, cn, 1, 2)
+        r31.Open("Select * from stati where idstato=" & C_Stato, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If Not r31.EOF Then
             If Not IsNt(r31.Fields(1).Value) Then
                 DataCombo1.Text = r31.Fields("DescStato").Value
@@ -1075,7 +1074,7 @@ Errore:
 
         If IsNt(Data.Text) = False Then
             sql = " select * from contatorend where anno = " & Year(CDate(Data.Text))
-            rrcd0.Open(sql, cn, 1, 2)
+            rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If Not rrcd0.EOF Then
                 rrcd0.MoveFirst()
 
