@@ -22,13 +22,13 @@ Friend Class I_TrattamentoIva
         ' set in Visualizza, is overwritten.
         If IsNt(N_riga) Then
             TblInput = "select * from Ivatrattamento"
-            ' ADODB cursor type 1 is keyset and lock type 2 is pessimistic, which gives an
+            ' The keyset cursor and the pessimistic lock give an
             ' updatable recordset for AddNew and Update.
-            rrcd1.Open(TblInput, cn, 1, 2)
+            rrcd1.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             rrcd1.AddNew()
         Else
             TblInput = "select * from Ivatrattamento where IdNum = " & N_riga
-            rrcd1.Open(TblInput, cn, 1, 2)
+            rrcd1.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             rrcd1.MoveFirst()
         End If
 
