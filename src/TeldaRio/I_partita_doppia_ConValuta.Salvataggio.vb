@@ -84,12 +84,12 @@ Partial Friend Class I_partita_doppia_ConValuta
 			TblInput = "Select * from templgg" & NomePc
 			' Opens a keyset cursor (1) with pessimistic locking (2), so the recordset can be
 			' updated.
-			rrcd1.Open(TblInput, cn, 1, 2)
+			rrcd1.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 			rrcd1.AddNew()
 		Else
 			' modifica
 			TblInput = "Select * from templgg" & NomePc & " where idnum=" & CStr(N_riga)
-			rrcd1.Open(TblInput, cn, 1, 2)
+			rrcd1.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 			rrcd1.MoveFirst()
 		End If
 		If IsDBNull(C_Progetto) Then C_Progetto = 0
@@ -304,7 +304,7 @@ e_Annulla:
                 ' The number goes through Controlla_Likestringa before being used in the LIKE
                 ' pattern.
                 TblInput = TblInput & " numerofatturaacquisto like '" & Controlla_Likestringa(NumeroFattura.Text) & "'"
-				rrcd0.Open(TblInput, cn, 1, 2)
+				rrcd0.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 				If rrcd0.EOF = False Then
 					ITA = "E' già stata registrata una fattura con lo stesso numero" & vbCrLf & "Vuoi registrare ugualmente ?"
 					ENG = "Invoice number already exists, double it?"
