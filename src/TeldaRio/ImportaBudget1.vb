@@ -14,8 +14,8 @@ Module ImportaBudget1
         Dim MyR As New ADODB.Recordset
         With MyR
             ' The table name carries the NomePc suffix so each computer fills its own import
-            ' table. Cursor type 1 is keyset and lock type 2 is pessimistic.
-            .Open("tempContiImportazione" & NomePc, ModuliUniversali.cn, 1, 2)
+            ' table.
+            .Open("tempContiImportazione" & NomePc, ModuliUniversali.cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             Rig = 1
             ' Data rows start at row 3.
             Rig = 3
