@@ -74,7 +74,7 @@ Partial Friend Class M_Iva
                 EseguiSqlComm(sql)
             End If
         End If
-        rrcd1.Open("Select * from " & NomeTempTotali, cn, 1, 2)
+        rrcd1.Open("Select * from " & NomeTempTotali, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Do Until rrcd1.EOF
             If Not IsNt(rrcd1.Fields("Aliquota").Value) _
                 And Not IsNt(rrcd1.Fields("Imponibile").Value) Then
@@ -104,16 +104,16 @@ Partial Friend Class M_Iva
         If C_TipoIva = "V" Or C_TipoIva = "VR" Or C_TipoIva = "VD" Then
             TblInput = TblInput & " where id = 2"
         End If
-        rrcd0.Open(TblInput, cn, 1, 2)
+        rrcd0.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         ' Only the first row is read. An empty result raises an error that Errore reports before
         ' carrying on, and IdContoiva then stays 0.
         IdContoiva = rrcd0.Fields("idGruppo").Value
         rrcd0.Close
 
         TblInput = "Select * from " & NomeTempTotali
-        rrcd0.Open(TblInput, cn, 1, 2)
+        rrcd0.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         TblInput = "select * from  " & NomeTemp
-        rrcd1.Open(TblInput, cn, 1, 3)
+        rrcd1.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
 
         ' Each rate yields a deductible line on the VAT account and, when only part is deductible,
         ' a non-deductible line on the rate's own account.
