@@ -47,11 +47,11 @@ Partial Friend Class M_Iva
         ' value edits the row whose idnum equals it.
         If IsNothing.IsNt(N_riga) Then
             TblInput = "Select * from templgg" & NomePc
-            rrcd1.Open(TblInput, cn, 1, 2)
+            rrcd1.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             rrcd1.AddNew()
         Else
             TblInput = "Select * from templgg" & NomePc & " where idnum=" & N_riga
-            rrcd1.Open(TblInput, cn, 1, 2)
+            rrcd1.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             rrcd1.MoveFirst()
         End If
 
@@ -189,7 +189,7 @@ Annulla:
         ' The header is the row with Traiva = 1. The first such row is updated, and a new one is
         ' added only when none exists.
         TblInput = "Select * from templgg" & NomePc & " where Traiva = 1"
-        rrcd1.Open(TblInput, cn, 1, 2)
+        rrcd1.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rrcd1.EOF Then rrcd1.AddNew()
         If IsDBNull(C_Progetto) Then C_Progetto = 0
 
