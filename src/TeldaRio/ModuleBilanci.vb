@@ -154,8 +154,7 @@ Module ModuleBilanci
         sql = sql + vbCrLf + " Sottogruppi, "
         sql = sql + vbCrLf + " importo  desc"
 
-        ' 1 and 2 are the ADODB values adOpenKeyset and adLockPessimistic.
-        rrcd1.Open(sql, cn, 1, 2)
+        rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         MyXl.Application.Visible = True
         ' Empty strings and 0 mean no level is open yet, so the first row opens headings and
         ' closes nothing. A row whose area id is 0 looks the same as this start state and gets no
@@ -412,7 +411,7 @@ L2:
         sql = sql + vbCrLf + " Sottogruppi, "
         sql = sql + vbCrLf + " importo  desc"
 
-        rrcd1.Open(sql, cn, 1, 2)
+        rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         MyXl.Application.Visible = True
         memorySottoGruppi = ""
         memoryGruppi = ""
@@ -1030,7 +1029,7 @@ L2:
         Dim rs As New ADODB.Recordset
         TblInput = "select * from datiazienda"
 
-        rs.Open(TblInput, cn, 1, 2)
+        rs.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         If Not rs.EOF Then
 
