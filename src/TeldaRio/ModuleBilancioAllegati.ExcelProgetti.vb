@@ -22,7 +22,7 @@ Partial Module ModuleBilancioAllegati
 
 
         sql = "select * from datiazienda"
-        rrcd0.Open(sql, cn, 1, 2)
+        rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If Not rrcd0.EOF Then
 
             MyXl.Application.Cells(1, 1).Value = rrcd0.Fields("nome").Value
@@ -106,7 +106,7 @@ Partial Module ModuleBilancioAllegati
         ' The handler is set only from here on, so an error while reading datiazienda or
         ' formatting the header goes to the caller instead.
         On Error GoTo errore
-        rrcd1.Open(sql, cn, 1, 2)
+        rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rrcd1.EOF Then
             GoTo Prossimo
         End If
@@ -202,7 +202,7 @@ Partial Module ModuleBilancioAllegati
 
                 ' An aggregate query always returns exactly one row. With no matching
                 ' transactions, its Rendicontato value is NULL rather than 0.
-                rrcd2.Open(sql, cn, 1, 2)
+                rrcd2.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 If Not rrcd2.EOF Then
                     ' A single aggregate row means MoveLast stays on that same row.
                     rrcd2.MoveLast()
@@ -260,7 +260,7 @@ Partial Module ModuleBilancioAllegati
                     sql = sql & StringaData(datarendiconto)
                     sql = sql & vbCrLf & " )"
 
-                    rrcd2.Open(sql, cn, 1, 2)
+                    rrcd2.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                     If Not rrcd2.EOF Then
                         MyXl.Application.Cells(Riga, 8).Value = rrcd2.Fields("Rendicontato").Value
                     End If
@@ -398,7 +398,7 @@ Prossimo:
         sql = sql & vbCrLf & " progetti.TitoloBreve"
         On Error GoTo errore
 
-        rrcd1.Open(sql, cn, 1, 2)
+        rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         ' An empty result jumps past both the rows and the totals. The section title and column
         ' headers are already written and stay on the sheet.
         If rrcd1.EOF Then
@@ -461,7 +461,7 @@ Prossimo:
                 sql = sql & vbCrLf & "))) "
 
 
-                rrcd2.Open(sql, cn, 1, 2)
+                rrcd2.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 If Not rrcd2.EOF Then
                     MyXl.Application.Cells(Riga, 4).Value = rrcd2.Fields("Rendicontato").Value
 
@@ -509,7 +509,7 @@ Prossimo:
                     sql = sql & StringaData(datarendiconto)
                     sql = sql & vbCrLf & " )"
 
-                    rrcd2.Open(sql, cn, 1, 2)
+                    rrcd2.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                     If Not rrcd2.EOF Then
                         MyXl.Application.Cells(Riga, 8).Value = rrcd2.Fields("Rendicontato").Value
                     End If
@@ -620,7 +620,7 @@ ProssimoChiusi:
         sql = sql & vbCrLf & " progetti.TitoloBreve"
         On Error GoTo errore
 
-        rrcd1.Open(sql, cn, 1, 2)
+        rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rrcd1.EOF Then
             ' With no earlier-closed project having transactions in the period, this skips the
             ' section's totals and the final column formatting, and goes straight to hiding Excel.
@@ -692,7 +692,7 @@ ProssimoChiusi:
                 sql = sql & vbCrLf & "))) "
 
 
-                rrcd2.Open(sql, cn, 1, 2)
+                rrcd2.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 If Not rrcd2.EOF Then
                     MyXl.Application.Cells(Riga, 4).Value = rrcd2.Fields("Rendicontato").Value
 
@@ -737,7 +737,7 @@ ProssimoChiusi:
                     sql = sql & StringaData(datarendiconto)
                     sql = sql & vbCrLf & " )"
 
-                    rrcd2.Open(sql, cn, 1, 2)
+                    rrcd2.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                     If Not rrcd2.EOF Then
                         MyXl.Application.Cells(Riga, 8).Value = rrcd2.Fields("Rendicontato").Value
                     End If
