@@ -28,9 +28,9 @@ Module ModuliDortevan
 		Dim Sqllocal As String
 		With rec
 			Sqllocal = "select * from Areeprogetti where IdNum = " & C_settore
-			' Cursor type 1 is a keyset cursor. Only the first row is read, so duplicate IdNum
+			' Only the first row is read, so duplicate IdNum
 			' values yield whichever row comes back first.
-			.Open(Sqllocal, cn, 1, LockTypeEnum.adLockPessimistic)
+			.Open(Sqllocal, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 			If .EOF = False Then
 				F_MacroArea = !Codice
 			End If
@@ -54,7 +54,7 @@ Module ModuliDortevan
 		Dim Sqllocal As String
 		With rec
 			Sqllocal = "select * from Areeprogetti where IdNum = " & C_settore
-			.Open(Sqllocal, cn, 1, LockTypeEnum.adLockPessimistic)
+			.Open(Sqllocal, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 			If .EOF = False Then
 				' Code and description are joined by a single space, so "0102" and "Scuola" give
 				' "0102 Scuola".
@@ -80,7 +80,7 @@ Module ModuliDortevan
 		Dim Sqllocal As String
 		With rec
 			Sqllocal = "select * from Areeprogetti where IdNum = " & C_settore
-			.Open(Sqllocal, cn, 1, LockTypeEnum.adLockPessimistic)
+			.Open(Sqllocal, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 			If .EOF = False Then
 				' The macro area is the row whose code equals the first two characters of this
 				' area's code. Area code "0102003" leads to the row coded "01", and that row's
@@ -114,7 +114,7 @@ Module ModuliDortevan
 			' Keyed by the row's own IdNum; the value returned is the row's IdImpegno column, not
 			' its id.
 			Sqllocal = "select * from ClientiImpegniProgetti where IdNum = " & C_Riga
-			.Open(Sqllocal, cn, 1, LockTypeEnum.adLockPessimistic)
+			.Open(Sqllocal, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 			If .EOF = False Then
 				F_ImpegnoClienti = !IdImpegno
 			End If
@@ -139,7 +139,7 @@ Module ModuliDortevan
 		With rec
 			' Same lookup as F_ImpegnoClienti, run on the supplier table.
 			Sqllocal = "select * from FornitoriImpegniProgetti where IdNum = " & C_Riga
-			.Open(Sqllocal, cn, 1, LockTypeEnum.adLockPessimistic)
+			.Open(Sqllocal, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 			If .EOF = False Then
 				F_ImpegnoFornitori = !IdImpegno
 			End If
@@ -165,7 +165,7 @@ Module ModuliDortevan
 			' Reads the same row as F_ImpegnoClienti but returns its description instead of the
 			' commitment id.
 			Sqllocal = "select * from ClientiImpegniProgetti where IdNum = " & C_Riga
-			.Open(Sqllocal, cn, 1, LockTypeEnum.adLockPessimistic)
+			.Open(Sqllocal, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 			If .EOF = False Then
 				F_ImpegnoDesClienti = !descrizione
 			End If
@@ -190,7 +190,7 @@ Module ModuliDortevan
 		With rec
 			' Reads the same row as F_ImpegnoFornitori but returns its description.
 			Sqllocal = "select * from FornitoriImpegniProgetti where IdNum = " & C_Riga
-			.Open(Sqllocal, cn, 1, LockTypeEnum.adLockPessimistic)
+			.Open(Sqllocal, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 			If .EOF = False Then
 				F_ImpegnoDesFornitori = !descrizione
 			End If
@@ -217,7 +217,7 @@ Module ModuliDortevan
 			' fraction, so 12.6 becomes "0000013".
 			Stri = Format(C_finanziatore, "0000000")
 			Sqllocal = "select * from AreeProgetti where Codice = '" & Stri & "'"
-			.Open(Sqllocal, cn, 1, LockTypeEnum.adLockPessimistic)
+			.Open(Sqllocal, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 			If .EOF = False Then
 				F_AreaSettore = !descrizione
 			End If
@@ -234,7 +234,7 @@ Module ModuliDortevan
 		Dim rec As New Recordset, Sqllocal As String
 		With rec
 			Sqllocal = "select * from conti where idconto = " & C_Conto
-			.Open(Sqllocal, cn, 1, LockTypeEnum.adLockPessimistic)
+			.Open(Sqllocal, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 			If .EOF = False Then
 				If !IdMacro = 2 Or !IdMacro = 3 Then F_Patrimoniale = True
 			End If
@@ -254,7 +254,7 @@ Module ModuliDortevan
 		' From here errors are skipped and execution continues at the next statement, so a failed
 		' open does not raise to the caller.
 		On Error Resume Next
-		rec.Open(TblInput, cn, 1, 2)
+		rec.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
 		If rec.EOF = False Then
 			' Only group 1 sets the flag; any other value leaves the False default.
@@ -283,7 +283,7 @@ Module ModuliDortevan
 		TblInput = "Select * from conti where idconto = " & idconto
 
 		On Error Resume Next
-		rec.Open(TblInput, cn, 1, 2)
+		rec.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
 		If rec.EOF = False Then
 			Select Case rec!IdMacro
@@ -317,7 +317,7 @@ Module ModuliDortevan
 		Dim Sqllocal As String
 		With rec
 			Sqllocal = "select * from AreeProgetti where IdNum = " & C_finanziatore
-			.Open(Sqllocal, cn, 1, LockTypeEnum.adLockPessimistic)
+			.Open(Sqllocal, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 			If .EOF = False Then
 				F_AreaProgetti = !Codice
 			End If
