@@ -173,7 +173,7 @@ Partial Friend Class PagamentiEmissione3
         sql += vbCrLf & " order by "
         sql += vbCrLf & " DataScadenza,  "
         sql += vbCrLf & " idfornitore  "
-        rrcd1.Open(sql, cn, 1, 2)
+        rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         ' With nothing selected, the method stops here, before the counter is read or any ledger
         ' entry or bank record is produced.
@@ -186,7 +186,7 @@ Partial Friend Class PagamentiEmissione3
 
 
         sql = "select * from datiazienda"
-        rrcd20.Open(sql, cn, 1, 2)
+        rrcd20.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         CodiceSia = rrcd20!CodiceSia
         rrcd20.Close()
 
@@ -198,7 +198,7 @@ Partial Friend Class PagamentiEmissione3
 
         ' rrcd0 is shared with CaricaTIRB and with the per-supplier lookup in the loop. It has to
         ' be closed before each Open, which is why CaricaTIRB closes it at its end.
-        rrcd0.Open(sql, cn, 1, 2)
+        rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         NumeroPagamento = rrcd0!Valore
 
@@ -206,7 +206,7 @@ Partial Friend Class PagamentiEmissione3
 
         NumeroPagamentoDistinta = 0
         rrcd0.Close()
-        rrcd2.Open("Pagamentodistinte", cn, 1, 2)
+        rrcd2.Open("Pagamentodistinte", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         Do While Not rrcd1.EOF
 
@@ -222,7 +222,7 @@ Partial Friend Class PagamentiEmissione3
 
                 sql = "select * from contatti where idcontatto = " & rrcd1!idFornitore
 
-                rrcd0.Open(sql, cn, 1, 2)
+                rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
                 sql = "select * from " _
                             & vbCrLf & " FornitoriEmettiPagamenti Where"
@@ -236,7 +236,7 @@ Partial Friend Class PagamentiEmissione3
                 sql = sql & vbCrLf & " and " _
                         & vbCrLf & " emetti =1 "
 
-                rrcd20.Open(sql, cn, 1, 2)
+                rrcd20.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 NumeroFattura = ""
                 ' No explicit Update is called here: ADO saves the pending field edits when
                 ' MoveNext leaves the row. Each detail row of the group gets the payment number
@@ -332,7 +332,7 @@ Partial Friend Class PagamentiEmissione3
 
         sql = "select * from tabellariba where id = 2"
 
-        rrcd0.Open(sql, cn, 1, 2)
+        rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
 
         ' Stores the last number given out. If no group passes the amount check, the stored value
@@ -349,7 +349,7 @@ Partial Friend Class PagamentiEmissione3
 
 
         sql1 = "Select * from PartitaDoppia"
-        rrcd4.Open(sql1, cn, 1, 2)
+        rrcd4.Open(sql1, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         rrcd4.AddNew()
         rrcd4!dataTransazione = Today
         rrcd4!DataReport = Today
@@ -408,12 +408,12 @@ Partial Friend Class PagamentiEmissione3
         ' IdTipoAnagrafica.
         sql = sql & vbCrLf & " where " _
                          & "idcontatto = " & rrcd1!idFornitore
-        rrcd21.Open(sql, cn, 1, 2)
+        rrcd21.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Dim tappa As Double
         tappa = rrcd21!idconto
         rrcd21.Close()
         sql1 = "Select * from PartitaDoppia"
-        rrcd4.Open(sql1, cn, 1, 2)
+        rrcd4.Open(sql1, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         rrcd4.AddNew()
         rrcd4!dataTransazione = Today
@@ -492,7 +492,7 @@ Partial Friend Class PagamentiEmissione3
         sql += vbCrLf & " Where  FornitoriEmettiPagamenti.Emetti = 1"
         Dim totale As Decimal
         totale = 0
-        rrcd0.Open(sql, cn, 1, 2)
+        rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Do While Not rrcd0.EOF
             With rrcd0
                 On Error Resume Next
@@ -680,7 +680,7 @@ Partial Friend Class PagamentiEmissione3
         sql += vbCrLf & " and " & "FornitoriPagamenti.datapagamento" & " < " & StringaData(Datacalcolo)
 
         On Error GoTo Errore
-        rrcd0.Open(sql, cn, 1, 2)
+        rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
 
         ProgressBar1.Visible = True
@@ -692,7 +692,7 @@ Partial Friend Class PagamentiEmissione3
             rrcd0.MoveFirst()
         End If
         With rrcd1
-            rrcd1.Open("FornitoriPreparaPagamenti" & NomePc, cn, 1, 2)
+            rrcd1.Open("FornitoriPreparaPagamenti" & NomePc, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             Do While Not rrcd0.EOF
                 .AddNew()
 
@@ -962,7 +962,7 @@ Errore:
         TPG16.R16C = RSet(TPG10.R10B, Len(TPG16.R16C))
 
         sql = "select * from contatti where idcontatto = " & Id_banca
-        rcd.Open(sql, cn, 1, 2)
+        rcd.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Try
             TPG16.R16E = rcd!IBAN
         Finally
@@ -996,7 +996,7 @@ Errore:
 
 
         sql = "select * from datiazienda"
-        rrcd20.Open(sql, cn, 1, 2)
+        rrcd20.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         CodiceSia = rrcd20!CodiceSia
 
         ' The company name, address and city are each cut to 30 characters. Firma keeps the full
@@ -1143,7 +1143,7 @@ Errore:
         sql = "select * from contatti where "
         sql = sql & vbCrLf & " idContatto = " & Id_banca
 
-        rrcd0.Open(sql, cn, 1, 2)
+        rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         On Error Resume Next
         ' ABI and CAB are padded to 5 digits, and the account number to 12. Dots are removed and
         ' spaces become zeros.
@@ -1160,7 +1160,7 @@ Errore:
         ccorrente = Replace(ccorrente, " ", "0")
 
         sql = "select * from datiazienda"
-        rrcd20.Open(sql, cn, 1, 2)
+        rrcd20.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         CodiceSia = rrcd20!CodiceSia
         rrcd20.Close()
 
@@ -1170,7 +1170,7 @@ Errore:
 
         sql = "select * from datiazienda"
 
-        rcdAzienda.Open(sql, cn, 1, 2)
+        rcdAzienda.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         CodiceSia = rcdAzienda!CodiceSia
 
