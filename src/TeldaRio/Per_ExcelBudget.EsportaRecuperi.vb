@@ -159,9 +159,8 @@ Partial Module Per_ExcelBudget
 
         On Error GoTo L1
         ' rrcd1 is shared by every query in this method, and ADO raises an error when Open is
-        ' called on a recordset that is already open, so each Open must follow a close. Cursor
-        ' type 1 is a keyset cursor.
-        rrcd1.Open(sql, cn, 1, ADODB.LockTypeEnum.adLockPessimistic)
+        ' called on a recordset that is already open, so each Open must follow a close.
+        rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         ' If AnnoPrev has rows, they are written and GoTo L0 skips the fallback. If it has none,
         ' the recordset is closed and the same query runs again for the year before.
         If rrcd1.EOF Then
@@ -350,7 +349,7 @@ Partial Module Per_ExcelBudget
         sql = sql & vbCrLf & "Personale.Datastart "
         ' There is no EOF check here: when the previous year is empty too, the loop does not run
         ' and the sheet keeps only its borders.
-        rrcd1.Open(sql, cn, 1, ADODB.LockTypeEnum.adLockPessimistic)
+        rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Rig = 6
         rrD = 0
         Do While Not rrcd1.EOF
@@ -513,7 +512,7 @@ L0:
         sql = sql & vbCrLf & " conti.NomeConto, "
         sql = sql & vbCrLf & " elencosedi.Città"
         On Error GoTo L1
-        rrcd1.Open(sql, cn, 1, ADODB.LockTypeEnum.adLockPessimistic)
+        rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         ' Writing continues below the staff rows already written on the same sheet.
         If Rig < 6 Then Rig = 6
         rrD = 0
@@ -581,7 +580,7 @@ L0:
             ' Lookup lists go to columns 42 to 44, starting at row 8. They sit right of the
             ' bordered block, which ends at column 30, and right of the last month column, 37, so
             ' data rows never reach them.
-            .Open("select Città from elencosedi order by città", cn, 1, ADODB.LockTypeEnum.adLockPessimistic)
+            .Open("select Città from elencosedi order by città", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             Rig = 8
             Col = 42
             Stringa = Lettera(Col)
@@ -594,7 +593,7 @@ L0:
         End With
 
         With rrcd1
-            .Open("select Descrizione from valute order by descrizione", cn, 1, ADODB.LockTypeEnum.adLockPessimistic)
+            .Open("select Descrizione from valute order by descrizione", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             Rig = 8
             Col = 43
             Stringa = Lettera(Col)
@@ -608,7 +607,7 @@ L0:
         With rrcd1
             ' NOT chiuso = 1 is unknown when chiuso is Null, so projects with no value there are
             ' left out along with the closed ones.
-            .Open("select titolobreve from progetti where not chiuso = 1 order by titolobreve", cn, 1, ADODB.LockTypeEnum.adLockPessimistic)
+            .Open("select titolobreve from progetti where not chiuso = 1 order by titolobreve", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             Rig = 8
             Col = 44
             Stringa = Lettera(Col)
@@ -762,7 +761,7 @@ L0:
         sql = sql & vbCrLf & " VOng.Descrizione, "
         sql = sql & vbCrLf & " V_1.Descrizione "
         On Error GoTo L1
-        rrcd1.Open(sql, cn, 1, ADODB.LockTypeEnum.adLockPessimistic)
+        rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         'righe e colonne di partenza
         Rig = 6
         rrD = 0
@@ -856,7 +855,7 @@ L0:
         MyXl.Application.Cells(Rig, Col).Value = "Recuperi"
 
         With rrcd1
-            .Open("select Città from elencosedi order by città", cn, 1, ADODB.LockTypeEnum.adLockPessimistic)
+            .Open("select Città from elencosedi order by città", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             Rig = 8
             Col = 42
             Stringa = Lettera(Col)
@@ -867,7 +866,7 @@ L0:
         End With
 
         With rrcd1
-            .Open("select descrizione from valute order by descrizione", cn, 1, ADODB.LockTypeEnum.adLockPessimistic)
+            .Open("select descrizione from valute order by descrizione", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             Rig = 8
             Col = 43
             Stringa = Lettera(Col)
@@ -878,7 +877,7 @@ L0:
         End With
 
         With rrcd1
-            .Open("select TitoloBreve from progetti where not chiuso = 1 order by titolobreve", cn, 1, ADODB.LockTypeEnum.adLockPessimistic)
+            .Open("select TitoloBreve from progetti where not chiuso = 1 order by titolobreve", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             Rig = 8
             Col = 44
             Stringa = Lettera(Col)
