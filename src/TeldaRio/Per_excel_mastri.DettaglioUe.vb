@@ -81,7 +81,7 @@ Partial Module Per_excel_mastri
         Numr_r = 0
 
         tblinput1 = "Select * from progetti where id = " & Id_Progetto
-        rrcd0.Open(tblinput1, cn, 1, 2)
+        rrcd0.Open(tblinput1, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         rrcd0.MoveFirst()
 
         Dim Pnumber As String = rrcd0.Fields("number").Value
