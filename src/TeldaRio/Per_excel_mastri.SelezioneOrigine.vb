@@ -81,7 +81,7 @@ Partial Module Per_excel_mastri
         tblinput1 = "Select * from progetti where id = " & Id_Progetto
         ' rrcd0 is shared; it is opened here and closed at the end of the header block, before the
         ' same code runs again for the financial sheet.
-        rrcd0.Open(tblinput1, cn, 1, 2)
+        rrcd0.Open(tblinput1, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         rrcd0.MoveFirst()
 
         nomeconsulente = rrcd0.Fields("number").Value
@@ -314,7 +314,7 @@ Partial Module Per_excel_mastri
                 ' open. When a counterpart with this transaction number and sede exists, its
                 ' project short title fills the next column. When none exists no column is added,
                 ' and the cells written after it sit one column further left.
-                rrcd5.Open("select * from partitadoppia where numerotransazione =" & .Fields(5).Value & " and idsede =" & .Fields("idsede").Value, cn, 1, 2)
+                rrcd5.Open("select * from partitadoppia where numerotransazione =" & .Fields(5).Value & " and idsede =" & .Fields("idsede").Value, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 If rrcd5.EOF = False Then
 
                     B = B + 1
@@ -329,7 +329,7 @@ Partial Module Per_excel_mastri
                 ' its project short title in the next two columns.
                 sql = "select * from partitadoppia where idtransazione =" & .Fields("idorigine").Value
 
-                rrcd5.Open(sql, cn, 1, 2)
+                rrcd5.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 If rrcd5.EOF = False Then
                     B = B + 1
 
@@ -518,7 +518,7 @@ Partial Module Per_excel_mastri
         d = 0
         Q = 0
         tblinput1 = "Select * from progetti where id = " & Id_Progetto
-        rrcd0.Open(tblinput1, cn, 1, 2)
+        rrcd0.Open(tblinput1, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         rrcd0.MoveFirst()
         nomeconsulente = rrcd0.Fields("number").Value
         If IsNt(rrcd0.Fields("projectlocation").Value) = False Then
@@ -757,7 +757,7 @@ Partial Module Per_excel_mastri
                 B = B + 1
                 MyXl.Application.Cells(Y, B).Value = rrcd.Fields("DataFattura").Value
 
-                rrcd5.Open("select * from partitadoppia where numerotransazione =" & .Fields("N Trans").Value & " and idsede =" & .Fields("idsede").Value, cn, 1, 2)
+                rrcd5.Open("select * from partitadoppia where numerotransazione =" & .Fields("N Trans").Value & " and idsede =" & .Fields("idsede").Value, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 If rrcd5.EOF = False Then
                     B = B + 1
                     MyXl.Application.Cells(Y, B).Value = CaricaValore("progetti", "titolobreve", "id", rrcd5.Fields("IdProgetto").Value)
@@ -845,7 +845,7 @@ Partial Module Per_excel_mastri
         TblInput = TblInput & " valute.descrizione"
 
         Contoreport = ""
-        rrcd.Open(TblInput, cn, 1, 2)
+        rrcd.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Do While rrcd.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd.EOF = False
             With rrcd
                 Y = Y + 1
