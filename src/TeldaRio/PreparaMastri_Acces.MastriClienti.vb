@@ -19,9 +19,9 @@ Partial Friend Class PreparaMastri_Acces
         MastroEnd = ""
         BadgeEnd = ""
         rsCodComm = rrcd3
-        ' Cursor type 1 (keyset) together with MoveLast makes RecordCount return the real row
+        ' The keyset cursor together with MoveLast makes RecordCount return the real row
         ' count. An empty result leaves the count at 0.
-        rsCodComm.Open("Select * from EstraiMastri" & NomePc & "", cn, 1, 2)
+        rsCodComm.Open("Select * from EstraiMastri" & NomePc & "", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If Not rsCodComm.EOF Then
             rsCodComm.MoveLast()
             ContaRigheExpPd = rsCodComm.RecordCount
@@ -45,7 +45,7 @@ ErrorHandler:
         BadgeEnd = ""
         rsCodComm = rrcd3
         ' Also records the last Budgetitem in sort order in MastroEnd.
-        rsCodComm.Open("Select * from EstraiMastri" & NomePc & " order by Budgetitem", cn, 1, 2)
+        rsCodComm.Open("Select * from EstraiMastri" & NomePc & " order by Budgetitem", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If Not rsCodComm.EOF Then
             rsCodComm.MoveLast()
             ContaRigheExp = rsCodComm.RecordCount
@@ -73,7 +73,7 @@ ErrorHandler:
         MastroEnd = ""
         BadgeEnd = ""
         rsCodComm = rrcd3
-        rsCodComm.Open("Select * from EstraiMastri" & NomePc & " where not nomesocietà is null order by nomesocietà", cn, 1, 2)
+        rsCodComm.Open("Select * from EstraiMastri" & NomePc & " where not nomesocietà is null order by nomesocietà", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If Not rsCodComm.EOF Then
             rsCodComm.MoveLast()
             ContaRigheExpDC = rsCodComm.RecordCount
@@ -175,7 +175,7 @@ ErrorHandler:
                 sql = sql & vbCrLf & "   nomesocietà"
                 Dim rsCdc As ADODB.Recordset
                 rsCdc = rrcd3
-                rsCdc.Open(sql, cn, 1, 2)
+                rsCdc.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 If Not rsCdc.EOF Then
                     BadgeIn = rsCdc.Fields("nomesocietà").Value
                     rsCdc.MoveLast()
@@ -196,7 +196,7 @@ ErrorHandler:
                 sql = sql & vbCrLf & "  nomesocietà"
                 Dim rsCdc1 As ADODB.Recordset
                 rsCdc1 = rrcd3
-                rsCdc1.Open(sql, cn, 1, 2)
+                rsCdc1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 If Not rsCdc1.EOF Then
                     rsCdc1.MoveLast()
                     BadgeFin = rsCdc1.Fields("nomesocietà").Value
@@ -213,7 +213,7 @@ ErrorHandler:
                 sql = sql & vbCrLf & "  nomesocietà"
                 Dim rsCdc As ADODB.Recordset
                 rsCdc = rrcd3
-                rsCdc.Open(sql, cn, 1, 2)
+                rsCdc.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 If Not rsCdc.EOF Then
                     BadgeIn = rsCdc.Fields("nomesocietà").Value
                     rsCdc.MoveLast()
@@ -237,7 +237,7 @@ ErrorHandler:
                     sql = sql & vbCrLf & "  nomesocietà"
                     Dim rsCdc1 As ADODB.Recordset
                     rsCdc1 = rrcd3
-                    rsCdc1.Open(sql, cn, 1, 2)
+                    rsCdc1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                     If Not rsCdc1.EOF Then
                         rsCdc1.MoveLast()
                         BadgeFin = rsCdc1.Fields("nomesocietà").Value
