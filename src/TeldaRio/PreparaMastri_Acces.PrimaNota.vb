@@ -95,9 +95,9 @@ Partial Class PreparaMastri_Acces
             sql += vbCrLf + "   datatransazione"
 
             With rrcd3
-                ' Cursor type 1 is a keyset cursor, which supports MoveLast and a usable
+                ' The keyset cursor supports MoveLast and a usable
                 ' RecordCount.
-                .Open(sql, cn, 1, 2)
+                .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 If .EOF = False Then
                     .MoveLast()
                     DatFin = .Fields("DataTransazione").Value
@@ -166,7 +166,7 @@ Partial Class PreparaMastri_Acces
                 sql += vbCrLf + "  datatransazione"
 
                 With rrcd3
-                    .Open(sql, cn, 1, 2)
+                    .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                     If .EOF = False Then
                         .MoveLast()
                         DatFin = .Fields("DataTransazione").Value
