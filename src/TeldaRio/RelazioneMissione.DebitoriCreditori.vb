@@ -100,9 +100,9 @@ Partial Public Class RelazioneMissione
         sql &= vbCrLf & "ORDER BY partitadoppia.IDGruppi,Tipoanagrafica.TipoAnagrafe, Contatti.NomeSocietà, Contatti.Città, Stati.DescStato"
 
         SalvaInTxtComando(sql)
-        ' Cursor type 1 (keyset) lets the recordset move backward, which MoveLast, RecordCount and
+        ' The keyset cursor lets the recordset move backward, which MoveLast, RecordCount and
         ' MoveFirst below rely on.
-        rrcd2.Open(sql, cn, 1, 2)
+        rrcd2.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rrcd2.State = ADODB.ObjectStateEnum.adStateClosed Then Exit Sub
 
         Dim ripetizioni As Integer
@@ -306,7 +306,7 @@ Errore:
         ' Sections are written in IdTipo order. Types with no Case below add only their
         ' description text.
         sql &= vbCrLf & " order by IdTipo"
-        rrcd1.Open(sql, cn, 1, 2)
+        rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rrcd1.State = ADODB.ObjectStateEnum.adStateClosed Then Exit Sub
 
         GestisciWord.WDVaiAllaFine()
