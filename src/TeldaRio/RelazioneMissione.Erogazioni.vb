@@ -26,9 +26,9 @@ Partial Public Class RelazioneMissione
         sql = sql & vbCrLf & "ORDER BY IdAreaBil, Capitolo"
 
 
-        ' Cursor type 1 is a keyset cursor. It supports the MoveLast and RecordCount used below to
+        ' The keyset cursor supports the MoveLast and RecordCount used below to
         ' size the table before filling it.
-        rrcd3.Open(sql, cn, 1, 2)
+        rrcd3.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rrcd3.State = ADODB.ObjectStateEnum.adStateClosed Then Exit Sub
 
 
@@ -64,7 +64,7 @@ Partial Public Class RelazioneMissione
             sql = sql & vbCrLf & "ORDER BY IdAreaBil, Capitolo, IdGruppiRD"
 
 
-            rrcd2.Open(sql, cn, 1, 2)
+            rrcd2.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If rrcd2.State = ADODB.ObjectStateEnum.adStateClosed Then rrcd3.Close() : Exit Sub
 
 
@@ -246,7 +246,7 @@ Errore:
         sql = sql & vbCrLf & "ORDER BY IdAreaBil, Capitolo"
 
 
-        rrcd3.Open(sql, cn, 1, 2)
+        rrcd3.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rrcd3.State = ADODB.ObjectStateEnum.adStateClosed Then Exit Sub
 
         WdAddSpazio()
@@ -259,7 +259,7 @@ Errore:
 
             sql = SqlErogazioni("IdAreaBil =" & CLng(rrcd3.Fields("IdAreaBil").Value))
 
-            rrcd2.Open(sql, cn, 1, 2)
+            rrcd2.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If rrcd2.State = ADODB.ObjectStateEnum.adStateClosed Then rrcd3.Close() : Exit Sub
 
             Dim CC As Integer
@@ -446,7 +446,7 @@ Errore:
         sql = sql & vbCrLf & ", RiepilogoBilancoContra.IdAreaBil"
         sql = sql & vbCrLf & "ORDER BY RiepilogoBilancoContra.IdAreaBil"
 
-        rrcd0.Open(sql, cn, 1, 2)
+        rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         ' With no areas, nothing is added to the text box.
         If rrcd0.EOF = True Then
             rrcd0.Close()
