@@ -30,9 +30,8 @@ On Error GoTo Err_
         sql = sql & vbCrLf & " GROUP BY A.Mastro, A.Conto, A.IdGruppi"
         sql = sql & vbCrLf & " ORDER BY "
         sql = sql & vbCrLf & " A.IdGruppi"
-        ' Cursor type 1 is adOpenKeyset and lock type 2 is adLockPessimistic. A keyset cursor is
-        ' what lets RecordCount below return a real count.
-        rrcd3.Open(sql, cn, 1, 2)
+        ' The keyset cursor is what lets RecordCount below return a real count.
+        rrcd3.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If Not rrcd3.EOF Then
             Call WdAddSpazio()
             ' The Mastro heading is printed once, taken from the first row only.
@@ -122,7 +121,7 @@ On Error GoTo Err_
             sql = sql & vbCrLf & " , GC.BudgetItem"
             
             ' Moving to the last record fills RecordCount. The extra row is for the heading.
-            rrcd2.Open(sql, cn, 1, 2)
+            rrcd2.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If rrcd2.State = ADODB.ObjectStateEnum.adStateClosed Then rrcd3.Close() : Exit Sub
             Righe = 1
             If Not rrcd2.EOF Then
