@@ -84,9 +84,8 @@ Partial Public Class RelazioneMissione
         sql = sql & vbCrLf & "  partitadoppia.IDGruppi"
         sql = sql & vbCrLf & " , GC.BudgetItem"
 
-        ' Cursor type 3 is adOpenStatic, which makes RecordCount valid after MoveLast. Lock type 2
-        ' is adLockPessimistic.
-        rrcd2.Open(sql, cn, 3, 2)
+        ' The static cursor makes RecordCount valid after MoveLast.
+        rrcd2.Open(sql, cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockPessimistic)
         If rrcd2.EOF = False Then
             rrcd2.MoveLast()
             ' One extra row is added for the header, so 4 records give a 5-row table.
