@@ -263,9 +263,8 @@ Partial Public Class RelazioneMissione
             Id_Tipo = 0
             On Error GoTo L1
 
-            ' ADODB cursor 1 is adOpenKeyset and lock 2 is adLockPessimistic, so the row can be
-            ' updated in place.
-            rrcd1.Open("Select * from BilancioRelazioneDiMissioneAnni  where Idnum = " & C_Riga, cn, 1, 2)
+            ' The keyset cursor and the pessimistic lock let the row be updated in place.
+            rrcd1.Open("Select * from BilancioRelazioneDiMissioneAnni  where Idnum = " & C_Riga, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
             rrcd1.Fields("Descrizione").Value = TextBox1.Text
             ' Fatto = 1 marks the section as done. The next time the section is opened,
@@ -306,8 +305,7 @@ L1:
         End If
         'Questi dati sono anagrafici
         On Error GoTo L0
-        ' Cursor 1 and lock 2 have the same meaning as in Salvataggio.
-        rrcd0.Open("datiazienda", cn, 1, 2)
+        rrcd0.Open("datiazienda", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         ' If there is no registry record, the details form opens so the user can enter it. Nothing
         ' is written to the text.
