@@ -50,7 +50,7 @@ Friend Class RibaEmissione1
         ' The batch number is taken from row 3 of tabellariba and saved before the user confirms,
         ' so the proposed file name can show it.
         sql = "select * from tabellariba where id = 3"
-        rrcd0.Open(sql, cn, 1, 2)
+        rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         NumeroDistinta = rrcd0.Fields("Valore").Value + 1
         rrcd0.Fields("Valore").Value = NumeroDistinta
         rrcd0.Update()
@@ -67,7 +67,7 @@ Friend Class RibaEmissione1
         Else
             ' On cancel, the counter is stepped back by one to undo the reservation made above.
             sql = "select * from tabellariba where id = 3"
-            rrcd0.Open(sql, cn, 1, 2)
+            rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             NumeroDistinta = rrcd0.Fields("Valore").Value - 1
             rrcd0.Fields("Valore").Value = NumeroDistinta
             rrcd0.Update()
@@ -135,7 +135,7 @@ Friend Class RibaEmissione1
         sql &= vbCrLf & " idfornitore  "
 
 
-        rrcd1.Open(sql, cn, 1, 2)
+        rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If rrcd1.EOF Then
             MsgBox(S_NoRcd)
             Close_rrcd()
@@ -150,19 +150,19 @@ Friend Class RibaEmissione1
         ' ccorrente, which the 14 records and ribadistinte rows use.
         CaricaTIRB()
         sql = "select * from datiazienda"
-        rrcd20.Open(sql, cn, 1, 2)
+        rrcd20.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         CodiceSia = rrcd20.Fields("CodiceSia").Value
         rrcd20.Close()
 
         ' Row 1 of tabellariba holds the last receipt number used. Numbering continues from it,
         ' and the new value is written back only after the loop.
         sql = "select * from tabellariba where  id = 1"
-        rrcd0.Open(sql, cn, 1, 2)
+        rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         NumeroRiba = rrcd0.Fields("Valore").Value
         NumeroRibaInizio = NumeroRiba + 1
         NumeroRibaDistinta = 0
         rrcd0.Close()
-        rrcd2.Open("ribadistinte", cn, 1, 2)
+        rrcd2.Open("ribadistinte", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Do Until rrcd1.EOF
             If rrcd1.Fields("ImportoPagamento").Value < 0 Or rrcd1.Fields("ImportoPagamento").Value = 0 Then
             Else
@@ -173,7 +173,7 @@ Friend Class RibaEmissione1
                 idCliente = RSet(rrcd1.Fields("idFornitore").Value, 12)
 
                 sql = "select * from contatti where idcontatto = " & rrcd1.Fields("idFornitore").Value
-                rrcd0.Open(sql, cn, 1, 2)
+                rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
                 sql = "select * from "
                 sql &= vbCrLf & " ClientiRiba Where"
@@ -188,7 +188,7 @@ Friend Class RibaEmissione1
 
                 ' Only detail rows still unpresented are stamped. Each gets the receipt number,
                 ' the customer's bank, today's date and the transaction number.
-                rrcd20.Open(sql, cn, 1, 2)
+                rrcd20.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 NumeroFattura = ""
                 Do Until rrcd20.EOF
                     With rrcd20
@@ -277,7 +277,7 @@ Friend Class RibaEmissione1
         Close_rrcd()
 
         sql = "select * from tabellariba where id = 1"
-        rrcd0.Open(sql, cn, 1, 2)
+        rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         rrcd0.Fields("Valore").Value = NumeroRiba
         rrcd0.Update()
         rrcd0.Close()
@@ -292,7 +292,7 @@ Friend Class RibaEmissione1
 
         Stringa = "Select * from PartitaDoppia"
 
-        rrcd4.Open(Stringa, cn, 1, 2)
+        rrcd4.Open(Stringa, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
 
         rrcd4.AddNew()
@@ -350,11 +350,11 @@ Friend Class RibaEmissione1
         sql &= vbCrLf & " INNER JOIN tipoanagrafica "
         sql &= vbCrLf & " ON contatti.IdTipoAnagrafica = tipoanagrafica.IdTipoAnagrafica"
         sql = sql & vbCrLf & " where idcontatto = " & rrcd1.Fields("idFornitore").Value
-        rrcd21.Open(sql, cn, 1, 2)
+        rrcd21.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         cont = rrcd21.Fields("idconto").Value
         rrcd21.Close()
 
-        rrcd4.Open(Stringa, cn, 1, 2)
+        rrcd4.Open(Stringa, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         rrcd4.AddNew()
         rrcd4.Fields("dataTransazione").Value = Today
@@ -440,7 +440,7 @@ Friend Class RibaEmissione1
         TI20.R20C4 = Space(24)
 
         sql = "select * from datiazienda"
-        rrcd20.Open(sql, cn, 1, 2)
+        rrcd20.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         CodiceSia = rrcd20.Fields("CodiceSia").Value
         ' The company name is split over two 24-character fields. Any characters past 48 are
         ' dropped.
@@ -520,7 +520,7 @@ Friend Class RibaEmissione1
         End If
 
         sql = "select * from datiazienda"
-        rrcd20.Open(sql, cn, 1, 2)
+        rrcd20.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         TI50.Filler52 = rrcd20.Fields("Codicefiscale").Value
         rrcd20.Close()
 
@@ -569,7 +569,7 @@ Friend Class RibaEmissione1
         sql = sql & vbCrLf & " or idContoBancaSbf = " & Id_GruppoBanca
         sql = sql & vbCrLf & " or idContoBancaAf = " & Id_GruppoBanca
         sql = sql & vbCrLf & " or idContoBancaAc = " & Id_GruppoBanca
-        rrcd0.Open(sql, cn, 1, 2)
+        rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         On Error Resume Next
         CodAbi = Format(rrcd0.Fields("Abi").Value, "00000")
         CodCab = Format(rrcd0.Fields("Cab").Value, "00000")
@@ -582,12 +582,12 @@ Friend Class RibaEmissione1
         ccorrente = Replace(ccorrente, " ", "0")
 
         sql = "select * from datiazienda"
-        rrcd20.Open(sql, cn, 1, 2)
+        rrcd20.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         CodiceSia = rrcd20.Fields("CodiceSia").Value
         rrcd20.Close()
         Dim dd20 As New ADODB.Recordset
         sql = "select * from datiazienda"
-        dd20.Open(sql, cn, 1, 2)
+        dd20.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         CodiceSia = dd20.Fields("CodiceSia").Value
 
@@ -660,7 +660,7 @@ Friend Class RibaEmissione1
         sql = sql & vbCrLf & " INNER JOIN"
         sql = sql & vbCrLf & " ClientiRiba ON contatti.IdContatto = ClientiRiba.IdFornitore"
         sql = sql & vbCrLf & " Where ClientiRiba.DataPresentazione Is Null and ClientiRiba.Emetti = 1"
-        rrcd0.Open(sql, cn, 1, 2)
+        rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         Dim SumTotale As Decimal = 0
         Do Until rrcd0.EOF
             With rrcd0
