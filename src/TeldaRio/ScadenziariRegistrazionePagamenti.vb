@@ -102,8 +102,8 @@ Friend Class ScadenziariRegistrazionePagamenti
                 If Not IsNt(DataGrid1.Rows.Item(C_rig).Cells("ImportoPagato").Value) Then
                     If Not IsNt(DataGrid1.Rows.Item(C_rig).Cells("ImportoPagamento").Value - DataGrid1.Rows.Item(C_rig).Cells("ImportoPagato").Value) Then
                         With rrcd0
-                            .Open("select * from fornitoripagamenti   fornitoripagamenti where id = " & DataGrid1.Rows.Item(C_rig).Cells("id").Value, cn, 1, 2)
-                            rrcd1.Open("fornitoripagamenti", cn, 1, 2)
+                            .Open("select * from fornitoripagamenti   fornitoripagamenti where id = " & DataGrid1.Rows.Item(C_rig).Cells("id").Value, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+                            rrcd1.Open("fornitoripagamenti", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                             If Not .EOF Then
                                 rrcd1.AddNew()
                                 rrcd1.Fields("ImportoPagamento").Value = DataGrid1.Rows.Item(C_rig).Cells("ImportoPagamento").Value - DataGrid1.Rows.Item(C_rig).Cells("ImportoPagato").Value
@@ -379,7 +379,7 @@ ErrorHandler:
     Private Sub Ridimensiona()
         With rrcd1
             ' A SUM without GROUP BY always returns one row, so this Close always runs.
-            .Open(" SELECT sum(Importopagamento) as Totale FROM fornitoripagamenti   where not seleziona =0", cn, 1, 3)
+            .Open(" SELECT sum(Importopagamento) as Totale FROM fornitoripagamenti   where not seleziona =0", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
             If Not .EOF Then
                 If Not IsNt(.Fields("Totale").Value) Then
                     TotalePagamento.Text = FormatNumber(.Fields("Totale").Value, 2)
@@ -614,7 +614,7 @@ ErrorHandler:
     ''' </summary>
     Private Sub Ripristina()
         With rrcd1
-            .Open(" SELECT sum(Importopagamento) as Totale FROM fornitoripagamenti   where not seleziona =0", cn, 1, 3)
+            .Open(" SELECT sum(Importopagamento) as Totale FROM fornitoripagamenti   where not seleziona =0", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
             If Not .EOF Then
                 If Not IsNt(.Fields("Totale").Value) Then
                     TotalePagamento.Text = FormatNumber(.Fields("Totale").Value, 2)
@@ -830,7 +830,7 @@ ErrorHandler:
         C_Contatto = 0
         Importo = 0
         TblInput = "select * from fornitoriratepagamenti "
-        rrcd25.Open(TblInput, cn, 1, 2)
+        rrcd25.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
 
         sql = "SELECT     TOP (100) PERCENT"
@@ -881,10 +881,10 @@ ErrorHandler:
             sql += vbCrLf & " , titolobreve"
             sql += vbCrLf & " , E.città"
         End If
-        rrcd5.Open(sql, cn, 1, 2)
+        rrcd5.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         ' This recordset is only appended to; nothing read from it is used.
         Tbloutput1 = "select * from partitadoppia where idtransazione =0"
-        rrcd4.Open(Tbloutput1, cn, 1, 2)
+        rrcd4.Open(Tbloutput1, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
         If Not IsNt(rrcd5.EOF) Then
 
             rrcd5.MoveLast()
@@ -1191,7 +1191,7 @@ ErrorHandler:
                 With rrcd1
 
                     ' The typed amount replaces the instalment's ImportoPagamento in the table.
-                    .Open(" SELECT * FROM fornitoripagamenti   where id = " & N_riga, cn, 1, 3)
+                    .Open(" SELECT * FROM fornitoripagamenti   where id = " & N_riga, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
                     If Not .EOF Then
                         .MoveFirst()
                         If Not IsNt(ImportoPagamento.Text) Then
@@ -1212,8 +1212,8 @@ ErrorHandler:
                     sql = "select * from  fornitoripagamenti   where id=" & N_riga
                     With rrcd0
                         sql = "select * from  fornitoripagamenti   where id=" & N_riga
-                        .Open(sql, cn, 1, 2)
-                        rrcd1.Open("fornitoripagamenti", cn, 1, 2)
+                        .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+                        rrcd1.Open("fornitoripagamenti", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                         If Not .EOF Then
                             rrcd1.AddNew()
                             rrcd1.Fields("ImportoPagamento").Value = ImportoRata.Text + 0 - (ImportoPagamento.Text + 0)
