@@ -8,11 +8,9 @@ Partial Module Funzioni_leggi_conto_fornitori
     ''' </summary>
     Public Function F_idDestinatario(ByRef C_Progetto) As Double
         F_idDestinatario = 0
-        Dim vamb As New ADODB.Recordset
-        Dim rs As ADODB.Recordset
+        Dim rs As New ADODB.Recordset
         If IsNt(C_Progetto) Then Exit Function
 
-        rs = vamb
         rs.Open("select iddestinatario from donazioniaperte where iddestinatario > 0 and idprogetto = " & NumeroSql(C_Progetto) & _
                 " group by iddestinatario", cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         If Not rs.EOF Then
@@ -26,11 +24,9 @@ Partial Module Funzioni_leggi_conto_fornitori
     ''' </summary>
     Public Function F_idReferente(ByRef C_Progetto) As Double
         F_idReferente = 0
-        Dim vamb As New ADODB.Recordset
-        Dim rs As ADODB.Recordset
+        Dim rs As New ADODB.Recordset
         If IsNt(C_Progetto) Then Exit Function
 
-        rs = vamb
         rs.Open("select idReferente from donazioniaperte where idReferente > 0 and idprogetto = " & NumeroSql(C_Progetto) & _
                 " group by idReferente", cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         If Not rs.EOF Then
@@ -44,11 +40,9 @@ Partial Module Funzioni_leggi_conto_fornitori
     ''' </summary>
     Public Function F_idCorrispondente(ByRef C_Progetto) As Double
         F_idCorrispondente = 0
-        Dim vamb As New ADODB.Recordset
-        Dim rs As ADODB.Recordset
+        Dim rs As New ADODB.Recordset
         If IsNt(C_Progetto) Then Exit Function
 
-        rs = vamb
         rs.Open("select idCorrispondente from donazioniaperte where idcorrispondente > 0 and idprogetto = " & NumeroSql(C_Progetto) & _
                 " group by idcorrispondente", cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         If Not rs.EOF Then
@@ -64,11 +58,9 @@ Partial Module Funzioni_leggi_conto_fornitori
     ''' </summary>
     Public Function F_idProventiSad(ByRef C_Progetto) As Double
         F_idProventiSad = 0
-        Dim vamb As New ADODB.Recordset
-        Dim rs As ADODB.Recordset
+        Dim rs As New ADODB.Recordset
         If IsNt(C_Progetto) Then Exit Function
 
-        rs = vamb
         rs.Open("select idConto from donazioniaperte where idConto > 0 and idprogetto = " & NumeroSql(C_Progetto) & _
                 " group by idConto", cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         If Not rs.EOF Then
@@ -83,11 +75,9 @@ Partial Module Funzioni_leggi_conto_fornitori
     ''' </summary>
     Public Function F_idOneriSad(ByRef C_Progetto) As Double
         F_idOneriSad = 0
-        Dim vamb As New ADODB.Recordset
-        Dim rs As ADODB.Recordset
+        Dim rs As New ADODB.Recordset
         If IsNt(C_Progetto) Then Exit Function
 
-        rs = vamb
         rs.Open("select idContoSad from donazioniaperte where idContoSad > 0 and idprogetto = " & NumeroSql(C_Progetto) & _
                 " group by idContoSad", cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         If Not rs.EOF Then
@@ -103,11 +93,9 @@ Partial Module Funzioni_leggi_conto_fornitori
     ''' </summary>
     Public Function F_maxQuotaOngSad(ByRef C_Progetto) As Double
         F_maxQuotaOngSad = 0
-        Dim vamb As New ADODB.Recordset
-        Dim rs As ADODB.Recordset
+        Dim rs As New ADODB.Recordset
         If IsNt(C_Progetto) Then Exit Function
 
-        rs = vamb
         Dim Sql As String
         Sql = "select max(Quotaong) as importo from donazioniaperte "
         Sql = Sql & " inner join donazionidettagli on donazioniaperte.idautonumber = donazionidettagli.iddonazione"
@@ -124,11 +112,9 @@ Partial Module Funzioni_leggi_conto_fornitori
     ''' </summary>
     Public Function F_maxQuotaPartnerSad(ByRef C_Progetto) As Double
         F_maxQuotaPartnerSad = 0
-        Dim vamb As New ADODB.Recordset
-        Dim rs As ADODB.Recordset
+        Dim rs As New ADODB.Recordset
         If IsNt(C_Progetto) Then Exit Function
 
-        rs = vamb
         Dim Sql As String
         Sql = "select max(QuotaControparte) as importo from donazioniaperte "
         Sql = Sql & " inner join donazionidettagli on donazioniaperte.idautonumber = donazionidettagli.iddonazione"
@@ -145,11 +131,9 @@ Partial Module Funzioni_leggi_conto_fornitori
     ''' </summary>
     Public Function F_MaxImportoSad(ByRef C_Progetto) As Double
         F_MaxImportoSad = 0
-        Dim vamb As New ADODB.Recordset
-        Dim rs As ADODB.Recordset
+        Dim rs As New ADODB.Recordset
         If IsNt(C_Progetto) Then Exit Function
 
-        rs = vamb
         Dim Sql As String
         Sql = "select max(Importo) as importo from donazioniaperte "
         Sql = Sql & " inner join donazionidettagli on donazioniaperte.idautonumber = donazionidettagli.iddonazione"
@@ -167,11 +151,9 @@ Partial Module Funzioni_leggi_conto_fornitori
     ''' </summary>
     Public Function F_IdTitoloBreve(ByVal Testo As String) As Long
         F_IdTitoloBreve = 0
-        Dim vamb As New ADODB.Recordset
-        Dim rs As ADODB.Recordset
+        Dim rs As New ADODB.Recordset
         If IsNt(Testo) Then Exit Function
 
-        rs = vamb
         Dim Sql As String
         Sql = "SELECT ID from Progetti "
         Sql = Sql & " where "
@@ -189,11 +171,9 @@ Partial Module Funzioni_leggi_conto_fornitori
     ''' </summary>
     Public Function F_idOneriPartner(ByRef C_Progetto) As Double
         F_idOneriPartner = 0
-        Dim vamb As New ADODB.Recordset
-        Dim rs As ADODB.Recordset
+        Dim rs As New ADODB.Recordset
         If IsNt(C_Progetto) Then Exit Function
 
-        rs = vamb
         rs.Open("select idContoPartner from donazioniaperte where idContoPartner > 0 and idprogetto = " & NumeroSql(C_Progetto) & _
                 " group by idContoPartner", cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         If Not rs.EOF Then
@@ -205,11 +185,9 @@ Partial Module Funzioni_leggi_conto_fornitori
     End Function
     Public Function F_idPartner(ByRef C_Donazione) As Decimal
         F_idPartner = 0
-        Dim vamb As New ADODB.Recordset
-        Dim rs As ADODB.Recordset
+        Dim rs As New ADODB.Recordset
         If IsNt(C_Donazione) Then Exit Function
 
-        rs = vamb
         Ssql = "select "
         Ssql = Ssql & " idcontroparte "
         Ssql = Ssql & " from "
@@ -228,11 +206,9 @@ Partial Module Funzioni_leggi_conto_fornitori
 
     Public Function F_QuotaControparteDonazione(ByRef C_Donazione) As Decimal
         F_QuotaControparteDonazione = 0
-        Dim vamb As New ADODB.Recordset
-        Dim rs As ADODB.Recordset
+        Dim rs As New ADODB.Recordset
         If IsNt(C_Donazione) Then Exit Function
 
-        rs = vamb
         Ssql = "select "
         Ssql = Ssql & " QuotaControparte "
         Ssql = Ssql & " from "
@@ -253,11 +229,9 @@ Partial Module Funzioni_leggi_conto_fornitori
     Public Function F_DataUltima(ByRef C_Donazione) As Date
         ' Today is the result when the argument is empty or no date is found.
         F_DataUltima = Today
-        Dim vamb As New ADODB.Recordset
-        Dim rs As ADODB.Recordset
+        Dim rs As New ADODB.Recordset
         If IsNt(C_Donazione) Then Exit Function
 
-        rs = vamb
         Ssql = "select "
         Ssql = Ssql & " Max(Datafine) as datafine"
         Ssql = Ssql & " from "
@@ -296,11 +270,9 @@ Partial Module Funzioni_leggi_conto_fornitori
 
     Public Function F_QuotaOngDonazione(ByRef C_Donazione) As Decimal
         F_QuotaOngDonazione = 0
-        Dim vamb As New ADODB.Recordset
-        Dim rs As ADODB.Recordset
+        Dim rs As New ADODB.Recordset
         If IsNt(C_Donazione) Then Exit Function
 
-        rs = vamb
         Dim Sql As String
         Sql = "select "
         Sql = Sql & " QuotaOng "
@@ -324,11 +296,9 @@ Partial Module Funzioni_leggi_conto_fornitori
     ''' </summary>
     Public Function F_Donazione(ByRef C_Donazione) As Decimal
         F_Donazione = 0
-        Dim vamb As New ADODB.Recordset
-        Dim rs As ADODB.Recordset
+        Dim rs As New ADODB.Recordset
         If IsNt(C_Donazione) Then Exit Function
 
-        rs = vamb
         Ssql = "select "
         Ssql = Ssql & " * "
         Ssql = Ssql & " from "
@@ -346,11 +316,9 @@ Partial Module Funzioni_leggi_conto_fornitori
     ''' </summary>
     Public Function F_IdDonazioneFromProject(ByRef C_Progetto) As Decimal
         F_IdDonazioneFromProject = 0
-        Dim vamb As New ADODB.Recordset
-        Dim rs As ADODB.Recordset
+        Dim rs As New ADODB.Recordset
         If IsNt(C_Progetto) Then Exit Function
 
-        rs = vamb
         Ssql = "select "
         Ssql = Ssql & " * "
         Ssql = Ssql & " from "
@@ -363,11 +331,9 @@ Partial Module Funzioni_leggi_conto_fornitori
     End Function
     Public Function F_ImportoDonazioneRic(ByRef C_Donazione) As Decimal
         F_ImportoDonazioneRic = 0
-        Dim vamb As New ADODB.Recordset
-        Dim rs As ADODB.Recordset
+        Dim rs As New ADODB.Recordset
         If IsNt(C_Donazione) Then Exit Function
 
-        rs = vamb
         rs.Open("select * from donazioniricevute where idautonumber = " & NumeroSql(C_Donazione), cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         If Not rs.EOF Then
             F_ImportoDonazioneRic = rs.Fields("Donazione").Value
@@ -381,11 +347,9 @@ Partial Module Funzioni_leggi_conto_fornitori
     ''' </summary>
     Public Function F_ImportoDonazione(ByRef C_Donazione) As Decimal
         F_ImportoDonazione = 0
-        Dim vamb As New ADODB.Recordset
-        Dim rs As ADODB.Recordset
+        Dim rs As New ADODB.Recordset
         If IsNt(C_Donazione) Then Exit Function
 
-        rs = vamb
         rs.Open("select * from donazionidettagli where iddonazione = " & NumeroSql(C_Donazione), cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         If Not rs.EOF Then
             F_ImportoDonazione = rs.Fields("importo").Value
@@ -400,11 +364,9 @@ Partial Module Funzioni_leggi_conto_fornitori
     ''' </summary>
     Public Function F_ContoProventiSAD(ByRef C_Donazione) As Decimal
         F_ContoProventiSAD = 0
-        Dim vamb As New ADODB.Recordset
-        Dim rs As ADODB.Recordset
+        Dim rs As New ADODB.Recordset
         If IsNt(C_Donazione) Then Exit Function
 
-        rs = vamb
         rs.Open("select * from donazioniaperte where idautonumber = " & NumeroSql(C_Donazione), cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         If Not rs.EOF Then
             F_ContoProventiSAD = rs.Fields("idconto").Value
@@ -417,11 +379,9 @@ Partial Module Funzioni_leggi_conto_fornitori
     ''' </summary>
     Public Function F_IdAreaBil(ByRef C_Progetto) As Double
         F_IdAreaBil = 0
-        Dim vamb As New ADODB.Recordset
-        Dim rs As ADODB.Recordset
+        Dim rs As New ADODB.Recordset
         If IsNt(C_Progetto) Then Exit Function
 
-        rs = vamb
         rs.Open("select * from areabilprogetti where idprogetto = " & NumeroSql(C_Progetto), cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         If Not rs.EOF Then
             F_IdAreaBil = rs.Fields("IdAreaBil").Value
@@ -431,11 +391,9 @@ Partial Module Funzioni_leggi_conto_fornitori
     End Function
     Public Function F_Area(ByRef C_Progetto) As String
         F_Area = "Unknown"
-        Dim vamb As New ADODB.Recordset
-        Dim rs As ADODB.Recordset
+        Dim rs As New ADODB.Recordset
         If IsNt(C_Progetto) Then Exit Function
 
-        rs = vamb
         Ssql = "SELECT "
         Ssql = Ssql & " * from "
         Ssql = Ssql & " AreeBilanci "
