@@ -68,11 +68,10 @@ Partial Module Per_excel_mastri
         ' the field order of TblInput. It also needs the fields SezIva, tipoiva, NumeroFattura,
         ' NumerofatturaAcquisto, Data doc, Amount and idsede.
         With rcd
-            ' Client-side keyset cursor with pessimistic locking (ADO constants 3, 1 and 2).
             .let_ActiveConnection(cn)
-            .CursorType = 1
-            .LockType = 2
-            .CursorLocation = 3
+            .CursorType = ADODB.CursorTypeEnum.adOpenKeyset
+            .LockType = ADODB.LockTypeEnum.adLockPessimistic
+            .CursorLocation = ADODB.CursorLocationEnum.adUseClient
             .Open(TblInput)
         End With
         valore = ""

@@ -69,9 +69,9 @@ Partial Module Per_excel_mastri
             ' CursorType 1, LockType 2 and CursorLocation 3 are ADO's keyset cursor, pessimistic
             ' locking and client-side cursor.
             .ActiveConnection = cn
-            .CursorType = 1
-            .LockType = 2
-            .CursorLocation = 3
+            .CursorType = ADODB.CursorTypeEnum.adOpenKeyset
+            .LockType = ADODB.LockTypeEnum.adLockPessimistic
+            .CursorLocation = ADODB.CursorLocationEnum.adUseClient
             .Open(TblInput)
         End With
         Contoreport = ""
@@ -543,9 +543,9 @@ Partial Module Per_excel_mastri
         On Error GoTo MyErr
         With rrcd
             .ActiveConnection = cn
-            .CursorType = 1
-            .LockType = 2
-            .CursorLocation = 3
+            .CursorType = ADODB.CursorTypeEnum.adOpenKeyset
+            .LockType = ADODB.LockTypeEnum.adLockPessimistic
+            .CursorLocation = ADODB.CursorLocationEnum.adUseClient
             .Open(TblInput)
         End With
 
