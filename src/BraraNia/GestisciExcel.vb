@@ -284,13 +284,13 @@ Errore:
 
                 res = MsgBox("'" & MyXl.Application.Worksheets(i).NAME & S_Ask, MsgBoxStyle.OkCancel + MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2)
                 'Sheet1' è il Foglio di Lavoro che cerchi?
-                If res = 6 Then
+                If res = MsgBoxResult.Yes Then
                     Tabella = MyXl.Application.Worksheets(i).NAME
                     MyXl.Application.Worksheets(Tabella).select()
                     xlSheet = MyXl.Application.Sheets(Tabella)
                     xlSheet = xlBook.Worksheets(Tabella)
                     GoTo Exit1
-                ElseIf res = 2 Then
+                ElseIf res = MsgBoxResult.Cancel Then
                     Tabella = ""
                     GoTo Exit1
                 End If

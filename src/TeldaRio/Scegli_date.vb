@@ -223,7 +223,7 @@ Friend Class Scegli_date
             sql = sql & vbNewLine & " and partitadoppia.eurodepositi > 0 and partitadoppia.idcontatto > 0"
 
             ' 6 is the value of MsgBoxResult.Yes. Only Yes adds the contatti.idstato = 1 filter.
-            If Responso = 6 Then
+            If Responso = MsgBoxResult.Yes Then
                 sql = sql & vbNewLine & " and Exists"
                 sql = sql & vbNewLine & " (SELECT     c.idstato"
                 sql = sql & vbNewLine & "  FROM contatti C"
