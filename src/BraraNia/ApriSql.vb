@@ -493,9 +493,7 @@ Errore:
         Return "C:\Coge\Sedi\"
     End Function
     Public Function F_IndirizzoLdf() As String
-        Dim Inserisg As String = ""
-        Inserisg = "C:\Coge\Sedi\"
-        Return Inserisg
+        Return "C:\Coge\Sedi\"
     End Function
     Public Function Leggi_IndirizzoMdf() As Boolean
         ' Always returns True. When no folder is found, it uses the fixed Sedi folder.
