@@ -47,7 +47,7 @@ Module ModValute
         With rs1
             .Open("select * from " & _
                   "progetti where " & _
-                  "id = " & C_Progetto, cn, 1, 2)
+                  "id = " & C_Progetto, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             If .EOF = False Then
                 ' InfoEuro counts as set only when it holds -1; any other value, like a missing
                 ' project row, leaves the result False.

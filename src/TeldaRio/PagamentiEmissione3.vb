@@ -67,7 +67,7 @@ Partial Friend Class PagamentiEmissione3
                             " where " _
                             & "emetti = 0 and " _
                             & "numerodistinta=" & Id_Distinta _
-                            , cn, 1, 2)
+                            , cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         ProgressBar1.Visible = True
         If Not rrcd1.EOF Then
@@ -103,7 +103,7 @@ Partial Friend Class PagamentiEmissione3
                              & "FornitoriEmettiPagamenti" & _
                              " where " _
                              & "numerodistinta=" & Id_Distinta _
-                             , cn, 1, 2)
+                             , cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         ProgressBar1.Visible = True
         If Not rrcd1.EOF Then
@@ -459,7 +459,7 @@ Partial Friend Class PagamentiEmissione3
         rrcd1.Open("select * from " _
                           & "FornitoriEmettiPagamenti" & _
                           "  where emetti = 0" _
-                          , cn, 1, 2)
+                          , cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         ProgressBar1.Visible = True
         If Not rrcd1.EOF Then

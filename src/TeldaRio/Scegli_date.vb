@@ -583,7 +583,6 @@ Friend Class Scegli_date
             sql = sql & vbNewLine & "  WHERE      M.numerotransazione = Percipientitesta.numerotransazione AND M.idsede = Percipientitesta.idsedelocale)"
             'Apro il recordset Principale
             On Error GoTo Eccola
-            ' Cursor type 1 and lock type 2 are ADO's keyset cursor and pessimistic lock.
             rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
             ' With no rows the bar stays hidden, P is not recomputed and the loop below does not
             ' run, so the report opens on an empty table.
