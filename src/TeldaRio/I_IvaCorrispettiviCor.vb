@@ -64,12 +64,14 @@ Friend Class I_IvaCorrispettiviCor
         '*******************************************************************************
         Dim C_Data1 As Date = DataCorrispettivo.Text
         Dim C_data2 As Date
-        ' A date before the definitive VAT date only shows a message here. Processing continues.
+        ' A date before the definitive VAT date stops the save.
         C_data2 = F_DataIvaDef(C_Sezionale_Iva, "C")
         If C_Data1 < C_data2 Then
             MsgBox("Data Errata! ")
             DataCorrispettivo.Focus()
+            Errore_Dati = True
             Cursor = Cursors.Default
+            GoTo uscita
         End If
 
         '*******************************************************************************
