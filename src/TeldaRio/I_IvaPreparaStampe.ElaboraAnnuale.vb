@@ -11,8 +11,8 @@ Partial Friend Class I_IvaPreparaStampe
 			Exit Sub
 		End If
 		
-		' Mese_Prima is always 31 December here, so the carry-over question is always asked.
-		Mese_Prima = DateSerial(Anno.Text, 12, 31)
+		' Mese_Prima is always 31 December of the year before, so the carry-over question is always asked.
+		Mese_Prima = DateSerial(Anno.Text - 1, 12, 31)
 		
 		' The table is emptied before the carry-over question, so answering No still leaves it
 		' empty.
