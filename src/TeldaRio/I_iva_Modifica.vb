@@ -23,7 +23,7 @@ Friend Class I_iva_Modifica
 
     Private Sub Combo4_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Combo4.SelectedIndexChanged
         ' Only one- or two-letter codes are taken. The English letters are turned back into the
-        ' codes the queries expect: P to A, S to V, PD to AR, PS to VR.
+        ' codes the queries expect: P to A, S to V, PR to AR, SD to VR.
         If IsNothing.IsNt(Combo4.Text) = False And Len(Combo4.Text) < 3 Then
             C_TipoIva = Trim(Combo4.Text)
             If C_TipoIva = "P" Then
@@ -32,10 +32,10 @@ Friend Class I_iva_Modifica
             If C_TipoIva = "S" Then
                 C_TipoIva = "V"
             End If
-            If C_TipoIva = "PD" Then
+            If C_TipoIva = "PR" Then
                 C_TipoIva = "AR"
             End If
-            If C_TipoIva = "PS" Then
+            If C_TipoIva = "SD" Then
                 C_TipoIva = "VR"
             End If
 
@@ -74,10 +74,10 @@ EndProc:
                 If C_TipoIva = "S" Then
                     C_TipoIva = "V"
                 End If
-                If C_TipoIva = "PD" Then
+                If C_TipoIva = "PR" Then
                     C_TipoIva = "AR"
                 End If
-                If C_TipoIva = "PS" Then
+                If C_TipoIva = "SD" Then
                     C_TipoIva = "VR"
                 End If
                 DCSezionale.Focus()
@@ -97,10 +97,10 @@ EndProc:
             If C_TipoIva = "S" Then
                 C_TipoIva = "V"
             End If
-            If C_TipoIva = "PD" Then
+            If C_TipoIva = "PR" Then
                 C_TipoIva = "AR"
             End If
-            If C_TipoIva = "PS" Then
+            If C_TipoIva = "SD" Then
                 C_TipoIva = "VR"
             End If
         End If

@@ -134,6 +134,33 @@ Public Class IvaTests
         Assert.False(Schermo.Leggi(Function() c.Visible))
     End Sub
 
+    ''' <summary>An English client picks the purchase reversals' register (PR) in I_iva_Modifica: its search lists the AR entry.</summary>
+    <Fact>
+    Public Sub AnEnglishClientFindsThePurchaseReversals()
+        Dim iva As Avvio_Iva = MenuIva()
+        Dim numero As String = Fattura(iva, Nothing)
+        Dim righe As String = " WHERE NumeroFatturaAcquisto = N'" & numero & "'"
+        Programma.Valore(Db, "UPDATE partitadoppia SET TipoIva = 'AR'" & righe)
+        Dim transazione As Integer = CInt(Programma.Valore(Db, "SELECT NumeroTransazione FROM partitadoppia" & righe & " AND TraIva = 1"))
+        Dim lingua As String = Schermo.Leggi(Function() TeldaRio.ModuleTraduzioni.Id_LinguaClient)
+        Schermo.Esegui(Sub() TeldaRio.ModuleTraduzioni.Id_LinguaClient = "EN")
+        Try
+            Schermo.Completa(Sub() iva.Command2.PerformClick())
+            Dim m As I_iva_Modifica = Schermo.Aperta(Of I_iva_Modifica)()
+            Schermo.Completa(Sub()
+                                 m.Combo4.Focus() : m.Combo4.SelectedIndex = 2 : Schermo.Tasto(m.Combo4, ChrW(13))
+                                 Scegli(m.DCSezionale, 1D)
+                                 Schermo.Tasto(m.Numero_Ricerca, ChrW(13))
+                             End Sub)
+            Assert.Equal("PR", Schermo.Leggi(Function() m.Combo4.Text))
+            Assert.True(Schermo.Leggi(Function() m.DataGrid1.Rows.Cast(Of DataGridViewRow)().Any(Function(r) CStr(r.Cells("NumeroTransazione").Value) = CStr(transazione))))
+            Schermo.Esegui(Sub() m.Close())
+        Finally
+            Schermo.Esegui(Sub() TeldaRio.ModuleTraduzioni.Id_LinguaClient = lingua)
+            Programma.Valore(Db, "DELETE FROM partitadoppia" & righe)
+        End Try
+    End Sub
+
     ''' <summary>Where the Access stand-in's log ends now: the report requests written after it are read by Rapporti.</summary>
     Private Function Segno() As Long
         Dim log As String = IO.Path.Combine(Programma.Radice, "work/output/access.log")
@@ -209,14 +236,23 @@ Public Class IvaTests
         Schermo.Esegui(Sub() p.Close())
     End Sub
 
-    ''' <summary>The provisional annual settlement of 2026 (ElaboraAnnuale, then ElaboraIntraAnnuale).</summary>
+    ''' <summary>The provisional annual settlement of 2026 (ElaboraAnnuale, then ElaboraIntraAnnuale); the credit carried over is the one 2025 closed with.</summary>
     <Fact>
     Public Sub TheAnnualSettlementHoldsTheInvoiceVat()
         Dim p As I_IvaPreparaStampe = Liquidazioni()
-        Dim prima As Long = Segno()
-        Assert.Equal({"Deduco il credito dell'anno precedente?"}, Schermo.Completa(Sub() p.Command7.PerformClick()))
-        Assert.Matches("\tLiquidazioneIvaRiepilogoEuro(ND)?\t", Rapporti(prima))
-        SettlementHoldsTheVat()
+        ' 2025 closed with a credit of 500; an earlier final run of 2026 left one of 900.
+        Programma.Valore(Db, "DELETE FROM Ivamensile WHERE IdData IN ('20251231', '20261231') " &
+                             "INSERT INTO Ivamensile (IdData, SaldoCredito) VALUES ('20251231', 500) " &
+                             "INSERT INTO Ivamensile (IdData, SaldoCredito) VALUES ('20261231', 900)")
+        Try
+            Dim prima As Long = Segno()
+            Assert.Equal({"Deduco il credito dell'anno precedente?"}, Schermo.Completa(Sub() p.Command7.PerformClick()))
+            Assert.Matches("\tLiquidazioneIvaRiepilogoEuro(ND)?\t", Rapporti(prima))
+            SettlementHoldsTheVat()
+            Assert.Equal(500D, CDec(Programma.Valore(Db, "SELECT AIvaDeducibile FROM liquidazioneiva WHERE Sigla = N'AP'")))
+        Finally
+            Programma.Valore(Db, "DELETE FROM Ivamensile WHERE IdData IN ('20251231', '20261231')")
+        End Try
         Schermo.Esegui(Sub() p.Close())
     End Sub
 
