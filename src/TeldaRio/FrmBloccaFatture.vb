@@ -96,6 +96,7 @@ Friend Class FrmBloccaFatture
             DataGrid1.RowTemplate.Height = (19)
             Exit Sub
         End If
+        If DataGrid1.CurrentRow Is Nothing Then Exit Sub
         If eventArgs.KeyCode = System.Windows.Forms.Keys.Z Then
             On Error Resume Next
 

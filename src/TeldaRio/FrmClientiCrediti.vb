@@ -114,6 +114,7 @@ Partial Friend Class FrmClientiCrediti
             sql = sql & vbCrLf & " and Presentata=0"
             EseguiSqlComm(sql)
         End If
+        Id_Pagamento = rrcd1.Fields("id").Value
 
 
         rrcd1.Close()
@@ -131,10 +132,10 @@ Partial Friend Class FrmClientiCrediti
         End If
         rrcd1.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
-        ' Three outcomes. Add a new invoice. Skip to Chiusura when there is no invoice, number or
-        ' selection. Otherwise leave the first row returned as it is, or skip if the filtered query
-        ' found nothing.
-        If IsNt(Id_Debito) And Not IsNt(FatturaNr.Text) And Not IsNt(C_Riga) Then
+        ' Three outcomes. Add a new invoice for a number typed with no invoice picked. Skip to
+        ' Chiusura when there is no invoice, number or selection. Otherwise leave the invoice
+        ' found as it is, or skip if the filtered query found nothing.
+        If IsNt(Id_Debito) And Not IsNt(FatturaNr.Text) And IsNt(C_Riga) Then
             rrcd1.AddNew()
         Else
             If IsNt(Id_Debito) And IsNt(FatturaNr.Text) And IsNt(C_Riga) Then
@@ -166,6 +167,8 @@ Partial Friend Class FrmClientiCrediti
         rrcd1.Fields("idtransazione").Value = 0
         rrcd1.Fields("DataRegistrazione").Value = DataEmissione.Text
         rrcd1.Update()
+        ' The instalment just saved belongs to the invoice made for its number.
+        EseguiSqlParam("update ClientiIncassi set idDebito = @p0 where id = @p1", rrcd1.Fields("idDebito").Value, Id_Pagamento)
 Letta:
         ' Id_Debito is re-read from the saved row so the count below uses the stored key.
         Id_Debito = rrcd1.Fields("idDebito").Value

@@ -694,7 +694,7 @@ Friend Class FrmScadenziarioManualeCliente
         Importo_Residuo = 0
         ' Both names must be set before Visualizza_movimento, which builds every query from them.
         NomeTabella = "clientiincassi"
-        NomeTabellaTotali = "clientiincassi"
+        NomeTabellaTotali = "clienticrediti"
         Call Visualizza_movimento()
     End Sub
 

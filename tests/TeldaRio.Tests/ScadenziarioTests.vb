@@ -101,6 +101,83 @@ Public Class ScadenziarioTests
         Schermo.Completa(Sub() f.Command4.PerformClick())
     End Sub
 
+    ''' <summary>
+    ''' Blocca fatture on a contact type with no invoices: Z and X find no row, so the suppliers' invoices keep their
+    ''' state (900001 blocked by Z on its row, 900003 free).
+    ''' </summary>
+    <Fact>
+    Public Sub BloccaFattureOnATypeWithoutInvoicesLeavesEveryInvoiceAsItIs()
+        Dim s As Avvio_Scadenziario = Menu()
+        Dati()
+        SecondoFornitore(1)
+        Schermo.Completa(Sub() s.Command9.PerformClick(), DialogResult.Yes)
+        Schermo.Completa(Sub() s.Command3.PerformClick())
+        Dim b As FrmBloccaFatture = Schermo.Aperta(Of FrmBloccaFatture)()
+        Dim Tipo As Action(Of Integer) = Sub(t)
+                                             b.DataCombo1.SelectedValue = t
+                                             Evento(b.DataCombo1, "OnSelectionChangeCommitted", EventArgs.Empty)
+                                         End Sub
+        Const Bloccate As String = "SELECT CONCAT((SELECT SUM(Bloccata) FROM fornitoridebiti WHERE IdFornitore = 900001) + (SELECT SUM(Bloccata) FROM fornitoripagamenti WHERE IdFornitore = 900001), ' ', " &
+            "(SELECT SUM(Bloccata) FROM fornitoridebiti WHERE IdFornitore = 900003) + (SELECT SUM(Bloccata) FROM fornitoripagamenti WHERE IdFornitore = 900003))"
+        Schermo.Completa(Sub()
+                             Tipo(2)
+                             b.DataGrid1.CurrentCell = b.DataGrid1.Rows(0).Cells(1)
+                             Evento(b.DataGrid1, "OnKeyUp", New KeyEventArgs(Keys.Z))
+                         End Sub)
+        Assert.Equal("2 0", Programma.Valore(Db, Bloccate))
+        Dim vuoto As Integer = CInt(Programma.Valore(Db, "SELECT MIN(IdTipoAnagrafica) FROM TipoAnagrafica WHERE IdTipoAnagrafica NOT IN (1, 2, 6, 8, 12, 13)"))
+        Schermo.Completa(Sub() Tipo(vuoto))
+        Assert.Equal(0, Schermo.Leggi(Function() b.DataGrid1.Rows.Count))
+        Schermo.Completa(Sub() Evento(b.DataGrid1, "OnKeyUp", New KeyEventArgs(Keys.Z)))
+        Assert.Equal("2 0", Programma.Valore(Db, Bloccate))
+        Schermo.Completa(Sub() Evento(b.DataGrid1, "OnKeyUp", New KeyEventArgs(Keys.X)))
+        Assert.Equal("2 0", Programma.Valore(Db, Bloccate))
+        Schermo.Completa(Sub() b.Command4.PerformClick())
+    End Sub
+
+    ''' <summary>An instalment saved with a new invoice number and no invoice picked: that invoice is made for the customer and holds the instalment.</summary>
+    <Fact>
+    Public Sub ACustomersInstalmentWithANewInvoiceNumberMakesThatInvoice()
+        Dim s As Avvio_Scadenziario = Menu()
+        DatiClienti()
+        Schermo.Completa(Sub() s.Command9.PerformClick(), DialogResult.Yes)
+        Dim c As FrmClientiCrediti_C = Crediti(s)
+        Schermo.Completa(Sub() c.Command1.PerformClick())
+        Dim f As FrmClientiCrediti = Schermo.Aperta(Of FrmClientiCrediti)()
+        Schermo.Completa(Sub()
+                             f.FatturaNr.Text = "V20"
+                             f.DataEmissione.Text = "01/12/2026"
+                             f.DataScadenza.Text = "31/12/2026"
+                             f.RataNr.Text = "1"
+                             f.ImportoRata.Text = "60"
+                             f.ImportoPagato.Text = "60"
+                             f.Command5.PerformClick()
+                         End Sub)
+        Assert.Equal("V20 900002 60.00", Programma.Valore(Db, "SELECT GROUP_CONCAT(CONCAT(C.NumeroFattura, ' ', C.IdFornitore, ' ', CAST(I.ImportoPagamento AS DECIMAL(18,2)))) FROM clienticrediti C INNER JOIN clientiincassi I ON I.IdDebito = C.IdDebito WHERE C.NumeroFattura = N'V20'"))
+        Schermo.Completa(Sub() f.Command4.PerformClick())
+        Schermo.Completa(Sub() Schermo.Aperta(Of FrmClientiCrediti_C)().Command4.PerformClick())
+    End Sub
+
+    ''' <summary>The manual allocation of a customer's collection, opened on it as the manual schedule form opens it, lists the customer's open instalment once with its invoice's description.</summary>
+    <Fact>
+    Public Sub TheManualAllocationOfACollectionListsTheCustomersOpenInstalment()
+        Dim s As Avvio_Scadenziario = Menu()
+        DatiClienti()
+        Schermo.Completa(Sub() s.Command9.PerformClick(), DialogResult.Yes)
+        Schermo.Completa(Sub()
+                             Id_Cliente = 900002
+                             Id_Transizione = 900003
+                             LoadForm("frmScadenziarioManualeCliente", True)
+                         End Sub)
+        Dim f As FrmScadenziarioManualeCliente = Schermo.Aperta(Of FrmScadenziarioManualeCliente)()
+        Assert.Equal(1, Schermo.Leggi(Function() f.DataGrid2.Rows.Count))
+        Assert.Equal(Programma.Valore(Db, "SELECT Descrizione FROM clienticrediti WHERE IdFornitore = 900002"), Schermo.Leggi(Function() f.DataGrid2.Rows(0).Cells("Descrizione").Value))
+        Schermo.Completa(Sub()
+                             f.Close()
+                             If TeldaRio.My.MyProject.Forms.FrmScadenziarioManuale.Visible Then TeldaRio.My.MyProject.Forms.FrmScadenziarioManuale.Close()
+                         End Sub)
+    End Sub
+
     <Fact>
     Public Sub EmettiPagamentiDeletesABatchAndFreesItsInstalments()
         Dim s As Avvio_Scadenziario = Menu()
