@@ -63,7 +63,6 @@ Partial Module CalcolaScadenze
         I = RataNr
         NumeroRata = NumeroRateFornitoriPagate(idDebito)
         RataNr = NumeroRata
-        I = RataNr
         If RataNr <= 0 Then
             RataNr = 1
         End If
@@ -118,7 +117,7 @@ Partial Module CalcolaScadenze
         If I = 0 Then
             I = 1
         End If
-        ' This guarantees at least one pass. For example, with 3 paid instalments I = 3,
+        ' This guarantees at least one pass. For example, with 3 instalments all paid, I = 3,
         ' NumeroRata becomes 2 and only NR = 3 runs.
         If NumeroRata + 1 > I Then
             NumeroRata = I - 1
@@ -127,8 +126,8 @@ Partial Module CalcolaScadenze
             ' An error inside the loop jumps to CalcolaScadenze_Prossima, which skips all
             ' remaining instalments.
             On Error GoTo CalcolaScadenze_Prossima
-            ' With NumeroRata 2 and NR 3, this writes RataNr 5.
-            NrRate = NR + NumeroRata
+            ' Instalments up to NumeroRata keep their rows; NR is the number of the one rewritten.
+            NrRate = NR
 
             ' Index 12 uses Oltre12. A higher NR matches no case and reuses the previous
             ' IntGiorni.
