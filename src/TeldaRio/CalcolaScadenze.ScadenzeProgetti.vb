@@ -135,7 +135,7 @@ Partial Module CalcolaScadenze
                 ' Only 13 term columns exist, and the 13th reads Oltre12. Beyond that,
                 ' scade_fattura keeps the last value.
                 For RigaRate = 1 To NrRate
-                    cont = RigaRate
+                    cont = JK * NrRate + RigaRate
                     Select Case RigaRate '
                         Case 1
                             scade_fattura = rrcd2.Fields("Scadenza1").Value
@@ -352,10 +352,11 @@ Partial Module CalcolaScadenze
                     If IsNt(K) = True Then K = DateSerial(anno, mese, giorno_calc)
 
 
-                    rrcd1.Filter = "iddebito =  " & rrcd0.Fields("IdAutonumber").Value
+                    rrcd1.Filter = "iddebito =  " & rrcd0.Fields("IdAutonumber").Value & " and RataNr = " & cont
 
-                    ' A row is added only when the line has none in BudgetPagamenti. Otherwise the
-                    ' first existing row for this IdAutonumber is overwritten.
+                    ' Each period's instalments are numbered on from the previous period's, so
+                    ' every one has its own row. A row is added only when the line has none with
+                    ' that RataNr in BudgetPagamenti; otherwise that row is overwritten.
                     If rrcd1.EOF = True Then
                         rrcd1.AddNew()
                     Else
@@ -406,7 +407,7 @@ Partial Module CalcolaScadenze
                     ' over 3 instalments gives 33.33, 33.33 and 33.34.
                     rrcd1.Fields("ImportoPagamento").Value = Math.Round(ImportoDebito / NrRate, 2)
 
-                    If cont = NrRate Then
+                    If RigaRate = NrRate Then
                         rrcd1.Fields("ImportoPagamento").Value = ImportoDebito - Math.Round(ImportoDebito / NrRate, 2) * (NrRate - 1)
                     End If
 
