@@ -148,9 +148,8 @@ Friend Class PagamentiEmissione
         ' The scroll position and row are saved so Ridimensiona can restore them after the reload.
         PosStart1 = DataGrid1.FirstDisplayedScrollingRowIndex
         PosDgv1 = DataGrid1.CurrentRow.Index
-        ' Reads the hidden first column by name. The column is hidden only from view and stays in
-        ' the data.
-        Id_banca = DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("idContatto").Value
+        ' The row is a supplier, so the bank stays the one chosen in DataCombo1, whose name is
+        ' shown again.
         DataCombo1.Text = CaricaValore("conti", "nomeconto + ' ' + contoreport", "idconto", Id_banca)
     End Sub
     Private Sub PagamentiEmissione_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated

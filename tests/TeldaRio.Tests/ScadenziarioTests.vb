@@ -726,4 +726,23 @@ Public Class ScadenziarioTests
         Schermo.Completa(Sub() pe.Command4.PerformClick())
     End Sub
 
+    ''' <summary>Prepara Pagamenti: a supplier's row double-clicked leaves the bank picked, which the next screen takes on.</summary>
+    <Fact>
+    Public Sub ASupplierDoubleClickedInThePaymentProposalLeavesTheBankPicked()
+        Dim s As Avvio_Scadenziario = Menu()
+        Dati()
+        Schermo.Completa(Sub() s.Command9.PerformClick(), DialogResult.Yes)
+        Dim pe As PagamentiEmissione = Proposta(s)
+        Schermo.Completa(Sub()
+                             pe.DataGrid1.CurrentCell = pe.DataGrid1.Rows(0).Cells(1)
+                             Evento(pe.DataGrid1, "OnDoubleClick", EventArgs.Empty)
+                         End Sub)
+        Assert.Equal("Banca Prova 3.2.1", Schermo.Leggi(Function() pe.DataCombo1.Text))
+        Schermo.Completa(Sub() pe.Command2.PerformClick())
+        Dim p1 As PagamentiEmissione1 = Schermo.Aperta(Of PagamentiEmissione1)()
+        Assert.Equal("Banca Prova", Schermo.Leggi(Function() p1.Combo1.Text))
+        Schermo.Completa(Sub() p1.Command4.PerformClick())
+        Schermo.Completa(Sub() Schermo.Aperta(Of PagamentiEmissione)().Command4.PerformClick())
+    End Sub
+
 End Class
