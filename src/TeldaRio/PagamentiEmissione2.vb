@@ -163,9 +163,10 @@ Partial Friend Class PagamentiEmissione2
         NumeroPagamentoDistinta = 0
         DataComodo = DateSerial(Year(CDate(Data.Text)), Month(CDate(Data.Text)), DateAndTime.Day(CDate(Data.Text)) + 1)
 
-        ' This makes one payment per supplier and due date. Marked rows (emetti = 1) are grouped
-        ' and summed, so negative rows reduce the payment of the same supplier and date, and
-        ' groups with a zero or negative sum are left out.
+        ' This makes one payment per supplier and due date. Marked rows (emetti = 1) of this batch
+        ' are grouped and summed, so negative rows reduce the payment of the same supplier and
+        ' date, and groups with a zero or negative sum are left out. Earlier batches keep their
+        ' mark, so they are left out by their number.
         sql = "SELECT     "
         sql = sql & vbCrLf & " IdFornitore AS IdFornitore, "
         sql = sql & vbCrLf & " DataScadenza AS DataScadenza, "
@@ -178,6 +179,7 @@ Partial Friend Class PagamentiEmissione2
         sql = sql & vbCrLf & " FornitoriEmettiPagamenti"
         sql = sql & vbCrLf & " WHERE     "
         sql = sql & vbCrLf & " (emetti =1) "
+        sql = sql & vbCrLf & " and numerodistinta = " & Id_Distinta
         sql = sql & vbCrLf & " GROUP BY "
         sql = sql & vbCrLf & " IdFornitore, "
         sql = sql & vbCrLf & " DataScadenza"
@@ -224,6 +226,7 @@ Partial Friend Class PagamentiEmissione2
                 sql = sql & vbCrLf & " Presentata =0 "
                 sql = sql & vbCrLf & " and "
                 sql = sql & vbCrLf & " emetti =1 "
+                sql = sql & vbCrLf & " and numerodistinta = " & Id_Distinta
                 rrcd20.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 NumeroFattura = ""
                 ' The source rows of the group get the payment number, the supplier's bank data
@@ -586,8 +589,8 @@ Partial Friend Class PagamentiEmissione2
     End Sub
 	
 	''' <summary>
-	''' This sums all rows marked Emetti = 1. With none marked, SUM is NULL, the addition fails and
-	''' is skipped, and the total shows zero.
+	''' This sums all rows of the batch marked Emetti = 1. With none marked, SUM is NULL, the
+	''' addition fails and is skipped, and the total shows zero.
 	''' </summary>
 	Private Sub CalcolaTotale()
 		sql ="SELECT     "
@@ -595,6 +598,7 @@ Partial Friend Class PagamentiEmissione2
 		sql = sql & vbCrLf & " FROM         "
 		sql = sql & vbCrLf & " FornitoriEmettiPagamenti"
 		sql = sql & vbCrLf & " Where  FornitoriEmettiPagamenti.Emetti = 1"
+		sql = sql & vbCrLf & " and numerodistinta = " & Id_Distinta
 		rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 		Dim importo As Decimal
 		
@@ -703,7 +707,7 @@ Partial Friend Class PagamentiEmissione2
         PosDgv1 = DataGrid1.CurrentRow.Index
         If eventArgs.KeyCode = Keys.S Then
             ' S marks the current row and N unmarks it, by IdNum. Z and X mark or unmark every row
-            ' of FornitoriEmettiPagamenti. Each change reloads the grid and the total.
+            ' of the batch in FornitoriEmettiPagamenti. Each change reloads the grid and the total.
             sql = "update FornitoriEmettiPagamenti set emetti = 1 where IdNum = " & DataGrid1.Rows(DataGrid1.CurrentRow.Index).Cells("IdNum").Value
             EseguiSqlComm(sql)
             Ridimensiona()
@@ -721,7 +725,7 @@ Partial Friend Class PagamentiEmissione2
         End If
         If eventArgs.KeyCode = Keys.Z Then
             On Error Resume Next
-            sql = "update FornitoriEmettiPagamenti set emetti = 1 "
+            sql = "update FornitoriEmettiPagamenti set emetti = 1 where numerodistinta = " & Id_Distinta
             EseguiSqlComm(sql)
             On Error Resume Next
             Ridimensiona()
@@ -730,7 +734,7 @@ Partial Friend Class PagamentiEmissione2
         End If
         If eventArgs.KeyCode = Keys.X Then
             On Error Resume Next
-            sql = "update FornitoriEmettiPagamenti set emetti = 0 "
+            sql = "update FornitoriEmettiPagamenti set emetti = 0 where numerodistinta = " & Id_Distinta
             EseguiSqlComm(sql)
             On Error Resume Next
             Ridimensiona()

@@ -745,4 +745,48 @@ Public Class ScadenziarioTests
         Schermo.Completa(Sub() Schermo.Aperta(Of PagamentiEmissione)().Command4.PerformClick())
     End Sub
 
+    ''' <summary>
+    ''' Emetti Pagamenti of a batch while an earlier, presented batch keeps its row (50.00 due 30/11/2026) marked: X and Z
+    ''' mark only this batch's rows, and its total, file and definitive list hold this batch's payment alone.
+    ''' </summary>
+    <Fact>
+    Public Sub EmettiPagamentiIssuesItsBatchAloneBesideAnEarlierPresentedOne()
+        Dim s As Avvio_Scadenziario = Menu()
+        Dati()
+        Distinta(s)
+        Dim n As Integer = CInt(Programma.Valore(Db, "SELECT MAX(NumeroDistinta) FROM FornitoriEmettiPagamenti"))
+        Programma.Valore(Db, "DELETE FROM PagamentoDistintaDefinitiva INSERT INTO FornitoriEmettiPagamenti (IdScadenziario, IdFornitore, NumeroFattura, DataFattura, DataScadenza, ImportoPagamento, IDBanca, Pagato, Presentata, NumeroDistinta, DataPresentazione, Emetti) " &
+            "VALUES (0, 900001, N'70', '20261001', '20261130', 50, 51002, 0, 1, " & (n - 1) & ", '20261101', 1)")
+        Programma.Valore(Db, "DELETE FROM datiazienda INSERT INTO datiazienda (Nome, Città, CodiceSia, ABI, CAB, CCORRENTE, ModuloFattura, SocioUnico, StatoLiquidazione, OrganoGoverno) VALUES (N'Ente Prova', N'Roma', N'A1B2C', 3069, 1600, N'000099999999', 0, 0, N'LN', N'LN')")
+        Dim cartella As String = IO.Path.Combine(Programma.Radice, "work", "output")
+        Dim file As String = IO.Path.Combine(cartella, "Banca Prova" & Year(Today) & Month(Today) & Today.Day & "_" & n.ToString("000000000") & ".txt")
+        If IO.File.Exists(file) Then IO.File.Delete(file)
+        Environment.SetEnvironmentVariable("BROWSE_FOLDER", cartella)
+        s = Schermo.Aperta(Of Avvio_Scadenziario)()
+        Schermo.Completa(Sub() s.Command14.PerformClick())
+        Dim d As PagamentiDistintaModifica = Schermo.Aperta(Of PagamentiDistintaModifica)()
+        Schermo.Completa(Sub()
+                             Dim r As DataGridViewRow = d.DataGrid1.Rows.Cast(Of DataGridViewRow).First(Function(x) CInt(x.Cells("NumeroDistinta").Value) = n)
+                             d.DataGrid1.CurrentCell = r.Cells(d.DataGrid1.Columns.Cast(Of DataGridViewColumn).First(Function(c) c.Visible).Index)
+                             Evento(d.DataGrid1, "OnDoubleClick", EventArgs.Empty)
+                             d.Command2.PerformClick()
+                         End Sub)
+        Dim e As PagamentiEmissione2 = Schermo.Aperta(Of PagamentiEmissione2)()
+        Assert.Equal("122,00", Schermo.Leggi(Function() e.TotaleDistinta.Text))
+        Const Vecchia As String = "SELECT Emetti FROM FornitoriEmettiPagamenti WHERE NumeroFattura = N'70'"
+        Schermo.Completa(Sub() Evento(e.DataGrid1, "OnKeyUp", New KeyEventArgs(Keys.X)))
+        Assert.True(CBool(Programma.Valore(Db, Vecchia)))
+        Schermo.Completa(Sub() Evento(e.DataGrid1, "OnKeyUp", New KeyEventArgs(Keys.Z)))
+        Dim m As List(Of String) = Schermo.Completa(Sub()
+                                                        Schermo.Scrivi(e.Data, "15/12/2026")
+                                                        Schermo.Scrivi(e.DataValuta, "16/12/2026")
+                                                        e.Command2.PerformClick()
+                                                    End Sub)
+        Assert.Contains("Nome Distinta:", String.Join(" | ", m))
+        ' The closing record (EF): one payment of 122.00.
+        Assert.Contains("0000001000000000000000000000000012200", IO.File.ReadAllText(file))
+        Assert.Equal(1, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM PagamentoDistintaDefinitiva")))
+        Schermo.Completa(Sub() Schermo.Aperta(Of PagamentiDistintaModifica)().Command4.PerformClick())
+    End Sub
+
 End Class
