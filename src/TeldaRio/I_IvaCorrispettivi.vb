@@ -73,13 +73,14 @@ Friend Class I_IvaCorrispettivi
             Exit Sub
         End If
 
-        ' These three checks only warn. Saving continues past a date before the register's defined
-        ' date, before its last receipts date, or on or before LaDataDef.
+        ' A date before the register's defined date stops the save. The next two checks only warn:
+        ' saving continues past a date before its last receipts date, or on or before LaDataDef.
         If CDate(DataCorrispettivo.Text) < F_DataIvaDef(Sezionale_Iva, "C") Then
             MsgBox("Data Errata! ")
             DataCorrispettivo.Focus()
+            Errore_Dati = True
             Cursor = System.Windows.Forms.Cursors.Default
-
+            Exit Sub
         End If
 
         If CDate(DataCorrispettivo.Text) < F_DataIvaUltima(Sezionale_Iva, "C") Then
@@ -96,7 +97,7 @@ Friend Class I_IvaCorrispettivi
         End If
 
 
-        ' Only this date check blocks. A date on or before LaDataDef aborts the save.
+        ' A date on or before LaDataDef aborts the save.
         If CDate(DataCorrispettivo.Text) <= LaDataDef() Then
             MsgBox("Data Errata! ")
             DataCorrispettivo.Focus()
