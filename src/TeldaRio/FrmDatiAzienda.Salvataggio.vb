@@ -78,13 +78,14 @@ Partial Friend Class FrmDatiAzienda
         If IsNothing.IsNt(DataCombo1.Text) = False Then
             rs = New ADODB.Recordset
             With rs
-                ' C_Id is set only when a list item is committed. Typed text that was never picked
-                ' from the list looks up the previous id, or 0 after start-up.
+                ' C_Id is set only when a list item is committed, so typed text that was never
+                ' picked from the list still finds the previous id, or 0 after start-up.
                 sql = "select * from comuni where IdNum =" & C_Id
                 .Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
-                ' With no matching town, postcode, province and country are left as they were.
-                If .EOF Then
+                ' With no matching town, or a town whose name is not the text in the box,
+                ' postcode, province and country are left as they were.
+                If .EOF OrElse .Fields("DES_COMUNE").Value & "" <> DataCombo1.Text Then
                     .Close()
                     Exit Sub
                 End If

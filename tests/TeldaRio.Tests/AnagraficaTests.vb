@@ -248,6 +248,7 @@ Public Class AnagraficaTests
                              Schermo.Tasto(f.IsoValuta, ChrW(13))
                          End Sub)
         Assert.Equal("XAL", Programma.Valore(Db, "SELECT IsoValuta FROM stati WHERE IdStato = 2 AND DescStato = N'Albania'"))
+        Assert.Equal("Albania", Schermo.Leggi(Function() TeldaRio.Funzioni_leggi_conto_fornitori.F_DescStato(2)))
         Assert.Equal(1, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM valute WHERE Descrizione = N'XAL' AND IdSede = 1 AND Id > 1008")))
         Programma.Valore(Db, "UPDATE stati SET IsoValuta = N'ALL' WHERE IdStato = 2")
         Schermo.Completa(Sub() f.Command4.PerformClick())
@@ -378,12 +379,21 @@ Public Class AnagraficaTests
         ' Saved with no tax regime, the data open again and are saved with one.
         Schermo.Completa(Sub() Clicca(Schermo.Aperta(Of Avvio_Anagrafica)().Button1))
         f = Schermo.Aperta(Of FrmDatiAzienda)()
+        ' A town then typed over the picked one, not picked from the list, keeps the postcode and
+        ' province typed for it.
         Schermo.Completa(Sub()
+                             Scegli(f.DataCombo1, "Napoli")
+                             f.Cap.Text = "81100"
+                             f.statooprovincia.Text = "CE"
+                             f.DataCombo1.Focus()
+                             f.DataCombo1.Text = "Casale Prova"
+                             Evento(f.DataCombo1, "OnLeave")
                              Scegli(f.DcFisco, "Ordinario")
                              f.RappresentanteLegale.Text = "Anna Rossi"
                              f.CmdCancel.PerformClick()
                          End Sub)
         Assert.Equal("RF01|Anna Rossi", Programma.Valore(Db, "SELECT CONCAT(RegimeFiscale, '|', RappresentanteLegale) FROM DatiAzienda WHERE nome = N'Associazione Prova'"))
+        Assert.Equal("Casale Prova (CE)|81100", Programma.Valore(Db, "SELECT CONCAT(città, '|', cap) FROM DatiAzienda WHERE nome = N'Associazione Prova'"))
         Schermo.Completa(Sub() Clicca(Schermo.Aperta(Of Avvio_Anagrafica)().Button1))
         f = Schermo.Aperta(Of FrmDatiAzienda)()
         Assert.Equal("Anna Rossi|IT", Schermo.Leggi(Function() f.RappresentanteLegale.Text & "|" & f.IdPaese.Text))
