@@ -280,7 +280,7 @@ RattiRicaviSelez:
         Mytable.Close()
     End Function
 
-    Public Function F_DescStato(ByRef C_Stato) As Double
+    Public Function F_DescStato(ByRef C_Stato) As String
 
 
         Dim mytable As New ADODB.Recordset
