@@ -295,7 +295,7 @@ K:
             .Close()
         End With
     End Function
-    Function F_DescStato(ByRef C_Stato) As Double
+    Function F_DescStato(ByRef C_Stato) As String
         Dim rs As New ADODB.Recordset
         F_DescStato = ""
         If IsNt(C_Stato) = True Then Exit Function
