@@ -100,6 +100,8 @@ Partial Class PreparaMastri_Acces
         ' Codes 13 and 9 are Enter and Tab. Either one accepts the typed start and moves on to the
         ' end account.
         If Asc(e.KeyChar) = 13 Or Asc(e.KeyChar) = 9 Then
+            ' A typed start is the code itself; the text of a picked item stands for that item's code.
+            ContoInizio = If(DataCombo1.Text = DataCombo1.GetItemText(DataCombo1.SelectedItem) AndAlso DataCombo1.SelectedValue IsNot Nothing, DataCombo1.SelectedValue, DataCombo1.Text)
             ContoFine = ContoInizio
             DataCombo2.Refresh()
             DataCombo2.Enabled = True
@@ -122,6 +124,7 @@ Partial Class PreparaMastri_Acces
     End Sub
     Private Sub DataCombo2_KeyPress(ByVal eventSender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DataCombo2.KeyPress
         If Asc(e.KeyChar) = 13 Or Asc(e.KeyChar) = 9 Then
+            ContoFine = If(DataCombo2.Text = DataCombo2.GetItemText(DataCombo2.SelectedItem) AndAlso DataCombo2.SelectedValue IsNot Nothing, DataCombo2.SelectedValue, DataCombo2.Text)
             On Error Resume Next
             Command30.Focus()
         End If
@@ -170,6 +173,7 @@ Partial Class PreparaMastri_Acces
     End Sub
     Private Sub DataCombo5_KeyPress(ByVal eventSender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DataCombo5.KeyPress
         If Asc(e.KeyChar) = 13 Or Asc(e.KeyChar) = 9 Then
+            ContoInizio = DataCombo5.Text
             If IsNt(ContoInizio) Then
                 Exit Sub
             End If
@@ -199,6 +203,7 @@ Partial Class PreparaMastri_Acces
     End Sub
     Private Sub DataCombo6_KeyPress(ByVal eventSender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DataCombo6.KeyPress
         If Asc(e.KeyChar) = 13 Or Asc(e.KeyChar) = 9 Then
+            ContoFine = DataCombo6.Text
             Command27.Focus()
         End If
     End Sub

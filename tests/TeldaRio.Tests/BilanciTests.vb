@@ -136,6 +136,26 @@ Public Class BilanciTests
                              f.Command27.PerformClick()
                          End Sub)
         Assert.Equal(-400D, CDec(Programma.Valore(Db, "SELECT COALESCE(SUM(EuroDepositi - EuroPrelievi), 0) FROM MastriFornitoriAcces")))
+        ' Ranges typed into the lists, each ended by Enter: the accounts 03.02.0001 to 07.01.0001 (bank
+        ' and sales; the supplier's line is in the contacts' ledger), then the contact Studio Rossi,
+        ' then the contacts from "A" to Studio Rossi.
+        Schermo.Completa(Sub()
+                             Scrivi(f.DataCombo1, "03.02.0001")
+                             Scrivi(f.DataCombo2, "07.01.0001")
+                             f.Command30.PerformClick()
+                         End Sub)
+        Assert.Equal(-150D, CDec(Programma.Valore(Db, "SELECT SUM(eurodepositi - EuroPrelievi) FROM MastriAcces")))
+        Dim contatti(,) As String = {{"Studio Rossi", ""}, {"A", "Studio Rossi"}}
+        For i As Integer = 0 To 1
+            Dim k As Integer = i
+            Schermo.Completa(Sub()
+                                 Evento(f.DataCombo5, "OnEnter")
+                                 Scrivi(f.DataCombo5, contatti(k, 0))
+                                 If contatti(k, 1) <> "" Then Scrivi(f.DataCombo6, contatti(k, 1))
+                                 f.Command27.PerformClick()
+                             End Sub)
+            Assert.Equal(-400D, CDec(Programma.Valore(Db, "SELECT COALESCE(SUM(EuroDepositi - EuroPrelievi), 0) FROM MastriFornitoriAcces")))
+        Next
         Schermo.Esegui(Sub() f.Command4.PerformClick())
         Schermo.Esegui(Sub() f.Command3.PerformClick())
         Schermo.Esegui(Sub() Schermo.Aperta(Of Avvio_stampe)().Command27.PerformClick())
