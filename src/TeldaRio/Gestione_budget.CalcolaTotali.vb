@@ -7,8 +7,9 @@ Partial Friend Class Gestione_budget
     ''' CalcolaTotali
     ''' </summary>
     Private Sub CalcolaTotali()
-        ' Builds one summed row per IdMacro for the selected project and year. The sql variable is
-        ' reassigned here, so any text from a previous call is dropped.
+        ' Builds one summed row per group of IdMacro (below 5, and 5 or more) for the selected
+        ' project and year. The sql variable is reassigned here, so any text from a previous call
+        ' is dropped.
         sql = "Select "
         sql += vbCrLf + " Anno"
         sql += vbCrLf + ", Sum(FirstBudget)  as T_Budget  "
@@ -23,19 +24,17 @@ Partial Friend Class Gestione_budget
 
         Next
 
-        sql += vbCrLf + ", IdMacro  "
+        sql += vbCrLf + ", Min(IdMacro) as IdMacro  "
         sql += vbCrLf + " FROM Conti  "
         ' Id_Progetto and Id_Anno go into the SQL text as bare literals, so they must hold numeric
         ' values or the query text is not valid.
         sql += " WHERE     (IdProgetto = " & Id_Progetto & ")  "
         sql += " AND (ANNO = " & Id_Anno & ")  "
-        ' Grouping by Anno and IdMacro gives at most one row per IdMacro. Anno is fixed by the
-        ' WHERE clause, so IdMacro alone decides which row is which.
+        ' Grouping by Anno and the IdMacro group gives at most one row per group. Anno is fixed by
+        ' the WHERE clause, and the row's lowest IdMacro tells which group it is.
         sql += vbCrLf + "GROUP BY"
         sql += vbCrLf + " Anno"
-        sql += vbCrLf + ", IdMacro  "
-        ' Rows arrive in ascending IdMacro order, and that order decides which row's values are
-        ' the last to be written into the labels.
+        sql += vbCrLf + ", Case When IdMacro < 5 Then 0 Else 1 End  "
         sql += vbCrLf + "ORDER BY"
         sql += vbCrLf + " Anno"
         sql += vbCrLf + ", IdMacro  "
@@ -46,9 +45,7 @@ Partial Friend Class Gestione_budget
             .Open(sql, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
             Do While Not .EOF
 
-                ' Rows with IdMacro below 5 fill the V labels and all others fill the O labels.
-                ' Each row writes over every label of its group, so when several IdMacro values
-                ' fall in one group, the labels end up showing only the last row in IdMacro order.
+                ' The row of IdMacro below 5 fills the V labels and the other fills the O labels.
                 If .Fields.Item("idmacro").Value < 5 Then
 
                     ' FormatNumber gives two decimals with the current culture's digit grouping.

@@ -162,6 +162,45 @@ Public Class CespitiBudgetCambiTests
     End Sub
 
     <Fact>
+    Public Sub TheBudgetsTotalsAddUpEveryMacroOfIncomeAndOfExpenses()
+        Dim menu As Avvio_1 = Azienda.Apri(Ditta)
+        PianoCespiti()
+        Dim anno As Integer = Year(Today)
+        ' Two macros in each part of project 101's budget, each with a group and an account of its own:
+        ' 2 and 3 of the income, 5 and 6 of the expenses.
+        Dim colonne As String = String.Join(", ", Enumerable.Range(1, 12).Select(Function(k) "Budget" & k & ", Speso" & k))
+        Dim zeri As String = String.Join(", ", Enumerable.Repeat("0", 23))
+        Programma.Valore(Db, "DELETE FROM gruppicoge WHERE IdGruppo BETWEEN 190091 AND 190094 " &
+            "INSERT INTO gruppicoge (IdGruppo, IdMacro, IdGruppi, IDBilETS, BudgetItem, Gruppi, Sottogruppi, Dettagli, Category, Number) VALUES " &
+            "(190091, 2, 'A.2', 10, '7.8', 'Proventi', 'Contributi', 'Contributi da enti', 7, 8), " &
+            "(190092, 3, 'A.3', 10, '7.9', 'Proventi', 'Altri proventi', 'Altri proventi', 7, 9), " &
+            "(190093, 5, 'B.14', 7, '8.8', 'Oneri', 'Oneri diversi', 'Oneri diversi', 8, 8), " &
+            "(190094, 6, 'B.15', 7, '8.9', 'Oneri', 'Altri oneri', 'Altri oneri', 8, 9) " &
+            "DELETE FROM conti WHERE IdGruppo BETWEEN 190091 AND 190094 " &
+            "INSERT INTO conti (IdConto, IdGruppo, IDMacro, IdGruppi, IdProgetto, ANNO, ContoReport, NomeConto, " & colonne & ") VALUES " &
+            "(19009101, 190091, 2, 'A.2', 101, " & anno & ", '7.8', 'Contributi da enti', 70, " & zeri & "), " &
+            "(19009201, 190092, 3, 'A.3', 101, " & anno & ", '7.9', 'Altri proventi', 30, " & zeri & "), " &
+            "(19009301, 190093, 5, 'B.14', 101, " & anno & ", '8.8', 'Oneri diversi', 20, " & zeri & "), " &
+            "(19009401, 190094, 6, 'B.15', 101, " & anno & ", '8.9', 'Altri oneri', 50, " & zeri & ")")
+        Schermo.Completa(Sub() menu.Command1.PerformClick())
+        Dim an As Avvio_Anagrafica = Schermo.Aperta(Of Avvio_Anagrafica)()
+        Schermo.Esegui(Sub()
+                           Evento(an, "OnActivated")
+                           an.SSTab1.SelectedTab = an.Progetti
+                       End Sub)
+        Schermo.Completa(Sub()
+                             ScegliVoce(an.DcProg1, "Struttura")
+                             an.AnnoC.Text = CStr(anno)
+                             an.Command7.PerformClick()
+                         End Sub)
+        Dim b As Gestione_budget = Schermo.Aperta(Of Gestione_budget)()
+        Dim somma As String = "SELECT SUM(FirstBudget) FROM conti WHERE IdProgetto = 101 AND Anno = " & anno & " AND IdMacro "
+        Assert.Equal({CDec(Programma.Valore(Db, somma & "< 5")), CDec(Programma.Valore(Db, somma & ">= 5"))},
+                     Schermo.Leggi(Function() {CDec(b.BudgetVT.Text), CDec(b.BudgetOT.Text)}))
+        Schermo.Completa(Sub() b.Command4.PerformClick())
+    End Sub
+
+    <Fact>
     Public Sub AConditionStateIsSavedOnceAndItsDuplicateRefused()
         Dim menu As Avvio_1 = Azienda.Apri(Ditta)
         Programma.Valore(Db, "DELETE FROM CespitiConservazione WHERE Descrizione = N'Ottimo stato'")
