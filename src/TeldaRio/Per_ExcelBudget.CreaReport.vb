@@ -200,147 +200,149 @@ Partial Module Per_ExcelBudget
                     MyXl.Application.Cells(6, N + 1).Value = " Budget Revised 5"
                     If IsNt(rrcd0.Fields("quindici").Value) = False Then MyXl.Application.Cells(7, N + 1).Value = rrcd0.Fields("quindici").Value
                 Case 16
+                    MyXl.Application.Cells(6, N + 1).Value = " XRate"
+                Case 17
 
                     MyXl.Application.Cells(6, N + 1).Value = " Budget 1"
                     ' Each Budget, Expenses and euroexpenses triple shares one rrcd0 field in row
                     ' 7.
                     If IsNt(rrcd0.Fields("Uno").Value) = False Then MyXl.Application.Cells(7, N + 1).Value = rrcd0.Fields("Uno").Value
-                Case 17
+                Case 18
 
                     MyXl.Application.Cells(6, N + 1).Value = " Expenses 1"
                     If IsNt(rrcd0.Fields("Uno").Value) = False Then MyXl.Application.Cells(7, N + 1).Value = rrcd0.Fields("Uno").Value
 
-                Case 18
+                Case 19
                     MyXl.Application.Cells(6, N + 1).Value = " euroexpenses 1"
                     If IsNt(rrcd0.Fields("Uno").Value) = False Then MyXl.Application.Cells(7, N + 1).Value = rrcd0.Fields("Uno").Value
 
-                Case 19
+                Case 20
                     ' voce 2
                     MyXl.Application.Cells(6, N + 1).Value = " Budget 2"
 
                     If IsNt(rrcd0.Fields("Due").Value) = False Then MyXl.Application.Cells(7, N + 1).Value = rrcd0.Fields("Due").Value
 
-                Case 20
+                Case 21
                     MyXl.Application.Cells(6, N + 1).Value = " Expenses 2"
                     If IsNt(rrcd0.Fields("Due").Value) = False Then MyXl.Application.Cells(7, N + 1).Value = rrcd0.Fields("Due").Value
 
-                Case 21
+                Case 22
                     MyXl.Application.Cells(6, N + 1).Value = " euroexpenses 2"
                     If IsNt(rrcd0.Fields("Due").Value) = False Then MyXl.Application.Cells(7, N + 1).Value = rrcd0.Fields("Due").Value
 
-                Case 22
+                Case 23
                     MyXl.Application.Cells(6, N + 1).Value = " Budget 3"
 
                     If IsNt(rrcd0.Fields("Tre").Value) = False Then MyXl.Application.Cells(7, N + 1).Value = rrcd0.Fields("Tre").Value
 
-                Case 23
+                Case 24
                     MyXl.Application.Cells(6, N + 1).Value = " Expenses 3"
                     If IsNt(rrcd0.Fields("Tre").Value) = False Then MyXl.Application.Cells(7, N + 1).Value = rrcd0.Fields("Tre").Value
-                Case 24
+                Case 25
                     MyXl.Application.Cells(6, N + 1).Value = " euroexpenses 3"
                     If IsNt(rrcd0.Fields("Tre").Value) = False Then MyXl.Application.Cells(7, N + 1).Value = rrcd0.Fields("Tre").Value
-                Case 25
+                Case 26
                     MyXl.Application.Cells(6, N + 1).Value = " Budget 4"
                     If IsNt(rrcd0.Fields("Quattro").Value) = False Then MyXl.Application.Cells(7, N + 1).Value = rrcd0.Fields("Quattro").Value
 
-                Case 26
+                Case 27
                     MyXl.Application.Cells(6, N + 1).Value = " Expenses 4"
                     If IsNt(rrcd0.Fields("Quattro").Value) = False Then MyXl.Application.Cells(7, N + 1).Value = rrcd0.Fields("Quattro").Value
-                Case 27
+                Case 28
                     MyXl.Application.Cells(6, N + 1).Value = " euroexpenses 4"
                     If IsNt(rrcd0.Fields("Quattro").Value) = False Then MyXl.Application.Cells(7, N + 1).Value = rrcd0.Fields("Quattro").Value
-                Case 28
+                Case 29
                     MyXl.Application.Cells(6, N + 1).Value = " Budget 5"
 
                     If IsNt(rrcd0.Fields("Cinque").Value) = False Then MyXl.Application.Cells(7, N + 1).Value = rrcd0.Fields("Cinque").Value
 
-                Case 29
+                Case 30
                     MyXl.Application.Cells(6, N + 1).Value = " Expenses 5"
                     If IsNt(rrcd0.Fields("Cinque").Value) = False Then MyXl.Application.Cells(7, N + 1).Value = rrcd0.Fields("Cinque").Value
-                Case 30
+                Case 31
                     MyXl.Application.Cells(6, N + 1).Value = " euroexpenses 5"
                     If IsNt(rrcd0.Fields("Cinque").Value) = False Then MyXl.Application.Cells(7, N + 1).Value = rrcd0.Fields("Cinque").Value
-                Case 31
+                Case 32
                     MyXl.Application.Cells(6, N + 1).Value = " Budget 6"
 
                     If IsNt(rrcd0.Fields("Sei").Value) = False Then MyXl.Application.Cells(7, N + 1).Value = rrcd0.Fields("Sei").Value
 
-                Case 32
+                Case 33
                     MyXl.Application.Cells(6, N + 1).Value = " Expenses 6"
                     If IsNt(rrcd0.Fields("Sei").Value) = False Then MyXl.Application.Cells(7, N + 1).Value = rrcd0.Fields("Sei").Value
-                Case 33
+                Case 34
                     MyXl.Application.Cells(6, N + 1).Value = " euroexpenses 6 "
 
                     If IsNt(rrcd0.Fields("Sei").Value) = False Then MyXl.Application.Cells(7, N + 1).Value = rrcd0.Fields("Sei").Value
 
-                Case 34
+                Case 35
                     MyXl.Application.Cells(6, N + 1).Value = " Budget 7"
 
                     If IsNt(rrcd0.Fields("Sette").Value) = False Then MyXl.Application.Cells(7, N + 1).Value = rrcd0.Fields("Sette").Value
 
-                Case 35
+                Case 36
                     MyXl.Application.Cells(6, N + 1).Value = " Expenses 7"
                     If IsNt(rrcd0.Fields("Sette").Value) = False Then MyXl.Application.Cells(7, N + 1).Value = rrcd0.Fields("Sette").Value
-                Case 36
+                Case 37
                     MyXl.Application.Cells(6, N + 1).Value = " euroexpenses 7"
 
                     If IsNt(rrcd0.Fields("Sette").Value) = False Then MyXl.Application.Cells(7, N + 1).Value = rrcd0.Fields("Sette").Value
 
-                Case 37
+                Case 38
                     MyXl.Application.Cells(6, N + 1).Value = " Budget 8"
                     If IsNt(rrcd0.Fields("Otto").Value) = False Then MyXl.Application.Cells(7, N + 1).Value = rrcd0.Fields("Otto").Value
 
-                Case 38
+                Case 39
                     MyXl.Application.Cells(6, N + 1).Value = " Expenses 8"
 
                     If IsNt(rrcd0.Fields("Otto").Value) = False Then MyXl.Application.Cells(7, N + 1).Value = rrcd0.Fields("Otto").Value
-                Case 39
+                Case 40
                     MyXl.Application.Cells(6, N + 1).Value = " euroexpenses 8"
 
                     If IsNt(rrcd0.Fields("Otto").Value) = False Then MyXl.Application.Cells(7, N + 1).Value = rrcd0.Fields("Otto").Value
-                Case 40
+                Case 41
                     'voce 9
                     MyXl.Application.Cells(6, N + 1).Value = " Budget 9"
 
                     If IsNt(rrcd0.Fields("Nove").Value) = False Then MyXl.Application.Cells(7, N + 1).Value = rrcd0.Fields("Nove").Value
 
-                Case 41
+                Case 42
                     MyXl.Application.Cells(6, N + 1).Value = " Expenses 9"
                     If IsNt(rrcd0.Fields("Nove").Value) = False Then MyXl.Application.Cells(7, N + 1).Value = rrcd0.Fields("Nove").Value
-                Case 42
+                Case 43
                     MyXl.Application.Cells(6, N + 1).Value = " euroexpenses 9"
 
                     If IsNt(rrcd0.Fields("Nove").Value) = False Then MyXl.Application.Cells(7, N + 1).Value = rrcd0.Fields("Nove").Value
 
-                Case 43
+                Case 44
                     MyXl.Application.Cells(6, N + 1).Value = " Budget 10"
 
                     If IsNt(rrcd0.Fields("Dieci").Value) = False Then MyXl.Application.Cells(7, N + 1).Value = rrcd0.Fields("Dieci").Value
 
-                Case 44
+                Case 45
                     MyXl.Application.Cells(6, N + 1).Value = " Expenses 10"
 
                     If IsNt(rrcd0.Fields("Dieci").Value) = False Then MyXl.Application.Cells(7, N + 1).Value = rrcd0.Fields("Dieci").Value
-                Case 45
+                Case 46
                     MyXl.Application.Cells(6, N + 1).Value = " euroexpenses 10"
 
                     If IsNt(rrcd0.Fields("Dieci").Value) = False Then MyXl.Application.Cells(7, N + 1).Value = rrcd0.Fields("Dieci").Value
 
-                Case 46
+                Case 47
                     MyXl.Application.Cells(6, N + 1).Value = " Budget 11"
 
-                Case 47
-                    MyXl.Application.Cells(6, N + 1).Value = " Expenses 11"
                 Case 48
-                    MyXl.Application.Cells(6, N + 1).Value = " euroexpenses 11"
+                    MyXl.Application.Cells(6, N + 1).Value = " Expenses 11"
                 Case 49
+                    MyXl.Application.Cells(6, N + 1).Value = " euroexpenses 11"
+                Case 50
                     MyXl.Application.Cells(6, N + 1).Value = " Budget 12"
 
-                Case 50
-                    MyXl.Application.Cells(6, N + 1).Value = " Expenses 12"
                 Case 51
-                    MyXl.Application.Cells(6, N + 1).Value = " euroexpenses 12 "
+                    MyXl.Application.Cells(6, N + 1).Value = " Expenses 12"
                 Case 52
+                    MyXl.Application.Cells(6, N + 1).Value = " euroexpenses 12 "
+                Case 53
                     MyXl.Application.Cells(6, N + 1).Value = " Contributo ONG "
             End Select
 
