@@ -2,8 +2,7 @@ Imports ADODB
 Partial Module CalcolaScadenze
     ''' <summary>
     ''' Arguments are ByRef and the caller sees their changes: IDPagamento may be filled from the
-    ''' supplier, ImportoDebito is replaced by the result of ImportiRateFattura, and idDebito may be
-    ''' taken from rrcdScadenza.
+    ''' supplier, and idDebito may be taken from rrcdScadenza.
     ''' </summary>
     Public Sub Calcola_scadenza(ByRef idFornitore As Object, ByRef ImportoDebito As Object, ByRef idDebito As Object, ByRef DataEmissione As Object, ByRef IDPagamento As Object)
         ' Errors during setup are ignored, so a failed lookup leaves later reads working on
@@ -57,10 +56,8 @@ Partial Module CalcolaScadenze
         NrRate = rrcd7.Fields("NrRate").Value
         RateScadenza = NrRate
         RateFatturaPagate = NumeroRateFornitoriPagate(idDebito)
-        NrRate = RateFatturaPagate
         RateScadenza = NrRate
         If NrRate <= 0 Then NrRate = 1
-        ImportoDebito = ImportiRateFattura(idDebito)
         '==================GESTIONE DECORRENZA
         If Not IsNt(rrcd7.Fields("IDDecorrenza").Value) Then
             sqlR = "select * from CondizioniPagamentoDecorrenza where iddecorrenza = " & CLng(rrcd7.Fields("IDDecorrenza").Value)

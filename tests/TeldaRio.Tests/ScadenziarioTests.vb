@@ -221,6 +221,45 @@ Public Class ScadenziarioTests
         Next
     End Sub
 
+    ''' <summary>The supplier's invoice 78 of 100 + 22% VAT saved through I_Iva on the 30/60-day terms: its schedule holds both instalments, 61.00 each, 30 and 60 days on.</summary>
+    <Fact>
+    Public Sub AnInvoiceSavedOnTwoInstalmentTermsIsScheduledInBoth()
+        Dim menu As Avvio_1 = Azienda.Apri("ProvaScadenze")
+        Dati()
+        Dim rate As Integer = DueRate()
+        Programma.Valore(Db, "DELETE FROM partitadoppia WHERE NumeroFatturaAcquisto = N'78' DELETE FROM conti WHERE IdConto = 150002026 " &
+            "INSERT INTO conti (IdConto, IdGruppo, IDMacro, IdGruppi, IdProgetto, ANNO, ContoReport, NomeConto, FirstBudget) VALUES (150002026, 150001, 5, N'B.07', 101, 2026, N'08.01.0001', N'Consulenze', 0)")
+        Schermo.Completa(Sub() menu.Command14.PerformClick())
+        Dim iva As Avvio_Iva = Schermo.Aperta(Of Avvio_Iva)()
+        Schermo.Completa(Sub()
+                             iva.SSTab1.SelectedIndex = 0
+                             iva.Command1.PerformClick()
+                         End Sub)
+        Dim f As I_Iva = Schermo.Aperta(Of I_Iva)()
+        Schermo.Completa(Sub()
+                             f.Combo4.Focus() : f.Combo4.SelectedIndex = 0 : Schermo.Tasto(f.Combo4, ChrW(13))
+                             Schermo.Tasto(f.DCSezionale, ChrW(13))
+                             Scrivi(f.Data, "10/11/2026")
+                             Scegli(f.C_intesta, 900001)
+                             Scegli(f.ComboBox1, rate)
+                             Scrivi(f.DataFattura, "10/11/2026")
+                             Scrivi(f.NumeroFattura, "78")
+                             Scegli(f.DataCombo3, 1001)
+                             Scrivi(f.TotFEuro, "122")
+                             Scegli(f.DCIvaTrattamento, 2)
+                             f.RadioButton3.PerformClick()
+                             Scegli(f.DcProgetto, 101)
+                             f.DCBItem.Focus()
+                             Scegli(f.DCBItem, 150002026)
+                             Scrivi(f.Descrizione, "Fattura 78 Fornitore Prova")
+                             Schermo.Tasto(f.Ref_Nr, ChrW(13))
+                             Scrivi(f.Eurodepositi, "100")
+                         End Sub)
+        Schermo.Completa(Sub() f.Command1.PerformClick())
+        Schermo.Esegui(Sub() f.Close())
+        Assert.Equal("1 2 61.00 2026-12-10,2 2 61.00 2027-01-10", Programma.Valore(Db, "SELECT GROUP_CONCAT(CONCAT(RataNr, ' ', NRrate, ' ', CAST(ImportoPagamento AS DECIMAL(18,2)), ' ', CAST(DataPagamento AS DATE)) ORDER BY RataNr) FROM fornitoripagamenti WHERE IdFornitore = 900001"))
+    End Sub
+
     <Fact>
     Public Sub BloccaFattureBlocksAndFreesAnInvoiceOrAllOfASupplierWithTheirInstalments()
         Dim s As Avvio_Scadenziario = Menu()
