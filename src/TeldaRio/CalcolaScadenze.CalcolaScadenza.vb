@@ -56,7 +56,6 @@ Partial Module CalcolaScadenze
         NrRate = rrcd7.Fields("NrRate").Value
         RateScadenza = NrRate
         RateFatturaPagate = NumeroRateFornitoriPagate(idDebito)
-        RateScadenza = NrRate
         If NrRate <= 0 Then NrRate = 1
         '==================GESTIONE DECORRENZA
         If Not IsNt(rrcd7.Fields("IDDecorrenza").Value) Then

@@ -62,10 +62,6 @@ Partial Module CalcolaScadenze
         RataNr = rrcd7.Fields("NrRate").Value
         I = RataNr
         NumeroRata = NumeroRateFornitoriPagate(idDebito)
-        RataNr = NumeroRata
-        If RataNr <= 0 Then
-            RataNr = 1
-        End If
         ImportoDebito = ImportiRateFattura(idDebito)
         ' Giorno* and mese* are module fields, so when IDDecorrenza is null they keep what the
         ' previous call left.
