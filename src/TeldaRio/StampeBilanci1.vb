@@ -1033,7 +1033,6 @@ NonEsiste:
             sql = sql & vbCrLf & "  P.IdProgetto, "
             sql = sql & vbCrLf & "  P.IDContatto, "
             sql = sql & vbCrLf & "  P.IdValuta,"
-            sql = sql & vbCrLf & "  P.IdProgetto,"
             sql = sql + StringaData(DataInizio) + " AS DataTransazione,"
             sql = sql + StringaData(DataInizio) + " As DataFattura, "
             ' Fixed values fill the columns the detail SELECT takes from each line. Both SELECTs
@@ -1109,7 +1108,6 @@ NonEsiste:
         sql = sql & vbCrLf & "  P.IdProgetto, "
         sql = sql & vbCrLf & "  P.IDContatto, "
         sql = sql & vbCrLf & "  P.IdValuta,"
-        sql = sql & vbCrLf & "  P.IdProgetto,"
         sql = sql & vbCrLf & " DataTransazione,"
         sql = sql & vbCrLf & " DataFattura, "
         sql = sql & vbCrLf & " NumeroFatturaAcquisto, "
@@ -1119,7 +1117,7 @@ NonEsiste:
         sql = sql & vbCrLf & "  P.ImportoPrelievi,"
         sql = sql & vbCrLf & "  P.EuroDepositi,"
         sql = sql & vbCrLf & "  P.EuroPrelievi,"
-        sql = sql & vbCrLf & "  P.NumeroTransazione, "
+        sql = sql & vbCrLf & "  P.NumeroTransazione "
         ' Totale repeats on every detail line. It holds the euro withdrawals of the same contact
         ' and project over the whole period.
         sql = sql & vbCrLf & ", (select sum (C.EuroPrelievi)"

@@ -161,6 +161,14 @@ Public Class BilanciTests
         Schermo.Esegui(Sub() Schermo.Aperta(Of Avvio_stampe)().Command27.PerformClick())
     End Sub
 
+    <Fact>
+    Public Sub TheSuppliersLedgerFromMayCarriesTheMonthsBeforeForward()
+        Apri()
+        ' From 1 May the April bill of Studio Rossi is one row carried forward from the opening of the year.
+        Schermo.Esegui(Sub() TeldaRio.StampeBilanci1.CaricaFornitoriParziale(New Date(2026, 1, 1), New Date(2026, 5, 1), New Date(2026, 12, 31), 0, "", ""))
+        Assert.Equal(-400D, CDec(Programma.Valore(Db, "SELECT SUM(EuroDepositi - EuroPrelievi) FROM MastriFornitoriAcces WHERE IDContatto = 7 AND Description = N'Riporto dal periodo precedente'")))
+    End Sub
+
     Private Shared Function ApriStampe() As Avvio_stampe
         Dim menu As Avvio_1 = Apri()
         Schermo.Completa(Sub() menu.Command13.PerformClick())
