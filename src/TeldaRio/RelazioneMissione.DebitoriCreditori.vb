@@ -164,9 +164,10 @@ Partial Public Class RelazioneMissione
 
             NomeConto = rrcd2.Fields("TipoAnagrafe").Value
             Nome = rrcd2.Fields("Nome").Value
-            Città = rrcd2.Fields("Città").Value
+            ' A contact with no city or no state gets an empty cell.
+            Città = If(IsDBNull(rrcd2.Fields("Città").Value), "", rrcd2.Fields("Città").Value)
 
-            Stato = rrcd2.Fields("Stato").Value
+            Stato = If(IsDBNull(rrcd2.Fields("Stato").Value), "", rrcd2.Fields("Stato").Value)
 
             ' A null sum, meaning no matching rows, is shown as zero with two decimals in the
             ' current culture's number format.

@@ -422,9 +422,9 @@ Public Class BilanciTests
         Dim acquisti As Integer = Schermo.Leggi(Function() r.DataGrid1.Rows.Cast(Of DataGridViewRow)().Count(Function(x) Not x.IsNewRow AndAlso CStr(x.Cells("IDGruppo").Value) = "10001"))
         Programma.Valore(Db, "DELETE FROM partitadoppia WHERE Description = N'Proiettore'")
         Assert.Equal(1, acquisti)
-        ' A payment of 150 to the creditor, and a bill of 100 from a second supplier, while the document is written.
+        ' A payment of 150 to the creditor, and a bill of 100 from a second supplier with no city or state on file, while the document is written.
         Const Fornitori As String = "DELETE FROM partitadoppia WHERE Description IN (N'Pagamento', N'Fattura') DELETE FROM contatti WHERE IdContatto = 8 "
-        Esegui(Fornitori & "INSERT INTO contatti (IdContatto, NomeSocietà, Città, IdStato, IdTipoAnagrafica, IdSede) VALUES (8, N'Tipografia Verdi', N'Roma', 1, 2, 1) " &
+        Esegui(Fornitori & "INSERT INTO contatti (IdContatto, NomeSocietà, Città, IdStato, IdTipoAnagrafica, IdSede) VALUES (8, N'Tipografia Verdi', NULL, NULL, 2, 1) " &
                "INSERT INTO partitadoppia (NumeroTransazione, IDTransazione, DataTransazione, IDConto, IDGruppo, IDMacro, IdProgetto, IDContatto, Description, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, IDSede, IDGruppi, IDQuadro, IDAreaBil) " &
                "VALUES (92, 92, '2026-05-20', 5, 103001, 2, 101, 7, N'Pagamento', 1001, 150, 0, 150, 0, 1, N'D.', 2, 0), (93, 93, '2026-06-05', 5, 103001, 2, 101, 8, N'Fattura', 1001, 0, 100, 0, 100, 1, N'D.', 2, 0)")
         Dim file As String = SalvaCome(Sub() r.Button3.PerformClick(), "RelazioneMissione_2026", ".Docx")
@@ -441,7 +441,7 @@ Public Class BilanciTests
         Assert.Contains("|Ricavi, rendite e proventi|" & FormatNumber(1000, 2) & "|", testo)
         ' Each creditor's own year: no opening, the payment as an increase, the bills as decreases.
         Assert.Contains("|Studio Rossi|Roma|Italy|" & FormatNumber(0, 2) & "|" & FormatNumber(150, 2) & "|" & FormatNumber(400, 2) & "|" & FormatNumber(-250, 2) & "|", testo)
-        Assert.Contains("|Tipografia Verdi|Roma|Italy|" & FormatNumber(0, 2) & "|" & FormatNumber(0, 2) & "|" & FormatNumber(100, 2) & "|" & FormatNumber(-100, 2) & "|", testo)
+        Assert.Contains("|Tipografia Verdi|||" & FormatNumber(0, 2) & "|" & FormatNumber(0, 2) & "|" & FormatNumber(100, 2) & "|" & FormatNumber(-100, 2) & "|", testo)
         Schermo.Esegui(Sub() r.Close())
     End Sub
 
