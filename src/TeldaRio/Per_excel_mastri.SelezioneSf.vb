@@ -91,7 +91,7 @@ Partial Module Per_excel_mastri
       ControlloFont = 0
 
       rrecset = New ADODB.Recordset
-      ' From here on, any error jumps to errore and the sub ends with no message, leaving the
+      ' From here on, any error jumps to errore and the sub ends with its message, leaving the
       ' sheet as far as it was written. Errors raised before this line are not caught here.
       On Error GoTo errore
       ' Every row of this query must have at least 36 fields, because field 35 is read below.
@@ -101,8 +101,8 @@ Partial Module Per_excel_mastri
       tblinput1 = "Select * from progetti where id = " & Id_Progetto
       rrcd0.Open(tblinput1, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
-      ' If no project matches Id_Progetto, this raises an error and the sub exits with no header
-      ' written.
+      ' If no project matches Id_Progetto, this raises an error and the sub exits with its message
+      ' and no header written.
       rrcd0.MoveFirst()
 
 
@@ -362,7 +362,8 @@ fine:
       Exit Sub
 
 errore:
-      ' Resume clears the pending error before leaving, so the caller never sees it.
+      ' The error is shown here, as the sibling budget sheets do: Resume clears it before leaving.
+      MsgBox(Err.Description)
       If (rrecset.State And ADODB.ObjectStateEnum.adStateOpen) <> 0 Then rrecset.Close()
       If (rrcd0.State And ADODB.ObjectStateEnum.adStateOpen) <> 0 Then rrcd0.Close()
       Resume fine

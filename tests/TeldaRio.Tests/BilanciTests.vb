@@ -511,6 +511,22 @@ Public Class BilanciTests
     End Sub
 
     <Fact>
+    Public Sub TheBudgetSheetOfAProjectThatIsNotThereSaysSo()
+        Apri()
+        ' The budget sheet of a project that is not in the list: the lookup's error is shown, not passed over.
+        Dim messaggi As List(Of String) = Schermo.Completa(Sub()
+                                                               TeldaRio.GestisciExcel.MyXl = New Microsoft.Office.Interop.Excel.Application()
+                                                               TeldaRio.GestisciExcel.xlBook = TeldaRio.GestisciExcel.MyXl.Workbooks.Add()
+                                                               TeldaRio.ModuliUniversali.TblInput = "SELECT 1"
+                                                               TeldaRio.VariabiliComuni.Id_Progetto = 999
+                                                               TeldaRio.Per_excel_mastri.Crea_Excel_Selezione_SF("Sheet1", 0, 1, New Date(19) {})
+                                                               TeldaRio.VariabiliComuni.Id_Progetto = 0
+                                                               TeldaRio.GestisciExcel.MyXl.Quit()
+                                                           End Sub)
+        Assert.Single(messaggi)
+    End Sub
+
+    <Fact>
     Public Sub EachLedgerReportRebuildsItsViewAndAsksAccessForIt()
         Dim f As PreparaMastri_Acces = ApriMastri()
         Dim casi(,) As Object = {{f.Button4, "ContiArea2018", "SELECT SUM(eurodepositi - EuroPrelievi) FROM MastriAcces WHERE idgruppo = 150001", 400},
