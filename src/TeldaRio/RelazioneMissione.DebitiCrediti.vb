@@ -23,8 +23,8 @@ Partial Public Class RelazioneMissione
     Private Sub WDDatiTipo6()
         Dim Riga As Integer
         Dim ErroreApertura As Boolean
-        ' Each error is shown and execution resumes at the next statement, so one failure does not
-        ' stop the later headings and tables; a query that fails to open ends the method.
+        ' Each error is shown, the recordset is closed and the method ends there, so a failed loop
+        ' test can't resume inside the loop.
         On Error GoTo errori
         sql = "SELECT     TOP (100) PERCENT "
         sql = sql & vbCrLf & " A.Mastro"
@@ -365,7 +365,8 @@ Partial Public Class RelazioneMissione
 errori:
         MsgBox(Err.Description)
         ErroreApertura = True
-        Resume Next
+        If rrcd2.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd2.Close()
+        Exit Sub
     End Sub
 #End Region
 

@@ -217,11 +217,12 @@ Partial Public Class RelazioneMissione
         GestisciWord.WdAddSpazio()
 
         Exit Sub
-' Any error shows its message and execution resumes at the next statement, so the table is still
-' built and the recordset is still closed. A query that fails to open ends the section.
+' Any error shows its message, closes the recordset and ends the section there, so a failed loop
+' test can't resume inside the loop.
 Errore:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd2.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd2.Close()
+        Exit Sub
     End Sub
 
     Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -380,7 +381,8 @@ Errore:
         Exit Sub
 Errore:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd1.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd1.Close()
+        Exit Sub
     End Sub
 
     Private Sub Button23_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button23.Click

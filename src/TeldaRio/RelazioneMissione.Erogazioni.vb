@@ -179,11 +179,13 @@ Partial Public Class RelazioneMissione
         WdAddSpazio()
 
         Exit Sub
-' Resume Next shows the message and carries on with the next statement. A failing cell write
-' therefore does not stop the rest of the section; a query that fails to open ends it.
+' Any error shows its message, closes the open recordsets and ends the section there, so a
+' failed loop test can't resume inside the loop.
 Errore:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd2.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd2.Close()
+        If rrcd3.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd3.Close()
+        Exit Sub
     End Sub
 
     ''' <summary>
@@ -345,7 +347,9 @@ Errore:
         Exit Sub
 Errore:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd2.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd2.Close()
+        If rrcd3.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd3.Close()
+        Exit Sub
     End Sub
 
 
@@ -475,7 +479,8 @@ Errore:
         Exit Sub
 Errore:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
+        Exit Sub
     End Sub
 
     ''' <summary>

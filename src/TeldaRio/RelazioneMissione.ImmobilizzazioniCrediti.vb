@@ -8,8 +8,7 @@ Partial Public Class RelazioneMissione
     Private Sub WDDatiTipo5()
         Dim Righe As Integer
 
-' Every error shows its message. Unless the outer recordset is closed or the detail query fails to open, execution resumes at the
-' statement after the one that failed, so a single failure can produce several messages before the routine ends.
+' Every error shows its message, closes the open recordsets and ends the routine there.
 On Error GoTo Err_
 
         ' Val and CInt reduce the text to a whole number, so only digits reach the SQL. Text with
@@ -221,8 +220,9 @@ On Error GoTo Err_
         Exit Sub
 Err_:
         MsgBox(Err.Description)
-        If rrcd3.State = ADODB.ObjectStateEnum.adStateClosed Then Exit Sub
-        Resume Next
+        If rrcd2.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd2.Close()
+        If rrcd3.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd3.Close()
+        Exit Sub
 
     End Sub
 

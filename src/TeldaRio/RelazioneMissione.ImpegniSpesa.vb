@@ -181,11 +181,12 @@ Partial Public Class RelazioneMissione
         WdAddSpazio()
 
         Exit Sub
-' Each error is shown, and execution then continues at the statement after the one that failed. A
-' single bad field therefore does not stop the rest of the table.
+' Each error is shown, the recordset is closed and the section ends there, so a failed loop test
+' can't resume inside the loop.
 ERR1:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd2.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd2.Close()
+        Exit Sub
     End Sub
 
     ''' <summary>
@@ -371,7 +372,8 @@ ERR1:
         Exit Sub
 ERR1:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd2.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd2.Close()
+        Exit Sub
     End Sub
 
     ''' <summary>

@@ -148,12 +148,12 @@ Partial Public Class RelazioneMissione
         GestisciWord.WdAddSpazio()
 
         Exit Sub
-' After showing the message, execution resumes at the statement after the one that failed, so the
-' rest of the table is still written. If the recordset is not open, the sub ends instead.
+' After showing the message, the recordset is closed and the sub ends, so a failed loop test can't
+' resume inside the loop.
 errorHandler:
         MsgBox(Err.Description)
-        If rrcd2.State = ADODB.ObjectStateEnum.adStateClosed Then Exit Sub
-        Resume Next
+        If rrcd2.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd2.Close()
+        Exit Sub
     End Sub
 
 
@@ -458,7 +458,7 @@ errorHandler:
         Exit Sub
 errorHandler:
         MsgBox(Err.Description)
-        If rrcd2.State = ADODB.ObjectStateEnum.adStateClosed Then Exit Sub
-        Resume Next
+        If rrcd2.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd2.Close()
+        Exit Sub
     End Sub
 End Class
