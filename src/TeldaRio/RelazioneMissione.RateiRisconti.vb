@@ -147,9 +147,10 @@ Partial Public Class RelazioneMissione
 
                 While rrcd2 IsNot Nothing AndAlso (rrcd2.State And ADODB.ObjectStateEnum.adStateOpen) = ADODB.ObjectStateEnum.adStateOpen AndAlso rrcd2.EOF() = False
 
-                    Dettagli = rrcd2.Fields("Dettagli").Value
+                    ' A row with no details or no description gets an empty cell.
+                    Dettagli = If(IsDBNull(rrcd2.Fields("Dettagli").Value), "", rrcd2.Fields("Dettagli").Value)
 
-                    Descrizioin = rrcd2.Fields("Description").Value
+                    Descrizioin = If(IsDBNull(rrcd2.Fields("Description").Value), "", rrcd2.Fields("Description").Value)
 
                     ' A subquery over no matching rows returns NULL, which is written out as 0.00.
                     If IsDBNull(rrcd2.Fields("Apertura").Value) = False Then
@@ -191,11 +192,12 @@ Partial Public Class RelazioneMissione
         WdAddSpazio()
 
         Exit Sub
-' Resume Next continues after the failing statement, so an error shows a message but the rest of
-' the section is still written.
+' Any error shows its message, closes the recordset and ends the section there, so a failed loop
+' test can't resume inside the loop.
 Errore:
         MsgBox(Err.Description)
-        Resume Next
+        If rrcd2.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd2.Close()
+        Exit Sub
 
     End Sub
 
