@@ -490,7 +490,7 @@ Alternativa:
     End Sub
 
     ''' <summary>
-    ''' Sends one statement per index, each made of DROP INDEX &lt;name&gt; ON &lt;table&gt;
+    ''' Sends one statement per index, each made of ALTER INDEX &lt;name&gt; ON &lt;table&gt;
     ''' followed by the Rebuil option text. The table lists in this routine and in DeleteKeys are
     ''' the same, statement for statement. A statement that fails is written to the command log, and
     ''' the routine carries on with the next one.
@@ -513,324 +513,324 @@ Alternativa:
 
         ' Statements on the partitadoppia tables use a three-part name built from nome_db. They
         ' therefore target that database whatever the connection's current database is.
-        sql = "DROP INDEX DataReport ON [" & nome_db & "].[dbo].[partitadoppia]  " & Rebuil
+        sql = "ALTER INDEX DataReport ON [" & nome_db & "].[dbo].[partitadoppia]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX DataFattura ON [" & nome_db & "].[dbo].[partitadoppia] " & Rebuil
+        sql = "ALTER INDEX DataFattura ON [" & nome_db & "].[dbo].[partitadoppia] " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX dataTransazione ON [" & nome_db & "].[dbo].[partitadoppia] " & Rebuil
+        sql = "ALTER INDEX dataTransazione ON [" & nome_db & "].[dbo].[partitadoppia] " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX idContatto ON [" & nome_db & "].[dbo].[partitadoppia] " & Rebuil
+        sql = "ALTER INDEX idContatto ON [" & nome_db & "].[dbo].[partitadoppia] " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX idconto ON [" & nome_db & "].[dbo].[partitadoppia] " & Rebuil
+        sql = "ALTER INDEX idconto ON [" & nome_db & "].[dbo].[partitadoppia] " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX IdGruppo ON [" & nome_db & "].[dbo].[partitadoppia] " & Rebuil
+        sql = "ALTER INDEX IdGruppo ON [" & nome_db & "].[dbo].[partitadoppia] " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX idprogetto ON [" & nome_db & "].[dbo].[partitadoppia] " & Rebuil
+        sql = "ALTER INDEX idprogetto ON [" & nome_db & "].[dbo].[partitadoppia] " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX idprogettorendiconto ON [" & nome_db & "].[dbo].[partitadoppia] " & Rebuil
+        sql = "ALTER INDEX idprogettorendiconto ON [" & nome_db & "].[dbo].[partitadoppia] " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX idsede ON [" & nome_db & "].[dbo].[partitadoppia] " & Rebuil
+        sql = "ALTER INDEX idsede ON [" & nome_db & "].[dbo].[partitadoppia] " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX IdSedeAmm ON [" & nome_db & "].[dbo].[partitadoppia] " & Rebuil
+        sql = "ALTER INDEX IdSedeAmm ON [" & nome_db & "].[dbo].[partitadoppia] " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX IdSedeCompetenza ON [" & nome_db & "].[dbo].[partitadoppia] " & Rebuil
+        sql = "ALTER INDEX IdSedeCompetenza ON [" & nome_db & "].[dbo].[partitadoppia] " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX IdValuta ON [" & nome_db & "].[dbo].[partitadoppia] " & Rebuil
+        sql = "ALTER INDEX IdValuta ON [" & nome_db & "].[dbo].[partitadoppia] " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX numerotransazione ON [" & nome_db & "].[dbo].[partitadoppia] " & Rebuil
+        sql = "ALTER INDEX numerotransazione ON [" & nome_db & "].[dbo].[partitadoppia] " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX Badge ON [" & nome_db & "].[dbo].[partitadoppia] " & Rebuil
+        sql = "ALTER INDEX Badge ON [" & nome_db & "].[dbo].[partitadoppia] " & Rebuil
         cn.Execute(sql)
 
         ' This is the only statement that takes the Disable suffix.
-        sql = "DROP INDEX [NumeroTransazione] ON [" & nome_db & "].[dbo].[partitadoppiaCollegate] " & Disable
+        sql = "ALTER INDEX [NumeroTransazione] ON [" & nome_db & "].[dbo].[partitadoppiaCollegate] " & Disable
         cn.Execute(sql)
-        sql = "DROP INDEX NumeroTransazione1 ON [" & nome_db & "].[dbo].[partitadoppiacollegate] " & Rebuil
+        sql = "ALTER INDEX NumeroTransazione1 ON [" & nome_db & "].[dbo].[partitadoppiacollegate] " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX NumeroTransazione2 ON [" & nome_db & "].[dbo].[partitadoppiacollegate] " & Rebuil
+        sql = "ALTER INDEX NumeroTransazione2 ON [" & nome_db & "].[dbo].[partitadoppiacollegate] " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX NumeroTransazione3 ON [" & nome_db & "].[dbo].[partitadoppiacollegate] " & Rebuil
+        sql = "ALTER INDEX NumeroTransazione3 ON [" & nome_db & "].[dbo].[partitadoppiacollegate] " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX idsede ON [" & nome_db & "].[dbo].[partitadoppiacollegate] " & Rebuil
+        sql = "ALTER INDEX idsede ON [" & nome_db & "].[dbo].[partitadoppiacollegate] " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX DataReport ON [" & nome_db & "].[dbo].[partitadoppiaextra] " & Rebuil
+        sql = "ALTER INDEX DataReport ON [" & nome_db & "].[dbo].[partitadoppiaextra] " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX DataFattura ON [" & nome_db & "].[dbo].[partitadoppiaextra] " & Rebuil
+        sql = "ALTER INDEX DataFattura ON [" & nome_db & "].[dbo].[partitadoppiaextra] " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX dataTransazione ON [" & nome_db & "].[dbo].[partitadoppiaextra] " & Rebuil
+        sql = "ALTER INDEX dataTransazione ON [" & nome_db & "].[dbo].[partitadoppiaextra] " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX idContatto ON [" & nome_db & "].[dbo].[partitadoppiaextra] " & Rebuil
+        sql = "ALTER INDEX idContatto ON [" & nome_db & "].[dbo].[partitadoppiaextra] " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX idconto ON [" & nome_db & "].[dbo].[partitadoppiaextra] " & Rebuil
+        sql = "ALTER INDEX idconto ON [" & nome_db & "].[dbo].[partitadoppiaextra] " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX IdGruppo ON [" & nome_db & "].[dbo].[partitadoppiaextra] " & Rebuil
+        sql = "ALTER INDEX IdGruppo ON [" & nome_db & "].[dbo].[partitadoppiaextra] " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX idprogetto ON [" & nome_db & "].[dbo].[partitadoppiaextra] " & Rebuil
+        sql = "ALTER INDEX idprogetto ON [" & nome_db & "].[dbo].[partitadoppiaextra] " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX idprogettorendiconto ON [" & nome_db & "].[dbo].[partitadoppiaextra] " & Rebuil
+        sql = "ALTER INDEX idprogettorendiconto ON [" & nome_db & "].[dbo].[partitadoppiaextra] " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX idsede ON [" & nome_db & "].[dbo].[partitadoppiaextra] " & Rebuil
+        sql = "ALTER INDEX idsede ON [" & nome_db & "].[dbo].[partitadoppiaextra] " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX IdSedeAmm ON [" & nome_db & "].[dbo].[partitadoppiaextra] " & Rebuil
+        sql = "ALTER INDEX IdSedeAmm ON [" & nome_db & "].[dbo].[partitadoppiaextra] " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX IdSedeCompetenza ON [" & nome_db & "].[dbo].[partitadoppiaextra] " & Rebuil
+        sql = "ALTER INDEX IdSedeCompetenza ON [" & nome_db & "].[dbo].[partitadoppiaextra] " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX IdValuta ON [" & nome_db & "].[dbo].[partitadoppiaextra] " & Rebuil
+        sql = "ALTER INDEX IdValuta ON [" & nome_db & "].[dbo].[partitadoppiaextra] " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX numerotransazione ON [" & nome_db & "].[dbo].[partitadoppiaextra] " & Rebuil
+        sql = "ALTER INDEX numerotransazione ON [" & nome_db & "].[dbo].[partitadoppiaextra] " & Rebuil
         cn.Execute(sql)
 
         ' From here on, table names are unqualified. They resolve in cn's current database and the
         ' login's default schema, so these statements reach the intended tables only when that
         ' database is nome_db.
-        sql = " DROP INDEX IdAreaBil ON AreaBilOng  " & Rebuil
+        sql = " ALTER INDEX IdAreaBil ON AreaBilOng  " & Rebuil
         cn.Execute(sql)
-        sql = " DROP INDEX IdAreaBil ON AreaBilProgetti  " & Rebuil
+        sql = " ALTER INDEX IdAreaBil ON AreaBilProgetti  " & Rebuil
         cn.Execute(sql)
-        sql = " DROP INDEX IdProgetto ON AreaBilProgetti  " & Rebuil
+        sql = " ALTER INDEX IdProgetto ON AreaBilProgetti  " & Rebuil
         cn.Execute(sql)
-        sql = " DROP INDEX IdCodice ON GruppiCogeRiclCee  " & Rebuil
+        sql = " ALTER INDEX IdCodice ON GruppiCogeRiclCee  " & Rebuil
         cn.Execute(sql)
-        sql = " DROP INDEX IDMacroContiCoge ON  GruppiCogeRiclCee  " & Rebuil
+        sql = " ALTER INDEX IDMacroContiCoge ON  GruppiCogeRiclCee  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [Idconto] ON [banchesedi]  " & Rebuil
+        sql = "ALTER INDEX [Idconto] ON [banchesedi]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdProgetto] ON [banchesedi]  " & Rebuil
+        sql = "ALTER INDEX [IdProgetto] ON [banchesedi]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdSede] ON [banchesedi]  " & Rebuil
+        sql = "ALTER INDEX [IdSede] ON [banchesedi]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdValuta] ON [banchesedi]  " & Rebuil
+        sql = "ALTER INDEX [IdValuta] ON [banchesedi]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [Id] ON [progetti]  " & Rebuil
+        sql = "ALTER INDEX [Id] ON [progetti]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdDataBilancio] ON [progetti]  " & Rebuil
+        sql = "ALTER INDEX [IdDataBilancio] ON [progetti]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdDate] ON [progetti]  " & Rebuil
+        sql = "ALTER INDEX [IdDate] ON [progetti]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdDateEnd] ON [progetti]  " & Rebuil
+        sql = "ALTER INDEX [IdDateEnd] ON [progetti]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdDateProroga] ON [progetti]  " & Rebuil
+        sql = "ALTER INDEX [IdDateProroga] ON [progetti]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdDateStart] ON [progetti]  " & Rebuil
+        sql = "ALTER INDEX [IdDateStart] ON [progetti]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdValutaReport] ON [progetti]  " & Rebuil
+        sql = "ALTER INDEX [IdValutaReport] ON [progetti]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdFinanziatore] ON [progetti]  " & Rebuil
+        sql = "ALTER INDEX [IdFinanziatore] ON [progetti]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdSede] ON [progetti]  " & Rebuil
+        sql = "ALTER INDEX [IdSede] ON [progetti]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdProgetto] ON [progettitermineHq]  " & Rebuil
+        sql = "ALTER INDEX [IdProgetto] ON [progettitermineHq]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdProgettoPrincipale] ON [progettitermine]  " & Rebuil
+        sql = "ALTER INDEX [IdProgettoPrincipale] ON [progettitermine]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [Id] ON [progettitermine]  " & Rebuil
+        sql = "ALTER INDEX [Id] ON [progettitermine]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdStato] ON [progettitermine]  " & Rebuil
-        cn.Execute(sql)
-
-        sql = "DROP INDEX [IdProgetto] ON [Personale]  " & Rebuil
-        cn.Execute(sql)
-        sql = "DROP INDEX [IdFunzione] ON [Personale]  " & Rebuil
-        cn.Execute(sql)
-        sql = "DROP INDEX [DataContratto] ON [Personale]  " & Rebuil
-        cn.Execute(sql)
-        sql = "DROP INDEX [IdTipoContributo] ON [Personale]  " & Rebuil
-        cn.Execute(sql)
-        sql = "DROP INDEX [idContatto] ON [Personale]  " & Rebuil
-        cn.Execute(sql)
-        sql = "DROP INDEX [Datastart] ON [Personale]  " & Rebuil
-        cn.Execute(sql)
-        sql = "DROP INDEX [DataFine] ON [Personale]  " & Rebuil
-        cn.Execute(sql)
-        sql = "DROP INDEX [idTipoContatto] ON [Personale]  " & Rebuil
-        cn.Execute(sql)
-        sql = "DROP INDEX [idValuta] ON [Personale]  " & Rebuil
-        cn.Execute(sql)
-        sql = "DROP INDEX [idConto] ON [Personale]  " & Rebuil
-        cn.Execute(sql)
-        sql = "DROP INDEX [idsede] ON [Personale]  " & Rebuil
+        sql = "ALTER INDEX [IdStato] ON [progettitermine]  " & Rebuil
         cn.Execute(sql)
 
-        sql = "DROP INDEX [IdProposta] ON [PrevisionaleAnno]  " & Rebuil
+        sql = "ALTER INDEX [IdProgetto] ON [Personale]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [Anno] ON [PrevisionaleAnno]  " & Rebuil
+        sql = "ALTER INDEX [IdFunzione] ON [Personale]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdSedeCompetenza] ON [PrevisionaleAnno]  " & Rebuil
+        sql = "ALTER INDEX [DataContratto] ON [Personale]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdConto] ON [PrevisionaleAnno]  " & Rebuil
+        sql = "ALTER INDEX [IdTipoContributo] ON [Personale]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdValuta] ON [PrevisionaleAnno]  " & Rebuil
+        sql = "ALTER INDEX [idContatto] ON [Personale]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdRisorsa] ON [PrevisionaleAnno]  " & Rebuil
+        sql = "ALTER INDEX [Datastart] ON [Personale]  " & Rebuil
         cn.Execute(sql)
-
-        sql = "DROP INDEX [IdProgetto] ON [ProventiPartners]  " & Rebuil
+        sql = "ALTER INDEX [DataFine] ON [Personale]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdValuta] ON [ProventiPartners]  " & Rebuil
+        sql = "ALTER INDEX [idTipoContatto] ON [Personale]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [idData] ON [ProventiPartners]  " & Rebuil
+        sql = "ALTER INDEX [idValuta] ON [Personale]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [idSede] ON [ProventiPartners]  " & Rebuil
+        sql = "ALTER INDEX [idConto] ON [Personale]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdConto] ON [ProventiPartners]  " & Rebuil
-        cn.Execute(sql)
-        sql = "DROP INDEX [IdTipoContributo] ON [ProventiPartners]  " & Rebuil
+        sql = "ALTER INDEX [idsede] ON [Personale]  " & Rebuil
         cn.Execute(sql)
 
-        sql = "DROP INDEX [Idconto] ON [conti]  " & Rebuil
+        sql = "ALTER INDEX [IdProposta] ON [PrevisionaleAnno]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdProgetto] ON [conti]  " & Rebuil
+        sql = "ALTER INDEX [Anno] ON [PrevisionaleAnno]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [Idgruppo] ON [gruppicoge]  " & Rebuil
+        sql = "ALTER INDEX [IdSedeCompetenza] ON [PrevisionaleAnno]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [Idcontatto] ON [contatti]  " & Rebuil
+        sql = "ALTER INDEX [IdConto] ON [PrevisionaleAnno]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [Idtipoconto] ON [conti]  " & Rebuil
+        sql = "ALTER INDEX [IdValuta] ON [PrevisionaleAnno]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [Idtipoconto] ON [tipi_di_conto]  " & Rebuil
-        cn.Execute(sql)
-        sql = "DROP INDEX [Idgruppi] ON [gruppicoge]  " & Rebuil
-        cn.Execute(sql)
-        sql = "DROP INDEX [Idgruppi] ON [conti]  " & Rebuil
-        cn.Execute(sql)
-        sql = "DROP INDEX [Idmacro] ON [gruppicoge]  " & Rebuil
-        cn.Execute(sql)
-        sql = "DROP INDEX [Idmastro] ON [conti]  " & Rebuil
+        sql = "ALTER INDEX [IdRisorsa] ON [PrevisionaleAnno]  " & Rebuil
         cn.Execute(sql)
 
-        sql = "DROP INDEX [Idcontatto] ON [donatori]  " & Rebuil
+        sql = "ALTER INDEX [IdProgetto] ON [ProventiPartners]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [DataInizio] ON [donatori]  " & Rebuil
+        sql = "ALTER INDEX [IdValuta] ON [ProventiPartners]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [idTipoContatto] ON [donatori]  " & Rebuil
+        sql = "ALTER INDEX [idData] ON [ProventiPartners]  " & Rebuil
+        cn.Execute(sql)
+        sql = "ALTER INDEX [idSede] ON [ProventiPartners]  " & Rebuil
+        cn.Execute(sql)
+        sql = "ALTER INDEX [IdConto] ON [ProventiPartners]  " & Rebuil
+        cn.Execute(sql)
+        sql = "ALTER INDEX [IdTipoContributo] ON [ProventiPartners]  " & Rebuil
+        cn.Execute(sql)
+
+        sql = "ALTER INDEX [Idconto] ON [conti]  " & Rebuil
+        cn.Execute(sql)
+        sql = "ALTER INDEX [IdProgetto] ON [conti]  " & Rebuil
+        cn.Execute(sql)
+        sql = "ALTER INDEX [Idgruppo] ON [gruppicoge]  " & Rebuil
+        cn.Execute(sql)
+        sql = "ALTER INDEX [Idcontatto] ON [contatti]  " & Rebuil
+        cn.Execute(sql)
+        sql = "ALTER INDEX [Idtipoconto] ON [conti]  " & Rebuil
+        cn.Execute(sql)
+        sql = "ALTER INDEX [Idtipoconto] ON [tipi_di_conto]  " & Rebuil
+        cn.Execute(sql)
+        sql = "ALTER INDEX [Idgruppi] ON [gruppicoge]  " & Rebuil
+        cn.Execute(sql)
+        sql = "ALTER INDEX [Idgruppi] ON [conti]  " & Rebuil
+        cn.Execute(sql)
+        sql = "ALTER INDEX [Idmacro] ON [gruppicoge]  " & Rebuil
+        cn.Execute(sql)
+        sql = "ALTER INDEX [Idmastro] ON [conti]  " & Rebuil
+        cn.Execute(sql)
+
+        sql = "ALTER INDEX [Idcontatto] ON [donatori]  " & Rebuil
+        cn.Execute(sql)
+        sql = "ALTER INDEX [DataInizio] ON [donatori]  " & Rebuil
+        cn.Execute(sql)
+        sql = "ALTER INDEX [idTipoContatto] ON [donatori]  " & Rebuil
         cn.Execute(sql)
 
 
         On Error GoTo ErrorHandler
-        sql = "DROP INDEX [Idcontatto] ON [DonazioniRicevute]  " & Rebuil
+        sql = "ALTER INDEX [Idcontatto] ON [DonazioniRicevute]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [Iddonazione] ON [DonazioniRicevute]  " & Rebuil
+        sql = "ALTER INDEX [Iddonazione] ON [DonazioniRicevute]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [DataDonazione] ON [DonazioniRicevute]  " & Rebuil
+        sql = "ALTER INDEX [DataDonazione] ON [DonazioniRicevute]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdBeneficiario] ON [DonazioniRicevute]  " & Rebuil
+        sql = "ALTER INDEX [IdBeneficiario] ON [DonazioniRicevute]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdConto] ON [DonazioniRicevute]  " & Rebuil
+        sql = "ALTER INDEX [IdConto] ON [DonazioniRicevute]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdContoInvii] ON [DonazioniRicevute]  " & Rebuil
+        sql = "ALTER INDEX [IdContoInvii] ON [DonazioniRicevute]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdControparte] ON [DonazioniRicevute]  " & Rebuil
-        cn.Execute(sql)
-
-        sql = "DROP INDEX [IdCorrispondente] ON [DonazioniAperte]  " & Rebuil
-        cn.Execute(sql)
-        sql = "DROP INDEX [IdBeneficiario] ON [DonazioniAperte]  " & Rebuil
-        cn.Execute(sql)
-        sql = "DROP INDEX [DataInizio] ON [DonazioniAperte]  " & Rebuil
-        cn.Execute(sql)
-        sql = "DROP INDEX [IdConto] ON [DonazioniAperte]  " & Rebuil
-        cn.Execute(sql)
-        sql = "DROP INDEX [IdArea] ON [DonazioniAperte]  " & Rebuil
-        cn.Execute(sql)
-        sql = "DROP INDEX [IdStato] ON [DonazioniAperte]  " & Rebuil
-        cn.Execute(sql)
-        sql = "DROP INDEX [IdProgetto] ON [DonazioniAperte]  " & Rebuil
-        cn.Execute(sql)
-        sql = "DROP INDEX [IdSponsor] ON [DonazioniAperte]  " & Rebuil
-        cn.Execute(sql)
-        sql = "DROP INDEX [IdContoSad] ON [DonazioniAperte]  " & Rebuil
-        cn.Execute(sql)
-        sql = "DROP INDEX [IdContoPartner] ON [DonazioniAperte]  " & Rebuil
-        cn.Execute(sql)
-        sql = "DROP INDEX [IdDestinatario] ON [DonazioniAperte]  " & Rebuil
-        cn.Execute(sql)
-        sql = "DROP INDEX [IdReferente] ON [DonazioniAperte]  " & Rebuil
+        sql = "ALTER INDEX [IdControparte] ON [DonazioniRicevute]  " & Rebuil
         cn.Execute(sql)
 
-        sql = "DROP INDEX [IdDonazioneRicevuta] ON [DonazioniIncassi]  " & Rebuil
+        sql = "ALTER INDEX [IdCorrispondente] ON [DonazioniAperte]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdDonazione] ON [DonazioniIncassi]  " & Rebuil
+        sql = "ALTER INDEX [IdBeneficiario] ON [DonazioniAperte]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [DataInizio] ON [DonazioniIncassi]  " & Rebuil
+        sql = "ALTER INDEX [DataInizio] ON [DonazioniAperte]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [DataFine] ON [DonazioniIncassi]  " & Rebuil
+        sql = "ALTER INDEX [IdConto] ON [DonazioniAperte]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [DataDonazione] ON [DonazioniIncassi]  " & Rebuil
+        sql = "ALTER INDEX [IdArea] ON [DonazioniAperte]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdContatto] ON [DonazioniIncassi]  " & Rebuil
+        sql = "ALTER INDEX [IdStato] ON [DonazioniAperte]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdBeneficiario] ON [DonazioniIncassi]  " & Rebuil
+        sql = "ALTER INDEX [IdProgetto] ON [DonazioniAperte]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdSedeamm] ON [DonazioniIncassi]  " & Rebuil
+        sql = "ALTER INDEX [IdSponsor] ON [DonazioniAperte]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdConto] ON [DonazioniIncassi]  " & Rebuil
+        sql = "ALTER INDEX [IdContoSad] ON [DonazioniAperte]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdContocp] ON [DonazioniIncassi]  " & Rebuil
+        sql = "ALTER INDEX [IdContoPartner] ON [DonazioniAperte]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdProgetto] ON [DonazioniIncassi]  " & Rebuil
+        sql = "ALTER INDEX [IdDestinatario] ON [DonazioniAperte]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdContoOng] ON [DonazioniIncassi]  " & Rebuil
-        cn.Execute(sql)
-        sql = "DROP INDEX [IdPeriodo] ON [DonazioniIncassi]  " & Rebuil
-        cn.Execute(sql)
-        sql = "DROP INDEX [IdContoPartner] ON [DonazioniIncassi]  " & Rebuil
-        cn.Execute(sql)
-        sql = "DROP INDEX [idOrigeCompensazione] ON [DonazioniIncassi]  " & Rebuil
-        cn.Execute(sql)
-        sql = "DROP INDEX [DataReport] ON [DonazioniIncassi]  " & Rebuil
-        cn.Execute(sql)
-        sql = "DROP INDEX [IdSedeCompetenza] ON [DonazioniIncassi]  " & Rebuil
+        sql = "ALTER INDEX [IdReferente] ON [DonazioniAperte]  " & Rebuil
         cn.Execute(sql)
 
-        sql = "DROP INDEX [IdDonazione] ON [DonazioniInviate]  " & Rebuil
+        sql = "ALTER INDEX [IdDonazioneRicevuta] ON [DonazioniIncassi]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdContatto] ON [DonazioniInviate]  " & Rebuil
+        sql = "ALTER INDEX [IdDonazione] ON [DonazioniIncassi]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdBanca] ON [DonazioniInviate]  " & Rebuil
+        sql = "ALTER INDEX [DataInizio] ON [DonazioniIncassi]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [NumeroTransazione] ON [DonazioniInviate]  " & Rebuil
+        sql = "ALTER INDEX [DataFine] ON [DonazioniIncassi]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdSede] ON [DonazioniInviate]  " & Rebuil
+        sql = "ALTER INDEX [DataDonazione] ON [DonazioniIncassi]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [DataFine] ON [DonazioniInviate]  " & Rebuil
+        sql = "ALTER INDEX [IdContatto] ON [DonazioniIncassi]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [DataTrasferimento] ON [DonazioniInviate]  " & Rebuil
+        sql = "ALTER INDEX [IdBeneficiario] ON [DonazioniIncassi]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdRigaIncasso] ON [DonazioniInviate]  " & Rebuil
+        sql = "ALTER INDEX [IdSedeamm] ON [DonazioniIncassi]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdConto] ON [DonazioniInviate]  " & Rebuil
+        sql = "ALTER INDEX [IdConto] ON [DonazioniIncassi]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdDistinta] ON [DonazioniInviate]   " & Rebuil
+        sql = "ALTER INDEX [IdContocp] ON [DonazioniIncassi]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdCorrispondente] ON [DonazioniInviate]  " & Rebuil
+        sql = "ALTER INDEX [IdProgetto] ON [DonazioniIncassi]  " & Rebuil
         cn.Execute(sql)
-
-        sql = "DROP INDEX [IdDonazione] ON [DonazioniDettagli]  " & Rebuil
+        sql = "ALTER INDEX [IdContoOng] ON [DonazioniIncassi]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdOrigine] ON [DonazioniDettagli]   " & Rebuil
+        sql = "ALTER INDEX [IdPeriodo] ON [DonazioniIncassi]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [IdControparte] ON [DonazioniDettagli]  " & Rebuil
+        sql = "ALTER INDEX [IdContoPartner] ON [DonazioniIncassi]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP INDEX [DataCampagna] ON [DonazioniDettagli]   " & Rebuil
+        sql = "ALTER INDEX [idOrigeCompensazione] ON [DonazioniIncassi]  " & Rebuil
         cn.Execute(sql)
-
-        sql = "DROP INDEX [IdAreaBil] ON [AreeBilanci]   " & Rebuil
+        sql = "ALTER INDEX [DataReport] ON [DonazioniIncassi]  " & Rebuil
         cn.Execute(sql)
-
-        sql = "DROP  INDEX [NumeroTransazione] ON [PartitaDoppiaRipartizioni] ([NumeroTransazione])" & Rebuil
-        cn.Execute(sql)
-        sql = "DROP  INDEX [IdSede] ON [PartitaDoppiaRipartizioni] ([IdSede])" & Rebuil
-        cn.Execute(sql)
-        sql = "DROP  INDEX [NumeroTransazione] ON [PartitaDoppiaRipartizioni] ([NumeroTransazioneOrigine])" & Rebuil
-        cn.Execute(sql)
-        sql = "DROP  INDEX [IdSede] ON [PartitaDoppiaRipartizioni] ([IdSedeOrigine])" & Rebuil
+        sql = "ALTER INDEX [IdSedeCompetenza] ON [DonazioniIncassi]  " & Rebuil
         cn.Execute(sql)
 
-        sql = "DROP   INDEX [NumeroTransazione] ON [ScadenziarioChiuso] " & Rebuil
+        sql = "ALTER INDEX [IdDonazione] ON [DonazioniInviate]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP   INDEX [IdSede] ON [ScadenziarioChiuso] " & Rebuil
+        sql = "ALTER INDEX [IdContatto] ON [DonazioniInviate]  " & Rebuil
         cn.Execute(sql)
-        sql = "DROP   INDEX [IdContatto] ON [ScadenziarioChiuso] " & Rebuil
+        sql = "ALTER INDEX [IdBanca] ON [DonazioniInviate]  " & Rebuil
+        cn.Execute(sql)
+        sql = "ALTER INDEX [NumeroTransazione] ON [DonazioniInviate]  " & Rebuil
+        cn.Execute(sql)
+        sql = "ALTER INDEX [IdSede] ON [DonazioniInviate]  " & Rebuil
+        cn.Execute(sql)
+        sql = "ALTER INDEX [DataFine] ON [DonazioniInviate]  " & Rebuil
+        cn.Execute(sql)
+        sql = "ALTER INDEX [DataTrasferimento] ON [DonazioniInviate]  " & Rebuil
+        cn.Execute(sql)
+        sql = "ALTER INDEX [IdRigaIncasso] ON [DonazioniInviate]  " & Rebuil
+        cn.Execute(sql)
+        sql = "ALTER INDEX [IdConto] ON [DonazioniInviate]  " & Rebuil
+        cn.Execute(sql)
+        sql = "ALTER INDEX [IdDistinta] ON [DonazioniInviate]   " & Rebuil
+        cn.Execute(sql)
+        sql = "ALTER INDEX [IdCorrispondente] ON [DonazioniInviate]  " & Rebuil
+        cn.Execute(sql)
+
+        sql = "ALTER INDEX [IdDonazione] ON [DonazioniDettagli]  " & Rebuil
+        cn.Execute(sql)
+        sql = "ALTER INDEX [IdOrigine] ON [DonazioniDettagli]   " & Rebuil
+        cn.Execute(sql)
+        sql = "ALTER INDEX [IdControparte] ON [DonazioniDettagli]  " & Rebuil
+        cn.Execute(sql)
+        sql = "ALTER INDEX [DataCampagna] ON [DonazioniDettagli]   " & Rebuil
+        cn.Execute(sql)
+
+        sql = "ALTER INDEX [IdAreaBil] ON [AreeBilanci]   " & Rebuil
+        cn.Execute(sql)
+
+        sql = "ALTER  INDEX [NumeroTransazione] ON [PartitaDoppiaRipartizioni] ([NumeroTransazione])" & Rebuil
+        cn.Execute(sql)
+        sql = "ALTER  INDEX [IdSede] ON [PartitaDoppiaRipartizioni] ([IdSede])" & Rebuil
+        cn.Execute(sql)
+        sql = "ALTER  INDEX [NumeroTransazione] ON [PartitaDoppiaRipartizioni] ([NumeroTransazioneOrigine])" & Rebuil
+        cn.Execute(sql)
+        sql = "ALTER  INDEX [IdSede] ON [PartitaDoppiaRipartizioni] ([IdSedeOrigine])" & Rebuil
+        cn.Execute(sql)
+
+        sql = "ALTER   INDEX [NumeroTransazione] ON [ScadenziarioChiuso] " & Rebuil
+        cn.Execute(sql)
+        sql = "ALTER   INDEX [IdSede] ON [ScadenziarioChiuso] " & Rebuil
+        cn.Execute(sql)
+        sql = "ALTER   INDEX [IdContatto] ON [ScadenziarioChiuso] " & Rebuil
         cn.Execute(sql)
 
         Exit Sub
