@@ -1242,6 +1242,8 @@ L0:
       PaginaPrima = Pagina
 
       StampaMdbNew()
+      ' A register build that stops on an error is shown, and the sezionale is left as it was.
+      If Err.Number <> 0 Then MsgBox(Err.Description) : Close_rrcd() : Exit Sub
     End If
 
     ' This write-back runs whether or not the period had rows. Only purchase and sales registers

@@ -494,6 +494,31 @@ Public Class IvaTests
         Schermo.Esegui(Sub() r.Close())
     End Sub
 
+    ''' <summary>The final register of the month after the last final print, its first invoice left without an invoice date: the build stops on it, the error is shown and the register's last printed date stays where it was.</summary>
+    <Fact>
+    Public Sub AFinalMonthRegisterThatFailsLeavesTheRegisterWhereItWas()
+        Dim iva As Avvio_Iva = MenuIva(Definitivo)
+        Dim ultima As Date = CDate(Programma.Valore(DbDef, "SELECT UltimaDataAcquistiR FROM ivasezionale WHERE id = 1"))
+        Dim numero As String = Fattura(iva, Nothing, DateSerial(Year(ultima), Month(ultima) + 1, 1).ToString("dd/MM/yyyy"))
+        Programma.Valore(DbDef, "UPDATE partitadoppia SET DataFattura = NULL WHERE NumeroFatturaAcquisto = N'" & numero & "'")
+        Schermo.Completa(Sub()
+                             iva.SSTab1.SelectedIndex = 1
+                             iva.Command4.PerformClick()
+                         End Sub)
+        Dim r As I_iva_stamparegistri = Schermo.Aperta(Of I_iva_stamparegistri)()
+        Schermo.Completa(Sub()
+                             r.Combo4.Focus() : r.Combo4.SelectedIndex = 0 : Schermo.Tasto(r.Combo4, ChrW(13))
+                             Scegli(r.DCSezionale, 1D)
+                             r.Check1.Focus()
+                             Evento(r.Check1, "OnClick")
+                         End Sub)
+        Dim messaggi As List(Of String) = Schermo.Completa(Sub() r.Command6.PerformClick())
+        Programma.Valore(DbDef, "DELETE FROM partitadoppia WHERE NumeroFatturaAcquisto = N'" & numero & "'")
+        Assert.Single(messaggi)
+        Assert.Equal(ultima, CDate(Programma.Valore(DbDef, "SELECT UltimaDataAcquistiR FROM ivasezionale WHERE id = 1")))
+        Schermo.Esegui(Sub() r.Close())
+    End Sub
+
     ''' <summary>Sales: an invoice to a customer of 1,000 + 22% on the project's revenue account gets a sales number, its VAT on the sales VAT account (IvaTabellaContiUtili row 2).</summary>
     <Fact>
     Public Sub ASalesInvoiceIsPostedWithItsVat()
