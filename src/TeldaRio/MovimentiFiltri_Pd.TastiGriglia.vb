@@ -8,8 +8,9 @@ Partial Friend Class MovimentiFiltri_Pd
 #End Region
 
     Private Sub DataGrid1_KeyUp(eventSender As Object, eventArgs As KeyEventArgs) Handles DataGrid1.KeyUp
-        ' Any runtime error jumps to L0, which resumes at the statement after the one that failed.
-        ' Later steps therefore still run after an earlier step has failed.
+        ' Up to the row check, any runtime error jumps to L0, which resumes at the statement after
+        ' the one that failed. After it, L1 shows the error and stops the shortcut, so a failed
+        ' deletion, working-table load or tick update is neither refreshed nor opened as done.
         On Error GoTo L0
         If DataGrid1 Is Nothing Then Exit Sub
         If IsNothing.IsNt(DataGrid1.Rows.Count) Then Exit Sub
@@ -99,7 +100,7 @@ Partial Friend Class MovimentiFiltri_Pd
         ' number, including Ctrl+X and Ctrl+Z, which act on the whole grid.
         If DataGrid1.Rows.Item(DataGrid1.CurrentRow.Index).Cells("numerotransazione").Value < 0 Or IsNothing.IsNt(DataGrid1.Rows.Item(DataGrid1.CurrentRow.Index).Cells("numerotransazione").Value) Then Exit Sub
         Ripeti = True
-        On Error GoTo L0
+        On Error GoTo L1
         ' Ctrl+D deletes. It needs delete rights and is refused when AB_Progetta is set.
         If eventArgs.KeyCode = 68 Then
 
@@ -165,7 +166,7 @@ Partial Friend Class MovimentiFiltri_Pd
                 End If
 
 
-                On Error GoTo L0
+                On Error GoTo L1
                 Call CancellaPn(C_numerotransazione, C_idSede)
 
                 C_numerotransazione = 0
@@ -323,7 +324,7 @@ Partial Friend Class MovimentiFiltri_Pd
             ' The loop stops when C_rig reaches Rows.Count, so it visits rows 0 to Count-1.
             Do Until C_rig = DataGrid1.Rows.Count
                 sql = "update " & NomeContabilità & "  set spunta=0 where  idtransazione=" & DataGrid1.Rows(C_rig).Cells(0).Value
-                EseguiSqlComm(sql)
+                cn.Execute(sql)
                 C_rig = C_rig + 1
 
             Loop
@@ -342,7 +343,7 @@ Partial Friend Class MovimentiFiltri_Pd
             Do Until C_rig = DataGrid1.Rows.Count
                 DataGrid1.Rows(C_rig).Selected = True
                 sql = "update " & NomeContabilità & "  set Spunta=1 where  idtransazione=" & DataGrid1.Rows(C_rig).Cells(0).Value
-                EseguiSqlComm(sql)
+                cn.Execute(sql)
                 DataGrid1.Rows(C_rig).Selected = True
                 C_rig = C_rig + 1
             Loop
@@ -355,6 +356,8 @@ Partial Friend Class MovimentiFiltri_Pd
         Exit Sub
 L0:
         Resume Next
+L1:
+        MsgBox(Err.Description)
     End Sub
 
     ''' <summary>

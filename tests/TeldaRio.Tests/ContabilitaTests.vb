@@ -424,6 +424,23 @@ Public Class ContabilitaTests
         Schermo.Completa(Sub() f.Command18.PerformClick())
     End Sub
 
+    ''' <summary>Ctrl+D on an entry whose deletion fails on the server (the depreciation table it also clears is away): the error is shown, and the entry is still there.</summary>
+    <Fact>
+    Public Sub AMovementsViewDeletionThatFailsIsShown()
+        Dim n As Integer
+        Dim f As MovimentiFiltri_Pd = Movimenti("70", n)
+        Programma.Valore(Db, "EXEC sp_rename 'CespitiAmmortamenti', 'CespitiAmmortamentiVia'")
+        Dim messaggi As List(Of String)
+        Try
+            messaggi = Schermo.Completa(Sub() Ctrl(f, 50001, Keys.D), DialogResult.Yes)
+        Finally
+            Programma.Valore(Db, "EXEC sp_rename 'CespitiAmmortamentiVia', 'CespitiAmmortamenti'")
+        End Try
+        Assert.Equal(2, messaggi.Count)
+        Assert.Equal(2, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM partitadoppia WHERE NumeroTransazione = " & n)))
+        Schermo.Completa(Sub() f.Command18.PerformClick())
+    End Sub
+
     <Fact>
     Public Sub TheBankAndCashReconciliationWorkbooksAreMadeForAnAccount()
         ' The account list holds the groups with a sub-account number (Number1), which the chart's finalising sets.
