@@ -61,6 +61,7 @@ Partial Class Avvio_Anagrafica
             sql = sql & vbCrLf & " INNER Join BilancioRiclETSConn On BilRendConti.IdEcon = BilancioRiclETSConn.IdEcon "
             sql = sql & vbCrLf & " INNER Join Gruppicoge On BilancioRiclETSConn.Id = Gruppicoge.IDBilETS"
             sql = sql & vbCrLf & " where Progetti.IdAreaBil = BilRendConti.idareabil"
+            sql = sql & vbCrLf & " and Progetti.id = " & IdProgetto
 
             sql = sql & vbCrLf & " Group By "
             sql = sql & vbCrLf & " Progetti.ID"

@@ -466,6 +466,28 @@ Public Class AnagraficaTests
     End Sub
 
     <Fact>
+    Public Sub EachRunningProjectGetsTheBudgetTitlesOfItsOwnArea()
+        Dim menu As Avvio_Anagrafica = MenuAnagrafica()
+        ' A title (category 99) that only area 2's statement line leads to.
+        Programma.Valore(Db, "DELETE FROM conti WHERE Anno = 2030 DELETE FROM contititoli WHERE T1 = N'99' DELETE FROM progetti WHERE id IN (99901, 99907) " &
+                         "DELETE FROM BilRendicontoGestionaleConn WHERE IdEcon = 99 DELETE FROM BilancioRiclETSConn WHERE Id = 99 DELETE FROM gruppicoge WHERE IDGruppo = 990001 " &
+                         "INSERT INTO BilRendicontoGestionaleConn (IdEcon, IdGruppi_2, NomeConto_2) VALUES (99, N'B.9', N'Titoli Prova') " &
+                         "INSERT INTO BilancioRiclETSConn (Id, IdModello, IdQuadro, IdEcon) VALUES (99, 1, 1, 99) " &
+                         "INSERT INTO gruppicoge (IDGruppo, IdMacro, gruppi, sottogruppi, dettagli, category, number, number1, budgetitem, IDBilETS) VALUES (990001, 5, N'Oneri', N'Titoli Prova', N'Titoli Prova', N'99', 1, 1, N'99.01.0001', 99) " &
+                         "INSERT INTO progetti (id, titolobreve, Type, IdDateStart, IdDateEnd, IdDateProroga, IdAreaBil, IdSTato) VALUES (99901, N'Budget Prova', N'Progetto', '20300101', '20301231', '20301231', 1, 1), " &
+                         "(99907, N'Budget Area Prova', N'Progetto', '20300101', '20301231', '20301231', 2, 1)")
+        Schermo.Completa(Sub()
+                             menu.AnnoB.Text = "2030"
+                             Clicca(menu.Button8)
+                         End Sub)
+        Dim titoli As String = "SELECT COUNT(*) FROM contititoli WHERE T1 = N'99' AND IdProgetto = "
+        Assert.True(CInt(Programma.Valore(Db, titoli & "99907")) > 0)
+        Assert.Equal(0, CInt(Programma.Valore(Db, titoli & "99901")))
+        Programma.Valore(Db, "DELETE FROM contititoli WHERE T1 = N'99' DELETE FROM conti WHERE IdGruppo = 990001 DELETE FROM progetti WHERE id = 99907 " &
+                         "DELETE FROM BilRendicontoGestionaleConn WHERE IdEcon = 99 DELETE FROM BilancioRiclETSConn WHERE Id = 99 DELETE FROM gruppicoge WHERE IDGruppo = 990001")
+    End Sub
+
+    <Fact>
     Public Sub TheVatAndInvoicingSystemAccountsAreMapped()
         Dim menu As Avvio_Anagrafica = MenuAnagrafica()
         Schermo.Completa(Sub() Clicca(menu.Button10))
