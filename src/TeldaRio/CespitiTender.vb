@@ -30,10 +30,9 @@ Friend Class CespitiTender
         ' From here on, a failing delete is ignored, and the form is still cleared and reloaded.
         On Error Resume Next
 
-        ' Runs before the selected row is deleted. It removes every row whose Descrizione does not
-        ' sort after '0', including empty descriptions. Rows with a NULL Descrizione stay, because
-        ' a comparison with NULL is never true.
-        Sql = "delete from CespitiProceduraAcquisti  where not Descrizione > '0'"
+        ' Runs before the selected row is deleted. It removes every row whose Descrizione is empty
+        ' or blank. Rows with a NULL Descrizione stay, because a comparison with NULL is never true.
+        Sql = "delete from CespitiProceduraAcquisti  where Descrizione = ''"
         ModuliUniversali.EseguiSqlComm(Sql)
 
         Sql = "delete  from CespitiProceduraAcquisti  where ID=" & C_tipo

@@ -264,6 +264,25 @@ Public Class CespitiBudgetCambiTests
     End Sub
 
     <Fact>
+    Public Sub DeletingAPurchaseProcedureLeavesTheOthersWhateverTheirNamesStartWith()
+        Dim menu As Avvio_1 = Azienda.Apri(Ditta)
+        Programma.Valore(Db, "DELETE FROM CespitiProceduraAcquisti WHERE id IN (99101, 99102, 99103) " &
+            "INSERT INTO CespitiProceduraAcquisti (id, Finanziatore, IdTipo, Descrizione, Minimo, Massimo) VALUES (99101, N'Raccolta fondi', 1, N'Cottimo Prova', 0, 100), " &
+            "(99102, N'Di supporto generale', 1, N'(art. 36) Procedura Prova', 0, 200), (99103, N'Raccolta fondi', 2, N' Gara Prova', 0, 300)")
+        Schermo.Completa(Sub() menu.Button1.PerformClick())
+        Dim av As Avvio_Cespiti = Schermo.Aperta(Of Avvio_Cespiti)()
+        Schermo.Completa(Sub() av.Command36.PerformClick())
+        Dim f As CespitiTender = Schermo.Aperta(Of CespitiTender)()
+        Schermo.Completa(Sub()
+                             DoppioClic(f.DataGrid1, "id", 99101)
+                             f.Command1.PerformClick()
+                         End Sub, DialogResult.Yes)
+        ' Only the row chosen goes: names starting with a bracket or a space, in any area, stay.
+        Assert.Equal("99102|99103", Programma.Valore(Db, "SELECT CONCAT(MIN(id), '|', MAX(id)) FROM CespitiProceduraAcquisti WHERE id IN (99101, 99102, 99103) HAVING COUNT(*) = 2"))
+        Schermo.Completa(Sub() f.Close())
+    End Sub
+
+    <Fact>
     Public Sub TheMonthsUicRateConvertsAProjectsDollarEntriesToEuro()
         Dim menu As Avvio_1 = Azienda.Apri(Ditta)
         Dim inizio As String = New Date(Today.Year, Today.Month, 1).ToString("yyyy-MM-dd")
