@@ -153,7 +153,8 @@ faiateniieffeti: Resume Next
         If IsNt(Me.Fine.Text) Then Exit Sub
         If IsNt(Me.CTasso.Text) Then Exit Sub
         If IsNt(Me.CValuta.Text) Then Exit Sub
-        On Error Resume Next
+        ' A column not found or a failing write ends in the message below, and the form stays open.
+        On Error GoTo errore
         sql = " select * from InforEuro" & NomePc
         sql = sql & vbCrLf & " where "
         ' CValuta and CTasso must already hold column names, which their Enter handlers produce
@@ -187,7 +188,7 @@ faiateniieffeti: Resume Next
         Do While Not C_rig = DataGrid1.Rows.Count
             ' Blank codes are skipped, and so is any code starting with "eur" in any case. LCase
             ' makes the Like match independent of case.
-            If Not IsNt(DataGrid1.Rows(C_rig).Cells(Me.CValuta.Text).Value) And Not LCase(DataGrid1.Rows(C_rig).Cells(Me.CValuta.Text).Value) Like "eur*" Then
+            If Not IsNt(DataGrid1.Rows(C_rig).Cells(Me.CValuta.Text).Value) AndAlso Not LCase(DataGrid1.Rows(C_rig).Cells(Me.CValuta.Text).Value) Like "eur*" Then
                 TblInput = "select * from CambiUic"
                 TblInput = TblInput & " where"
                 ' Only the first three characters, trimmed, are used as the code, so a cell "GBP
@@ -224,6 +225,11 @@ faiateniieffeti: Resume Next
         CmdStop_Click(Me)
         Call Close_rrcd()
         Me.Close()
+        Exit Sub
+errore:
+        MsgBox(Err.Description)
+        CmdStop_Click(Me)
+        Call Close_rrcd()
 	End Sub
 	
     Private Sub Command35_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command35.Click

@@ -727,6 +727,30 @@ Public Class AnagraficaTests
         Assert.Equal("GBP 0.8568|USD 1.0823", Programma.Valore(Db, "SELECT CONCAT(MIN(CONCAT(IsoValuta, ' ', Tasso)), '|', MAX(CONCAT(IsoValuta, ' ', Tasso))) FROM CambiUic WHERE Inizio = '20310301' AND Fine = '20310331' HAVING COUNT(*) = 2"))
     End Sub
 
+    <Fact>
+    Public Sub ARateColumnLeftAsABareNumberIsReportedAndTheMonthsRatesKept()
+        Dim csv As String = IO.Path.Combine(Programma.Radice, "work", "output", "CambiProvaNumero.csv")
+        IO.File.WriteAllLines(csv, {"Data,Paese,Valuta,ISO,Tasso,Inverso,Fonte", "01/04/2031,Stati Uniti,Dollaro,USD,1.0823,0.9240,BCE"})
+        IO.Directory.CreateDirectory(IO.Path.Combine(Programma.Radice, "work", "C:", "coge", "cogedati"))
+        Programma.Valore(Db, "DELETE FROM CambiUic WHERE Inizio = '20310401' INSERT INTO CambiUic (IsoValuta, Inizio, Fine, Tasso) VALUES ('CHF', '20310401', '20310430', 0.9)")
+        Dim menu As Avvio_Anagrafica = MenuAnagrafica()
+        ApriFile(Sub() Clicca(menu.Button9), csv)
+        Dim f As CambiUicImportaCsv = Schermo.Aperta(Of CambiUicImportaCsv)()
+        ' The rate column is typed as its number and Enter is not pressed, so it names no column.
+        Dim m As List(Of String) = Schermo.Completa(Sub()
+                                                        f.Inizio.Text = "01/04/2031"
+                                                        f.Fine.Text = "30/04/2031"
+                                                        f.CValuta.Text = "4"
+                                                        Schermo.Tasto(f.CValuta, ChrW(13))
+                                                        f.CTasso.Text = "5"
+                                                        f.Command1.PerformClick()
+                                                    End Sub)
+        Assert.Single(m)
+        Assert.Equal("CHF", Programma.Valore(Db, "SELECT MIN(IsoValuta) FROM CambiUic WHERE Inizio = '20310401' HAVING COUNT(*) = 1"))
+        Assert.True(Schermo.Leggi(Function() f.Visible))
+        Schermo.Completa(Sub() f.Close())
+    End Sub
+
     ''' <summary>The supplier error search's debts and instalments of the supplier named, as "debts|instalments".</summary>
     Friend Shared Function DebitiScadenze(ByVal f As FrmCercaErroriFornitori, ByVal nome As String) As String
         Return Schermo.Leggi(Function()
