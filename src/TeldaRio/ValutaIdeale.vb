@@ -136,8 +136,10 @@ errHandler:
         TblInput = "select "
         TblInput = TblInput & " valute.id as idValuta, "
         TblInput = TblInput & " valute.descrizione, "
-        TblInput = TblInput & "  valute"
-        TblInput = TblInput & " Where "
+        TblInput = TblInput & " progetti.IdDateStart as DataInizio, progetti.IdDateProroga as DataFine, progetti.IdSede "
+        TblInput = TblInput & " from valute"
+        TblInput = TblInput & " inner join valuteloco on valuteloco.id = valute.id inner join progetti on progetti.IdSede = valuteloco.IdSede "
+        TblInput = TblInput & " Where progetti.id = ? and "
         TblInput = TblInput & " ((  "
         TblInput = TblInput & " (valuteloco.Descrizione) Not Like 'local' "
         TblInput = TblInput & " And "
@@ -150,9 +152,9 @@ errHandler:
         TblInput = TblInput & " group by "
         TblInput = TblInput & " valute.id, "
         TblInput = TblInput & " valute.descrizione, "
-        TblInput = TblInput & " progetti.id,"
+        TblInput = TblInput & " progetti.id, progetti.IdDateStart, progetti.IdDateProroga, progetti.IdSede"
 
-        rrcd2.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        Call ApriPerId(rrcd2, TblInput, cn, C_Progetto, ADODB.LockTypeEnum.adLockPessimistic)
         If rrcd2.EOF = False Then
             rrcd2.MoveLast()
             Passi = rrcd2.RecordCount
