@@ -175,7 +175,7 @@ Partial Module CreaTabelle
         Ssql = Ssql & vbCrLf & " ,Inizio datetime NULL"
         Ssql = Ssql & vbCrLf & " ,Fine datetime NULL"
         Ssql = Ssql & vbCrLf & " ,Tasso Decimal(18,4)   NULL"
-        Ssql = Ssql & vbCrLf & " ,IdProgetto int NULL, IdValuta int NULL, TassoCalcolato Decimal(18,6) NULL"
+        Ssql = Ssql & vbCrLf & " ,IdProgetto int NULL, IdValuta int NULL, TassoCalcolato Decimal(18,6) NULL, IdSede int NULL"
         Ssql = Ssql & vbCrLf & " )"
         cn_Synchro.Execute(Ssql)
         Ssql = "CREATE TABLE  CambiInfoEuro ("
