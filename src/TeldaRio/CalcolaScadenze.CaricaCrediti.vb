@@ -178,8 +178,10 @@ Partial Module CalcolaScadenze
         NomeTabellaPagamento = "ClientiIncassi"
         TabRate = "ClientiRateIncassi"
 
-        ' Only rows with more than one instalment need splitting.
+        ' Only rows with more than one instalment need splitting, and only while their credit has
+        ' no instalment 2: a credit split by an earlier run is left as it is.
         sql = "Select * from ClientiIncassi where NrRate > 1"
+        sql = sql & vbCrLf & " AND NOT EXISTS (SELECT ID FROM ClientiIncassi B WHERE B.IdDebito = ClientiIncassi.IdDebito AND B.RataNr > 1)"
         If Not IsNt(C_Fornitore) Then
             sql = sql & vbCrLf & " AND IDFornitore =" & C_Fornitore
         End If

@@ -188,9 +188,11 @@ Partial Module CalcolaScadenze
         'FINE STORICO FORNITORI
 
         sql = "Select * from fornitoripagamenti where "
-        ' Only rows whose terms call for more than one instalment are split. Single-instalment
-        ' rows are already complete from the insert above.
+        ' Only rows whose terms call for more than one instalment are split, and only while their
+        ' debt has no instalment 2: a debt split by an earlier run is left as it is. Single-
+        ' instalment rows are already complete from the insert above.
         sql = sql & vbCrLf & " NrRate > 1  "
+        sql = sql & vbCrLf & " AND NOT EXISTS (SELECT ID FROM fornitoripagamenti B WHERE B.IdDebito = fornitoripagamenti.IdDebito AND B.RataNr > 1)"
         If IsNt(C_Fornitore) = False Then
             sql = sql & vbCrLf & " AND"
             sql = sql & vbCrLf & " IDFornitore =" & C_Fornitore

@@ -750,6 +750,23 @@ Public Class ScadenziarioTests
         Schermo.Completa(Sub() f.Command4.PerformClick())
     End Sub
 
+    ''' <summary>The schedules loaded again after a rebuild: a debt and a credit on two instalments keep their two halves.</summary>
+    <Fact>
+    Public Sub ASecondLoadLeavesTheInstalmentsOfARebuildAsTheyAre()
+        Dim s As Avvio_Scadenziario = Menu()
+        Dati()
+        DatiClienti()
+        Programma.Valore(Db, "UPDATE partitadoppia SET IdPagamento = " & DueRate() & " WHERE IDTransazione IN (900001, 900002)")
+        Schermo.Completa(Sub() s.Command9.PerformClick(), DialogResult.Yes)
+        Assert.Empty(Schermo.Completa(Sub()
+                                          CaricaDebitiScad(0)
+                                          CaricaCreditiScad(0)
+                                      End Sub))
+        Const Elenco As String = "SELECT CONCAT(COUNT(*), ':', CAST(MIN(ImportoPagamento) AS DECIMAL(18,2)), '-', CAST(MAX(ImportoPagamento) AS DECIMAL(18,2))) FROM "
+        Assert.Equal("2:61.00-61.00", Programma.Valore(Db, Elenco & "fornitoripagamenti WHERE IdFornitore = 900001"))
+        Assert.Equal("2:122.00-122.00", Programma.Valore(Db, Elenco & "clientiincassi WHERE IdFornitore = 900002"))
+    End Sub
+
     ''' <summary>Prepara Pagamenti: of two instalments due on the same day, one partly paid in the ledger (100 of 122), the other unpaid (50), the proposal is what is still due of both; the bank picked shows its name.</summary>
     <Fact>
     Public Sub ThePaymentProposalCountsTheUnpaidInstalmentsOfADayWithAPayment()
