@@ -82,6 +82,8 @@ Partial Friend Class FrmClientiCrediti
         End If
 
         rrcd1.Fields("RataNr").Value = RataNr.Text
+        ' From here on a failed write stops the save and is reported; the form keeps what was typed.
+        On Error GoTo ErroreSalvataggio
 
         ' A chosen invoice overrides idDebito. Id_Debito follows it so that the ClientiCrediti
         ' update further down targets the same invoice.
@@ -197,6 +199,14 @@ Chiusura:
         RataNr.Enabled = True
         RataNr.ReadOnly = False
         Azzera()
+        Exit Sub
+ErroreSalvataggio:
+        MsgBox(Err.Description)
+        Resume Chiudi
+Chiudi:
+        On Error Resume Next
+        rrcd1.CancelUpdate()
+        Close_rrcd()
     End Sub
 
     Private Sub Azzera()

@@ -26,7 +26,7 @@ Partial Friend Class FrmFornitoriDebiti
     Dim C_Debito, C_transazione, C_Pagamento, C_Rata, PP, P As Double
     ''' <summary>
     ''' Saves the payable header and then one instalment for it. Errore tells the caller whether the
-    ''' required-field checks stopped the save.
+    ''' required-field checks or a database error stopped the save.
     ''' </summary>
     Private Sub Salvataggio()
 
@@ -81,6 +81,10 @@ Partial Friend Class FrmFornitoriDebiti
             ' Project, registration date and amount come from the journal transaction, not the
             ' form. ImportoDebito therefore always follows that transaction's europrelievi value.
             .Fields("IdProgetto").Value = CaricaValore("Partitadoppia", "IdProgetto", "idtransazione", C_transazione)
+            ' CaricaValore gives a blank for a 0, which IDPagamento and IdProgetto above can't
+            ' take, so they keep their value. From here on a failed write stops the save and is
+            ' reported.
+            On Error GoTo ErroreSalvataggio
             .Fields("idtransazione").Value = C_transazione
             .Fields("DataEmissione").Value = DataEmissione.Text
             .Fields("DataRegistrazione").Value = CaricaValore("Partitadoppia", "datatransazione", "idtransazione", C_transazione)
@@ -124,7 +128,7 @@ Partial Friend Class FrmFornitoriDebiti
             If IsNothing.IsNt(RataNr.Text) = True Then RataNr.Text = "1"
             .Fields("RataNr").Value = RataNr.Text
             If IsNothing.IsNt(C_Debito) = False Then .Fields("idDebito").Value = C_Debito
-            On Error Resume Next
+            On Error GoTo ErroreSalvataggio
             .Fields("DataPagamento").Value = DataScadenza.Text
             .Fields("ImportoPagamento").Value = ImportoRata.Text
             .Fields("ImportoPagato").Value = 0
@@ -158,6 +162,17 @@ Partial Friend Class FrmFornitoriDebiti
         RataNr.Enabled = True
         RataNr.ReadOnly = False
         Azzera()
+        Exit Sub
+ErroreSalvataggio:
+        ' A failed write is reported and the form keeps what was typed, so it is not cleared as if
+        ' saved.
+        Errore = True
+        MsgBox(Err.Description)
+        Resume Chiudi
+Chiudi:
+        On Error Resume Next
+        rrcd1.CancelUpdate()
+        Close_rrcd()
     End Sub
     ''' <summary>
     ''' Clears the form for a new entry. Because the ids go back to 0, the next save inserts instead

@@ -660,6 +660,26 @@ Public Class ScadenziarioTests
         Schermo.Completa(Sub() Schermo.Aperta(Of FrmFornitoriDebiti_C)().Command4.PerformClick())
     End Sub
 
+    ''' <summary>Correzione: an instalment saved with a due date that doesn't exist shows the error and the form keeps what was typed.</summary>
+    <Fact>
+    Public Sub ASuppliersInstalmentSavedWithAWrongDateShowsTheErrorAndIsNotCleared()
+        Dim s As Avvio_Scadenziario = Menu()
+        Dati()
+        Dim g As FrmFornitoriDebiti_C = Debiti(s)
+        Schermo.Completa(Sub() g.Command1.PerformClick())
+        Dim f As FrmFornitoriDebiti = Schermo.Aperta(Of FrmFornitoriDebiti)()
+        Dim m As List(Of String) = Schermo.Completa(Sub()
+                                                        f.DataGrid1.CurrentCell = f.DataGrid1.Rows(0).Cells(f.DataGrid1.Columns.Cast(Of DataGridViewColumn).First(Function(x) x.Visible).Index)
+                                                        Evento(f.DataGrid1, "OnDoubleClick", EventArgs.Empty)
+                                                        f.DataScadenza.Text = "31/02/2027"
+                                                        f.Command5.PerformClick()
+                                                    End Sub)
+        Assert.Single(m)
+        Assert.Equal("31/02/2027", Schermo.Leggi(Function() f.DataScadenza.Text))
+        Schermo.Completa(Sub() f.Command4.PerformClick())
+        Schermo.Completa(Sub() Schermo.Aperta(Of FrmFornitoriDebiti_C)().Command4.PerformClick())
+    End Sub
+
     ''' <summary>Ctrl+D on a debt in Correzione deletes it with its instalments; another supplier's payment not assigned to an instalment stays.</summary>
     <Fact>
     Public Sub ASuppliersDebtDeletedWithCtrlDLeavesOtherSuppliersPayments()
