@@ -250,7 +250,7 @@ DataFalse:
             sql &= vbCrLf & "               and datatransazione < " & MinoreStringaData(CDate(DataFine.Text))
         End If
         sql &= vbCrLf & "               ) as SaldoContabile," & vbCrLf
-        sql &= vbCrLf & " (SUM(D.ImportoPagamento)-" & vbCrLf
+        sql &= vbCrLf & " (COALESCE(SUM(D.ImportoPagamento), 0)-" & vbCrLf
         sql &= vbCrLf & " (SELECT     COALESCE(SUM(ImportoPagato), 0) AS Expr1" & vbCrLf
         sql &= vbCrLf & "               FROM   ClientiRateIncassi AS P" & vbCrLf
         sql &= vbCrLf & "               Where (IdFornitore = C.idcontatto) " & vbCrLf
@@ -259,7 +259,7 @@ DataFalse:
         End If
         ' Saldo is the scheduled amount minus the collected instalments, e.g. Scadenze 1,200.00
         ' and Pagamenti 500.00 give 700.00. A contact with no ClientiRateIncassi rows before the
-        ' cutoff counts 0 collected.
+        ' cutoff counts 0 collected, and one with no ClientiIncassi rows before it 0 scheduled.
         sql &= vbCrLf & "               )) as Saldo," & vbCrLf
         sql &= vbCrLf & " SUM(D.ImportoPagamento) AS Scadenze," & vbCrLf
         sql &= vbCrLf & " (SELECT     SUM(ImportoPagato) AS Expr1" & vbCrLf
@@ -273,6 +273,12 @@ DataFalse:
         sql &= vbCrLf & " FROM contatti C " & vbCrLf
         sql &= vbCrLf & " left join ClientiIncassi D" & vbCrLf
         sql &= vbCrLf & " ON C.IdContatto = D.IDFornitore" & vbCrLf
+        ' The cutoff is strict: rows dated on DataFine itself are excluded, here and in every
+        ' subquery. It sits in the join, so a contact with no ClientiIncassi row before the date
+        ' is still listed, with no scheduled amount.
+        If Not IsNt(DataFine.Text) And IsDate(DataFine.Text) Then
+            sql &= vbCrLf & " and D.datapagamento < " & MinoreStringaData(CDate(DataFine.Text))
+        End If
         sql &= vbCrLf & " where "
         sql &= vbCrLf & "       (" & vbCrLf
         ' A contact is listed only if it has at least one collected instalment or at least one
@@ -308,12 +314,6 @@ DataFalse:
         If Not IsNt(Id_Cliente) Then
             sql &= vbCrLf & " and C.idcontatto =" & Id_Cliente
         End If
-        ' The cutoff is strict: rows dated on DataFine itself are excluded, here and in every
-        ' subquery. This condition sits in WHERE on the left-joined table, so contacts with no
-        ' ClientiIncassi row before the date drop out entirely.
-        If Not IsNt(DataFine.Text) And IsDate(DataFine.Text) Then
-            sql &= vbCrLf & " and D.datapagamento < " & MinoreStringaData(CDate(DataFine.Text))
-        End If
         sql &= vbCrLf & " GROUP BY " & vbCrLf
         sql &= vbCrLf & " C.idcontatto, " & vbCrLf
         sql &= vbCrLf & " C.NomeSocietà" & vbCrLf
@@ -323,7 +323,7 @@ DataFalse:
         ' added and every contact is listed.
         If Check12.CheckState = System.Windows.Forms.CheckState.Checked Then
             sql &= vbCrLf & " having "
-            sql &= vbCrLf & " (SUM(D.ImportoPagamento)-" & vbCrLf
+            sql &= vbCrLf & " (COALESCE(SUM(D.ImportoPagamento), 0)-" & vbCrLf
             sql &= vbCrLf & " (SELECT     COALESCE(SUM(ImportoPagato), 0) AS Expr1" & vbCrLf
             sql &= vbCrLf & "               FROM   ClientiRateIncassi AS P" & vbCrLf
             sql &= vbCrLf & "               Where (IdFornitore = C.idcontatto) " & vbCrLf
@@ -334,7 +334,7 @@ DataFalse:
         End If
         If Check11.CheckState = System.Windows.Forms.CheckState.Checked Then
             sql &= vbCrLf & " having "
-            sql &= vbCrLf & " (SUM(D.ImportoPagamento)-" & vbCrLf
+            sql &= vbCrLf & " (COALESCE(SUM(D.ImportoPagamento), 0)-" & vbCrLf
             sql &= vbCrLf & " (SELECT     COALESCE(SUM(ImportoPagato), 0) AS Expr1" & vbCrLf
             sql &= vbCrLf & "               FROM   ClientiRateIncassi AS P" & vbCrLf
             sql &= vbCrLf & "               Where (IdFornitore = C.idcontatto) " & vbCrLf
@@ -354,7 +354,7 @@ DataFalse:
                 sql &= vbCrLf & "               and PD.datatransazione < " & MinoreStringaData(CDate(DataFine.Text))
             End If
             sql &= vbCrLf & "               ) -" & vbCrLf
-            sql &= vbCrLf & " (SUM(D.ImportoPagamento)-" & vbCrLf
+            sql &= vbCrLf & " (COALESCE(SUM(D.ImportoPagamento), 0)-" & vbCrLf
             sql &= vbCrLf & " (SELECT     COALESCE(SUM(ImportoPagato), 0) AS Expr1" & vbCrLf
             sql &= vbCrLf & "               FROM   ClientiRateIncassi AS P" & vbCrLf
             sql &= vbCrLf & "               Where (IdFornitore = C.idcontatto) " & vbCrLf

@@ -426,6 +426,23 @@ Public Class ScadenziarioTests
         Schermo.Completa(Sub() Schermo.Aperta(Of FrmClientiCrediti_C)().Command4.PerformClick())
     End Sub
 
+    ''' <summary>A cutoff before the customer's instalment but after its collection: the customer is listed, open by what it paid.</summary>
+    <Fact>
+    Public Sub ACustomerWithOnlyItsCollectionBeforeTheCutoffIsListedOpen()
+        Dim s As Avvio_Scadenziario = Menu()
+        DatiClienti()
+        Schermo.Completa(Sub() s.Command9.PerformClick(), DialogResult.Yes)
+        Programma.Valore(Db, "UPDATE clientiincassi SET DataPagamento = '20261215' WHERE IdFornitore = 900002")
+        Dim c As FrmClientiCrediti_C = Crediti(s)
+        Schermo.Completa(Sub()
+                             Schermo.Scrivi(c.DataFine, "01/12/2026")
+                             Schermo.Tasto(c.DataFine, ChrW(13))
+                         End Sub)
+        Assert.Equal(1, Schermo.Leggi(Function() c.DataGrid3.Rows.Count))
+        Assert.Equal(-100D, Cella(c.DataGrid3, 0, "Saldo"))
+        Schermo.Completa(Sub() c.Command4.PerformClick())
+    End Sub
+
     <Fact>
     Public Sub ACustomersInstalmentIsCorrectedAndDeletedAndThenItsInvoice()
         Dim s As Avvio_Scadenziario = Menu()
