@@ -704,7 +704,7 @@ Public Class AnagraficaTests
         Programma.Valore(Db, "DELETE FROM CambiUic WHERE Inizio = '20310301' INSERT INTO CambiUic (IsoValuta, Inizio, Fine, Tasso) VALUES ('CHF', '20310301', '20310331', 0.9)")
         Dim menu As Avvio_Anagrafica = MenuAnagrafica()
         ApriFile(Sub() Clicca(menu.Button9), csv)
-        Dim f As CambiUicImportaCsv = Schermo.Aperta(Of CambiUicImportaCsv)()
+        Dim f As CambiUicImportaCsv = Schermo.Attiva(Schermo.Aperta(Of CambiUicImportaCsv)())
         Dim m As List(Of String) = Schermo.Completa(Sub()
                                                         f.Inizio.Text = "01/03/2031"
                                                         f.Fine.Text = "31/03/2031"
@@ -735,7 +735,7 @@ Public Class AnagraficaTests
         Programma.Valore(Db, "DELETE FROM CambiUic WHERE Inizio = '20310401' INSERT INTO CambiUic (IsoValuta, Inizio, Fine, Tasso) VALUES ('CHF', '20310401', '20310430', 0.9)")
         Dim menu As Avvio_Anagrafica = MenuAnagrafica()
         ApriFile(Sub() Clicca(menu.Button9), csv)
-        Dim f As CambiUicImportaCsv = Schermo.Aperta(Of CambiUicImportaCsv)()
+        Dim f As CambiUicImportaCsv = Schermo.Attiva(Schermo.Aperta(Of CambiUicImportaCsv)())
         ' The rate column is typed as its number and Enter is not pressed, so it names no column.
         Dim m As List(Of String) = Schermo.Completa(Sub()
                                                         f.Inizio.Text = "01/04/2031"
