@@ -477,7 +477,7 @@ uscita:
                     On Error Resume Next
                     If Not IsNt(rrcd11.Fields("maxfine").Value) Then
                         sql = "update  cambi set Fine = "
-                        sql = sql & vbCrLf & " CONVERT(DATETIME, '2025-12-31', 102) "
+                        sql = sql & vbCrLf & " CONVERT(DATETIME, '2099-12-31', 102) "
                         sql = sql & vbCrLf & " where "
                         sql = sql & vbCrLf & " idValuta= " & rrcd3.Fields("IdValuta").Value
                         sql = sql & vbCrLf & " and "

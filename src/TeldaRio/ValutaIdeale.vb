@@ -250,7 +250,7 @@ errHandler:
             With rrcd11
                 If IsNt(rrcd11.Fields("maxfine").Value) = False Then
                     TblInput = "update  cambi set Fine = "
-                    TblInput = TblInput & " CONVERT(DATETIME, '2025-12-31', 102) "
+                    TblInput = TblInput & " CONVERT(DATETIME, '2099-12-31', 102) "
                     TblInput = TblInput & " where "
                     TblInput = TblInput & " idValuta= " & rrcd2.Fields("IdValuta").Value
                     TblInput = TblInput & " and "
