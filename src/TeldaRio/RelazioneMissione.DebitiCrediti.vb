@@ -22,7 +22,6 @@ Partial Public Class RelazioneMissione
     ''' </summary>
     Private Sub WDDatiTipo6()
         Dim Riga As Integer
-        Dim ErroreApertura As Boolean
         ' Each error is shown, the recordset is closed and the method ends there, so a failed loop
         ' test can't resume inside the loop.
         On Error GoTo errori
@@ -100,9 +99,7 @@ Partial Public Class RelazioneMissione
         ' subqueries correlate on.
         sql = sql & vbCrLf & " GROUP BY A.Mastro, A.Conto, partitadoppia.IDGruppi, GC.BudgetItem, GC.Dettagli, GC.IDGruppo"
         sql = sql & vbCrLf & " , partitadoppia.IDGruppo"
-        ErroreApertura = False
         rrcd2.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-        If ErroreApertura Then Exit Sub
         If Not rrcd2.EOF Then
             ' RecordCount is read after MoveLast so the keyset cursor has counted every row.
             ' MoveFirst then rewinds for the fill loop.
@@ -269,9 +266,7 @@ Partial Public Class RelazioneMissione
         sql = sql & vbCrLf & " ORDER BY "
         sql = sql & vbCrLf & "  IDGruppi"
         sql = sql & vbCrLf & " , BudgetItem"
-        ErroreApertura = False
         rrcd2.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
-        If ErroreApertura Then Exit Sub
         ' Reset so an empty payables result does not reuse the receivables row count.
         Riga = 0
         If Not rrcd2.EOF Then
@@ -364,7 +359,6 @@ Partial Public Class RelazioneMissione
         Exit Sub
 errori:
         MsgBox(Err.Description)
-        ErroreApertura = True
         If rrcd2.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd2.Close()
         Exit Sub
     End Sub
