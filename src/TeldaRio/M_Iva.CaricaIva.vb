@@ -23,21 +23,21 @@ Partial Friend Class M_Iva
             sql = sql & vbCrLf & " Aliquota, "
             sql = sql & vbCrLf & " QuotaDeduzione, "
             sql = sql & vbCrLf & " Imponibile,"
-            sql = sql & vbCrLf & " IdGruppo,"
+            sql = sql & vbCrLf & " IdGruppo, IdConto,"
             sql = sql & vbCrLf & " TipoIva,"
             sql = sql & vbCrLf & " TraIva)"
             sql = sql & vbCrLf & " SELECT "
             sql = sql & NomeTemp & " .Aliquota, "
             sql = sql & NomeTemp & " .QuotaDeduzione,"
             sql = sql & vbCrLf & " (Sum(EuroDepositi)-Sum(EuroPrelievi)) AS IvaEuro, "
-            sql = sql & NomeTemp & " .IdGruppo, "
+            sql = sql & NomeTemp & " .IdGruppo, " & NomeTemp & " .IdConto, "
             sql = sql & NomeTemp & " .TipoIva,"
             sql = sql & NomeTemp & " .TraIva"
             sql = sql & vbCrLf & " FROM (" & NomeTemp & "  INNER JOIN IvaTrattamento ON " & NomeTemp & " .TraIva = IvaTrattamento.IdNum) INNER JOIN IvaTipoTrattamento ON IvaTrattamento.Tipo = IvaTipoTrattamento.Tipo"
             sql = sql & vbCrLf & " GROUP BY "
             sql = sql & NomeTemp & " .Aliquota, "
             sql = sql & NomeTemp & " .QuotaDeduzione, "
-            sql = sql & NomeTemp & " .IdGruppo, "
+            sql = sql & NomeTemp & " .IdGruppo, " & NomeTemp & " .IdConto, "
             sql = sql & NomeTemp & " .TipoIva, "
             sql = sql & NomeTemp & " .TraIva, "
             sql = sql & vbCrLf & " IvaTipoTrattamento.Tipo"
@@ -52,21 +52,21 @@ Partial Friend Class M_Iva
                 sql = sql & vbCrLf & " Aliquota, "
                 sql = sql & vbCrLf & " QuotaDeduzione, "
                 sql = sql & vbCrLf & " Imponibile,"
-                sql = sql & vbCrLf & " IdGruppo,"
+                sql = sql & vbCrLf & " IdGruppo, IdConto,"
                 sql = sql & vbCrLf & " TipoIva,"
                 sql = sql & vbCrLf & " TraIva)"
                 sql = sql & vbCrLf & " SELECT "
                 sql = sql & NomeTemp & " .Aliquota, "
                 sql = sql & NomeTemp & " .QuotaDeduzione,"
                 sql = sql & vbCrLf & " (Sum(EuroPrelievi)-Sum(EuroDepositi))  AS IvaEuro, "
-                sql = sql & NomeTemp & " .IdGruppo, "
+                sql = sql & NomeTemp & " .IdGruppo, " & NomeTemp & " .IdConto, "
                 sql = sql & NomeTemp & " .TipoIva,"
                 sql = sql & NomeTemp & " .TraIva"
                 sql = sql & vbCrLf & " FROM (" & NomeTemp & "  INNER JOIN IvaTrattamento ON " & NomeTemp & " .TraIva = IvaTrattamento.IdNum) INNER JOIN IvaTipoTrattamento ON IvaTrattamento.Tipo = IvaTipoTrattamento.Tipo"
                 sql = sql & vbCrLf & " GROUP BY "
                 sql = sql & NomeTemp & " .Aliquota, "
                 sql = sql & NomeTemp & " .QuotaDeduzione, "
-                sql = sql & NomeTemp & " .IdGruppo, "
+                sql = sql & NomeTemp & " .IdGruppo, " & NomeTemp & " .IdConto, "
                 sql = sql & NomeTemp & " .TipoIva, "
                 sql = sql & NomeTemp & " .TraIva, "
                 sql = sql & vbCrLf & " IvaTipoTrattamento.Tipo"
@@ -115,8 +115,8 @@ Partial Friend Class M_Iva
         TblInput = "select * from  " & NomeTemp
         rrcd1.Open(TblInput, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
 
-        ' Each rate yields a deductible line on the VAT account and, when only part is deductible,
-        ' a non-deductible line on the rate's own account.
+        ' Each rate of an account yields a deductible line on the VAT account and, when only part
+        ' is deductible, a non-deductible line on that account.
         Do Until rrcd0.EOF
             ' Reset so that a value from the previous rate cannot carry over.
             Calcolo_Iva = Nothing
@@ -221,7 +221,7 @@ SCAP0:
             rrcd1.Fields("idsede").Value = Id_sedeglobale
             rrcd1.Fields("dataTransazione").Value = Data.Text
             rrcd1.Fields("idconto").Value = rrcd0.Fields("idconto").Value
-            ' Group and project follow the account linked to this rate.
+            ' The account is the one the totals row was summed on; group and project follow it.
             rrcd1.Fields("IdGruppo").Value = Conto_Collegato(rrcd1.Fields("idconto").Value)
             rrcd1.Fields("idprogetto").Value = Progetto_Collegato(rrcd1.Fields("idconto").Value)
             Descrizione.Text = "Iva " & C_TipoIva & " " & rrcd0.Fields("Aliquota").Value & " %"

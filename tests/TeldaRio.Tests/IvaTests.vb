@@ -94,13 +94,8 @@ Public Class IvaTests
         Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*)" & righe & SenzaCodici)))
     End Sub
 
-    ''' <summary>The invoice is found in I_iva_Modifica; in M_Iva its cost line's amount and the supplier's invoice number are changed, and the save writes the entry back with its new VAT line.</summary>
-    <Fact>
-    Public Sub AnInvoiceIsCorrectedAndItsLinesWrittenBack()
-        Dim iva As Avvio_Iva = MenuIva()
-        Dim numero As String = Fattura(iva, Nothing)
-        Dim righe As String = " FROM partitadoppia WHERE NumeroFatturaAcquisto = N'" & numero & "'"
-        Dim transazione As Integer = CInt(Programma.Valore(Db, "SELECT NumeroTransazione" & righe & " AND TraIva = 1"))
+    ''' <summary>The purchase entry found in I_iva_Modifica (register 1) and opened for correction in M_Iva.</summary>
+    Private Function Correzione(ByVal iva As Avvio_Iva, ByVal transazione As Integer) As M_Iva
         Schermo.Completa(Sub() iva.Command2.PerformClick())
         Dim m As I_iva_Modifica = Schermo.Aperta(Of I_iva_Modifica)()
         Schermo.Completa(Sub()
@@ -110,7 +105,17 @@ Public Class IvaTests
                              DoppioClic(m.DataGrid1, "NumeroTransazione", transazione)
                              m.Command2.PerformClick()
                          End Sub)
-        Dim c As M_Iva = Schermo.Aperta(Of M_Iva)()
+        Return Schermo.Aperta(Of M_Iva)()
+    End Function
+
+    ''' <summary>The invoice is found in I_iva_Modifica; in M_Iva its cost line's amount and the supplier's invoice number are changed, and the save writes the entry back with its new VAT line.</summary>
+    <Fact>
+    Public Sub AnInvoiceIsCorrectedAndItsLinesWrittenBack()
+        Dim iva As Avvio_Iva = MenuIva()
+        Dim numero As String = Fattura(iva, Nothing)
+        Dim righe As String = " FROM partitadoppia WHERE NumeroFatturaAcquisto = N'" & numero & "'"
+        Dim transazione As Integer = CInt(Programma.Valore(Db, "SELECT NumeroTransazione" & righe & " AND TraIva = 1"))
+        Dim c As M_Iva = Correzione(iva, transazione)
         Dim corretto As String = numero & "/C"
         Dim messaggi As List(Of String) = Schermo.Completa(Sub()
                                                                ' The cost line 1,000 becomes 1,200: the form recomputes its VAT line.
@@ -132,6 +137,23 @@ Public Class IvaTests
         ' All three lines keep the invoice's register number.
         Assert.Equal(1, CInt(Programma.Valore(Db, "SELECT COUNT(DISTINCT NumeroFattura)" & nuove & " AND NumeroFattura > 0")))
         Assert.False(Schermo.Leggi(Function() c.Visible))
+    End Sub
+
+    ''' <summary>A partly deductible invoice corrected in M_Iva, its cost line 1,000 becoming 1,200: the VAT not deducted (132) goes again to the line's cost account, its group and project, with no message.</summary>
+    <Fact>
+    Public Sub ACorrectedPartlyDeductibleInvoicePostsTheRestOfItsVatOnTheCost()
+        Dim iva As Avvio_Iva = MenuIva()
+        Dim numero As String = Fattura(iva, Nothing, trattamento:=Parziale(Db))
+        Dim righe As String = " FROM partitadoppia WHERE NumeroFatturaAcquisto = N'" & numero & "'"
+        Dim c As M_Iva = Correzione(iva, CInt(Programma.Valore(Db, "SELECT NumeroTransazione" & righe & " AND TraIva = 1")))
+        Assert.Empty(Schermo.Completa(Sub()
+                                          DoppioClic(c.DataGrid1, "euroDepositi", 1000D)
+                                          Scrivi(c.Eurodepositi, "1200")
+                                          DoppioClic(c.DataGrid1, "euroPrelievi", 1220D)
+                                          Scrivi(c.TotFEuro, "1464")
+                                          c.Command1.PerformClick()
+                                      End Sub))
+        Assert.Equal(132D, CDec(Programma.Valore(Db, "SELECT EuroDepositi" & righe & " AND TraIva = 98 AND IdConto = 150002026 AND IdGruppo = 150001 AND IdProgetto = 101")))
     End Sub
 
     ''' <summary>An English client picks the purchase reversals' register (PR) in I_iva_Modifica: its search lists the AR entry.</summary>
