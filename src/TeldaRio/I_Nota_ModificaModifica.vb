@@ -29,9 +29,9 @@ Friend Class I_Nota_ModificaModifica
 		Stringa_sql = Stringa_sql & " Notaintestazione.DataNota > " & StringaData(DataDefinitiva)
 		Stringa_sql = Stringa_sql & " and year(Notaintestazione.DataNota) = @Anno"
 		If Not IsNt(Numero_Ricerca.Text) Then
-			' Numero_Ricerca.Text is converted to a number here, so it must hold a number when not
-			' empty. Entering 50 lists notes 40 to 60 of that year.
-			Stringa_sql = Stringa_sql & " and Notaintestazione.NumeroNota between " & Numero_Ricerca.Text - 10 & " and " & Numero_Ricerca.Text + 10
+			' Numero_Ricerca.Text is read as a number by Val here, so text that is no number counts
+			' as 0. Entering 50 lists notes 40 to 60 of that year.
+			Stringa_sql = Stringa_sql & " and Notaintestazione.NumeroNota between " & Val(Numero_Ricerca.Text) - 10 & " and " & Val(Numero_Ricerca.Text) + 10
 		End If
 		
 		Stringa_sql = Stringa_sql & " order by "

@@ -156,6 +156,20 @@ Public Class IvaTests
         Assert.Equal(132D, CDec(Programma.Valore(Db, "SELECT EuroDepositi" & righe & " AND TraIva = 98 AND IdConto = 150002026 AND IdGruppo = 150001 AND IdProgetto = 101")))
     End Sub
 
+    ''' <summary>The credit notes' correction list searched with a number that is no number (letters): the list of the year loads, as for 0, with no error.</summary>
+    <Fact>
+    Public Sub TheNotesCorrectionListTakesASearchThatIsNoNumber()
+        MenuIva()
+        Schermo.Completa(Sub() LoadForm("i_Nota_ModificaModifica", True))
+        Dim n As I_Nota_ModificaModifica = Schermo.Aperta(Of I_Nota_ModificaModifica)()
+        Schermo.Completa(Sub()
+                             Scrivi(n.Anno, "2026")
+                             Scrivi(n.Numero_Ricerca, "abc")
+                         End Sub)
+        Assert.Equal(8, Schermo.Leggi(Function() n.DataGrid1.Columns.Count))
+        Schermo.Esegui(Sub() n.Close())
+    End Sub
+
     ''' <summary>An English client picks the purchase reversals' register (PR) in I_iva_Modifica: its search lists the AR entry.</summary>
     <Fact>
     Public Sub AnEnglishClientFindsThePurchaseReversals()
