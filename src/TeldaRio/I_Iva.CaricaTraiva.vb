@@ -50,6 +50,9 @@ Gest_Err:
 		If TipoTrattamento = 1 And IsNt(C_Contatto) Then
 			C_intesta.Focus()
 		ElseIf TipoTrattamento = 1 Then 
+			' Cleared first: a failed lookup or a contact with no account leaves "Seleziona", not
+			' the account of an earlier line.
+			C_Conto = 0
 			TblInput = "SELECT tipoanagrafica.IdTipoAnagrafica"
 			TblInput = TblInput &  vbCrLf & ", tipoanagrafica.IDConto"
 			TblInput = TblInput & vbCrLf & " FROM "

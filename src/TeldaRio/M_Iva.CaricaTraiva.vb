@@ -83,6 +83,9 @@ Errore:
         If Operazione = 1 Then
             'OPERAZIONE ESENTE quindi c'è il conto del contatto e lo acquisisco dalla
             'tabella contatti -------------------
+            ' Cleared first: a failed lookup or a contact with no account leaves "Seleziona", not
+            ' the account of an earlier line.
+            C_Conto = 0
             TblInput = "SELECT tipoanagrafica.IdTipoAnagrafica" _
                 & vbCrLf & ", tipoanagrafica.IDConto" _
                 & vbCrLf & " FROM " _
