@@ -101,7 +101,7 @@ Friend Class PagamentiEmissione
         sql = "SELECT "
         ' With the left join, an instalment with no payment yet counts for its whole amount.
         sql = sql & vbCrLf & " sum(importopagamento-coalesce(P.importopagato,0)) As Totale "
-        sql = sql & vbCrLf & " From Fornitoripagamenti left  join fornitoriratepagamenti P on P.idrata=fornitoripagamenti.id"
+        sql = sql & vbCrLf & " From Fornitoripagamenti left  join (select idrata, sum(importopagato) as importopagato from fornitoriratepagamenti group by idrata) P on P.idrata=fornitoripagamenti.id"
         ' No account filter is applied here, so the total is the same whichever account is chosen.
         sql = sql & vbCrLf & " where bloccata =0"
         sql = sql & vbCrLf & " group by Datapagamento"
@@ -187,7 +187,7 @@ Friend Class PagamentiEmissione
         sql = sql & vbCrLf & " NomeSocietà,"
         sql = sql & vbCrLf & " sum(importopagamento-coalesce(P.importopagato,0)) As Totale "
         sql = sql & vbCrLf & " From "
-        sql = sql & vbCrLf & " Fornitoripagamenti left  join fornitoriratepagamenti P on P.idrata=fornitoripagamenti.id"
+        sql = sql & vbCrLf & " Fornitoripagamenti left  join (select idrata, sum(importopagato) as importopagato from fornitoriratepagamenti group by idrata) P on P.idrata=fornitoripagamenti.id"
         sql = sql & vbCrLf & " inner join contatti C on C.idcontatto = fornitoripagamenti.idfornitore"
         sql = sql & vbCrLf & " GROUP BY "
         sql = sql & vbCrLf & " idcontatto, "
@@ -234,7 +234,7 @@ Friend Class PagamentiEmissione
         sql = "SELECT "
         sql = sql & vbCrLf & " Datapagamento As Scadenza, "
         sql = sql & vbCrLf & " sum(importopagamento-coalesce(P.importopagato,0)) As Totale "
-        sql = sql & vbCrLf & " From Fornitoripagamenti left  join fornitoriratepagamenti P on P.idrata=fornitoripagamenti.id"
+        sql = sql & vbCrLf & " From Fornitoripagamenti left  join (select idrata, sum(importopagato) as importopagato from fornitoriratepagamenti group by idrata) P on P.idrata=fornitoripagamenti.id"
         sql = sql & vbCrLf & " where bloccata =0"
         sql = sql & vbCrLf & " group by Datapagamento"
         sql = sql & vbCrLf & " having "

@@ -437,7 +437,7 @@ ERRLAB:
 		sql = sql & vbCrLf & " contatti.Abi, "
 		sql = sql & vbCrLf & " contatti.Cab, "
 		sql = sql & vbCrLf & " contatti.CCorrente"
-		sql = sql & vbCrLf & " From Fornitoripagamenti left  join fornitoriratepagamenti P on P.idrata=fornitoripagamenti.id"
+		sql = sql & vbCrLf & " From Fornitoripagamenti left  join (select idrata, sum(importopagato) as importopagato from fornitoriratepagamenti group by idrata) P on P.idrata=fornitoripagamenti.id"
 		sql = sql & vbCrLf & " INNER JOIN contatti ON FornitoriPagamenti.IdFornitore = contatti.IdContatto"
 		sql = sql & vbCrLf & " where     "
 		' Only unlocked instalments are listed. An instalment already held in another working

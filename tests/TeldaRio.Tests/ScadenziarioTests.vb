@@ -838,6 +838,32 @@ Public Class ScadenziarioTests
         Schermo.Completa(Sub() Schermo.Aperta(Of PagamentiEmissione)().Command4.PerformClick())
     End Sub
 
+    ''' <summary>The supplier's invoice 77 of 122.00 paid 30.00 and 40.00 in the ledger, on 01/12 and 02/12/2026 (its one instalment's two payments after the rebuild).</summary>
+    Private Shared Sub DuePagamenti(ByVal s As Avvio_Scadenziario)
+        Programma.Valore(Db, "INSERT INTO partitadoppia (IDTransazione, NumeroTransazione, DataTransazione, DataFattura, IDGruppo, IDConto, IDContatto, Description, IdValuta, EuroDepositi, EuroPrelievi, ImportoDepositi, ImportoPrelievi, Spunta, Correzione, Definito, NumeroFatturaAcquisto, IdProgetto, IdPagamento, Loco, ReportLocked, Seleziona, IDSede, IdSedeCompetenza) " &
+            "VALUES (900004, 9004, '20261201', '20261201', 103001, 0, 900001, N'Pagamento fattura 77', 1001, 30, 0, 30, 0, 0, 0, 0, N'', 1, 1, 0, 0, 0, 1, 1), " &
+            "(900005, 9005, '20261202', '20261202', 103001, 0, 900001, N'Pagamento fattura 77', 1001, 40, 0, 40, 0, 0, 0, 0, N'', 1, 1, 0, 0, 0, 1, 1)")
+        Schermo.Completa(Sub() s.Command9.PerformClick(), DialogResult.Yes)
+        Assert.Equal(2, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM fornitoriratepagamenti R INNER JOIN fornitoripagamenti F ON F.ID = R.IdRata WHERE F.IdFornitore = 900001")))
+    End Sub
+
+    ''' <summary>Prepara Pagamenti: an instalment of 122.00 with two payments (30.00 and 40.00) is proposed, and put in the batch, for the 52.00 still due.</summary>
+    <Fact>
+    Public Sub AnInstalmentWithTwoPaymentsIsProposedForWhatIsStillDue()
+        Dim s As Avvio_Scadenziario = Menu()
+        Dati()
+        DuePagamenti(s)
+        Dim pe As PagamentiEmissione = Proposta(s)
+        Assert.Equal("52,00", Schermo.Leggi(Function() pe.ImportoEmissione.Text))
+        Assert.Equal(52D, Cella(pe.DataGrid1, 0, "Totale"))
+        Schermo.Completa(Sub() pe.Command2.PerformClick())
+        Dim p1 As PagamentiEmissione1 = Schermo.Aperta(Of PagamentiEmissione1)()
+        Schermo.Completa(Sub() Evento(p1.DataGrid1, "OnKeyUp", New KeyEventArgs(Keys.Z)))
+        Assert.Equal("52,00", Schermo.Leggi(Function() p1.TotaleDistinta.Text))
+        Schermo.Completa(Sub() p1.Command4.PerformClick())
+        Schermo.Completa(Sub() Schermo.Aperta(Of PagamentiEmissione)().Command4.PerformClick())
+    End Sub
+
     ''' <summary>
     ''' Emetti Pagamenti of a batch while an earlier, presented batch keeps its row (50.00 due 30/11/2026) marked: X and Z
     ''' mark only this batch's rows, and its total, file and definitive list hold this batch's payment alone.
