@@ -1207,7 +1207,9 @@ ErrorHandler:
                 ' A typed amount that differs from the instalment splits it. A new unticked
                 ' instalment is added for the difference, with the same RataNr and NrRate one
                 ' higher. Example: ImportoRata 1,000.00 and 600 typed leave this row at 600 and
-                ' add a row of 400.
+                ' add a row of 400. The payments already made move to the new row, so this row
+                ' holds only the amount typed to pay: with 400 paid of 1,000, the row of 400 is
+                ' settled by them and the row of 600 closes once posted.
                 If Not IsNt(ImportoRata.Text) And Not IsNt(ImportoPagamento.Text) And Not ImportoPagamento.Text = ImportoRata.Text Then
                     sql = "select * from  fornitoripagamenti   where id=" & N_riga
                     With rrcd0
@@ -1237,6 +1239,7 @@ ErrorHandler:
                             rrcd1.Fields("presentata").Value = 0
                             rrcd1.Fields("Seleziona").Value = 0
                             rrcd1.Update()
+                            EseguiSqlParam("update fornitoriratepagamenti set idrata = @p0 where idrata = @p1", rrcd1.Fields("id").Value, N_riga)
                         End If
                         rrcd1.Close()
                         .Close()

@@ -864,6 +864,33 @@ Public Class ScadenziarioTests
         Schermo.Completa(Sub() Schermo.Aperta(Of PagamentiEmissione)().Command4.PerformClick())
     End Sub
 
+    ''' <summary>Contabilizza Pagamenti: a partly paid instalment (100.00 of 122.00) double-clicked, the 22.00 proposed confirmed and posted: the instalment is paid off and leaves the list.</summary>
+    <Fact>
+    Public Sub APartlyPaidInstalmentPaidForItsProposedRemainderIsClosed()
+        Dim s As Avvio_Scadenziario = Menu()
+        Dati()
+        Programma.Valore(Db, "INSERT INTO partitadoppia (IDTransazione, NumeroTransazione, DataTransazione, DataFattura, IDGruppo, IDConto, IDContatto, Description, IdValuta, EuroDepositi, EuroPrelievi, ImportoDepositi, ImportoPrelievi, Spunta, Correzione, Definito, NumeroFatturaAcquisto, IdProgetto, IdPagamento, Loco, ReportLocked, Seleziona, IDSede, IdSedeCompetenza) " &
+            "VALUES (900004, 9004, '20261201', '20261201', 103001, 0, 900001, N'Pagamento fattura 77', 1001, 100, 0, 100, 0, 0, 0, 0, N'', 1, 1, 0, 0, 0, 1, 1)")
+        Schermo.Completa(Sub() s.Command9.PerformClick(), DialogResult.Yes)
+        Schermo.Completa(Sub() s.Command10.PerformClick())
+        Dim r As ScadenziariRegistrazionePagamenti = Schermo.Aperta(Of ScadenziariRegistrazionePagamenti)()
+        Schermo.Completa(Sub()
+                             r.DataGrid1.CurrentCell = r.DataGrid1.Rows(0).Cells(0)
+                             Evento(r.DataGrid1, "OnDoubleClick", EventArgs.Empty)
+                             Tasto(r.ImportoPagamento, ChrW(13))
+                             r.DCBItem.SelectedValue = 51001
+                             Evento(r.DCBItem, "OnSelectionChangeCommitted", EventArgs.Empty)
+                             r.Iddata.Text = "14/12/2026"
+                             r.Data_report.Text = "14/12/2026"
+                         End Sub)
+        Assert.Equal("22,00", Schermo.Leggi(Function() r.TotalePagamento.Text))
+        Schermo.Completa(Sub() r.Command1.PerformClick())
+        ' Each instalment of the supplier is covered by its payments, and the list is empty.
+        Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM fornitoripagamenti F WHERE F.IdFornitore = 900001 AND F.ImportoPagamento <> COALESCE((SELECT SUM(R.ImportoPagato) FROM fornitoriratepagamenti R WHERE R.IdRata = F.ID), 0)")))
+        Assert.Equal(0, Schermo.Leggi(Function() r.DataGrid1.Rows.Count))
+        Schermo.Completa(Sub() r.Command7.PerformClick())
+    End Sub
+
     ''' <summary>
     ''' Emetti Pagamenti of a batch while an earlier, presented batch keeps its row (50.00 due 30/11/2026) marked: X and Z
     ''' mark only this batch's rows, and its total, file and definitive list hold this batch's payment alone.
