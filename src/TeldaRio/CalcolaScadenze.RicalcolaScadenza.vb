@@ -396,12 +396,12 @@ primam1:
             rsScadenze1.Fields("idtransazione").Value = rrcd0.Fields("idtransazione").Value
             rsScadenze1.Fields("IDPagamento").Value = IDPagamento
             ' Each instalment gets the amount divided by I, rounded to cents, so 100 / 3 gives
-            ' 33.33. The last one takes rrcd0's amount plus the remaining residue.
+            ' 33.33. The last one takes its own share plus the remaining residue.
             rsScadenze1.Fields("ImportoPagamento").Value = Math.Round(ImportoDebito / I, 2)
             ImportoResiduo = ImportoResiduo - rsScadenze1.Fields("ImportoPagamento").Value
             If NrRate = I Then
                 rsScadenze1.Fields("ImportoPagamento").Value =
-                        rrcd0.Fields("ImportoPagamento").Value + ImportoResiduo
+                        rsScadenze1.Fields("ImportoPagamento").Value + ImportoResiduo
             End If
             ApriSql.Stringa = rsScadenze1.Fields("id").Value
             rsScadenze1.Update()

@@ -804,6 +804,21 @@ Public Class ScadenziarioTests
         Assert.Equal("2:122.00-122.00", Programma.Valore(Db, Elenco & "clientiincassi WHERE IdFornitore = 900002"))
     End Sub
 
+    ''' <summary>RiCalcola_scadenza on the supplier's invoice of 122 scheduled whole, its row current in rrcd0, with the 30/60-day terms: two instalments of 61, the last its own share plus what is left.</summary>
+    <Fact>
+    Public Sub ARecalculatedDebtsLastInstalmentIsItsOwnShare()
+        Menu()
+        Dati()
+        Dim rate As Integer = DueRate()
+        Schermo.Completa(Sub()
+                             CaricaDebitiScad(0)
+                             rrcd0.Open("SELECT * FROM fornitoripagamenti WHERE IdFornitore = 900001", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+                             RiCalcola_scadenza(900001, 122, rrcd0.Fields("IdDebito").Value, #11/10/2026#, rate)
+                             rrcd0.Close()
+                         End Sub)
+        Assert.Equal("2:61.00-61.00", Programma.Valore(Db, "SELECT CONCAT(COUNT(*), ':', CAST(MIN(ImportoPagamento) AS DECIMAL(18,2)), '-', CAST(MAX(ImportoPagamento) AS DECIMAL(18,2))) FROM fornitoripagamenti WHERE IdFornitore = 900001"))
+    End Sub
+
     ''' <summary>Prepara Pagamenti: of two instalments due on the same day, one partly paid in the ledger (100 of 122), the other unpaid (50), the proposal is what is still due of both; the bank picked shows its name.</summary>
     <Fact>
     Public Sub ThePaymentProposalCountsTheUnpaidInstalmentsOfADayWithAPayment()
