@@ -20,8 +20,9 @@ Partial Module CalcolaScadenze
     Private rrcdScadenza As Recordset = New ADODB.Recordset
     Private NumeroRate As Double
     ''' <summary>
-    ''' Maps a contact to its due-date table. Anagrafica types 1, 6, 8, 11, 12, 17, 18 and 20 go to
-    ''' clienticrediti. Every other type, and a missing contact, keeps the default fornitoridebiti.
+    ''' Maps a contact to its due-date table. Anagrafica types 1, 6, 8, 9, 11, 12, 13, 17, 18 and 20
+    ''' go to clienticrediti, as ApriClienti takes them. Every other type, and a missing contact,
+    ''' keeps the default fornitoridebiti.
     ''' The empty Case lines fall through to that default.
     ''' </summary>
     Function F_TabellaDebito(ByRef C_Contatto) As String
@@ -40,12 +41,14 @@ Partial Module CalcolaScadenze
             Case 8
                 F_TabellaDebito = "clienticrediti"
             Case 9
+                F_TabellaDebito = "clienticrediti"
             Case 10
             Case 11
                 F_TabellaDebito = "clienticrediti"
             Case 12
                 F_TabellaDebito = "clienticrediti"
             Case 13
+                F_TabellaDebito = "clienticrediti"
             Case 14
             Case 15
             Case 16
@@ -80,12 +83,14 @@ Partial Module CalcolaScadenze
             Case 8
                 F_TabellaPagamento = "ClientiIncassi"
             Case 9
+                F_TabellaPagamento = "ClientiIncassi"
             Case 10
             Case 11
                 F_TabellaPagamento = "ClientiIncassi"
             Case 12
                 F_TabellaPagamento = "ClientiIncassi"
             Case 13
+                F_TabellaPagamento = "ClientiIncassi"
             Case 14
             Case 15
             Case 16

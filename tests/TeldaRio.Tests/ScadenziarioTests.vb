@@ -819,6 +819,22 @@ Public Class ScadenziarioTests
         Assert.Equal("2:61.00-61.00", Programma.Valore(Db, "SELECT CONCAT(COUNT(*), ':', CAST(MIN(ImportoPagamento) AS DECIMAL(18,2)), '-', CAST(MAX(ImportoPagamento) AS DECIMAL(18,2))) FROM fornitoripagamenti WHERE IdFornitore = 900001"))
     End Sub
 
+    ''' <summary>The customer's invoice V12 of 244 scheduled on posting (AggiornaScadenziari) with the customer of anagrafica type 9, then 13: ImportoDebitiPagati finds its instalments among the customers', where the posting wrote them.</summary>
+    <Fact>
+    Public Sub TheInstalmentsOfACustomerOfType9Or13AreFoundWhereThePostingWroteThem()
+        Menu()
+        For Each tipo As Integer In {9, 13}
+            DatiClienti()
+            Programma.Valore(Db, "UPDATE contatti SET IdTipoAnagrafica = " & tipo & " WHERE IdContatto = 900002")
+            Dim importo As Decimal
+            Schermo.Completa(Sub()
+                                 AggiornaScadenziari(9002, 1, False)
+                                 importo = ImportoDebitiPagati(900002, 900002)
+                             End Sub)
+            Assert.Equal(244D, importo)
+        Next
+    End Sub
+
     ''' <summary>Prepara Pagamenti: of two instalments due on the same day, one partly paid in the ledger (100 of 122), the other unpaid (50), the proposal is what is still due of both; the bank picked shows its name.</summary>
     <Fact>
     Public Sub ThePaymentProposalCountsTheUnpaidInstalmentsOfADayWithAPayment()
