@@ -20,6 +20,7 @@ Partial Module CalcolaScadenze
 
 
         Dim giorni_differenza, sommatoria_differenze As Double
+        Dim errCalcolo As Exception = Nothing
 
         cnMySQL.Open(ApriSql.ConnServer & "database=" & ApriSql.Nome_Db)
 
@@ -346,9 +347,9 @@ Partial Module CalcolaScadenze
 
                     End Select
 
-                    ' From here to the end of the sub every error is ignored and execution carries
-                    ' on with the next statement, including after a failed write.
-                    On Error Resume Next
+                    ' From here on, a failing statement ends the run through the cleanup at
+                    ' Fine_Calcolo, which raises the error to the caller.
+                    On Error GoTo Err_Salva_Preventivo
                     If IsNt(K) = True Then K = DateSerial(anno, mese, giorno_calc)
 
 
@@ -434,6 +435,7 @@ Partial Module CalcolaScadenze
         End While
 
 Fine_Calcolo:
+        On Error Resume Next
         rrcd3.Requery()
 
 
@@ -443,9 +445,12 @@ Fine_Calcolo:
 
         cnMySQL.Close()
 
+        On Error GoTo 0
+        If errCalcolo IsNot Nothing Then Throw errCalcolo
         Exit Sub
 
 Err_Salva_Preventivo:
+        errCalcolo = Err.GetException()
         Resume Fine_Calcolo
         Close_rrcd()
     End Sub

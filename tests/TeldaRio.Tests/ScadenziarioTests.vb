@@ -835,6 +835,15 @@ Public Class ScadenziarioTests
         Next
     End Sub
 
+    ''' <summary>The payments of a project line worked out on the set-up's ProgettiDettaglioAttività, which has no quantity and no description for the line: the failed write of its payment row reaches the caller, where the run passed over it and returned as if done.</summary>
+    <Fact>
+    Public Sub AProjectLinesPaymentRowThatFailsIsNotPassedOverAsDone()
+        Menu()
+        Programma.Valore(Db, "DELETE FROM BudgetPagamenti DELETE FROM ProgettiDettaglioAttività " &
+            "INSERT INTO ProgettiDettaglioAttività (IdConto, IDPagamento, StartDate, DateStart, Durata, PrezzoBudget, Tasso) VALUES (51002, 1, '20261110', '20261110', 1, 100, 1)")
+        Assert.ThrowsAny(Of Exception)(Sub() Schermo.Completa(AddressOf Calcola_AltreScadenze_ProgettiDettaglioAttività))
+    End Sub
+
     ''' <summary>Prepara Pagamenti: of two instalments due on the same day, one partly paid in the ledger (100 of 122), the other unpaid (50), the proposal is what is still due of both; the bank picked shows its name.</summary>
     <Fact>
     Public Sub ThePaymentProposalCountsTheUnpaidInstalmentsOfADayWithAPayment()
