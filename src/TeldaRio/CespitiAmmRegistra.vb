@@ -486,13 +486,14 @@ Friend Class CespitiAmmRegistra
                 Exit Sub
             End If
             '
-            On Error Resume Next
+            cn.BeginTrans()
+            On Error GoTo ErrRegistra
 
 
             C_rig = 0
             ' Each ticked row with a residual posts two journal lines, then one depreciation
-            ' record. Under On Error Resume Next a failure in one write does not stop the others
-            ' or the loop.
+            ' record. The run is one transaction: a failure in any write stops the loop at
+            ' ErrRegistra, which rolls back every row of the run and shows the error.
             Do Until C_rig = DataGrid1.Rows.Count
                 DataGrid1.Rows(C_rig).Selected = True
                 If Not IsNt(DataGrid1.Rows(C_rig).Cells("Seleziona").Value) Then
@@ -508,16 +509,22 @@ Friend Class CespitiAmmRegistra
                 '
                 C_rig += 1
             Loop
+            cn.CommitTrans()
         End If
         ' This message also shows when the user answers No. Inizio and Fine are then 0.
         MsgBox(S_InfoRegTra() & Inizio & S_InfoAnd() & Fine)
+Ricarica:
         Close_rrcd()
         ' The rebuild rereads the posted amounts and ticks every row again.
         CaricaAmmortamenti()
         Ridimensiona()
+        Exit Sub
+ErrRegistra:
+        MsgBox(Err.Description)
+        cn.RollbackTrans()
+        Resume Ricarica
     End Sub
     Private Sub Salvataggio()
-        On Error Resume Next
         Dim rr As ADODB.Recordset
         ' rr refers to the same recordset object as rrcd1. It must be closed here because
         ' Ridimensiona opens rrcd1 again for the totals.

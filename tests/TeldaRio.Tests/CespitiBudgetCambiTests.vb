@@ -362,6 +362,28 @@ Public Class CespitiBudgetCambiTests
     End Sub
 
     <Fact>
+    Public Sub ADepreciationWhosePostingFailsIsNeitherHalfPostedNorReportedAsPosted()
+        Dim menu As Avvio_1 = Azienda.Apri(Ditta)
+        PianoCespiti()
+        Dim anno As Integer = Year(Today) + 1
+        ' Next year's chart is not made yet: the asset's charge has no account for it, so its second journal line fails.
+        Programma.Valore(Db, "DELETE FROM cespiti DELETE FROM conti WHERE Anno = " & anno & " DELETE FROM partitadoppia WHERE Ref_Nr = N'Armadio Prova'")
+        Cespite(100094, "Armadio Prova", 0)
+        Dim ric As Ric_Cespiti = Ricerca(menu)
+        Schermo.Completa(Sub() ric.Command3.PerformClick())
+        Dim a As CespitiAmmRegistra = Schermo.Aperta(Of CespitiAmmRegistra)()
+        Dim m As List(Of String) = Schermo.Completa(Sub()
+                                                        Scrivi(a.DataTransazione, New Date(anno, 12, 31).ToString("dd/MM/yyyy"))
+                                                        a.Command3.PerformClick()
+                                                    End Sub, DialogResult.Yes)
+        Assert.DoesNotContain(m, Function(x) x.StartsWith(TeldaRio.S_InfoRegTra()))
+        Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM partitadoppia WHERE Ref_Nr = N'Armadio Prova'")))
+        Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM cespitiammortamenti WHERE IdCespite = 100094")))
+        Schermo.Completa(Sub() a.Close())
+        Schermo.Completa(Sub() Schermo.Aperta(Of Ric_Cespiti)().Command4.PerformClick())
+    End Sub
+
+    <Fact>
     Public Sub TheAssetsRegisterIsExportedToExcel()
         Dim menu As Avvio_1 = Azienda.Apri(Ditta)
         PianoCespiti()
