@@ -122,7 +122,8 @@ Partial Class MovimentiFiltri_Pd
         sql = sql & vbCrLf & " AND (gruppicoge.idmacro = 3 OR gruppicoge.idmacro = 5)"
 
         ' ss holds the GROUP BY list. It is built once and reused for the balance-sheet half, so
-        ' every non-aggregated column selected in either half must appear in it.
+        ' every non-aggregated column selected in both halves must appear in it; that half's own
+        ' counterparty columns are added to it there.
         Dim ss As String = ""
         Dim pos As Int16 = 0
 
@@ -192,14 +193,6 @@ Partial Class MovimentiFiltri_Pd
                 ss = ss & vbCrLf & ", P.IdValuta "
             Else
                 ss = ss & vbCrLf & " P.IdValuta "
-            End If
-        End If
-
-        If Check14.CheckState = CheckState.Checked Then
-            If Len(ss) > pos Then
-                ss = ss & vbCrLf & ", P.idcontatto "
-            Else
-                ss = ss & vbCrLf & " P.idcontatto "
             End If
         End If
 
@@ -355,10 +348,10 @@ Partial Class MovimentiFiltri_Pd
         End If
         If IsNt(ss) = False Then
             If Check14.CheckState = CheckState.Checked Then
-                ' The counterparty name is selected only in the balance-sheet half (as
-                ' Deb_Creditor), so it is added to the grouping here, after ss has already been
-                ' used for the first GROUP BY.
-                ss = "CC.nomesocietà,  " & vbCrLf & ss
+                ' The counterparty name and id are selected only in the balance-sheet half (as
+                ' Deb_Creditor and idcontatto), so they are added to the grouping here, after ss has
+                ' already been used for the first GROUP BY.
+                ss = "CC.nomesocietà, P.idcontatto, " & vbCrLf & ss
             End If
             sql = sql & vbCrLf & " GROUP BY " & vbCrLf & ss
             If Check9.CheckState = CheckState.Checked Then

@@ -131,6 +131,28 @@ Public Class ContabilitaTests
         Schermo.Completa(Sub() f.Command18.PerformClick())
     End Sub
 
+    ''' <summary>Balances from a start date after the year's first day, by counterparty (Check14): the income half shows no counterparty, so two contacts' income lines make one row.</summary>
+    <Fact>
+    Public Sub TheBalancesByCounterpartyFromADateShowAnIncomeRowOnce()
+        Dim n As Integer
+        Dim f As MovimentiFiltri_Pd = Movimenti("40", n)
+        For Each c As String In {"915101, 0, 30, 0, 30", "915102, 0, 45, 0, 45"}
+            Programma.Valore(Db, "INSERT INTO partitadoppia (NumeroTransazione, DataTransazione, DataFattura, IdSede, IdValuta, Description, IDGruppo, IdConto, IdProgetto, IDMacro, IDQuadro, IDAreaBil, IdContatto, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi) " &
+                             "SELECT NumeroTransazione, DataTransazione, DataFattura, IdSede, IdValuta, N'Vendita contatti', 129001, 0, 103, 3, 5, 2, " & c & " FROM partitadoppia WHERE NumeroTransazione = " & n & " AND IDGruppo = 50001")
+        Next
+        Dim messaggi As List(Of String) = Schermo.Completa(Sub()
+                                                                f.Check13.Checked = True
+                                                                f.Check14.Checked = True
+                                                                f.DataInizio.Text = "02/01/" & Year(Today)
+                                                                f.Command2.PerformClick()
+                                                            End Sub)
+        Dim vendite As List(Of Decimal) = Schermo.Leggi(Function() f.DataGrid2.Rows.Cast(Of DataGridViewRow)().Where(Function(r) CStr(r.Cells("BudgetItem").Value) = "07.01.0001").Select(Function(r) CDec(r.Cells("Euro").Value)).ToList())
+        Programma.Valore(Db, "DELETE FROM partitadoppia WHERE Description = N'Vendita contatti'")
+        Schermo.Completa(Sub() f.Command18.PerformClick())
+        Assert.Empty(messaggi)
+        Assert.Equal({-75D}, vendite)
+    End Sub
+
     <Fact>
     Public Sub TheErrorSearchListsAnUnbalancedEntryAndCtrlDDeletesIt()
         Dim m As Avvio_contabilita = Contabilita()
