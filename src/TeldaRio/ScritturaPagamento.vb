@@ -295,15 +295,14 @@ Module ScritturaPagamento
 
     End Function
     ''' <summary>
-    ''' Same lookup as F_MioAbi, reading ccorrente. Converting to Integer raises OverflowException
-    ''' for values above 2,147,483,647 and InvalidCastException for text that is not numeric.
-    ''' Leading zeros are dropped here as well.
+    ''' Same lookup as F_MioAbi, reading ccorrente. The account number is returned as the text
+    ''' stored, leading zeros and letters included, and is empty when nothing is found.
     ''' </summary>
-    Function F_MioCcorrente() As Integer
+    Function F_MioCcorrente() As String
 
-        Dim xmioabi As New Integer
+        Dim xmioabi As String
 
-        xmioabi = 0
+        xmioabi = ""
 
 
         If IsNt(Id_banca) = True Then
@@ -425,13 +424,13 @@ Module ScritturaPagamento
 
     End Function
     ''' <summary>
-    ''' ccorrente of the given contact, with the same Integer limits as F_MioCcorrente.
+    ''' ccorrente of the given contact, as the text stored, as F_MioCcorrente returns it.
     ''' </summary>
-    Function F_SuoCcorrente(ByRef C_Contatto As Double) As Integer
+    Function F_SuoCcorrente(ByRef C_Contatto As Double) As String
 
-        Dim xmioabi As New Integer
+        Dim xmioabi As String
 
-        xmioabi = 0
+        xmioabi = ""
 
 
         If IsNt(C_Contatto) = True Then

@@ -510,6 +510,21 @@ Public Class ContabilitaTests
                          End Sub)
     End Sub
 
+    ''' <summary>The account number of the session's bank and of a contact, as the bank file's lines take it: its leading zeros and letters kept.</summary>
+    <Fact>
+    Public Sub ABanksAccountNumberIsReadAsItIsWritten()
+        Azienda.Apri("ProvaContabilita")
+        Programma.Valore(Db, "DELETE FROM contatti WHERE IdContatto IN (915201, 915202) " &
+                         "INSERT INTO contatti (IdContatto, NomeSocietà, IdTipoAnagrafica, ccorrente) VALUES (915201, N'Banca Conto', 1, N'000012345678'), (915202, N'Banca Lettere', 1, N'CC0012345678')")
+        Dim conti As String() = Schermo.Leggi(Function()
+                                                  Id_banca = 915201
+                                                  Dim r As String() = {F_MioCcorrente(), F_SuoCcorrente(915202)}
+                                                  Id_banca = 0
+                                                  Return r
+                                              End Function)
+        Assert.Equal({"000012345678", "CC0012345678"}, conti)
+    End Sub
+
     <Fact>
     Public Sub TheEntryFormRefusesADateOfAClosedYearAndALineWithoutDescription()
         Dim m As Avvio_contabilita = Contabilita()
