@@ -282,7 +282,7 @@ errore:
 
         sql = "select "
         sql += vbCrLf & "  C.IdMacro,"
-        sql += vbCrLf & "  C.idconto, IdValuta ,idgruppi, Contoreport"
+        sql += vbCrLf & "  C.idconto, IdValuta ,C.idgruppi, Contoreport"
         sql += vbCrLf & "  from "
         sql += NomeContabilità & " " & "P "
         sql += vbCrLf & "   inner join conti C on p.idconto=c.idconto"
@@ -291,9 +291,9 @@ errore:
         ' NoHw narrows the idgruppi pattern to codes ending in 2. CaricaSalFinJournal applies the
         ' same choice, and the two must agree because the columns built here are filled there.
         If NoHw = True Then
-            sql += vbCrLf & "  and IdMacro = 1 and idgruppi like 'C.IV.%2'"
+            sql += vbCrLf & "  and C.IdMacro = 1 and C.idgruppi like 'C.IV.%2'"
         Else
-            sql += vbCrLf & "  and IdMacro = 1 and idgruppi like 'C.IV.%'"
+            sql += vbCrLf & "  and C.IdMacro = 1 and C.idgruppi like 'C.IV.%'"
         End If
         sql += vbCrLf & "  and "
         sql += vbCrLf & " (P.datatransazione  between " & StringaData(DataInizio) & "  and " & StringaData(DataFine) & ")"
@@ -301,7 +301,7 @@ errore:
         sql += vbCrLf & "  C.IdMacro,"
         sql += vbCrLf & "  C.idconto,"
         sql += vbCrLf & "  idValuta,"
-        sql += vbCrLf & "  idgruppi, Contoreport"
+        sql += vbCrLf & "  C.idgruppi, Contoreport"
         ' This order fixes the column order. Column i holds the i-th account/currency pair, sorted
         ' by ContoReport and then by currency.
         sql += vbCrLf & "  order by  Contoreport,idValuta"
@@ -396,7 +396,7 @@ L0:
         On Error GoTo L0
         sql = "select "
         sql += vbCrLf & "  C.IdMacro,"
-        sql += vbCrLf & "  C.idconto, IdValuta ,idgruppi, Contoreport"
+        sql += vbCrLf & "  C.idconto, IdValuta ,C.idgruppi, Contoreport"
         sql += vbCrLf & "  from "
         sql += NomeContabilità & " " & "P "
         sql += vbCrLf & "   inner join conti C on p.idconto=c.idconto"
@@ -429,7 +429,7 @@ L0:
         sql += vbCrLf & "  C.IdMacro,"
         sql += vbCrLf & "  C.idconto,"
         sql += vbCrLf & "  idValuta,"
-        sql += vbCrLf & "  idgruppi, Contoreport"
+        sql += vbCrLf & "  C.idgruppi, Contoreport"
         sql += vbCrLf & "  order by  Contoreport,idValuta"
         i = 0
         ReDim A_dc(0)

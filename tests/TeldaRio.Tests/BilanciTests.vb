@@ -169,6 +169,19 @@ Public Class BilanciTests
         Assert.Equal(-400D, CDec(Programma.Valore(Db, "SELECT SUM(EuroDepositi - EuroPrelievi) FROM MastriFornitoriAcces WHERE IDContatto = 7 AND Description = N'Riporto dal periodo precedente'")))
     End Sub
 
+    <Fact>
+    Public Sub TheSitesCashBalancesHaveAColumnForEachBankAccount()
+        Apri()
+        ' The bank account filed under a sub-level of the liquidity group (C.IV.1) is the first balance column of site 1.
+        Try
+            Esegui("UPDATE conti SET IdGruppi = N'C.IV.1' WHERE IdConto = 1")
+            Schermo.Completa(Sub() TeldaRio.FunzioniXlsBudget.View_StdFin(1, New Date(2026, 1, 1), New Date(2026, 12, 31), False), DialogResult.OK, 120)
+        Finally
+            Esegui("UPDATE conti SET IdGruppi = N'C.IV' WHERE IdConto = 1")
+        End Try
+        Assert.Equal(1, CInt(Programma.Valore(Db, "SELECT Col1 FROM Journal" & TeldaRio.ApriSql.NomePc & "CP")))
+    End Sub
+
     Private Shared Function ApriStampe() As Avvio_stampe
         Dim menu As Avvio_1 = Apri()
         Schermo.Completa(Sub() menu.Command13.PerformClick())
