@@ -407,11 +407,13 @@ L0:
         End If
         sql += vbCrLf & " )  "
         sql += vbCrLf & "  and not"
-        sql += vbCrLf & "  (p.idprogetto=" & C_Progetto
-        ' Both the table name and "Partitadoppia" are replaced by alias P. Replace compares
-        ' case-sensitively here, so only those exact spellings change.
-        Ac = Replace(Stringa_UnioneP, NomeContabilità, "P")
-        Ac = Replace(Ac, "Partitadoppia", "P")
+        sql += vbCrLf & "  (C.idprogetto=" & C_Progetto
+        ' The columns are the accounts that belong to no project of the journal, so this tests the
+        ' account's project, as ExpJournal2 does. Both the table name and "Partitadoppia" are
+        ' replaced by alias C. Replace compares case-sensitively here, so only those exact
+        ' spellings change.
+        Ac = Replace(Stringa_UnioneP, NomeContabilità, "C")
+        Ac = Replace(Ac, "Partitadoppia", "C")
         If S_Unione Then
             sql += vbCrLf & Ac
         End If

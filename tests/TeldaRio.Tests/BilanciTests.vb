@@ -182,6 +182,29 @@ Public Class BilanciTests
         Assert.Equal(1, CInt(Programma.Valore(Db, "SELECT Col1 FROM Journal" & TeldaRio.ApriSql.NomePc & "CP")))
     End Sub
 
+    <Fact>
+    Public Sub TheProjectJournalHasAColumnPairForEachAccountOutsideTheProject()
+        Apri()
+        ' The consulting bill booked wholly on project 102: the supplier's account, of project 101, is a column of its journal.
+        Dim celle As Object() = Nothing
+        Try
+            Esegui("UPDATE partitadoppia SET IdProgetto = 102 WHERE NumeroTransazione = 3 AND IDConto = 5")
+            Assert.Empty(Schermo.Completa(Sub()
+                                              TeldaRio.GestisciExcel.MyXl = New Microsoft.Office.Interop.Excel.Application()
+                                              TeldaRio.GestisciExcel.xlBook = TeldaRio.GestisciExcel.MyXl.Workbooks.Add()
+                                              TeldaRio.GestisciExcel.xlSheet = TeldaRio.GestisciExcel.xlBook.Worksheets(1)
+                                              TeldaRio.FunzioniXlsBudget.Exp_StdJournal(102, "EUR", New Date(2026, 1, 1), New Date(2026, 12, 31), New Date(2026, 1, 1), New Date(2026, 12, 31))
+                                              celle = {TeldaRio.GestisciExcel.MyXl.Cells(3, 10).Value, TeldaRio.GestisciExcel.MyXl.Cells(3, 11).Value, TeldaRio.GestisciExcel.MyXl.Cells(7, 11).Value}
+                                              TeldaRio.GestisciExcel.MyXl.Quit()
+                                          End Sub))
+        Finally
+            Esegui("UPDATE partitadoppia SET IdProgetto = 101 WHERE NumeroTransazione = 3 AND IDConto = 5")
+        End Try
+        ' Its Debit and Credit over the consulting line, which holds the 400 credited to the supplier.
+        Assert.Equal({"Debit", "Credit"}, celle.Take(2).Select(Function(x) CStr(x)).ToArray())
+        Assert.Equal(400D, CDec(celle(2)))
+    End Sub
+
     Private Shared Function ApriStampe() As Avvio_stampe
         Dim menu As Avvio_1 = Apri()
         Schermo.Completa(Sub() menu.Command13.PerformClick())
