@@ -641,6 +641,7 @@ Module MastriXLS
         vbCrLf & " P.DataFattura," &
         vbCrLf & " gruppicoge.idgruppi" &
         vbCrLf & ", P.idtransazione" &
+        vbCrLf & ", P.idsede" &
         vbCrLf & " FROM " &
         vbCrLf & " gruppicoge " &
         vbCrLf & " INNER JOIN " & NomeContabilità & " AS P" &
@@ -698,7 +699,6 @@ Module MastriXLS
             vbCrLf & " gruppicoge.Gruppi, " &
             vbCrLf & " gruppicoge.Sottogruppi," &
             vbCrLf & " gruppicoge.Dettagli, " &
-            StringaData(DateStart) & ", " &
             StringaData(DateStart) & ", " &
             vbCrLf & " 0 , " &
             vbCrLf & " 'Riporto dal periodo precedente'," &
@@ -770,7 +770,8 @@ Module MastriXLS
 
         End If
 
-        ' This ORDER BY applies to the whole UNION result, not only the second SELECT.
+        ' This ORDER BY applies to the whole UNION result, not only the second SELECT, so each
+        ' column it names is in the select list (idsede too, 0 on the brought-forward row).
         Ssql = Ssql + vbCrLf & " ORDER BY " &
         vbCrLf & " gruppicoge.BudgetItem," &
         vbCrLf & " P.DataTransazione, " &

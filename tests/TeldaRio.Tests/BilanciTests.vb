@@ -162,11 +162,26 @@ Public Class BilanciTests
     End Sub
 
     <Fact>
-    Public Sub TheSuppliersLedgerFromMayCarriesTheMonthsBeforeForward()
+    Public Sub TheLedgersFromMayCarryTheMonthsBeforeForward()
         Apri()
         ' From 1 May the April bill of Studio Rossi is one row carried forward from the opening of the year.
         Schermo.Esegui(Sub() TeldaRio.StampeBilanci1.CaricaFornitoriParziale(New Date(2026, 1, 1), New Date(2026, 5, 1), New Date(2026, 12, 31), 0, "", ""))
         Assert.Equal(-400D, CDec(Programma.Valore(Db, "SELECT SUM(EuroDepositi - EuroPrelievi) FROM MastriFornitoriAcces WHERE IDContatto = 7 AND Description = N'Riporto dal periodo precedente'")))
+        ' The accounts' ledger from 1 May: the bank's 1000 in and 150 out carried forward as one row.
+        Dim riporti As New List(Of Decimal)
+        Assert.Empty(Schermo.Completa(Sub()
+                                          Dim inizio As Date = New Date(2026, 1, 1), dal As Date = New Date(2026, 5, 1), al As Date = New Date(2026, 12, 31)
+                                          TeldaRio.MastriXLS.Elabora_Mastri(inizio, dal, al, False)
+                                          If TeldaRio.VariabiliComuni.ErrOpen Then Return
+                                          With TeldaRio.ModuliUniversali.rrcd1
+                                              Do Until .EOF
+                                                  If CStr(.Fields("Description").Value) = "Riporto dal periodo precedente" Then riporti.Add(CDec(.Fields("EuroDepositi").Value) - CDec(.Fields("EuroPrelievi").Value))
+                                                  .MoveNext()
+                                              Loop
+                                              .Close()
+                                          End With
+                                      End Sub))
+        Assert.Contains(850D, riporti)
     End Sub
 
     <Fact>
