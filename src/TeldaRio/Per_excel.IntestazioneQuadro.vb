@@ -6,7 +6,10 @@ Partial Module Per_excel
     Private Sub IntestazioneQuadro(ByRef DataInizio As Date, ByRef DataFine As Date)
 
         Dim Fc
+        Dim RigaFineMastro As Long
 
+        ' The held ledger ends on the last row written before any total below.
+        RigaFineMastro = Riga
         If IsNothing.IsNt(NomeTabExc) = True Then
             NomeTabExc = "Sheet1"
         End If
@@ -48,6 +51,16 @@ Partial Module Per_excel
                 Fc.ColorIndex = 36
                 Fc = Nothing
             Next N
+            ' The held ledger's total, as PiedeAllegatoBilancio writes it for the last ledger.
+            Stringa = "=sum(C" & RigaInizioMastro & ":C" & RigaFineMastro & ")"
+            MyXl.Application.Cells(Riga, 3).Value = Stringa
+            Stringa = "=sum(D" & RigaInizioMastro & ":D" & RigaFineMastro & ")"
+            MyXl.Application.Cells(Riga, 4).Value = Stringa
+            Stringa = "=sum(E" & RigaInizioMastro & ":E" & RigaFineMastro & ")"
+            MyXl.Application.Cells(Riga, 5).Value = Stringa
+            Stringa = "=sum(F" & RigaInizioMastro & ":F" & RigaFineMastro & ")"
+            MyXl.Application.Cells(Riga, 6).Value = Stringa
+            MyXl.Application.Cells(Riga, 2).Value = "Totale  " & memoryMastro
 
         End If
         If IsNothing.IsNt(memoryQuadro) = False Then

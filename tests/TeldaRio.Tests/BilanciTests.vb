@@ -578,6 +578,31 @@ Public Class BilanciTests
     End Sub
 
     <Fact>
+    Public Sub TheBalanceAnnexTotalsTheLastLedgerOfASectionBeforeTheNext()
+        Apri()
+        ' The bank's figures under assets and the supplier's under liabilities: the bank's ledger has its total before the liabilities begin.
+        Const Saldi As String = "DELETE FROM TmpBilancio WHERE IdGruppo IN (51001, 103001)"
+        Dim celle As New List(Of String)
+        Try
+            Esegui(Saldi & " INSERT INTO TmpBilancio (IdGruppo, IdMacro, Apertura, MovDare, MovAvere, Saldo) VALUES (51001, 1, 0, 1000, 150, 850), (103001, 2, 0, 0, 400, -400)")
+            Assert.Empty(Schermo.Completa(Sub()
+                                              TeldaRio.GestisciExcel.MyXl = New Microsoft.Office.Interop.Excel.Application()
+                                              TeldaRio.GestisciExcel.xlBook = TeldaRio.GestisciExcel.MyXl.Workbooks.Add()
+                                              TeldaRio.GestisciExcel.xlSheet = TeldaRio.GestisciExcel.xlBook.Worksheets(1)
+                                              TeldaRio.Per_excel.Crea_Excel_AllegatiBilancio(New Date(2026, 1, 1), New Date(2026, 12, 31))
+                                              For r As Integer = 1 To 60
+                                                  celle.Add(CStr(TeldaRio.GestisciExcel.MyXl.Cells(r, 1).Value) & "|" & CStr(TeldaRio.GestisciExcel.MyXl.Cells(r, 2).Value))
+                                              Next
+                                              TeldaRio.GestisciExcel.MyXl.Quit()
+                                          End Sub))
+        Finally
+            Esegui(Saldi)
+        End Try
+        Dim totale As Integer = celle.IndexOf("|Totale  " & CStr(Programma.Valore(Db, "SELECT Gruppi FROM gruppicoge WHERE IDGruppo = 51001")))
+        Assert.InRange(totale, 0, celle.FindIndex(Function(x) x.EndsWith("|Fornitori")))
+    End Sub
+
+    <Fact>
     Public Sub EachLedgerReportRebuildsItsViewAndAsksAccessForIt()
         Dim f As PreparaMastri_Acces = ApriMastri()
         Dim casi(,) As Object = {{f.Button4, "ContiArea2018", "SELECT SUM(eurodepositi - EuroPrelievi) FROM MastriAcces WHERE idgruppo = 150001", 400},
