@@ -77,8 +77,8 @@ Partial Module Per_excel_mastri
         y_tot = 0
         h = 0
         ris_m_Annuale = New ADODB.Recordset
-        ' From here on any run-time error jumps to Prob14, which resumes at label 1000 and leaves
-        ' the sub; cells already written stay on the sheet.
+        ' From here on any run-time error jumps to Prob14, which shows it, resumes at label 1000 and
+        ' leaves the sub; cells already written stay on the sheet.
         On Error GoTo Prob14
 
 
@@ -103,7 +103,7 @@ Partial Module Per_excel_mastri
         rrcd0.Open(TblInput2, cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
 
         ' If no project matches Id_Progetto, MoveFirst raises and the error handler ends the sub
-        ' after only the header formatting.
+        ' with its message after only the header formatting.
         rrcd0.MoveFirst()
 
         NroReport = rrcd0.Fields("number").Value
@@ -355,6 +355,8 @@ Partial Module Per_excel_mastri
         Exit Sub
 
 Prob14:
+        ' The error is shown here, as the sibling budget sheets do: Resume clears it before leaving.
+        MsgBox(Err.Description)
         If rrcd0.State <> ADODB.ObjectStateEnum.adStateClosed Then rrcd0.Close()
         Resume 1000
 

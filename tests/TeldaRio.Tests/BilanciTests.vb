@@ -565,16 +565,20 @@ Public Class BilanciTests
     Public Sub TheBudgetSheetOfAProjectThatIsNotThereSaysSo()
         Apri()
         ' The budget sheet of a project that is not in the list: the lookup's error is shown, not passed over.
-        Dim messaggi As List(Of String) = Schermo.Completa(Sub()
-                                                               TeldaRio.GestisciExcel.MyXl = New Microsoft.Office.Interop.Excel.Application()
-                                                               TeldaRio.GestisciExcel.xlBook = TeldaRio.GestisciExcel.MyXl.Workbooks.Add()
-                                                               TeldaRio.ModuliUniversali.TblInput = "SELECT 1"
-                                                               TeldaRio.VariabiliComuni.Id_Progetto = 999
-                                                               TeldaRio.Per_excel_mastri.Crea_Excel_Selezione_SF("Sheet1", 0, 1, New Date(19) {})
-                                                               TeldaRio.VariabiliComuni.Id_Progetto = 0
-                                                               TeldaRio.GestisciExcel.MyXl.Quit()
-                                                           End Sub)
-        Assert.Single(messaggi)
+        ' The same for the sheet of its exchange rates.
+        For Each foglio As Action In {Sub() TeldaRio.Per_excel_mastri.Crea_Excel_Selezione_SF("Sheet1", 0, 1, New Date(19) {}),
+                                      Sub() TeldaRio.Per_excel_mastri.Crea_Excel_Selezione_Cambi("Sheet1", 0, 1, New Date(19) {})}
+            Dim messaggi As List(Of String) = Schermo.Completa(Sub()
+                                                                   TeldaRio.GestisciExcel.MyXl = New Microsoft.Office.Interop.Excel.Application()
+                                                                   TeldaRio.GestisciExcel.xlBook = TeldaRio.GestisciExcel.MyXl.Workbooks.Add()
+                                                                   TeldaRio.ModuliUniversali.TblInput = "SELECT 1"
+                                                                   TeldaRio.VariabiliComuni.Id_Progetto = 999
+                                                                   foglio()
+                                                                   TeldaRio.VariabiliComuni.Id_Progetto = 0
+                                                                   TeldaRio.GestisciExcel.MyXl.Quit()
+                                                               End Sub)
+            Assert.Single(messaggi)
+        Next
     End Sub
 
     <Fact>
