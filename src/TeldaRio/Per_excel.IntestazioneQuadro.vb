@@ -51,16 +51,20 @@ Partial Module Per_excel
                 Fc.ColorIndex = 36
                 Fc = Nothing
             Next N
-            ' The held ledger's total, as PiedeAllegatoBilancio writes it for the last ledger.
-            Stringa = "=sum(C" & RigaInizioMastro & ":C" & RigaFineMastro & ")"
-            MyXl.Application.Cells(Riga, 3).Value = Stringa
-            Stringa = "=sum(D" & RigaInizioMastro & ":D" & RigaFineMastro & ")"
-            MyXl.Application.Cells(Riga, 4).Value = Stringa
-            Stringa = "=sum(E" & RigaInizioMastro & ":E" & RigaFineMastro & ")"
-            MyXl.Application.Cells(Riga, 5).Value = Stringa
-            Stringa = "=sum(F" & RigaInizioMastro & ":F" & RigaFineMastro & ")"
-            MyXl.Application.Cells(Riga, 6).Value = Stringa
-            MyXl.Application.Cells(Riga, 2).Value = "Totale  " & memoryMastro
+            ' The held ledger's total, as PiedeAllegatoBilancio writes it for the last ledger; at
+            ' the first section (rows up to 6 hold the company details) a name held from an
+            ' earlier report has no ledger on this sheet.
+            If RigaFineMastro > 6 Then
+                Stringa = "=sum(C" & RigaInizioMastro & ":C" & RigaFineMastro & ")"
+                MyXl.Application.Cells(Riga, 3).Value = Stringa
+                Stringa = "=sum(D" & RigaInizioMastro & ":D" & RigaFineMastro & ")"
+                MyXl.Application.Cells(Riga, 4).Value = Stringa
+                Stringa = "=sum(E" & RigaInizioMastro & ":E" & RigaFineMastro & ")"
+                MyXl.Application.Cells(Riga, 5).Value = Stringa
+                Stringa = "=sum(F" & RigaInizioMastro & ":F" & RigaFineMastro & ")"
+                MyXl.Application.Cells(Riga, 6).Value = Stringa
+                MyXl.Application.Cells(Riga, 2).Value = "Totale  " & memoryMastro
+            End If
 
         End If
         If IsNothing.IsNt(memoryQuadro) = False Then
