@@ -131,10 +131,11 @@ ErrDb1:
 
 	''' <summary>
 	''' Saves, then clears the form. When an existing record was being edited, the form also closes
-	''' and Id_Progetto goes back to 0.
+	''' and Id_Progetto goes back to 0. A save that a check stopped (Errore) leaves the form as typed.
 	''' </summary>
 	Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
 		Salvataggio()
+		If Errore Then Exit Sub
 		Azzera()
         If Not IsNothing.IsNt(Id_Progetto) Then
             Id_Progetto = 0

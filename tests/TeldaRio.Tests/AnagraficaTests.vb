@@ -561,6 +561,30 @@ Public Class AnagraficaTests
         Schermo.Completa(Sub() f.Command13.PerformClick())
     End Sub
 
+    ''' <summary>An edited project saved with a date that doesn't exist: the warning is shown and the form stays open with what was typed.</summary>
+    <Fact>
+    Public Sub AProjectSavedWithAWrongDateKeepsWhatWasTyped()
+        Programma.Valore(Db, "DELETE FROM progetti WHERE id = 99905 " &
+                         "INSERT INTO progetti (id, titolobreve, Type, IdDateStart, IdDateEnd, IdDateProroga, IdAreaBil, IdSTato, Chiuso) VALUES (99905, N'Pozzi Datati', N'Progetto', '20300101', '20301231', '20301231', 1, 1, 0)")
+        Dim menu As Avvio_Anagrafica = MenuAnagrafica()
+        Schermo.Completa(Sub()
+                             Evento(menu, "OnActivated")
+                             DoppioClic(menu.DataGrid1, "ID", 99905)
+                         End Sub)
+        Dim f As Project = Schermo.Aperta(Of Project)()
+        Dim messaggi As List(Of String) = Schermo.Completa(Sub()
+                                                               f.titolobreve.Text = "Pozzi Ridatati"
+                                                               f.Iddateend.Text = "31/02/2030"
+                                                               f.Command1.PerformClick()
+                                                           End Sub)
+        Assert.Equal(TeldaRio.S_WrongDate(), Assert.Single(messaggi))
+        Assert.False(Schermo.Leggi(Function() f.IsDisposed))
+        Assert.Equal("Pozzi Ridatati", Schermo.Leggi(Function() f.titolobreve.Text))
+        Assert.Equal("Pozzi Datati", Programma.Valore(Db, "SELECT titolobreve FROM progetti WHERE id = 99905"))
+        Schermo.Completa(Sub() f.Command13.PerformClick())
+        Programma.Valore(Db, "DELETE FROM progetti WHERE id = 99905")
+    End Sub
+
     <Fact>
     Public Sub ACurrencyIsReplacedFromADateAndTheOldBalancesCarriedOver()
         Programma.Valore(Db, "DELETE FROM elencosedi WHERE IdSede = 7 INSERT INTO elencosedi (IdSede, Città, IdStato) VALUES (7, N'Sede Prova', 1) " &
