@@ -875,6 +875,7 @@ ERR_Renamed:
     End Sub
     Private Sub Salvataggio()
         On Error GoTo ERR_Renamed
+        ApriSql.Errore = False
         C_Codice = ""
         If C_Quadro <> 3 And C_Quadro <> 5 Then
             C_Codice = CaricaValore("BilancioRiclETSConn", "IdGruppi", "Id", C_IdBilEts)
@@ -955,8 +956,15 @@ ERR_Renamed:
         On Error Resume Next
         N_riga = Nothing
         Exit Sub
+' A failed read or write is shown and stops the save; Errore tells Command4 to keep the form as typed.
 ERR_Renamed:
-        Resume Next
+        MsgBox(Err.Description)
+        ApriSql.Errore = True
+        Resume Chiudi
+Chiudi:
+        On Error Resume Next
+        rrcd1.CancelUpdate()
+        Close_rrcd()
     End Sub
 
     Private Sub Visualizza()

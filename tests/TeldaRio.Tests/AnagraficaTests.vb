@@ -86,6 +86,33 @@ Public Class AnagraficaTests
         Schermo.Completa(Sub() f.Close())
     End Sub
 
+    ''' <summary>A new account whose write the server refuses: the error is shown and the form keeps what was typed, where it was cleared as if saved.</summary>
+    <Fact>
+    Public Sub AnAccountWhoseWriteIsRefusedIsShownAndKeptInTheForm()
+        Dim menu As Avvio_Anagrafica = MenuAnagrafica()
+        Programma.Valore(Db, "DELETE FROM gruppicoge WHERE dettagli = N'Clienti rifiutati'")
+        Schermo.Completa(Sub() Clicca(menu.Button4))
+        Dim f As Classificazione_coge = Schermo.Aperta(Of Classificazione_coge)()
+        Schermo.Completa(Sub()
+                             Riga(f.DataGrid1, "IDGruppo", 36001)
+                             f.Command2.PerformClick()
+                             f.Dettagli.Text = "Clienti rifiutati"
+                             f.Number1.Text = "8"
+                             Schermo.Tasto(f.Number1, ChrW(13))
+                         End Sub)
+        Programma.Valore(Db, "ALTER TABLE gruppicoge ADD CONSTRAINT CK_Rifiuto CHECK (dettagli <> N'Clienti rifiutati')")
+        Dim messaggi As List(Of String)
+        Try
+            messaggi = Schermo.Completa(Sub() f.Command4.PerformClick())
+        Finally
+            Programma.Valore(Db, "ALTER TABLE gruppicoge DROP CONSTRAINT CK_Rifiuto")
+        End Try
+        Assert.Contains("CK_Rifiuto", Assert.Single(messaggi))
+        Assert.Equal("Clienti rifiutati", Schermo.Leggi(Function() f.Dettagli.Text))
+        Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM gruppicoge WHERE dettagli = N'Clienti rifiutati'")))
+        Schermo.Completa(Sub() f.Close())
+    End Sub
+
     <Fact>
     Public Sub ASystemAccountIsMappedToALedgerAccount()
         Dim menu As Avvio_Anagrafica = MenuAnagrafica()
