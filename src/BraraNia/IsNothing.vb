@@ -21,7 +21,9 @@ Module IsNothing
         Select Case t.Name
             Case ("Empty") : Exit Function
             Case ("ComboBox")
-                sBuffer = VarToTest.ToString
+                ' The shown text is tested, as a string is below (the control's ToString is never empty).
+                sBuffer = VarToTest.Text
+                VarToTest = sBuffer
                 If sBuffer = Nothing Then
                     IsNt = True
                 End If

@@ -28,4 +28,13 @@ Public Class AvvioTests
         Schermo.Esegui(Sub() f.Close())
     End Sub
 
+    ''' <summary>IsNt of a combo box tests the text it shows, as for a text box: blank or zero is empty, a name is not.</summary>
+    <Fact>
+    Public Sub IsNtTestsTheTextOfAComboBox()
+        Dim esito = Function(testo As String) Schermo.Leggi(Function() IsNothing.IsNt(New System.Windows.Forms.ComboBox With {.Text = testo}))
+        Assert.True(esito(""))
+        Assert.True(esito("0"))
+        Assert.False(esito("Roma"))
+    End Sub
+
 End Class
