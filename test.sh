@@ -25,11 +25,12 @@ dotnet build src/TeldaRio/TeldaRio.vbproj -nologo -v q
 mkdir -p work/C:/coge/FilesETS work/C:/coge/cogedati work/output
 cp -u src/TeldaRio/FilesETS/* work/C:/coge/FilesETS/   # the report templates
 # each test class in a test host of its own, on a display of its own with a window manager
-# (forms get activated as on a desktop), in the test host's own application domain (Mono's unload
-# of a second domain that held forms can spin or crash after the last test)
+# (forms get activated as on a desktop; the tests start once it runs, as one that comes later
+# activates a menu in the middle of a test), in the test host's own application domain (Mono's
+# unload of a second domain that held forms can spin or crash after the last test)
 for t in tests/*/*.vbproj; do
   dotnet build "$t" -nologo -v q
   for c in $(grep -ho '^Public Class [A-Za-z]*Tests' "$(dirname "$t")"/*.vb | cut -d' ' -f3); do
-    xvfb-run -a -s "-screen 0 1280x1024x24" bash -c 'openbox >/dev/null 2>&1 & sleep 1; dotnet test "$0" --no-build -nologo --filter "FullyQualifiedName~.$1" -- xUnit.AppDomain=denied' "$t" "$c"
+    xvfb-run -a -s "-screen 0 1280x1024x24" bash -c 'r=$(mktemp -u); openbox --startup "touch $r" >/dev/null 2>&1 & for i in $(seq 600); do [ -e "$r" ] && break; sleep 0.1; done; rm -f "$r"; dotnet test "$0" --no-build -nologo --filter "FullyQualifiedName~.$1" -- xUnit.AppDomain=denied' "$t" "$c"
   done
 done
