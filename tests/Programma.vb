@@ -18,7 +18,8 @@ Public Module Programma
         Return cartella
     End Function
 
-    Private Prima As String() = {}
+    ''' <summary>The windows there before the program was started (the test's own among them).</summary>
+    Public Prima As String() = {}
 
     ''' <summary>Starts the program with its start command; the windows already on the display are not its own.</summary>
     Public Function Avvia(ByVal nome As String) As Process

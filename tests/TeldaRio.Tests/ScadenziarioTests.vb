@@ -11,7 +11,8 @@ Public Class ScadenziarioTests
                              If TeldaRio.My.MyProject.Forms.Avvio_Scadenziario.Visible Then TeldaRio.My.MyProject.Forms.Avvio_Scadenziario.Close()
                              m.Command16.PerformClick()
                          End Sub)
-        Return Schermo.Aperta(Of Avvio_Scadenziario)()
+        ' Once active, as the user finds it: the start menu's activation, which clears the chosen contact, has come before.
+        Return Schermo.Attiva(Schermo.Aperta(Of Avvio_Scadenziario)())
     End Function
 
     ''' <summary>

@@ -174,11 +174,12 @@ Public Class StartTests
         Return uscita.Trim()
     End Function
 
-    ''' <summary>The id of a window on screen with this exact text, within the seconds given ("" if none).</summary>
+    ''' <summary>The id of a window of the program on screen with this exact text, within the seconds given ("" if none).</summary>
     Private Function Finestra(ByVal testo As String, ByVal secondi As Integer) As String
         For n As Integer = 1 To secondi * 2
-            Dim trovate As String = Xdotool("search --onlyvisible --name ""^" & testo & "$""")
-            If trovate <> "" Then Return trovate.Split(ChrW(10))(0)
+            ' The program's: a window of the test's own, hidden before the start, may be put back on screen by a window manager that comes late to it.
+            Dim trovate As String() = Xdotool("search --onlyvisible --name ""^" & testo & "$""").Split({ChrW(10)}, StringSplitOptions.RemoveEmptyEntries).Except(Programma.Prima).ToArray()
+            If trovate.Length > 0 Then Return trovate(0)
             Threading.Thread.Sleep(500)
         Next
         Return ""
