@@ -433,11 +433,26 @@ Friend Class Login
 		End If
 		' In VB, = binds tighter than And, so this reads as e.Control And (e.KeyCode = Keys.D).
 		If e.Control And e.KeyCode = Keys.D Then
+			' As in the save, the last administrator is kept: the user is not deleted when no other
+			' administrator is left.
+			Dim CmdAdmin As New ADODB.Command
+			CmdAdmin.ActiveConnection = cn
+			CmdAdmin.CommandText = "select Administrator from AbilitazioneAccessi where administrator  = 1 and not IdNum = ?"
+			CmdAdmin.Parameters.Append(CmdAdmin.CreateParameter("IdNum", ADODB.DataTypeEnum.adDouble, ADODB.ParameterDirectionEnum.adParamInput, , Id_Utente))
+			rrcd1.Open(CmdAdmin, , CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockReadOnly)
+			If rrcd1.EOF Then
+				MsgBox("Occorre inserire almeno un amministratore di sistema! Operazione annullata")
+				Call Close_rrcd()
+				Exit Sub
+			End If
+			Call Close_rrcd()
 			If MsgBox("Vuoi cancellare " & txtNomeUtente.Text & "?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
-			' The delete runs immediately on the connection, outside rrcd1. The grid keeps the old
-			' row until ridimensiona runs again.
+			' The delete runs immediately on the connection, outside rrcd1; then, as after a save, the
+			' grid is reloaded and the form cleared, so the deleted user is no longer selected.
 			sql = "delete from AbilitazioneAccessi where IdNum=" & Id_Utente
 			cn.Execute(sql)
+			Call ridimensiona()
+			Call Azzera()
 
 		End If
 	End Sub

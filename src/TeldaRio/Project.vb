@@ -131,7 +131,7 @@ ErrDb1:
 
 	''' <summary>
 	''' Saves, then clears the form. When an existing record was being edited, the form also closes
-	''' and Id_Progetto goes back to 0. A save that a check stopped (Errore) leaves the form as typed.
+	''' and Id_Progetto goes back to 0. A save that a check or a failed write stopped (Errore) leaves the form as typed.
 	''' </summary>
 	Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
 		Salvataggio()
@@ -446,9 +446,8 @@ ErrDb1:
             rrcd1.Fields("IdDateProroga").Value = mData
         End If
 
-        ' From here on, any failing field assignment or Update is skipped without a message and
-        ' the save goes on with the next line.
-        On Error Resume Next
+        ' From here on, a failing field assignment or Update is shown and stops the save (ErrDb1).
+        On Error GoTo ErrDb1
         rrcd1.Fields("ProjectLocation").Value = ProjectLocation.Text
         rrcd1.Fields("idSede").Value = Id_sedeglobale
         rrcd1.Fields("idSTato").Value = C_Stato
@@ -470,9 +469,17 @@ ErrDb1:
         Me.Cursor = Cursors.Default
         Me.Cursor = Cursors.Default
         Exit Sub
+' A failed write is shown; Errore tells Command1 to keep the form as typed, and the edit is
+' cancelled and the recordset closed.
 ErrDb1:
         MsgBox(Err.Description)
-        Resume Next
+        Errore = True
+        Resume Chiudi
+Chiudi:
+        On Error Resume Next
+        rrcd1.CancelUpdate()
+        rrcd1.Close()
+        Me.Cursor = Cursors.Default
     End Sub
 	Private Sub Titolobreve_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles titolobreve.Enter
 		With titolobreve

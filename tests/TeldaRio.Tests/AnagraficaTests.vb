@@ -612,6 +612,34 @@ Public Class AnagraficaTests
         Programma.Valore(Db, "DELETE FROM progetti WHERE id = 99905")
     End Sub
 
+    ''' <summary>An edited project whose write the server refuses: the error is shown and the form stays open with what was typed, where it was closed as if saved.</summary>
+    <Fact>
+    Public Sub AProjectWhoseWriteIsRefusedIsShownAndKeptInTheForm()
+        Programma.Valore(Db, "DELETE FROM progetti WHERE id = 99918 " &
+                         "INSERT INTO progetti (id, titolobreve, Type, IdDateStart, IdDateEnd, IdDateProroga, IdAreaBil, IdSTato, Chiuso) VALUES (99918, N'Pozzi Rifiutati', N'Progetto', '20300101', '20301231', '20301231', 1, 1, 0)")
+        Dim menu As Avvio_Anagrafica = MenuAnagrafica()
+        Schermo.Completa(Sub()
+                             Evento(menu, "OnActivated")
+                             DoppioClic(menu.DataGrid1, "ID", 99918)
+                         End Sub)
+        Dim f As Project = Schermo.Aperta(Of Project)()
+        Programma.Valore(Db, "ALTER TABLE progetti ADD CONSTRAINT CK_Rifiuto CHECK (kindofproject <> N'Rifiutato')")
+        Dim messaggi As List(Of String)
+        Try
+            messaggi = Schermo.Completa(Sub()
+                                            f.Kindofproject.Text = "Rifiutato"
+                                            f.Command1.PerformClick()
+                                        End Sub)
+        Finally
+            Programma.Valore(Db, "ALTER TABLE progetti DROP CONSTRAINT CK_Rifiuto")
+        End Try
+        Assert.Contains("CK_Rifiuto", Assert.Single(messaggi))
+        Assert.False(Schermo.Leggi(Function() f.IsDisposed))
+        Assert.Equal("Rifiutato", Schermo.Leggi(Function() f.Kindofproject.Text))
+        Schermo.Completa(Sub() f.Command13.PerformClick())
+        Programma.Valore(Db, "DELETE FROM progetti WHERE id = 99918")
+    End Sub
+
     <Fact>
     Public Sub ACurrencyIsReplacedFromADateAndTheOldBalancesCarriedOver()
         Programma.Valore(Db, "DELETE FROM elencosedi WHERE IdSede = 7 INSERT INTO elencosedi (IdSede, Città, IdStato) VALUES (7, N'Sede Prova', 1) " &
@@ -911,6 +939,31 @@ Public Class AnagraficaTests
                                                                End Sub, DialogResult.Yes)
             Assert.Equal({"Vuoi cancellare utenteprova?"}, messaggi)
             Assert.Equal("capoprova", Programma.Valore(Db, "SELECT GROUP_CONCAT(NomeUtente) FROM AbilitazioneAccessi"))
+            Schermo.Completa(Sub() f.Close())
+        Finally
+            Programma.Valore(Db, "DELETE FROM AbilitazioneAccessi")
+        End Try
+    End Sub
+
+    ''' <summary>Ctrl+D on the only administrator is refused as the save refuses it; a user deleted leaves the grid and the form.</summary>
+    <Fact>
+    Public Sub TheOnlyAdministratorIsNotDeletedAndADeletedUserIsNoLongerShown()
+        Dim menu As Avvio_Anagrafica = MenuAnagrafica()
+        Programma.Valore(Db, "DELETE FROM AbilitazioneAccessi INSERT INTO AbilitazioneAccessi (NomeUtente, Administrator, A_Inserisci, A_Cancella, A_Iva, A_Bilancio, A_Personale, A_PFinanza, A_Synchro, A_EmettiPagamenti, A_Progetta, Disabilita) " &
+                         "VALUES (N'capoprova', 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 0), (N'utenteprova', 0, 1, 0, 0, 0, 0, 0, 0, 0, 0, 0)")
+        Try
+            Schermo.Completa(Sub() Clicca(menu.Button2))
+            Dim f As Login = Schermo.Aperta(Of Login)()
+            Dim cancella = Function(nome As String) Schermo.Completa(Sub()
+                                                                         Riga(f.DataGrid1, "NomeUtente", nome)
+                                                                         Evento(f.DataGrid1, "OnClick")
+                                                                         Evento(f.DataGrid1, "OnKeyUp", New KeyEventArgs(Keys.Control Or Keys.D))
+                                                                     End Sub, DialogResult.Yes)
+            Assert.Equal({"Occorre inserire almeno un amministratore di sistema! Operazione annullata"}, cancella("capoprova"))
+            Assert.Equal({"Vuoi cancellare utenteprova?"}, cancella("utenteprova"))
+            Assert.Equal("capoprova", Programma.Valore(Db, "SELECT GROUP_CONCAT(NomeUtente) FROM AbilitazioneAccessi"))
+            Assert.Equal("", Schermo.Leggi(Function() f.txtNomeUtente.Text))
+            Assert.DoesNotContain("utenteprova", Schermo.Leggi(Function() f.DataGrid1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells("NomeUtente").Value)).ToList()))
             Schermo.Completa(Sub() f.Close())
         Finally
             Programma.Valore(Db, "DELETE FROM AbilitazioneAccessi")
