@@ -175,9 +175,8 @@ EndProc:
             Stringa_sql = Stringa_sql & vbCrLf & " FROM partitadoppia  "
             Stringa_sql = Stringa_sql & vbCrLf & " left JOIN contatti ON partitadoppia.IDContatto = contatti.IdContatto"
 
-            ' LIKE with a trailing '%' is a prefix match, so type "A" also returns "AR" rows, and
-            ' "V" also returns "VR" and "VD".
-            Stringa_sql = Stringa_sql & vbCrLf & " where partitadoppia.TipoIva like @TipoIva + '%'"
+            ' Only rows of the chosen type: "A" lists no "AR" rows, "V" no "VR" or "VD" rows.
+            Stringa_sql = Stringa_sql & vbCrLf & " where partitadoppia.TipoIva = @TipoIva"
             Stringa_sql = Stringa_sql & vbCrLf & " and partitadoppia.Seziva = " & C_Sezionale_Iva
             Stringa_sql = Stringa_sql & vbCrLf & " and  partitadoppia.idcontatto >0 "
             Stringa_sql = Stringa_sql & vbCrLf & " and partitadoppia.datatransazione >  " & StringaData(DataDefinitiva)
@@ -346,6 +345,9 @@ errorhandler:
         Dim i As Integer
 
         On Error Resume Next
+        ' Without a current row (an empty list) nothing is picked, and the button stays as the
+        ' search left it.
+        If DataGrid1.CurrentRow Is Nothing Then Exit Sub
         i = DataGrid1.CurrentRow.Index
         ' Cells are read by the column names of the query. The checked date is the registration
         ' date (datatransazione), not DataFattura.

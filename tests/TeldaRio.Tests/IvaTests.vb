@@ -197,6 +197,28 @@ Public Class IvaTests
         End Try
     End Sub
 
+    ''' <summary>The purchases' register (A) searched in I_iva_Modifica lists no purchase reversal (AR).</summary>
+    <Fact>
+    Public Sub ThePurchasesSearchListsNoReversal()
+        Dim iva As Avvio_Iva = MenuIva()
+        Dim righe As String = " WHERE NumeroFatturaAcquisto = N'" & Fattura(iva, Nothing) & "'"
+        Programma.Valore(Db, "UPDATE partitadoppia SET TipoIva = 'AR'" & righe)
+        Dim transazione As Integer = CInt(Programma.Valore(Db, "SELECT NumeroTransazione FROM partitadoppia" & righe & " AND TraIva = 1"))
+        Try
+            Schermo.Completa(Sub() iva.Command2.PerformClick())
+            Dim m As I_iva_Modifica = Schermo.Aperta(Of I_iva_Modifica)()
+            Schermo.Completa(Sub()
+                                 m.Combo4.Focus() : m.Combo4.SelectedIndex = 0 : Schermo.Tasto(m.Combo4, ChrW(13))
+                                 Scegli(m.DCSezionale, 1D)
+                                 Schermo.Tasto(m.Numero_Ricerca, ChrW(13))
+                             End Sub)
+            Assert.False(Schermo.Leggi(Function() m.DataGrid1.Rows.Cast(Of DataGridViewRow)().Any(Function(r) CStr(r.Cells("NumeroTransazione").Value) = CStr(transazione))))
+            Schermo.Esegui(Sub() m.Close())
+        Finally
+            Programma.Valore(Db, "DELETE FROM partitadoppia" & righe)
+        End Try
+    End Sub
+
     ''' <summary>Where the Access stand-in's log ends now: the report requests written after it are read by Rapporti.</summary>
     Private Function Segno() As Long
         Dim log As String = IO.Path.Combine(Programma.Radice, "work/output/access.log")
