@@ -146,9 +146,10 @@ Friend Class I_Nota_ModificaModifica
 	End Sub
 	
 	Private Sub DataGrid1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGrid1.DoubleClick
-		' Any failing step is skipped, so without a current row the shared values keep what they
-		' held before.
+		' Any failing step is skipped; without a current row (an empty list) nothing is picked, and
+		' the button stays as the search left it.
 		On Error Resume Next
+		If DataGrid1.CurrentRow Is Nothing Then Exit Sub
 		Me.Cursor = Cursors.WaitCursor
           
   

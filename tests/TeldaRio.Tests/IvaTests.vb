@@ -170,6 +170,32 @@ Public Class IvaTests
         Schermo.Esegui(Sub() n.Close())
     End Sub
 
+    ''' <summary>A note picked in the credit notes' correction list, then a search that finds none: a double-click on the empty list leaves the correction button off.</summary>
+    <Fact>
+    Public Sub AnEmptyNotesListPicksNoNote()
+        MenuIva()
+        Programma.Valore(Db, "DELETE FROM Notaintestazione WHERE IdNota = 9701 " &
+                             "INSERT INTO Notaintestazione (IdNota, IdContatto, NumeroNota, DataNota, IdSede, NumeroTransazione) VALUES (9701, 9001, 1, '20260120', 1, 9701)")
+        Try
+            Schermo.Completa(Sub() LoadForm("i_Nota_ModificaModifica", True))
+            Dim n As I_Nota_ModificaModifica = Schermo.Aperta(Of I_Nota_ModificaModifica)()
+            Schermo.Completa(Sub()
+                                 Scrivi(n.Anno, "2026")
+                                 DoppioClic(n.DataGrid1, "idnota", 9701)
+                             End Sub)
+            Assert.True(Schermo.Leggi(Function() n.Command2.Enabled))
+            Schermo.Completa(Sub()
+                                 Scrivi(n.Numero_Ricerca, "99990")
+                                 Evento(n.DataGrid1, "OnDoubleClick")
+                             End Sub)
+            Assert.Equal(0, Schermo.Leggi(Function() n.DataGrid1.Rows.Count))
+            Assert.False(Schermo.Leggi(Function() n.Command2.Enabled))
+            Schermo.Esegui(Sub() n.Close())
+        Finally
+            Programma.Valore(Db, "DELETE FROM Notaintestazione WHERE IdNota = 9701")
+        End Try
+    End Sub
+
     ''' <summary>An English client picks the purchase reversals' register (PR) in I_iva_Modifica: its search lists the AR entry.</summary>
     <Fact>
     Public Sub AnEnglishClientFindsThePurchaseReversals()
