@@ -119,9 +119,9 @@ Partial Class I_Iva
         With rrcd0
             TblInput = "SELECT IdGruppo FROM ivaTabellaContiUtili"
 
-            ' A and AR read the VAT account group from row 1 and V, VR and VD from row 2. Any
+            ' A, AR and RA read the VAT account group from row 1 and V, VR and VD from row 2. Any
             ' other type adds no filter, so the first row returned is used.
-            If Tipoiva = "A" Or Tipoiva = "AR" Then
+            If Tipoiva = "A" Or Tipoiva = "AR" Or Tipoiva = "RA" Then
                 TblInput = TblInput & " where id = 1"
 
             End If

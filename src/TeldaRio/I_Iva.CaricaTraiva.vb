@@ -76,7 +76,7 @@ Gest_Err:
 			DCBItem.Enabled = True
 			IdContoiva = 0
 			TblInput = "SELECT  IdGruppo FROM ivaTabellaContiUtili"
-			If Tipoiva = "A" Or Tipoiva = "AR" Then TblInput = TblInput & " where id = 1"
+			If Tipoiva = "A" Or Tipoiva = "AR" Or Tipoiva = "RA" Then TblInput = TblInput & " where id = 1"
 			If Tipoiva = "V" Or Tipoiva = "VR" Or Tipoiva = "VD" Then TblInput = TblInput & " where id = 2"
 			rrcd0.Open(TblInput, cn, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
 			IdContoiva = rrcd0.Fields("idGruppo").Value

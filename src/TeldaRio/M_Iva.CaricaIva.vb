@@ -94,9 +94,8 @@ Partial Friend Class M_Iva
         IdContoiva = 0
         TblInput = "SELECT IdGruppo FROM ivaTabellaContiUtili"
 
-        ' RA matches neither test, so the query is unfiltered and the first row returned supplies
-        ' the account.
-        If C_TipoIva = "A" Or C_TipoIva = "AR" Then
+        ' A, AR and RA read row 1, V, VR and VD row 2.
+        If C_TipoIva = "A" Or C_TipoIva = "AR" Or C_TipoIva = "RA" Then
             TblInput = TblInput & " where id = 1"
         End If
 

@@ -119,9 +119,9 @@ Errore:
             IdContoiva = 0
             With rrcd0
                 TblInput = "SELECT  IdGruppo FROM ivaTabellaContiUtili"
-                ' A and AR read row 1, and V, VR and VD read row 2. Any other code leaves the
+                ' A, AR and RA read row 1, and V, VR and VD read row 2. Any other code leaves the
                 ' query unfiltered, and the first row returned is used.
-                If C_TipoIva = "A" Or C_TipoIva = "AR" Then
+                If C_TipoIva = "A" Or C_TipoIva = "AR" Or C_TipoIva = "RA" Then
                     TblInput = TblInput & " where id = 1"
                 End If
                 If C_TipoIva = "V" Or C_TipoIva = "VR" Or C_TipoIva = "VD" Then
