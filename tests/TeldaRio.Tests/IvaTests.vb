@@ -170,6 +170,32 @@ Public Class IvaTests
         Schermo.Esegui(Sub() n.Close())
     End Sub
 
+    ''' <summary>A note picked in the credit notes' correction list, then a search that finds none: a double-click on the empty list leaves the correction button off.</summary>
+    <Fact>
+    Public Sub AnEmptyNotesListPicksNoNote()
+        MenuIva()
+        Programma.Valore(Db, "DELETE FROM Notaintestazione WHERE IdNota = 9701 " &
+                             "INSERT INTO Notaintestazione (IdNota, IdContatto, NumeroNota, DataNota, IdSede, NumeroTransazione) VALUES (9701, 9001, 1, '20260120', 1, 9701)")
+        Try
+            Schermo.Completa(Sub() LoadForm("i_Nota_ModificaModifica", True))
+            Dim n As I_Nota_ModificaModifica = Schermo.Aperta(Of I_Nota_ModificaModifica)()
+            Schermo.Completa(Sub()
+                                 Scrivi(n.Anno, "2026")
+                                 DoppioClic(n.DataGrid1, "idnota", 9701)
+                             End Sub)
+            Assert.True(Schermo.Leggi(Function() n.Command2.Enabled))
+            Schermo.Completa(Sub()
+                                 Scrivi(n.Numero_Ricerca, "99990")
+                                 Evento(n.DataGrid1, "OnDoubleClick")
+                             End Sub)
+            Assert.Equal(0, Schermo.Leggi(Function() n.DataGrid1.Rows.Count))
+            Assert.False(Schermo.Leggi(Function() n.Command2.Enabled))
+            Schermo.Esegui(Sub() n.Close())
+        Finally
+            Programma.Valore(Db, "DELETE FROM Notaintestazione WHERE IdNota = 9701")
+        End Try
+    End Sub
+
     ''' <summary>An English client picks the purchase reversals' register (PR) in I_iva_Modifica: its search lists the AR entry.</summary>
     <Fact>
     Public Sub AnEnglishClientFindsThePurchaseReversals()
@@ -193,6 +219,28 @@ Public Class IvaTests
             Schermo.Esegui(Sub() m.Close())
         Finally
             Schermo.Esegui(Sub() TeldaRio.ModuleTraduzioni.Id_LinguaClient = lingua)
+            Programma.Valore(Db, "DELETE FROM partitadoppia" & righe)
+        End Try
+    End Sub
+
+    ''' <summary>The purchases' register (A) searched in I_iva_Modifica lists no purchase reversal (AR).</summary>
+    <Fact>
+    Public Sub ThePurchasesSearchListsNoReversal()
+        Dim iva As Avvio_Iva = MenuIva()
+        Dim righe As String = " WHERE NumeroFatturaAcquisto = N'" & Fattura(iva, Nothing) & "'"
+        Programma.Valore(Db, "UPDATE partitadoppia SET TipoIva = 'AR'" & righe)
+        Dim transazione As Integer = CInt(Programma.Valore(Db, "SELECT NumeroTransazione FROM partitadoppia" & righe & " AND TraIva = 1"))
+        Try
+            Schermo.Completa(Sub() iva.Command2.PerformClick())
+            Dim m As I_iva_Modifica = Schermo.Aperta(Of I_iva_Modifica)()
+            Schermo.Completa(Sub()
+                                 m.Combo4.Focus() : m.Combo4.SelectedIndex = 0 : Schermo.Tasto(m.Combo4, ChrW(13))
+                                 Scegli(m.DCSezionale, 1D)
+                                 Schermo.Tasto(m.Numero_Ricerca, ChrW(13))
+                             End Sub)
+            Assert.False(Schermo.Leggi(Function() m.DataGrid1.Rows.Cast(Of DataGridViewRow)().Any(Function(r) CStr(r.Cells("NumeroTransazione").Value) = CStr(transazione))))
+            Schermo.Esegui(Sub() m.Close())
+        Finally
             Programma.Valore(Db, "DELETE FROM partitadoppia" & righe)
         End Try
     End Sub
