@@ -868,7 +868,8 @@ NonEsiste:
         Sql = Sql + vbCrLf + " OrdineBilancio.Natura, "
         Sql = Sql + vbCrLf + " OrdineBilancio.Ordine,"
         Sql = Sql + vbCrLf + " gruppicoge.IDMacro AS IdMacro, "
-        Sql = Sql + vbCrLf + " OrdineBilancio.IDMacro, "
+        ' A view's columns need names of their own: the section's macro is not a second IDMacro.
+        Sql = Sql + vbCrLf + " OrdineBilancio.IDMacro AS IdMacroOrdine, "
         Sql = Sql + vbCrLf + " gruppicoge.BudgetItem"
         Sql = Sql + vbCrLf + " FROM         "
         Sql = Sql + vbCrLf + " PartitaDoppia  AS P"
@@ -883,8 +884,8 @@ NonEsiste:
         Sql = Sql + vbCrLf + ") AND (NOT ( P.idconto = " & Id_GruppoApertura()
         Sql = Sql + vbCrLf + ")) AND EXISTS"
         Sql = Sql + vbCrLf + "(SELECT     idgruppo"
-        Sql = Sql + vbCrLf + "  FROM          PartitaDoppia  P"
-        Sql = Sql + vbCrLf + "     WHERE      (p.IdGruppo = " & Id_GruppoApertura() & ") AND (NumeroTransazione = partitadoppia.NumeroTransazione) AND (IdSede = partitadoppia.IdSede))"
+        Sql = Sql + vbCrLf + "  FROM          PartitaDoppia  B"
+        Sql = Sql + vbCrLf + "     WHERE      (B.IdGruppo = " & Id_GruppoApertura() & ") AND (B.NumeroTransazione = P.NumeroTransazione) AND (B.IdSede = P.IdSede))"
         ' BETWEEN includes both ends, so IDMacro 2 and 3.
         Sql = Sql + vbCrLf + "  AND (gruppicoge.IDMacro BETWEEN 2 AND 3)"
         Sql = Sql + vbCrLf + " group by    "

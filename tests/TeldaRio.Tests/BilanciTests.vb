@@ -185,6 +185,22 @@ Public Class BilanciTests
     End Sub
 
     <Fact>
+    Public Sub TheOpeningsViewHoldsTheSuppliersOpeningOfTheYear()
+        Apri()
+        ' An opening entry of 1 January: the supplier's 300 against the opening balance group.
+        Const Apertura As String = "DELETE FROM partitadoppia WHERE NumeroTransazione = 9"
+        Try
+            Esegui(Apertura & " INSERT INTO partitadoppia (NumeroTransazione, IDTransazione, DataTransazione, IDConto, IDGruppo, IDMacro, IdProgetto, IDContatto, IdValuta, ImportoDepositi, ImportoPrelievi, EuroDepositi, EuroPrelievi, IDSede, IdSedeCompetenza) " &
+                   "VALUES (9, 9, '2026-01-01', 5, 103001, 2, 101, 7, 1001, 0, 300, 0, 300, 1, 1), (9, 9, '2026-01-01', 0, @p0, 0, 101, 0, 1001, 300, 0, 300, 0, 1, 1)",
+                   Programma.Valore(Db, "SELECT IdGruppo FROM TabellaContiUtili WHERE Id = 1"))
+            Schermo.Esegui(Sub() TeldaRio.StampeBilanci1.EstraiAperture(New Date(2026, 12, 31), New Date(2026, 1, 1)))
+            Assert.Equal(-300D, CDec(Programma.Valore(Db, "SELECT SUM(euro) FROM EstraiAperture WHERE idgruppo = 103001")))
+        Finally
+            Esegui(Apertura)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub TheSitesCashBalancesHaveAColumnForEachBankAccount()
         Apri()
         ' The bank account filed under a sub-level of the liquidity group (C.IV.1) is the first balance column of site 1.
