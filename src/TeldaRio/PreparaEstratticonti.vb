@@ -334,6 +334,8 @@ Friend Class PreparaEstratticonti
 			Call Formatta_data(Valore_Data, Risultato_Data)
 			DataFine.Text = Valore_Data
 		End If
+		' A text that is still no date after formatting is left as typed: the print buttons refuse it.
+		If Not IsDate(DataFine.Text) Then Exit Sub
 		' An end date before the intermediate date is rejected, and focus returns to DataFine.
 		If CDate(DataFine.Text) < CDate(DataInizio1.Text) Then
 			MsgBox(S_WrongDate, MsgBoxStyle.OkOnly)

@@ -552,6 +552,22 @@ Public Class ScadenziarioTests
     End Sub
 
     <Fact>
+    Public Sub AStatementsEndDateThatIsNoDateIsLeftWithoutAnError()
+        Dim s As Avvio_Scadenziario = Menu()
+        Schermo.Completa(Sub()
+                             s.SSTab1.SelectedIndex = 1
+                             s.Command11.PerformClick()
+                             s.SSTab1.SelectedIndex = 0
+                         End Sub)
+        Dim p As PreparaEstratticonti = Schermo.Aperta(Of PreparaEstratticonti)()
+        Assert.Empty(Schermo.Completa(Sub()
+                                          p.DataFine.Text = "fine anno"
+                                          Evento(p.DataFine, "OnLeave", EventArgs.Empty)
+                                      End Sub))
+        Schermo.Completa(Sub() p.Command3.PerformClick())
+    End Sub
+
+    <Fact>
     Public Sub EmettiPagamentiWritesTheBankFileOfABatchInANewSession()
         Dim s As Avvio_Scadenziario = Menu()
         Dati()
