@@ -3,8 +3,8 @@ Module ImportaBudget1
     Dim Rig As Short
     Dim Col As Short
     ''' <summary>
-    ''' Any runtime error resumes at the next statement, so a cell or field that fails leaves that
-    ''' value unset and the import goes on.
+    ''' Any runtime error shows its message and resumes at the next statement, so a cell or field
+    ''' that fails leaves that value unset and the import goes on.
     ''' </summary>
     Public Sub ImportaBudget(ByRef NomeFileXls As String)
         On Error GoTo L0
@@ -105,6 +105,7 @@ Module ImportaBudget1
         CloseExcel()
         Exit Sub
 L0:
+        MsgBox(Err.Description)
         Resume Next
     End Sub
 

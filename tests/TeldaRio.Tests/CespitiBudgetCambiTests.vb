@@ -201,6 +201,20 @@ Public Class CespitiBudgetCambiTests
     End Sub
 
     <Fact>
+    Public Sub ABudgetImportWhoseTableFailsToOpenSaysSo()
+        Azienda.Apri(Ditta)
+        ' A Budget sheet; the import table tempContiImportazione of this PC is not there.
+        Dim file As String = IO.Path.Combine(Programma.Radice, "work", "output", "ImportaBudgetProva.xlsx")
+        Dim x As New Microsoft.Office.Interop.Excel.Application()
+        Dim w As Object = x.Workbooks.Add()
+        w.Worksheets(1).Name = "Budget"
+        w.SaveCopyAs(file)
+        x.Quit()
+        Dim m As List(Of String) = Schermo.Completa(Sub() TeldaRio.ImportaBudget1.ImportaBudget(file))
+        Assert.Contains(m, Function(t) t.Contains("tempContiImportazione"))
+    End Sub
+
+    <Fact>
     Public Sub AConditionStateIsSavedOnceAndItsDuplicateRefused()
         Dim menu As Avvio_1 = Azienda.Apri(Ditta)
         Programma.Valore(Db, "DELETE FROM CespitiConservazione WHERE Descrizione = N'Ottimo stato'")
