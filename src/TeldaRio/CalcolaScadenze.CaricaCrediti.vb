@@ -345,6 +345,9 @@ Partial Module CalcolaScadenze
         Dim IDBanca As Long
 
         rrcd0.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        ' What is left of a receipt is written through a second recordset, so the walk goes on to
+        ' the receipts after it.
+        rsRate.Open("Select * from ClientiRateIncassi where 1 = 0", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
 
         Do While Not rrcd0.EOF
@@ -406,24 +409,29 @@ Partial Module CalcolaScadenze
                         IDBanca = rrcd0.Fields("IDBanca").Value
                         ImportoPagatoTransazioni = ImportoPagatoTransazioni - ImportoPagatoRate
                         If ImportoPagatoTransazioni = 0 Then Exit Do
+                        rrcd1.MoveNext()
+                        ' Past the last open instalment, the receipt keeps what it settled and the
+                        ' rest becomes a receipt of its own, not yet applied.
                         If rrcd1.EOF = True Then
-                            rrcd0.AddNew()
-                            rrcd0.Fields("IdDebito").Value = 0
-                            rrcd0.Fields("IdRata").Value = 0
-                            rrcd0.Fields("IdTransazione").Value = IDTransazione
-                            rrcd0.Fields("IdFornitore").Value = IDFornitore
-                            rrcd0.Fields("DataPagato").Value = DataPagato
-                            rrcd0.Fields("ImportoPagato").Value = ImportoPagatoTransazioni
-                            rrcd0.Fields("IDBanca").Value = IDBanca
+                            rrcd0.Fields("ImportoPagato").Value = rrcd0.Fields("ImportoPagato").Value - ImportoPagatoTransazioni
                             rrcd0.Update()
+                            rsRate.AddNew()
+                            rsRate.Fields("IdDebito").Value = 0
+                            rsRate.Fields("IdRata").Value = 0
+                            rsRate.Fields("IdTransazione").Value = IDTransazione
+                            rsRate.Fields("IdFornitore").Value = IDFornitore
+                            rsRate.Fields("DataPagato").Value = DataPagato
+                            rsRate.Fields("ImportoPagato").Value = ImportoPagatoTransazioni
+                            rsRate.Fields("IDBanca").Value = IDBanca
+                            rsRate.Update()
                             Exit Do
                         End If
                 End Select
-                rrcd1.MoveNext()
             Loop
             rrcd1.Close()
             rrcd0.MoveNext()
         Loop
+        rsRate.Close()
 
         rrcd0.Close()
         ' Stops normal flow from running into the error handler.

@@ -337,6 +337,9 @@ Partial Module CalcolaScadenze
 
         Dim rs2 As Recordset = rrcd0
         rs2.Open(sql, cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+        ' What is left of a payment is written through a second recordset, so the walk goes on to
+        ' the payments after it.
+        rsRate.Open("Select * from FornitoriRatePagamenti where 1 = 0", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
 
         While Not rs2.EOF
 
@@ -400,23 +403,27 @@ Partial Module CalcolaScadenze
                             GoTo uscita
                         End If
 
+                        rrcd1.MoveNext()
+                        ' Past the last open instalment, the payment keeps what it settled and the
+                        ' rest becomes a payment of its own, not yet matched.
                         If rrcd1.EOF = True Then
-                            rs2.AddNew()
-                            rs2.Fields("IdDebito").Value = 0
-                            rs2.Fields("IdRata").Value = 0
-                            rs2.Fields("IdTransazione").Value = idTransazione
-                            rs2.Fields("IdFornitore").Value = IdFornitore
-                            rs2.Fields("DataPagato").Value = DataPagato
-                            rs2.Fields("ImportoPagato").Value = ImportoPagatodas
-                            rs2.Fields("IDBanca").Value = IDbanca
+                            rs2.Fields("ImportoPagato").Value = rs2.Fields("ImportoPagato").Value - ImportoPagatodas
                             rs2.Update()
+                            rsRate.AddNew()
+                            rsRate.Fields("IdDebito").Value = 0
+                            rsRate.Fields("IdRata").Value = 0
+                            rsRate.Fields("IdTransazione").Value = idTransazione
+                            rsRate.Fields("IdFornitore").Value = IdFornitore
+                            rsRate.Fields("DataPagato").Value = DataPagato
+                            rsRate.Fields("ImportoPagato").Value = ImportoPagatodas
+                            rsRate.Fields("IDBanca").Value = IDbanca
+                            rsRate.Update()
                             GoTo uscita
 
                         End If
 
                 End Select
 
-                rrcd1.MoveNext()
             End While
 ' rrcd1 is closed on every path out of the inner loop, because it is opened again for the next
 ' payment and an ADODB recordset that is already open cannot be opened again.
@@ -424,6 +431,7 @@ uscita:
             rrcd1.Close()
             rs2.MoveNext()
         End While
+        rsRate.Close()
         rs2.Close()
         rs2 = Nothing
 

@@ -63,8 +63,7 @@ Partial Module CalcolaScadenze
         I = RataNr
         NumeroRata = NumeroRateFornitoriPagate(idDebito)
         ImportoDebito = ImportiRateFattura(idDebito)
-        ' Giorno* and mese* are module fields, so when IDDecorrenza is null they keep what the
-        ' previous call left.
+        ' Giorno* and mese* are module fields; without an IDDecorrenza they are cleared.
         If IsNothing.IsNt(rrcd7.Fields("IDDecorrenza").Value) = False Then
 
 
@@ -106,6 +105,9 @@ Partial Module CalcolaScadenze
                 Giorno3 = 0
             End If
             rsScadenze.Close()
+        Else
+            mese1 = 0 : mese2 = 0 : mese3 = 0
+            Giorno = 0 : Giorno1 = 0 : Giorno2 = 0 : Giorno3 = 0
         End If
         ' Rebuilding the date through DateSerial drops any time part of DataEmissione.
         appoggio = DateSerial(Year(DataEmissione), Month(DataEmissione), DateAndTime.Day(DataEmissione))

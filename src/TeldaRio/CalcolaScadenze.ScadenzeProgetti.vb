@@ -119,8 +119,7 @@ Partial Module CalcolaScadenze
                 If NrRate <= 0 Then NrRate = 1
                 'la rate di solito e rispetto alla data finale
                 If IsNt(rrcd2.Fields("IDDecorrenza").Value) = False Then  'ci  sono altri vincoli obbligatori, 
-                    ' When IDDecorrenza is null, these fixed days and excluded months are not
-                    ' reset and keep the values from the previous line.
+                    ' When IDDecorrenza is null, no fixed days and no excluded months apply.
                     rrcd3.Filter = "iddecorrenza = " & rrcd2.Fields("IDDecorrenza").Value
                     rrcd3.MoveFirst()
                     Giorno = rrcd3.Fields("GiornoScadenza").Value '96,97,99
@@ -130,6 +129,9 @@ Partial Module CalcolaScadenze
                     If IsNt(rrcd3.Fields("mese1").Value) = False Then mese_stop = rrcd3.Fields("mese1").Value Else mese_stop = 0
                     If IsNt(rrcd3.Fields("mese2").Value) = False Then mese_stop2 = rrcd3.Fields("mese2").Value Else mese_stop2 = 0
                     If IsNt(rrcd3.Fields("mese3").Value) = False Then mese_stop3 = rrcd3.Fields("mese3").Value Else mese_stop3 = 0
+                Else
+                    Giorno = 0 : giorno_num = 0 : giorni = 0 : giorno_num3 = 0
+                    mese_stop = 0 : mese_stop2 = 0 : mese_stop3 = 0
                 End If
                 rrcd1.Requery()
                 rrcd1.Filter = "iddebito = " & rrcd0.Fields("IdAutonumber").Value
@@ -377,8 +379,7 @@ Partial Module CalcolaScadenze
                     rrcd1.Fields("IdBanca").Value = 0
                     ' The amount is Tasso times quantitàbudget. With one of them missing the other
                     ' is used alone, and when only quantitàbudget is missing Tasso is also
-                    ' multiplied by PrezzoBudget. With both missing ImportoDebito keeps the
-                    ' previous line's amount.
+                    ' multiplied by PrezzoBudget. With both missing it is PrezzoBudget.
                     If (IsNt(rrcd0.Fields("Tasso").Value) = False) And (IsNt(rrcd0.Fields("quantitàbudget").Value) = False) Then
 
 
@@ -395,6 +396,10 @@ Partial Module CalcolaScadenze
                     If (IsNt(rrcd0.Fields("Tasso").Value) = False) And (IsNt(rrcd0.Fields("quantitàbudget").Value) = True) Then
 
                         ImportoDebito = 1 * rrcd0.Fields("Tasso").Value
+                    End If
+
+                    If (IsNt(rrcd0.Fields("Tasso").Value) = True) And (IsNt(rrcd0.Fields("quantitàbudget").Value) = True) Then
+                        ImportoDebito = 1 * rrcd0.Fields("PrezzoBudget").Value
                     End If
 
 
@@ -421,9 +426,12 @@ Partial Module CalcolaScadenze
 
             Next               'fine scrittura rateo
 
+            ' A failed requery (rrcd4 is not opened here) is passed over, as in Calcola_AltreScadenze_Da_File.
+            On Error Resume Next
             rrcd2.Requery()
             rrcd3.Requery()
             rrcd4.Requery()
+            On Error GoTo Err_Salva_Preventivo
             If giorni_differenza <> 1 Then
                 sommatoria_differenze = sommatoria_differenze + giorni_differenza
                 If sommatoria_differenze > 10000 Then sommatoria_differenze = 10000

@@ -805,6 +805,17 @@ Public Class ScadenziarioTests
         Assert.Equal("2:122.00-122.00", Programma.Valore(Db, Elenco & "clientiincassi WHERE IdFornitore = 900002"))
     End Sub
 
+    ''' <summary>The customer's collection of 300 against its one instalment of 244, loaded: the collection keeps the 244 it settled and the 56 left is a collection of its own, not yet applied.</summary>
+    <Fact>
+    Public Sub ACollectionLargerThanTheOpenInstalmentsLeavesItsRestUnapplied()
+        Menu()
+        DatiClienti(False)
+        Registra(900002, 9002, "20261110", 244, 0, "Fattura V12 Cliente Prova")
+        Registra(900003, 9003, "20261120", 0, 300, "Incasso V12 Cliente Prova")
+        Schermo.Completa(Sub() CaricaCreditiScad(900002))
+        Assert.Equal("244.00/56.00", Programma.Valore(Db, "SELECT CONCAT(CAST(SUM(CASE WHEN IdDebito <> 0 THEN ImportoPagato END) AS DECIMAL(18,2)), '/', CAST(SUM(CASE WHEN IdDebito = 0 THEN ImportoPagato END) AS DECIMAL(18,2))) FROM clientirateincassi WHERE IdFornitore = 900002"))
+    End Sub
+
     ''' <summary>RiCalcola_scadenza on the supplier's invoice of 122 scheduled whole, its row current in rrcd0, with the 30/60-day terms: two instalments of 61, the last its own share plus what is left.</summary>
     <Fact>
     Public Sub ARecalculatedDebtsLastInstalmentIsItsOwnShare()
@@ -818,6 +829,23 @@ Public Class ScadenziarioTests
                              rrcd0.Close()
                          End Sub)
         Assert.Equal("2:61.00-61.00", Programma.Valore(Db, "SELECT CONCAT(COUNT(*), ':', CAST(MIN(ImportoPagamento) AS DECIMAL(18,2)), '-', CAST(MAX(ImportoPagamento) AS DECIMAL(18,2))) FROM fornitoripagamenti WHERE IdFornitore = 900001"))
+    End Sub
+
+    ''' <summary>RiCalcola_scadenza on the month's-end terms 4, then on the 30/60-day terms with no due-date rule: the last instalment falls 60 days on, on 10/01/2027, not on the month's end of the call before.</summary>
+    <Fact>
+    Public Sub ARecalculationOnTermsWithoutADueDateRuleKeepsNoFixedDayOfTheCallBefore()
+        Menu()
+        Dati()
+        Dim rate As Integer = DueRate()
+        Programma.Valore(Db, "UPDATE CondizioniPagamento SET IDDecorrenza = NULL WHERE IdPagamento = " & rate)
+        Schermo.Completa(Sub()
+                             CaricaDebitiScad(0)
+                             rrcd0.Open("SELECT * FROM fornitoripagamenti WHERE IdFornitore = 900001", cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
+                             RiCalcola_scadenza(900001, 122, rrcd0.Fields("IdDebito").Value, #11/10/2026#, 4)
+                             RiCalcola_scadenza(900001, 122, rrcd0.Fields("IdDebito").Value, #11/10/2026#, rate)
+                             rrcd0.Close()
+                         End Sub)
+        Assert.Equal(#1/10/2027#, CDate(Programma.Valore(Db, "SELECT MAX(DataPagamento) FROM fornitoripagamenti WHERE IdFornitore = 900001")))
     End Sub
 
     ''' <summary>The customer's invoice V12 of 244 scheduled on posting (AggiornaScadenziari) with the customer of anagrafica type 9, then 13: ImportoDebitiPagati finds its instalments among the customers', where the posting wrote them.</summary>
@@ -843,6 +871,22 @@ Public Class ScadenziarioTests
         Programma.Valore(Db, "DELETE FROM BudgetPagamenti DELETE FROM ProgettiDettaglioAttività " &
             "INSERT INTO ProgettiDettaglioAttività (IdConto, IDPagamento, StartDate, DateStart, Durata, PrezzoBudget, Tasso) VALUES (51002, 1, '20261110', '20261110', 1, 100, 1)")
         Assert.ThrowsAny(Of Exception)(Sub() Schermo.Completa(AddressOf Calcola_AltreScadenze_ProgettiDettaglioAttività))
+    End Sub
+
+    ''' <summary>Two project lines worked out with the quantity and description columns the routine reads: the second, with no rate and no quantity, is scheduled for its budget price of 30, not for the 100 (2 x 50) of the line before.</summary>
+    <Fact>
+    Public Sub AProjectLineWithNoRateAndNoQuantityIsScheduledForItsOwnPrice()
+        Menu()
+        Programma.Valore(Db, "DELETE FROM BudgetPagamenti DELETE FROM ProgettiDettaglioAttività " &
+            "ALTER TABLE ProgettiDettaglioAttività ADD quantitàbudget decimal(18,2) NULL ALTER TABLE ProgettiDettaglioAttività ADD DescrizioneAttività nvarchar(255) NULL")
+        Try
+            Programma.Valore(Db, "INSERT INTO ProgettiDettaglioAttività (IdConto, IDPagamento, StartDate, DateStart, Durata, PrezzoBudget, Tasso, quantitàbudget, DescrizioneAttività) VALUES " &
+                "(51002, 1, '20261110', '20261110', 1, 0, 2, 50, N'Prima'), (51002, 1, '20261110', '20261110', 1, 30, NULL, NULL, N'Seconda')")
+            Schermo.Completa(AddressOf Calcola_AltreScadenze_ProgettiDettaglioAttività)
+            Assert.Equal(30D, CDec(Programma.Valore(Db, "SELECT ImportoPagamento FROM BudgetPagamenti WHERE Note = N'Scadenza Seconda'")))
+        Finally
+            Programma.Valore(Db, "ALTER TABLE ProgettiDettaglioAttività DROP COLUMN quantitàbudget ALTER TABLE ProgettiDettaglioAttività DROP COLUMN DescrizioneAttività")
+        End Try
     End Sub
 
     ''' <summary>Prepara Pagamenti: of two instalments due on the same day, one partly paid in the ledger (100 of 122), the other unpaid (50), the proposal is what is still due of both; the bank picked shows its name.</summary>
