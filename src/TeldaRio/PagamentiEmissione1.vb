@@ -74,7 +74,7 @@ Partial Friend Class PagamentiEmissione1
 		' Aggiungo i record nella $pagamenti
 		Dim rs As ADODB.Recordset = rrcd1
 		rs.Open("FornitoriEmettiPagamenti", cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-		On Error GoTo ERRLAB
+		On Error GoTo ERRRIGA
 		
 		Do While rrcd0.EOF = False
 			rs.AddNew()
@@ -126,15 +126,18 @@ Partial Friend Class PagamentiEmissione1
 			PP = PP + P
 			ProgressBar1.Value = CInt(PP)
 			' Each copied row is deleted from the working table. The second pass below then sees
-			' only the rows that were not ticked.
+			' only the rows that were not ticked or not issued.
 			rrcd0.Delete(AffectEnum.adAffectCurrent)
+NonEmessa:
 			rrcd0.MoveNext()
 		Loop
+		On Error GoTo ERRLAB
 		
 		rs.Close()
 		rs = Nothing
 
-		' The rows that were not chosen are unlocked, so the next preparation lists them again.
+		' The rows that were not chosen or not issued are unlocked, so the next preparation lists
+		' them again.
 		rrcd1.Open("select * from FornitoriPreparaPagamenti" & NomePc, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 		ProgressBar1.Visible = True
 		If rrcd1.EOF = False Then
@@ -167,6 +170,12 @@ ERRLAB:
 		' After an error the message is shown and execution continues with the next statement, so
 		' the remaining steps still run.
 		Resume Next
+ERRRIGA: 
+		' A row that fails to be issued is shown and left, neither locked nor taken from the
+		' working table, so the unlocking below frees it for the next preparation.
+		MsgBox(Err.Description)
+		rs.CancelUpdate()
+		Resume NonEmessa
 	End Sub
 	''' <summary>
 	''' Advances the payment counter by one and returns the new value. A NULL counter starts at 1,
@@ -487,6 +496,7 @@ ERRLAB:
 		
 		Dim rs As ADODB.Recordset = rrcd1
 		rs.Open("FornitoriPreparaPagamenti" & NomePc, cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+		On Error GoTo ERRRIGA
 		
 		Do While rrcd0.EOF = False
 			
@@ -528,8 +538,10 @@ ERRLAB:
 			
 			ProgressBar1.Value = CInt(PP)
 
+NonCaricata:
 			rrcd0.MoveNext()
 		Loop
+		On Error GoTo ERRLAB
 		rs.Close()
 		rs = Nothing
 		
@@ -539,6 +551,11 @@ ERRLAB:
 		Exit Sub
 ERRLAB: 
 		Resume Next
+ERRRIGA: 
+		' A row that fails to enter the working table is not locked, so the next preparation
+		' lists it again.
+		rs.CancelUpdate()
+		Resume NonCaricata
 	End Sub
 	Private Sub PagamentiEmissione1_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 		On Error Resume Next

@@ -102,6 +102,28 @@ Public Class ScadenziarioTests
         Schermo.Completa(Sub() f.Command4.PerformClick())
     End Sub
 
+    ''' <summary>Emetti of a batch whose payment row the issued payments' table refuses: the error is shown and the instalment is left free for the next proposal, where it was locked and dropped as if issued.</summary>
+    <Fact>
+    Public Sub ABatchRowThatIsNotIssuedIsLeftFree()
+        Dim s As Avvio_Scadenziario = Menu()
+        Dati()
+        Schermo.Completa(Sub() s.Command9.PerformClick(), DialogResult.Yes)
+        Dim pe As PagamentiEmissione = Proposta(s)
+        Schermo.Completa(Sub() pe.Command2.PerformClick())
+        Dim p1 As PagamentiEmissione1 = Schermo.Aperta(Of PagamentiEmissione1)()
+        Schermo.Completa(Sub() Evento(p1.DataGrid1, "OnKeyUp", New KeyEventArgs(Keys.Z)))
+        Programma.Valore(Db, "ALTER TABLE FornitoriEmettiPagamenti ADD CONSTRAINT CK_Rifiuto CHECK (NumeroFattura <> N'77')")
+        Dim m As List(Of String)
+        Try
+            m = Schermo.Completa(Sub() p1.Command2.PerformClick())
+        Finally
+            Programma.Valore(Db, "ALTER TABLE FornitoriEmettiPagamenti DROP CONSTRAINT CK_Rifiuto")
+        End Try
+        Assert.Contains("CK_Rifiuto", String.Join(" | ", m))
+        Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM fornitoripagamenti WHERE IdFornitore = 900001 AND Bloccata = 1")))
+        Schermo.Completa(Sub() pe.Command4.PerformClick())
+    End Sub
+
     ''' <summary>
     ''' Blocca fatture on a contact type with no invoices: Z and X find no row, so the suppliers' invoices keep their
     ''' state (900001 blocked by Z on its row, 900003 free).
