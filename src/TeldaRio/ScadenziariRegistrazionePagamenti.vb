@@ -412,6 +412,10 @@ ErrorHandler:
         sql += vbCrLf & " contatti ON FornitoriPagamenti.IdFornitore = contatti.IdContatto"
         sql += vbCrLf & " Inner Join"
         sql += vbCrLf & " partitadoppia ON FornitoriPagamenti.idTransazione = partitadoppia.IDTransazione"
+        If Check1.CheckState = System.Windows.Forms.CheckState.Unchecked Then
+            sql += vbCrLf & " Left Join progetti ON partitadoppia.IdProgetto = progetti.ID"
+            sql += vbCrLf & " Left Join ElencoSedi AS E ON partitadoppia.IdSedeCompetenza = E.IdSede"
+        End If
         ' An instalment is open when its payments do not add up to its amount or it has no
         ' payments at all. The NOT EXISTS branch is needed because with no payments the sum is
         ' NULL and the comparison is neither true nor false. Example: 1000 with 400 paid is
@@ -533,6 +537,8 @@ ErrorHandler:
         If Check1.CheckState = System.Windows.Forms.CheckState.Unchecked Then
             sql += vbCrLf & " Inner Join"
             sql += vbCrLf & " partitadoppia ON FornitoriPagamenti.idTransazione = partitadoppia.IDTransazione"
+            sql += vbCrLf & " Left Join progetti ON partitadoppia.IdProgetto = progetti.ID"
+            sql += vbCrLf & " Left Join ElencoSedi AS E ON partitadoppia.IdSedeCompetenza = E.IdSede"
         End If
         sql += vbCrLf & " where not "
         sql += vbCrLf & " FornitoriPagamenti.seleziona = 0"
@@ -650,6 +656,10 @@ ErrorHandler:
         sql += vbCrLf & " contatti ON FornitoriPagamenti.IdFornitore = contatti.IdContatto"
         sql += vbCrLf & " Inner Join"
         sql += vbCrLf & " partitadoppia ON FornitoriPagamenti.idTransazione = partitadoppia.IDTransazione"
+        If Check1.CheckState = System.Windows.Forms.CheckState.Unchecked Then
+            sql += vbCrLf & " Left Join progetti ON partitadoppia.IdProgetto = progetti.ID"
+            sql += vbCrLf & " Left Join ElencoSedi AS E ON partitadoppia.IdSedeCompetenza = E.IdSede"
+        End If
         sql += vbCrLf & " where (not "
         sql += vbCrLf & " FornitoriPagamenti.ImportoPagamento= (select sum(ImportoPagato) as ImportoPagato from FornitoriRatePagamenti where FornitoriPagamenti.ID = FornitoriRatePagamenti.Idrata)"
         sql += vbCrLf & " or "
@@ -762,6 +772,8 @@ ErrorHandler:
         If Check1.CheckState = System.Windows.Forms.CheckState.Unchecked Then
             sql += vbCrLf & " Inner Join"
             sql += vbCrLf & " partitadoppia ON FornitoriPagamenti.idTransazione = partitadoppia.IDTransazione"
+            sql += vbCrLf & " Left Join progetti ON partitadoppia.IdProgetto = progetti.ID"
+            sql += vbCrLf & " Left Join ElencoSedi AS E ON partitadoppia.IdSedeCompetenza = E.IdSede"
         End If
         sql += vbCrLf & " where not "
         sql += vbCrLf & " FornitoriPagamenti.seleziona = 0"
@@ -857,6 +869,10 @@ ErrorHandler:
         sql += vbCrLf & " contatti ON FornitoriPagamenti.IdFornitore = contatti.IdContatto"
         sql += vbCrLf & " Inner Join"
         sql += vbCrLf & " partitadoppia ON FornitoriPagamenti.idTransazione = partitadoppia.IDTransazione"
+        If Check1.CheckState = System.Windows.Forms.CheckState.Unchecked Then
+            sql += vbCrLf & " Left Join progetti ON partitadoppia.IdProgetto = progetti.ID"
+            sql += vbCrLf & " Left Join ElencoSedi AS E ON partitadoppia.IdSedeCompetenza = E.IdSede"
+        End If
         sql += vbCrLf & " where (not "
         sql += vbCrLf & " FornitoriPagamenti.ImportoPagamento= (select sum(ImportoPagato) as ImportoPagato from FornitoriRatePagamenti where FornitoriPagamenti.ID = FornitoriRatePagamenti.Idrata)"
         sql += vbCrLf & " or "

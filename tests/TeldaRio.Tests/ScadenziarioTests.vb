@@ -954,6 +954,32 @@ Public Class ScadenziarioTests
         Schermo.Completa(Sub() r.Command7.PerformClick())
     End Sub
 
+    ''' <summary>Contabilizza Pagamenti with Group unticked: the list, which then orders by project and site, shows the instalment, and the ticked instalment is posted.</summary>
+    <Fact>
+    Public Sub AnInstalmentIsListedAndPostedWithGroupUnticked()
+        Dim s As Avvio_Scadenziario = Menu()
+        Dati()
+        Schermo.Completa(Sub() s.Command9.PerformClick(), DialogResult.Yes)
+        Schermo.Completa(Sub() s.Command10.PerformClick())
+        Dim r As ScadenziariRegistrazionePagamenti = Schermo.Aperta(Of ScadenziariRegistrazionePagamenti)()
+        Schermo.Completa(Sub() Evento(r.Check1, "OnClick", EventArgs.Empty))
+        Assert.False(Schermo.Leggi(Function() r.Check1.Checked))
+        Assert.Equal(1, Schermo.Leggi(Function() r.DataGrid1.Rows.Count))
+        Schermo.Completa(Sub()
+                             Dim c As Integer = r.DataGrid1.Columns("Seleziona").Index
+                             r.DataGrid1.CurrentCell = r.DataGrid1.Rows(0).Cells(c)
+                             Evento(r.DataGrid1, "OnCellMouseClick", New DataGridViewCellMouseEventArgs(c, 0, 1, 1, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0)))
+                             r.DCBItem.SelectedValue = 51001
+                             Evento(r.DCBItem, "OnSelectionChangeCommitted", EventArgs.Empty)
+                             r.Iddata.Text = "14/12/2026"
+                             r.Data_report.Text = "14/12/2026"
+                         End Sub)
+        Schermo.Completa(Sub() r.Command1.PerformClick())
+        Assert.Equal(122D, CDec(Programma.Valore(Db, "SELECT SUM(ImportoPagato) FROM fornitoriratepagamenti WHERE IdFornitore = 900001")))
+        Assert.Equal(0, Schermo.Leggi(Function() r.DataGrid1.Rows.Count))
+        Schermo.Completa(Sub() r.Command7.PerformClick())
+    End Sub
+
     ''' <summary>
     ''' Emetti Pagamenti of a batch while an earlier, presented batch keeps its row (50.00 due 30/11/2026) marked: X and Z
     ''' mark only this batch's rows, and its total, file and definitive list hold this batch's payment alone.
