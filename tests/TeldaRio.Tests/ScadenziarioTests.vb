@@ -102,6 +102,28 @@ Public Class ScadenziarioTests
         Schermo.Completa(Sub() f.Command4.PerformClick())
     End Sub
 
+    ''' <summary>Emetti of a batch whose payment row the issued payments' table refuses: the error is shown and the instalment is left free for the next proposal, where it was locked and dropped as if issued.</summary>
+    <Fact>
+    Public Sub ABatchRowThatIsNotIssuedIsLeftFree()
+        Dim s As Avvio_Scadenziario = Menu()
+        Dati()
+        Schermo.Completa(Sub() s.Command9.PerformClick(), DialogResult.Yes)
+        Dim pe As PagamentiEmissione = Proposta(s)
+        Schermo.Completa(Sub() pe.Command2.PerformClick())
+        Dim p1 As PagamentiEmissione1 = Schermo.Aperta(Of PagamentiEmissione1)()
+        Schermo.Completa(Sub() Evento(p1.DataGrid1, "OnKeyUp", New KeyEventArgs(Keys.Z)))
+        Programma.Valore(Db, "ALTER TABLE FornitoriEmettiPagamenti ADD CONSTRAINT CK_Rifiuto CHECK (NumeroFattura <> N'77')")
+        Dim m As List(Of String)
+        Try
+            m = Schermo.Completa(Sub() p1.Command2.PerformClick())
+        Finally
+            Programma.Valore(Db, "ALTER TABLE FornitoriEmettiPagamenti DROP CONSTRAINT CK_Rifiuto")
+        End Try
+        Assert.Contains("CK_Rifiuto", String.Join(" | ", m))
+        Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM fornitoripagamenti WHERE IdFornitore = 900001 AND Bloccata = 1")))
+        Schermo.Completa(Sub() pe.Command4.PerformClick())
+    End Sub
+
     ''' <summary>
     ''' Blocca fatture on a contact type with no invoices: Z and X find no row, so the suppliers' invoices keep their
     ''' state (900001 blocked by Z on its row, 900003 free).
@@ -988,6 +1010,32 @@ Public Class ScadenziarioTests
         Schermo.Completa(Sub() r.Command1.PerformClick())
         ' Each instalment of the supplier is covered by its payments, and the list is empty.
         Assert.Equal(0, CInt(Programma.Valore(Db, "SELECT COUNT(*) FROM fornitoripagamenti F WHERE F.IdFornitore = 900001 AND F.ImportoPagamento <> COALESCE((SELECT SUM(R.ImportoPagato) FROM fornitoriratepagamenti R WHERE R.IdRata = F.ID), 0)")))
+        Assert.Equal(0, Schermo.Leggi(Function() r.DataGrid1.Rows.Count))
+        Schermo.Completa(Sub() r.Command7.PerformClick())
+    End Sub
+
+    ''' <summary>Contabilizza Pagamenti with Group unticked: the list, which then orders by project and site, shows the instalment, and the ticked instalment is posted.</summary>
+    <Fact>
+    Public Sub AnInstalmentIsListedAndPostedWithGroupUnticked()
+        Dim s As Avvio_Scadenziario = Menu()
+        Dati()
+        Schermo.Completa(Sub() s.Command9.PerformClick(), DialogResult.Yes)
+        Schermo.Completa(Sub() s.Command10.PerformClick())
+        Dim r As ScadenziariRegistrazionePagamenti = Schermo.Aperta(Of ScadenziariRegistrazionePagamenti)()
+        Schermo.Completa(Sub() Evento(r.Check1, "OnClick", EventArgs.Empty))
+        Assert.False(Schermo.Leggi(Function() r.Check1.Checked))
+        Assert.Equal(1, Schermo.Leggi(Function() r.DataGrid1.Rows.Count))
+        Schermo.Completa(Sub()
+                             Dim c As Integer = r.DataGrid1.Columns("Seleziona").Index
+                             r.DataGrid1.CurrentCell = r.DataGrid1.Rows(0).Cells(c)
+                             Evento(r.DataGrid1, "OnCellMouseClick", New DataGridViewCellMouseEventArgs(c, 0, 1, 1, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0)))
+                             r.DCBItem.SelectedValue = 51001
+                             Evento(r.DCBItem, "OnSelectionChangeCommitted", EventArgs.Empty)
+                             r.Iddata.Text = "14/12/2026"
+                             r.Data_report.Text = "14/12/2026"
+                         End Sub)
+        Schermo.Completa(Sub() r.Command1.PerformClick())
+        Assert.Equal(122D, CDec(Programma.Valore(Db, "SELECT SUM(ImportoPagato) FROM fornitoriratepagamenti WHERE IdFornitore = 900001")))
         Assert.Equal(0, Schermo.Leggi(Function() r.DataGrid1.Rows.Count))
         Schermo.Completa(Sub() r.Command7.PerformClick())
     End Sub
