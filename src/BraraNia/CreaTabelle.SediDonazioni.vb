@@ -58,7 +58,7 @@ L0:
         Next
         Ssql = "CREATE TABLE AltriDebiti (IdDebito int NOT NULL IDENTITY(1,1), IdConto int NULL, IdSede int NULL, IdTransazione int NULL, Descrizione nvarchar (100) NULL, ImportoDebito Decimal(18,2) NULL, DataEmissione smalldatetime NULL, IdPagamento int NULL)"
         cn_Synchro.Execute(Ssql)
-        Ssql = "CREATE TABLE ProgettiDettaglioAttività (IdAutonumber int NOT NULL IDENTITY(1,1), IdConto int NULL, IDPagamento int NULL, StartDate smalldatetime NULL, DateStart smalldatetime NULL, Durata int NULL, PrezzoBudget Decimal(18,2) NULL, Tasso Decimal(18,6) NULL)"
+        Ssql = "CREATE TABLE ProgettiDettaglioAttività (IdAutonumber int NOT NULL IDENTITY(1,1), IdConto int NULL, IDPagamento int NULL, StartDate smalldatetime NULL, DateStart smalldatetime NULL, Durata int NULL, PrezzoBudget Decimal(18,2) NULL, Tasso Decimal(18,6) NULL, quantitàbudget Decimal(18,2) NULL, DescrizioneAttività nvarchar (255) NULL)"
         cn_Synchro.Execute(Ssql)
         Ssql = "CREATE TABLE ProventiForfait (IdNum int NOT NULL IDENTITY(1,1), IdProgetto int NULL, IdData smalldatetime NULL, IdConto int NULL, Importo Decimal(18,2) NULL)"
         cn_Synchro.Execute(Ssql)

@@ -902,29 +902,29 @@ Public Class ScadenziarioTests
         Next
     End Sub
 
-    ''' <summary>The payments of a project line worked out on the set-up's ProgettiDettaglioAttività, which has no quantity and no description for the line: the failed write of its payment row reaches the caller, where the run passed over it and returned as if done.</summary>
+    ''' <summary>The payments of a project line worked out while the server refuses its payment row (a CHECK constraint): the failed write reaches the caller, where the run passed over it and returned as if done.</summary>
     <Fact>
     Public Sub AProjectLinesPaymentRowThatFailsIsNotPassedOverAsDone()
         Menu()
         Programma.Valore(Db, "DELETE FROM BudgetPagamenti DELETE FROM ProgettiDettaglioAttività " &
-            "INSERT INTO ProgettiDettaglioAttività (IdConto, IDPagamento, StartDate, DateStart, Durata, PrezzoBudget, Tasso) VALUES (51002, 1, '20261110', '20261110', 1, 100, 1)")
-        Assert.ThrowsAny(Of Exception)(Sub() Schermo.Completa(AddressOf Calcola_AltreScadenze_ProgettiDettaglioAttività))
+            "INSERT INTO ProgettiDettaglioAttività (IdConto, IDPagamento, StartDate, DateStart, Durata, PrezzoBudget, Tasso, quantitàbudget, DescrizioneAttività) VALUES (51002, 1, '20261110', '20261110', 1, 100, 100, 1, N'Prima') " &
+            "ALTER TABLE BudgetPagamenti ADD CONSTRAINT CK_Rifiuto CHECK (ImportoPagamento <> 100)")
+        Try
+            Assert.ThrowsAny(Of Exception)(Sub() Schermo.Completa(AddressOf Calcola_AltreScadenze_ProgettiDettaglioAttività))
+        Finally
+            Programma.Valore(Db, "ALTER TABLE BudgetPagamenti DROP CONSTRAINT CK_Rifiuto")
+        End Try
     End Sub
 
-    ''' <summary>Two project lines worked out with the quantity and description columns the routine reads: the second, with no rate and no quantity, is scheduled for its budget price of 30, not for the 100 (2 x 50) of the line before.</summary>
+    ''' <summary>Two project lines worked out: the second, with no rate and no quantity, is scheduled for its budget price of 30, not for the 100 (2 x 50) of the line before.</summary>
     <Fact>
     Public Sub AProjectLineWithNoRateAndNoQuantityIsScheduledForItsOwnPrice()
         Menu()
         Programma.Valore(Db, "DELETE FROM BudgetPagamenti DELETE FROM ProgettiDettaglioAttività " &
-            "ALTER TABLE ProgettiDettaglioAttività ADD quantitàbudget decimal(18,2) NULL ALTER TABLE ProgettiDettaglioAttività ADD DescrizioneAttività nvarchar(255) NULL")
-        Try
-            Programma.Valore(Db, "INSERT INTO ProgettiDettaglioAttività (IdConto, IDPagamento, StartDate, DateStart, Durata, PrezzoBudget, Tasso, quantitàbudget, DescrizioneAttività) VALUES " &
-                "(51002, 1, '20261110', '20261110', 1, 0, 2, 50, N'Prima'), (51002, 1, '20261110', '20261110', 1, 30, NULL, NULL, N'Seconda')")
-            Schermo.Completa(AddressOf Calcola_AltreScadenze_ProgettiDettaglioAttività)
-            Assert.Equal(30D, CDec(Programma.Valore(Db, "SELECT ImportoPagamento FROM BudgetPagamenti WHERE Note = N'Scadenza Seconda'")))
-        Finally
-            Programma.Valore(Db, "ALTER TABLE ProgettiDettaglioAttività DROP COLUMN quantitàbudget ALTER TABLE ProgettiDettaglioAttività DROP COLUMN DescrizioneAttività")
-        End Try
+            "INSERT INTO ProgettiDettaglioAttività (IdConto, IDPagamento, StartDate, DateStart, Durata, PrezzoBudget, Tasso, quantitàbudget, DescrizioneAttività) VALUES " &
+            "(51002, 1, '20261110', '20261110', 1, 0, 2, 50, N'Prima'), (51002, 1, '20261110', '20261110', 1, 30, NULL, NULL, N'Seconda')")
+        Schermo.Completa(AddressOf Calcola_AltreScadenze_ProgettiDettaglioAttività)
+        Assert.Equal(30D, CDec(Programma.Valore(Db, "SELECT ImportoPagamento FROM BudgetPagamenti WHERE Note = N'Scadenza Seconda'")))
     End Sub
 
     ''' <summary>Prepara Pagamenti: of two instalments due on the same day, one partly paid in the ledger (100 of 122), the other unpaid (50), the proposal is what is still due of both; the bank picked shows its name.</summary>
